@@ -1,0 +1,70 @@
+Namespace FreePhotomasterPro.NET
+Partial Class Thumbnail
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuPageEdit2 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents CheckMamezu As System.Windows.Forms.CheckBox
+    Friend WithEvents ImageListOuterLine As System.Windows.Forms.ImageList
+    Friend WithEvents mnuSubAlbum25 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSubAlbum26 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSubAlbum27 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuViewChange As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPictureViewChange0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPictureViewChange1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPictureViewChange2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPictureViewChange3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPictureViewChange4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPicMove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPicMoveForward As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPicMoveBackward As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTextEdit As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuTextSetting10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTextSetting11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTextSetting13 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuComment As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTextSetting21 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTextSetting22 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTextSetting23 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTextSetting24 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTextSetting26 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuTextSetting28 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuCommentStep0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMamezu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMamezuEdit00 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRegWordChangeGroupe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuGroupe0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCommentStep1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMamezuEdit01 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem19 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMamezuEdit03 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMamezuEdit04 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem20 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuMamezuEdit06 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMamezuEdit07 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuMamezuEdit08 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuGroupe1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuGroupe2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHeaderFooter As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuHFContentsEdit0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFContentsEdit1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFContentsEdit2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFContentsEdit3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFContentsEdit4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFContentsEdit5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFContentsEdit6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem21 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHFContentsEdit8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFContentsEdit9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem22 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuHFRegWordChangeGroupe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFGroupe0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFGroupe1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuHFGroupe2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem23 As System.Windows.Forms.ToolStripSeparator
+End Class
+End Namespace

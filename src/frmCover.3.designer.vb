@@ -1,0 +1,75 @@
+Namespace FreePhotomasterPro.NET
+Partial Class frmCover
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents CoverContentsWidth As System.Windows.Forms.ComboBox
+    Public WithEvents CoverContentsUnderline As System.Windows.Forms.ComboBox
+    Public WithEvents Label37 As System.Windows.Forms.Label
+    Public WithEvents Label42 As System.Windows.Forms.Label
+    Public WithEvents Label43 As System.Windows.Forms.Label
+    Public WithEvents Label44 As System.Windows.Forms.Label
+    Public WithEvents Label45 As System.Windows.Forms.Label
+    Public WithEvents Label46 As System.Windows.Forms.Label
+    Public WithEvents Label47 As System.Windows.Forms.Label
+    Public WithEvents Label48 As System.Windows.Forms.Label
+    Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+    Friend WithEvents ComboItem9 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem8 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem7 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem6 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem5 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem4 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem3 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem2 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem1 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Friend WithEvents ComboItem0 As FreePhotomasterPro.NET.ReadOnlyComboBox
+    Public WithEvents txtContent9 As System.Windows.Forms.TextBox
+    Public WithEvents Check9 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent8 As System.Windows.Forms.TextBox
+    Public WithEvents Check8 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent7 As System.Windows.Forms.TextBox
+    Public WithEvents Check7 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent6 As System.Windows.Forms.TextBox
+    Public WithEvents Check6 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent5 As System.Windows.Forms.TextBox
+    Public WithEvents Check5 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent4 As System.Windows.Forms.TextBox
+    Public WithEvents Check4 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent3 As System.Windows.Forms.TextBox
+    Public WithEvents Check3 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent2 As System.Windows.Forms.TextBox
+    Public WithEvents Check2 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent1 As System.Windows.Forms.TextBox
+    Public WithEvents Check1 As System.Windows.Forms.CheckBox
+    Public WithEvents txtContent0 As System.Windows.Forms.TextBox
+    Public WithEvents Check0 As System.Windows.Forms.CheckBox
+    Public WithEvents btnAllDelete As System.Windows.Forms.Button
+    Public WithEvents Label16 As System.Windows.Forms.Label
+    Public WithEvents Label15 As System.Windows.Forms.Label
+    Public WithEvents Label14 As System.Windows.Forms.Label
+    Public WithEvents Label13 As System.Windows.Forms.Label
+    Public WithEvents Label12 As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents ComboTitleName As System.Windows.Forms.ComboBox
+    Public WithEvents Label38 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents ListView1 As System.Windows.Forms.ListView
+    Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Public WithEvents btnResetGroupTitleFormatSetting As System.Windows.Forms.Button
+    Public WithEvents btnRegGroupTitleFormatSetting As System.Windows.Forms.Button
+    Public WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents TabControl2 As System.Windows.Forms.TabControl
+    Friend WithEvents TabPage7 As System.Windows.Forms.TabPage
+    Public WithEvents Label49 As System.Windows.Forms.Label
+    Public WithEvents Label50 As System.Windows.Forms.Label
+End Class
+End Namespace
