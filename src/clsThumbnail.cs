@@ -7,7 +7,6 @@ using System.Runtime.InteropServices;
 using System.Runtime.CompilerServices;
 
 using Microsoft.VisualBasic;
-using Microsoft.Office.Interop.Excel;
 namespace FreePhotomasterPro.NET
 {
     public class clsThumbnail
@@ -53,7 +52,7 @@ namespace FreePhotomasterPro.NET
                 {
                     // The extension comparison uses a case-sensitive text compare, so ".heic" in
                     // lower case only matches if GetKAKUTYOSI returns it in upper case.
-                    if (Operators.CompareString(cAlbum1.GetKAKUTYOSI(filePath), ".HEIC", false) == 0 | Operators.CompareString(cAlbum1.GetKAKUTYOSI(filePath), ".HEIF", false) == 0)
+                    if (Operators.CompareString(System.IO.Path.GetExtension(filePath).ToUpper(), ".HEIC", false) == 0 | Operators.CompareString(System.IO.Path.GetExtension(filePath).ToUpper(), ".HEIF", false) == 0)
                     {
                         hbmp = 0;
                         return hbmp;
@@ -140,15 +139,22 @@ namespace FreePhotomasterPro.NET
 
             // These releases run whether or not an exception was thrown, so they must stay outside
             // the try block; each object may still be null when an earlier step failed.
-            cPrintAttr.MRComObject(ref MyShellFolder, false);
-            cPrintAttr.MRComObject(ref ppsfDeskTop, false);
-            cPrintAttr.MRComObject(ref pIExtractImage, false);
+            MRComObject(ref MyShellFolder);
+            MRComObject(ref ppsfDeskTop);
+            MRComObject(ref pIExtractImage);
 
             //Returm HBITMAP Handle
             return hbmp;
         }
 
 
+
+        // Releases a COM object and clears the reference.
+        private static void MRComObject<T>(ref T obj) where T : class
+        {
+            if (obj != null && Marshal.IsComObject(obj)) Marshal.ReleaseComObject(obj);
+            obj = null;
+        }
 
         #region ShellFolder
         public class ShellInterop
