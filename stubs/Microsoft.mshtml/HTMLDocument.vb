@@ -1,0 +1,14 @@
+' Stand-in for the HTML document interop assembly (Microsoft.mshtml.dll). Thumbnail.12.vb imports its
+' namespace mshtml but names none of its types or members; the namespace holds just the document type,
+' with no members, so that the import resolves.
+' owner: ST1 (done)
+Option Strict Off
+Option Explicit On
+
+Namespace mshtml
+
+    ''' <summary>An HTML document (no member is used by the program).</summary>
+    Public Interface HTMLDocument
+    End Interface
+
+End Namespace
