@@ -476,10 +476,6 @@ Partial Friend Class CommentInfo
         Call ResetObjectDrawMode(True)
     End Sub
 
-    Private Sub Toolbar1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ToolStrip1.MouseDown
-        PanelPenBrushVisibleFalse()
-        PanelFontColorVisibleFalse()
-    End Sub
 
     Private Sub YokoText_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles YokoText.Enter
         ' Cleared on entry so that LostFocus writes at most one undo record per editing session,

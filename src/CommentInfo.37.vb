@@ -5,7 +5,7 @@ Partial Friend Class CommentInfo
 
 
     '[2020/06/13 1861]ここから
-    Private Sub ExMamezu_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ExMamezu_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ExMamezu.MouseDown
 
 
         ' Shift holds all modifier keys read from Control.ModifierKeys when the event is handled.
@@ -248,7 +248,7 @@ Partial Friend Class CommentInfo
 
                     If mRectObject.RectHandlePos = mRectObject.EnumRectHandlePos.mm_RotateHandle Then
                         'Polygon回転の初期設定及び座標の回転
-                        SetCenterPTForRotatePolygon(0, Index)
+                        SetCenterPTForRotatePolygon(1, Index)
                         FlagRotatePolygon = True
                     End If
 
@@ -662,11 +662,11 @@ Partial Friend Class CommentInfo
     Private Sub lblNoMamezu_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblNoMamezu.Leave
         ToolTip1.SetToolTip(lblNoMamezu, String.Empty)
     End Sub
-    Private Sub ExMamezu_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ExMamezu_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExMamezu.MouseHover
 
     End Sub
 
-    Private Sub ExMamezu_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ExMamezu_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExMamezu.MouseLeave
 
         ' This clears the hint on lblNoMamezu, not on ExMamezu.
         ToolTip1.SetToolTip(lblNoMamezu, String.Empty)

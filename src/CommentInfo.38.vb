@@ -12,7 +12,7 @@ Partial Friend Class CommentInfo
     Inherits System.Windows.Forms.Form
 
 
-    Private Sub ExMamezu_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ExMamezu_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ExMamezu.MouseMove
         Dim X As Single
         Dim Y As Single
         Dim RetC As cAPIFunctions.RECTEx
@@ -177,7 +177,7 @@ Partial Friend Class CommentInfo
     End Sub
 
 
-    Private Sub ExMamezu_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub ExMamezu_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ExMamezu.MouseUp
         Dim Button As MouseButtons = e.Button
         Dim KeyCode As Keys = Windows.Forms.Control.ModifierKeys
         Dim X As Single

@@ -9,10 +9,6 @@ Partial Friend Class CommentInfo
 
     '物件及び用紙リサイズ用、縦横分割スクロールバー使用時、TRUEの時処理中
    
-    ''' <summary>
-    ''' This is the back colour of a pen-style box under the mouse.
-    ''' </summary>
-    Private Const PenMouseMoveColor As Integer = &HC0C0C0 'QBColor(7)
 
     Private Sub PenStyle_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 

@@ -4,10 +4,6 @@ Namespace FreePhotomasterPro.NET
 Partial Friend Class CommentInfo
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Nmax is used only in the shadow correction call, as two of its arguments.
-    ''' </summary>
-    Private Const Nmax As Int32 = 10
 
     '写真リセット処理の追加
     Private Sub リセットToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles リセットToolStripButton4.Click

@@ -467,13 +467,6 @@ Partial Class CommentInfo
         End If
     End Sub
 
-    ''クリックした時、開いているパネルがあれば閉じる
-    ''フォントサイズ・色パネル
-    Private Sub Split1_Panel1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Split1.MouseDown
-        ' Clicking elsewhere closes any open pen/brush or font colour panel.
-        PanelPenBrushVisibleFalse()
-        PanelFontColorVisibleFalse()
-    End Sub
 
     Private Sub ToolStrip1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ToolStrip1.MouseDown
         PanelPenBrushVisibleFalse()

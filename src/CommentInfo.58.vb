@@ -75,7 +75,7 @@ Partial Friend Class CommentInfo
 
     End Function
 
-    Public Sub mnuPicturePaste_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Public Sub mnuPicturePaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPicturePaste.Click
         PicturePaste(True)
     End Sub
 

@@ -410,7 +410,7 @@ NextObject:
         Me.カンバスサイズToolStripButton1.PerformClick()
     End Sub
 
-    Private Sub AutoLevelToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AutoLevelToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoLevelToolStripButton4.Click
 
         'プレセットをする
         Me.PreSet(False)
@@ -439,7 +439,7 @@ NextObject:
         DoAutoLevel(Me)
     End Sub
 
-    Private Sub オートシェイプの書式を初期値に戻すToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub オートシェイプの書式を初期値に戻すToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles オートシェイプの書式を初期値に戻すToolStripMenuItem.Click
         Dim tmpRet As System.Windows.Forms.DialogResult = System.Windows.Forms.MessageBox.Show("すべてのオートシェイプの書式を初期値に戻します。よろしいですか？", "フリー版フォトマスターII Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
         System.Windows.Forms.Application.DoEvents()
         ' Only No cancels. Closing the box otherwise continues.

@@ -335,7 +335,7 @@ Partial Friend Class CommentInfo
     ''' <summary>
     ''' PoleLinkPointNum is tracked separately from this array's length, as with MeasurePointF.
     ''' </summary>
-    Private PoleLinkPointF() As System.Drawing.PointF
+    Friend PoleLinkPointF() As System.Drawing.PointF
     Private FlagPoleLinkDrawMode As Boolean
     Private FlagPoleLinkPointFCompleted As Boolean
     Public PoleLinkPointNum As Integer

@@ -105,8 +105,8 @@ Partial Public Class Thumbnail
         BI.bmiHeader.biHeight = H
         BI.bmiHeader.biWidth = W
         BI.bmiHeader.biPlanes = 1
-        BI.bmiHeader.biCompression = cPublicVar.BI_RGB
-        BmpNo = cAPIFunctions.CreateDIBSection(hDC, BI, cPublicVar.DIB_RGB_COLORS, hHouRe, 0, 0)
+        BI.bmiHeader.biCompression = cAPIFunctions.BI_RGB
+        BmpNo = cAPIFunctions.CreateDIBSection(hDC, BI, cAPIFunctions.DIB_RGB_COLORS, hHouRe, 0, 0)
         ' GetHdc keeps the Graphics object locked until ReleaseHdc, so the early exit must release
         ' it first.
         If BmpNo = 0 Then
@@ -191,7 +191,7 @@ Partial Public Class Thumbnail
         DrawThumbNailSelectedLine(MemoryDC) '24-11-03
 
         Call cAPIFunctions.SetStretchBltMode(hDC, cAPIFunctions.COLORONCOLOR)
-        Anser = cAPIFunctions.BitBlt(hDC, -HScrollValue, 0, W, H, MemoryDC, 0, 0, cPublicVar.SRCCOPY)
+        Anser = cAPIFunctions.BitBlt(hDC, -HScrollValue, 0, W, H, MemoryDC, 0, 0, cAPIFunctions.SRCCOPY)
 
         ' Cleanup order: select the old bitmap back in, then delete the DC, then the bitmap; the
         ' HDC is released last.

@@ -134,7 +134,7 @@ Partial Public Class Thumbnail
 					emPictureWidth = emBitmapEx.bmWidth
 					emPictureHeight = emBitmapEx.bmHeight
 					PicRect(emLeftLineNo, emTopLineNo, emRightSideNo, emBottomLineNo, emPictureWidth, emPictureHeight, MyH, MyW)
-					emCreateBitmap = cAPIFunctions.CreateDIBSection(emCreateHDC, emBitmapInfo, cPublicVar.DIB_RGB_COLORS, BitsInfo, 0, 0)
+					emCreateBitmap = cAPIFunctions.CreateDIBSection(emCreateHDC, emBitmapInfo, cAPIFunctions.DIB_RGB_COLORS, BitsInfo, 0, 0)
 					If emCreateBitmap <> 0 Then
 						emResizeNewBitmap = cAPIFunctions.CreateCompatibleDC(emCreateHDC)
 						emResizeOldBitmap = cAPIFunctions.SelectObject(emResizeNewBitmap, emCreateBitmap)
@@ -165,14 +165,14 @@ Partial Public Class Thumbnail
 					' or not the thumbnail was created.
 					cAPIFunctions.DeleteObject(emThumbBitmap)
 				Else
-					emCreateBitmap = cAPIFunctions.CreateDIBSection(emCreateHDC, emBitmapInfo, cPublicVar.DIB_RGB_COLORS, BitsInfo, 0, 0)
+					emCreateBitmap = cAPIFunctions.CreateDIBSection(emCreateHDC, emBitmapInfo, cAPIFunctions.DIB_RGB_COLORS, BitsInfo, 0, 0)
 					If emCreateBitmap <> 0 Then
 						DrawFileIcon(cDrawPicture.mstrPath & strMsgInfo, emCreateBitmap, emCreateHDC)
 						ThumbBitmap(emDestNo) = emCreateBitmap
 					End If
 				End If
 			Else
-				emCreateBitmap = cAPIFunctions.CreateDIBSection(emCreateHDC, emBitmapInfo, cPublicVar.DIB_RGB_COLORS, BitsInfo, 0, 0)
+				emCreateBitmap = cAPIFunctions.CreateDIBSection(emCreateHDC, emBitmapInfo, cAPIFunctions.DIB_RGB_COLORS, BitsInfo, 0, 0)
 				If emCreateBitmap <> 0 Then
 					DrawFileIcon(cDrawPicture.mstrPath & strMsgInfo, emCreateBitmap, emCreateHDC)
 					ThumbBitmap(emDestNo) = emCreateBitmap

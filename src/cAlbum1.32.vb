@@ -10,7 +10,6 @@ Partial Module cAlbum1
 	
 	'UPGRADE_NOTE: m_AlbumForm は Object にアップグレードされました。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="A9E4979A-37FA-4718-9994-97DD76ED70A7"' をクリックしてください。
 	
-	Private Const WM_SETREDRAW As Integer = &HB
 
     Sub LayoutChangeForSelectedPage()
         Dim i As Integer

@@ -4,12 +4,6 @@ Imports VB = Microsoft.VisualBasic
 Namespace FreePhotomasterPro.NET
 Partial Module cAlbumObjectArray
 
-    ''' <summary>
-    ''' Clip keys are built as (PicNum - 1) * ObjectNumPerPic + j. For example, picture 3, clip 2
-    ''' gives key "2002". A picture with more than 1000 clips would produce keys that fall into the
-    ''' next picture's range.
-    ''' </summary>
-    Public Const ObjectNumPerPic As Int32 = 1000
 
     ''' <summary>
     ''' Deletes the temp-folder files behind one picture's clips. The cClipPic entries stay in

@@ -8,13 +8,6 @@ Partial Module cAlbumObjectArray
 
 	'Album object Array index=AlbumPageIndex
 
-	''' <summary>
-	''' Key stride for every m_col* collection: object i of slot N is stored under the string (N -
-	''' 1) * 1000 + i, so slot 3's second object is "2002". Each slot owns keys (N - 1) * 1000 + 1
-	''' through N * 1000. A slot with more than 1000 objects would reuse the next slot's keys.
-	''' </summary>
-	Public Const ObjectNumPerPic As Integer = _
-		1000
 
 	'----------------------------------------------------
 	Sub SubPseudMoveAlbumObjectByPic(ByVal Index As Integer, ByVal NDest As Integer, ByVal NSrc As Integer)

@@ -5,20 +5,6 @@ Imports System.IO
 Namespace FreePhotomasterPro.NET
 Partial Module cDrawPicture
 
-    ''' <summary>
-    ''' For every rotate or flip call, CheckJPEGOrientation treats a nonzero result as a new bitmap
-    ''' handle and 0 as failure. Width and height are passed ByRef, so the library may write to
-    ''' them.
-    ''' </summary>
-    Declare Function Rotate90 Lib "albumtif.dll" (ByVal hBitmap As Integer, ByRef iWidth As Integer, ByRef iHeight As Integer) As Integer
-    Declare Function Rotate180 Lib "albumtif.dll" (ByVal hBitmap As Integer, ByRef iWidth As Integer, ByRef iHeight As Integer) As Integer
-    ''' <summary>
-    ''' The Alias maps the VB name RotateAnyAngleEx to the export RotateAnyAngle. The angle is a
-    ''' Single in degrees, as in the 270 passed below.
-    ''' </summary>
-    Declare Function RotateAnyAngleEx Lib "albumtif.dll" Alias "RotateAnyAngle" (ByVal hBitmap As Integer, ByVal dAngle As Single, ByRef iWidth As Integer, ByRef iHight As Integer) As Integer
-    Declare Function FlipHorizontal Lib "albumtif.dll" (ByVal hBitmap As Integer, ByRef iWidth As Integer, ByRef iHight As Integer) As Integer
-    Declare Function FlipVertical Lib "albumtif.dll" (ByVal hBitmap As Integer, ByRef iWidth As Integer, ByRef iHight As Integer) As Integer
 
     '■引き出し線設定のデフォルト値をセットする
     Private Sub SetThumbNailLeadStringPublicVar()

@@ -17,7 +17,6 @@ Partial Module cDrawPicture
 
 #Region "カタログ情報の表示"
 
-    Public Const TVM_GETNEXTITEM As Integer = 4362
 
 #End Region 'カタログ情報の表示
 
@@ -842,11 +841,11 @@ Partial Module cDrawPicture
         End If
 
 
-        If psfCurrentFolder Is Nothing = False Then
+        If psfCurrentFolder Is Nothing = False AndAlso Marshal.IsComObject(psfCurrentFolder) Then
             Marshal.ReleaseComObject(psfCurrentFolder)
         End If
 
-        Marshal.ReleaseComObject(psfMainNamespace)
+        If Marshal.IsComObject(psfMainNamespace) Then Marshal.ReleaseComObject(psfMainNamespace)
 
         ' Every pidl from DecomposePIDL is freed here, whether or not the loop reached it.
         For Each pidlZero In ppidlArray

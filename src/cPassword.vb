@@ -59,5 +59,13 @@ Module cPassword
             Return False
         End If
     End Function
+
+    ''' <summary>
+    ''' The measurement functions count as accepted only while the measurement password is
+    ''' registered under the user's key (IsMeasurePasswordRegged).
+    ''' </summary>
+    Public Function IsMeasureAccepted() As Boolean
+        Return IsMeasurePasswordRegged()
+    End Function
 End Module
 End Namespace

@@ -456,11 +456,11 @@ Partial Public Class frmAlbumThumbnail
         Bi.bmiHeader.biHeight = -BmpH
         Bi.bmiHeader.biWidth = BmpW
         Bi.bmiHeader.biPlanes = 1
-        Bi.bmiHeader.biCompression = cPublicVar.BI_RGB
+        Bi.bmiHeader.biCompression = cAPIFunctions.BI_RGB
 
         g = picThumbNailDetail.CreateGraphics
         hDc = g.GetHdc        '一時的にhDcを割り当てる
-        hBitmap = cAPIFunctions.CreateDIBSection(hDc, Bi, cPublicVar.DIB_RGB_COLORS, lpBits, 0, 0)
+        hBitmap = cAPIFunctions.CreateDIBSection(hDc, Bi, cAPIFunctions.DIB_RGB_COLORS, lpBits, 0, 0)
         g.ReleaseHdc(hDc)
         g.Dispose()
 
@@ -729,7 +729,7 @@ Partial Public Class frmAlbumThumbnail
         If FlagHeader = True Then
             TempSelectedBrush = cAPIFunctions.CreateSolidBrush(RGB(255, 210, 166))
             OldSelectedBrush = cAPIFunctions.SelectObject(hMemDC, TempSelectedBrush)
-            NewSelectedPen = cAPIFunctions.CreatePen(cPublicVar.PS_SOLID, 1, RGB(0, 0, 0))
+            NewSelectedPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, RGB(0, 0, 0))
             OldSelectedPen = cAPIFunctions.SelectObject(hMemDC, NewSelectedPen)
             cAPIFunctions.RectangleEx(hMemDC, (KOMART + OffsetX) * cPublicVar.CMillToPixelX, KOMAYO * cPublicVar.CMillToPixelY, (KOMART + OffsetX + GroupW) * cPublicVar.CMillToPixelX, (KOMAYO + HeadH - HPV * ScaleH) * cPublicVar.CMillToPixelY)
             Dummy = cAPIFunctions.SelectObject(hMemDC, OldSelectedPen)
@@ -767,7 +767,7 @@ Partial Public Class frmAlbumThumbnail
                 ' Each brush and pen is selected out again before DeleteObject, since an object
                 ' still selected into the DC should not be deleted.
                 OldSelectedBrush = cAPIFunctions.SelectObject(hMemDC, TempSelectedBrush)
-                NewSelectedPen = cAPIFunctions.CreatePen(cPublicVar.PS_SOLID, 1, RGB(0, 0, 0))
+                NewSelectedPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, RGB(0, 0, 0))
                 OldSelectedPen = cAPIFunctions.SelectObject(hMemDC, NewSelectedPen)
                 cAPIFunctions.RectangleEx(hMemDC, StartX * cPublicVar.CMillToPixelX, StartY * cPublicVar.CMillToPixelY, (StartX + KOMARY) * cPublicVar.CMillToPixelX, (StartY + KOMATATE) * cPublicVar.CMillToPixelY)
                 Dummy = cAPIFunctions.SelectObject(hMemDC, OldSelectedPen)
@@ -779,7 +779,7 @@ Partial Public Class frmAlbumThumbnail
                     TitleT = StartY
                     TempSelectedBrush = cAPIFunctions.CreateSolidBrush(RGB(22, 142, 9))
                     OldSelectedBrush = cAPIFunctions.SelectObject(hMemDC, TempSelectedBrush)
-                    NewSelectedPen = cAPIFunctions.CreatePen(cPublicVar.PS_SOLID, 1, RGB(0, 0, 0))
+                    NewSelectedPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, RGB(0, 0, 0))
                     OldSelectedPen = cAPIFunctions.SelectObject(hMemDC, NewSelectedPen)
                     cAPIFunctions.RectangleEx(hMemDC, TitleL * cPublicVar.CMillToPixelX, TitleT * cPublicVar.CMillToPixelY, (TitleL + ComW) * cPublicVar.CMillToPixelX, (TitleT + TitleH - fontHeight * ScaleH) * cPublicVar.CMillToPixelY)
                     Dummy = cAPIFunctions.SelectObject(hMemDC, OldSelectedPen)
@@ -792,7 +792,7 @@ Partial Public Class frmAlbumThumbnail
                     CommentT = StartY + TitleH
                     TempSelectedBrush = cAPIFunctions.CreateSolidBrush(RGB(255, 255, 255)) '白
                     OldSelectedBrush = cAPIFunctions.SelectObject(hMemDC, TempSelectedBrush)
-                    NewSelectedPen = cAPIFunctions.CreatePen(cPublicVar.PS_SOLID, 1, RGB(0, 0, 0))
+                    NewSelectedPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, RGB(0, 0, 0))
                     OldSelectedPen = cAPIFunctions.SelectObject(hMemDC, NewSelectedPen)
                     ' The bottom works out to StartY + KOMATATE, so the title and comment together
                     ' match the picture height.
@@ -808,7 +808,7 @@ Partial Public Class frmAlbumThumbnail
         If FlagFooter = True Then
             TempSelectedBrush = cAPIFunctions.CreateSolidBrush(RGB(196, 255, 255))  '薄い水色
             OldSelectedBrush = cAPIFunctions.SelectObject(hMemDC, TempSelectedBrush)
-            NewSelectedPen = cAPIFunctions.CreatePen(cPublicVar.PS_SOLID, 1, RGB(0, 0, 0))
+            NewSelectedPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, RGB(0, 0, 0))
             OldSelectedPen = cAPIFunctions.SelectObject(hMemDC, NewSelectedPen)
             ' The top leaves the FPV gap above the box, and the bottom works out to PaperHi -
             ' KOMAHI.

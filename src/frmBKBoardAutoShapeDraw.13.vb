@@ -400,7 +400,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             bi.bmiHeader.biHeight = -1 * tmpHeight
             bi.bmiHeader.biWidth = tmpWidth
             bi.bmiHeader.biPlanes = 1
-            bi.bmiHeader.biCompression = cPublicVar.BI_RGB
+            bi.bmiHeader.biCompression = cAPIFunctions.BI_RGB
 
             ' 描画先指定
             Graph = Me.CreateGraphics

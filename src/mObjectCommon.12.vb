@@ -40,6 +40,78 @@ Partial Module mObjectCommon
         mm_Pole = 13
         mm_Lead = 14
         mm_AddLine = 15
+        ' Other names of the kinds above, as some callers write them.
+        YokoTextBoxType = 1
+        TateTextBoxType = 2
+        ArrowType = 3
+        EllipseType = 4
+        RectType = 5
+        LineType = 6
+        BracketsType = 7
+        CurlyBraceType = 8
+        LeftBracketType = 9
+        ClipPicType = 10
+        LineBalloonType = 11
+        PolygonType = 12
+        PoleType = 13
+        LeadType = 14
+        mc_ObjectYokoTextBox = 1
+        mc_ObjectTateTextBox = 2
+        mc_ObjectArrow = 3
+        mc_ObjectEllipse = 4
+        mc_ObjectRect = 5
+        mc_ObjectLine = 6
+        mc_ObjectBrackets = 7
+        mc_ObjectCurlyBrace = 8
+        mc_ObjectLeftBracket = 9
+        mc_ObjectClipPic = 10
+        mc_ObjectLineBalloon = 11
+        mc_ObjectPolygon = 12
+        mc_ObjectPole = 13
+        mc_ObjectLead = 14
+        mm_bracket = 7
+        mmAddLineSelect = 15
+        ' Kinds that no object of the program has; they are negative so that no selection entry
+        ' ever holds them and the highest kind stays mm_AddLine.
+        mm_Measure = -1
+        mm_RectBalloon = -2
+        mm_EllipseBalloon = -3
+        mm_YokoLine = -4
+        mm_YokoBracket = -5
+        mm_TateBracket = -6
+        mm_FreeRect = -7
+        mm_MojiTextBox = -8
+        mm_RyakuTextBox = -9
+    End Enum
+
+    ''' <summary>
+    ''' The kinds of EnumObjectSelect under the names the area selection of CommentInfo uses.
+    ''' </summary>
+    Public Enum ObjectEnum
+        mm_TextBoxH = 1
+        mm_TextBoxV = 2
+        mm_Arrow = 3
+        mm_EllipseB = 4
+        mm_RectA = 5
+        mm_Line = 6
+        mm_Brackets = 7
+        mm_CurlyBrace = 8
+        mm_LeftBraket = 9
+        mm_ClipPic = 10
+        mm_LineBalloon = 11
+        mm_PolygonObject = 12
+        mm_Polyline = 12
+        mm_Pole = 13
+        mm_leadObject = 14
+        mm_AddLine = 15
+    End Enum
+
+    ''' <summary>
+    ''' The rows of SelectedObjectClass: row 0 the object kind, row 1 its number.
+    ''' </summary>
+    Public Enum EnumSelectedRef
+        mm_ObjectSelect = 0
+        mm_ObjectNum = 1
     End Enum
 
     ''' <summary>
