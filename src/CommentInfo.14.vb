@@ -419,7 +419,7 @@ Partial Friend Class CommentInfo
 
     End Sub
 
-    Private Sub ExMamezu_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ExMamezu_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ExMamezu.DoubleClick
 
         If mObjectCommon.FlagObjectDraw Then
             ' Index 1 is the ExMamezu picture, so only a polygon drawn there is finished.

@@ -104,7 +104,7 @@ Partial Friend Class CommentInfo
         lngOldBmp = cAPIFunctions.SelectObject(lngSourceDC, hBmpRet)
 		
 		'描画WindowのDCを解放
-		lngDc.ReleaseHdc(New System.IntPtr(lngDestDC))
+		lngDc.ReleaseHdc(lngDestDC)
 		
         If tmpFillBorderOption.FlagFill = True Then
             If tmpFillBorderOption.FillStyle = cPublicVar.EnumFillStyle.MM_SOLID Then

@@ -961,10 +961,10 @@ Partial Friend Class CommentInfo
         FlagCombo = True
 
         ''フォント選択コンボ設定
-        InitialSetComboFontName(ComboFontName2)
+        mFontName.InitialSetComboFontName(ComboFontName2)
 
         ''フォントサイズコンボ設定
-        InitialSetComboFontSize(ComboFontSize2)
+        mToolStripCombo.InitialSetComboFontSize(ComboFontSize2)
 
         FlagCombo = False
 

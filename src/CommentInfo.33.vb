@@ -236,7 +236,7 @@ Partial Friend Class CommentInfo
 
             ' The HDC must be released before the Graphics is disposed and before DrawPicObject
             ' draws on ExMamezu. GDI+ does not allow Graphics calls while an HDC is held.
-            MamezuPicObject.ReleaseHdc(CType(MasterDest, IntPtr))
+            MamezuPicObject.ReleaseHdc(MasterDest)
             MamezuPicObject.Dispose()
 
             Call DrawPicObject(ExMamezu, 1, 0, 0, Nothing)
@@ -555,7 +555,7 @@ Partial Friend Class CommentInfo
         End If
         cAPIFunctions.SelectObject(NewDC, PrevObjecth)
         cAPIFunctions.DeleteDC(NewDC)
-        PictDC.ReleaseHdc(CType(MasterDest, IntPtr))
+        PictDC.ReleaseHdc(MasterDest)
 
         ' Returns 0 when CreateDIBSection fails. Otherwise the caller owns the returned DIB and
         ' must delete it.
@@ -675,7 +675,7 @@ Partial Friend Class CommentInfo
             cAPIFunctions.DeleteDC(dest)
             cAPIFunctions.SelectObject(NewDC, OldObjectH)
             cAPIFunctions.DeleteDC(NewDC)
-            PictDC.ReleaseHdc(CType(MasterDest, IntPtr))
+            PictDC.ReleaseHdc(MasterDest)
             cAPIFunctions.DeleteObject(tmphDIBitmap)
 
             tmpImage = cDrawPicture.GetBitmapImage(newDIB)
@@ -683,7 +683,7 @@ Partial Friend Class CommentInfo
             GetTrimPicture = tmpImage
         Else
 
-            PictDC.ReleaseHdc(CType(MasterDest, IntPtr))
+            PictDC.ReleaseHdc(MasterDest)
             cAPIFunctions.DeleteObject(tmphDIBitmap)
             ' Nothing here means CreateDIBSection failed.
             GetTrimPicture = Nothing

@@ -31,7 +31,7 @@ Partial Friend Class CommentInfo
             ' The handle must go back through ReleaseHdc before Dispose. Zeroing it makes a second
             ' call harmless.
             If Not g_pHDC = 0 Then
-                g_Graphics.ReleaseHdc(New System.IntPtr(g_pHDC))
+                g_Graphics.ReleaseHdc(g_pHDC)
                 g_pHDC = 0
             End If
             g_Graphics.Dispose()

@@ -647,7 +647,7 @@ Namespace FreePhotomasterPro.NET
             Dim lReturn As Integer
             Dim lDrawMode As Integer
 
-            lPen = SetPenStyle(cPenStyle.mm_PS_DASH, 1, RGB(0, 0, 0))
+            lPen = mObjectCommon.SetPenStyle(cPenStyle.mm_PS_DASH, 1, RGB(0, 0, 0))
             lReturn = cAPIFunctions.SelectObject(pHDC, lPen)
             ' The previous draw mode returned here is restored at the end, so later drawing on
             ' this DC is unaffected.

@@ -97,7 +97,7 @@ Partial Friend Class CommentInfo
         ' before the Graphics is disposed.
         cAPIFunctions.SelectObject(hDC, hOldPen)
         Call cAPIFunctions.DeleteObject(hpen)
-        g.ReleaseHdc(CType(hDC, System.IntPtr))
+        g.ReleaseHdc(hDC)
         g.Dispose()
         Exit Sub
 

@@ -31,7 +31,7 @@ Partial Friend Class CommentInfo
             m_PolygonPoint(i).y = Yorg + objClass.PY(i) * tmpPageScale + pY
         Next
 
-        Dim tmpPen As Integer = SetPenStyle(cPenStyle.mm_PS_DASH, 1, RGB(0, 0, 0))
+        Dim tmpPen As Integer = mObjectCommon.SetPenStyle(cPenStyle.mm_PS_DASH, 1, RGB(0, 0, 0))
         Dim halfPen As Integer = SelectObject(pHDC, tmpPen)
         Dim rop2Old As Integer = SetROP2NOT(pHDC)
 
@@ -79,7 +79,7 @@ Partial Friend Class CommentInfo
         Call SelectObject(pHDC, brushOld)
         Call DeleteObject(tmpPen)
 
-        g.ReleaseHdc(CType(pHDC, System.IntPtr))
+        g.ReleaseHdc(pHDC)
         g.Dispose()
     End Sub
     ''' <summary>
@@ -92,7 +92,7 @@ Partial Friend Class CommentInfo
         TrimPolygonDrawAlternateLine(pHDC, objClass)
         mPolygonObject.DrawPolygonHandle(PicView, g, pHDC, objClass, -HScrollValue, -VScrollvalue, False)
         ' The HDC must be released before the Graphics is disposed.
-        g.ReleaseHdc(CType(pHDC, System.IntPtr))
+        g.ReleaseHdc(pHDC)
         g.Dispose()
 
     End Sub
@@ -205,7 +205,7 @@ Partial Friend Class CommentInfo
         Call SelectObject(pHDC, brushOld)
         Call DeleteObject(tmpBrush)
 
-        g.ReleaseHdc(CType(pHDC, System.IntPtr))
+        g.ReleaseHdc(pHDC)
         g.Dispose()
     End Sub
 

@@ -963,7 +963,7 @@ Partial Class CommentInfo
         ReDrawObjectWithTextBox(True)
     End Sub
 
-    Private Sub PanelBrush_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PanelBrush_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelBrush.Click
         PanelBrush.Visible = False
         FlagPanelBrushShow = False
     End Sub

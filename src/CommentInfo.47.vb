@@ -42,7 +42,7 @@ Partial Friend Class CommentInfo
             '全体の選択オブジェクトをクリアにする  (ClassObjectCommon.vb)
             EraseSelectedObjectClass()
             '線枠等を再表示する -> 一旦消去（引数にvbNullをセットする)	(ClassObjectCommon.vb)
-            DrawAutoShape(vbNullString)
+            DrawAutoShape(Nothing)
         End If
 
         Dim ScaleH As Integer, ScaleW As Integer

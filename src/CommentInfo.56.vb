@@ -383,7 +383,7 @@ Partial Class CommentInfo
 
 #End Region
 
-    Private Sub ExMamezu_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub ExMamezu_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ExMamezu.Paint
         Dim Index As Integer, hdc As Integer
         Dim BasePic As System.Windows.Forms.PictureBox
         Dim PenColor As Color = Color.LightGreen

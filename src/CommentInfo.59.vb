@@ -8,7 +8,7 @@ Namespace FreePhotomasterPro.NET
 Partial Friend Class CommentInfo
     Inherits System.Windows.Forms.Form
 
-    Private Enum EnumMamezuKind
+    Friend Enum EnumMamezuKind
         MM_MmaezuFirstShow = 0
         MM_MamezuExchange
         MM_MmaezuUnDoReDo
@@ -152,7 +152,7 @@ Partial Friend Class CommentInfo
 
         ' The screen DC is still released on this early return.
         If hCreatedBitmap = 0 Then
-            tmpGraphics.ReleaseHdc(New IntPtr(hdc))
+            tmpGraphics.ReleaseHdc(hdc)
             tmpGraphics.Dispose()
             Return hCreatedBitmap
         End If
@@ -200,7 +200,7 @@ Partial Friend Class CommentInfo
         Call cAPIFunctions.SelectObject(hSrcdc, hPrevBitmap)
         Call cAPIFunctions.DeleteDC(hSrcdc)
 
-        tmpGraphics.ReleaseHdc(New IntPtr(hdc))
+        tmpGraphics.ReleaseHdc(hdc)
         tmpGraphics.Dispose()
 
         Return hCreatedBitmap

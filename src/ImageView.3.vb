@@ -1028,7 +1028,7 @@ Partial Friend Class ImageView
 
                 End If
 
-                g.ReleaseHdc(CType(hDestDC, IntPtr))
+                g.ReleaseHdc(hDestDC)
                 ' The handle is zeroed so the Catch block does not release the HDC a second time.
                 hDestDC = 0
 
@@ -1042,7 +1042,7 @@ Partial Friend Class ImageView
 
         Catch ex As Exception
             If hDestDC <> 0 Then
-                g.ReleaseHdc(CType(hDestDC, IntPtr))
+                g.ReleaseHdc(hDestDC)
             End If
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try

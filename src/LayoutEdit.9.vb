@@ -922,9 +922,9 @@ Partial Public Class LayoutEdit
         Dim Pen As System.Drawing.Pen = New Pen(System.Drawing.Color.DarkGray, 1)
         ' The connector runs from 3 px below chkKeisen, 6 px in from its left edge, down to the
         ' vertical middle of Label14.
-        glay.DrawLine(Pen, chkKeisen.Left + 6, chkKeisen.Top + chkKeisen.Height + 3, chkKeisen.Left + 6, Label14.Top + Label14.Height / 2)
+        glay.DrawLine(Pen, chkKeisen.Left + 6, chkKeisen.Top + chkKeisen.Height + 3, chkKeisen.Left + 6, CInt(Label14.Top + Label14.Height / 2))
         ' It then turns right and stops 3 px short of Label14's left edge.
-        glay.DrawLine(Pen, chkKeisen.Left + 6, Label14.Top + Label14.Height / 2, Label14.Left - 3, Label14.Top + Label14.Height / 2)
+        glay.DrawLine(Pen, chkKeisen.Left + 6, CInt(Label14.Top + Label14.Height / 2), Label14.Left - 3, CInt(Label14.Top + Label14.Height / 2))
     End Sub
 
 

@@ -455,7 +455,7 @@ Partial Public Class Thumbnail
         m_TotalpageNum = ReMaxPageNum
         Dim tempTotalPicKosuu As Integer = GetTotalKosu(2)
 
-		ResetAlbumTotalObject(tempTotalPicKosuu)
+		ResetAlbumTotalObject(tempTotalPicKosuu, False, False, False)
         ReDim PicArray(tempTotalPicKosuu)
 
         For V = 1 To tempTotalPicKosuu

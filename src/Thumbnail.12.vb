@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 Imports System.IO
 Imports mshtml
 Imports System.Media
-Imports Interop
+' (Imports Interop: no namespace of that name exists here; a referenced assembly's Friend type Interop made it an error)
 Imports System.Data.OleDb
 Imports System.Drawing.Imaging
 Imports System.Drawing.Text

@@ -444,7 +444,7 @@ Partial Public Class Thumbnail
                     End If
                 End If
             Next
-            gr2.ReleaseHdc(CType(tHDC, IntPtr))
+            gr2.ReleaseHdc(tHDC)
             PicPanelClear()
             ArrangePanel(False, m_PicRow)
             ThumbNailRefreshFromOffScreen(gr2)
@@ -454,7 +454,7 @@ Partial Public Class Thumbnail
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             ' After any failure the whole view is rebuilt from the folder.
-            gr2.ReleaseHdc(CType(tHDC, IntPtr))
+            gr2.ReleaseHdc(tHDC)
             Me.Cursor = Cursors.Default
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             ThumbNailShow(m_Tree1NodePath, m_Csh1.PIDL, m_Csh1.relPIDL, True)
@@ -546,7 +546,7 @@ Partial Public Class Thumbnail
                 End If
             Next
 
-            Graph1.ReleaseHdc(CType(hFolderDC, IntPtr))
+            Graph1.ReleaseHdc(hFolderDC)
             Graph1.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

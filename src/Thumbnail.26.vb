@@ -726,7 +726,7 @@ Partial Public Class Thumbnail
 
         ' AddAlbumFile uses GrphDC, so it must run before the DC is released.
         AddAlbumFile(tmpintFolderKen, GrphDC, CreationInfo, int2, int3)
-        InternalG.ReleaseHdc(New IntPtr(GrphDC))
+        InternalG.ReleaseHdc(GrphDC)
         InternalG.Dispose()
 
         ' The result is also True when no subfolder was found and tmpintFolderKen is 0.

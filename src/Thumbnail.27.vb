@@ -257,7 +257,7 @@ Partial Public Class Thumbnail
             emAlbumDataFolderhBitmap = tmpEmAlbumDataFolderIconBitmap
         End If
         ' The HDC must be released before the Graphics object is disposed.
-        pDC.ReleaseHdc(CType(hDeskDC, IntPtr))
+        pDC.ReleaseHdc(hDeskDC)
         pDC.Dispose()
         tmpIcon.Dispose()
         'アルバムデータフォルダアイコン

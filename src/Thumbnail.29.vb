@@ -224,11 +224,11 @@ Partial Public Class Thumbnail
         ' In recycle-bin mode, strMyFile already holds the full path, and strRecycleBinFile holds
         ' the name used as the catalog key.
         If m_FlagRecycleBin = False Then
-            TargetFileName = Me.strMyFile(i + 1 - intFolderKen)
-            TargetFilePathName = Me.mstrPath & TargetFileName
+            TargetFileName = strMyFile(i + 1 - intFolderKen)
+            TargetFilePathName = mstrPath & TargetFileName
         Else
-            TargetFilePathName = Me.strMyFile(i + 1 - intFolderKen)
-            TargetFileName = Me.strRecycleBinFile(i + 1 - intFolderKen)
+            TargetFilePathName = strMyFile(i + 1 - intFolderKen)
+            TargetFileName = strRecycleBinFile(i + 1 - intFolderKen)
         End If
 
         ' HEIC files are detected only when FlagWPD is set. Their old bitmap is freed, and they
@@ -652,7 +652,7 @@ Partial Public Class Thumbnail
                         hFont = 0
                     End If
                     If pHDC <> 0 Then
-                        g.ReleaseHdc(CType(pHDC, IntPtr))
+                        g.ReleaseHdc(pHDC)
                         pHDC = 0
                         g.Dispose()
                     End If
@@ -676,7 +676,7 @@ Partial Public Class Thumbnail
                         hFont = 0
                     End If
                     If pHDC <> 0 Then
-                        g.ReleaseHdc(CType(pHDC, IntPtr))
+                        g.ReleaseHdc(pHDC)
                         pHDC = 0
                         g.Dispose()
                     End If
@@ -701,7 +701,7 @@ Partial Public Class Thumbnail
             DrawThumbNailSelectedLine(pHDC)
         End If
         If pHDC <> 0 Then
-            g.ReleaseHdc(CType(pHDC, IntPtr))
+            g.ReleaseHdc(pHDC)
             pHDC = 0
             g.Dispose()
         End If

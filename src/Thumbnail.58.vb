@@ -661,7 +661,7 @@ Partial Public Class Thumbnail
         If cAlbumLayout.m_FlagPrePrint Then Exit Sub
         ' The help file is checked first, so a missing file shows a message instead of calling
         ' ShowHelp.
-        If Not IO.File.Exists(m_HelpFilePath) Then
+        If Not System.IO.File.Exists(m_HelpFilePath) Then
             MessageBox.Show("ヘルプファイルが見つかりません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If

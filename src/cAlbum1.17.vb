@@ -867,7 +867,7 @@ Partial Module cAlbum1
         'ポイントを保存
         SetAlbumObjectArray()
         'テンプレート選択内の合計約物表示
-        TCShowSelectChangeFromThumbNail(1, SelectedTotalCount, -Num_pre2)
+        TCShowSelectChangeFromThumbNail(1, SelectedTotalCount, -Num_pre2, 0)
 
 
         'テンプレート選択内のタイトル表示選択

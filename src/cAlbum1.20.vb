@@ -96,7 +96,7 @@ Partial Module cAlbum1
         If FlagProgressDraw = True Then
 			empicStatusFrom = picStatusFrom.MM_FileCopy
 			' The status form is owned by whichever form started the album update.
-			If m_AlbumForm Is m_Thumbnail Then
+			If m_AlbumForm Is My.Forms.m_Thumbnail Then
 				frmPicStatus.Show(Thumbnail)
 			Else
                 frmPicStatus.Show(frmAlbum)

@@ -23,7 +23,7 @@ Partial Module cAlbum1
 		End If
 		
 		
-		If m_AlbumForm Is m_Thumbnail Then
+		If m_AlbumForm Is My.Forms.m_Thumbnail Then
 			With Thumbnail
 				.ToolStrip2.Select()
 			End With
@@ -38,7 +38,7 @@ Partial Module cAlbum1
         ' Showing also resets zoom: zoom in and fit on, zoom out off, ChangeIndex 0. Without
         ' showing, only the layout type changes.
         If blnFlagShow Then
-            If m_AlbumForm Is m_Thumbnail Then
+            If m_AlbumForm Is My.Forms.m_Thumbnail Then
                 With Thumbnail
                     .ChangeIndex = 0
                     .拡大ToolStripButton2.Enabled = True

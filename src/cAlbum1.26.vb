@@ -203,7 +203,7 @@ Partial Module cAlbum1
             For i = 1 To KosuLeft
                 If PLeft + i > GetUbound(PicArray, 0) Then ReDim Preserve PicArray(PLeft + i) '20090910
                 strFile = PicArray(PLeft + i)
-                If .ExPic(i - 1 + ip2) IsNot Nothing Then PictureShow(.ExPic(i - 1 + ip2), strFile, cAlbumObjectDraw.PictureFrom.MM_FromAlbum)
+                If .ExPic(i - 1 + ip2) IsNot Nothing Then PictureShow(.ExPic(i - 1 + ip2), strFile, cAlbumObjectDraw.PictureFrom.MM_FromAlbum, PLeft + i, True)
             Next
         End With
 

@@ -1,6 +1,5 @@
 Option Strict Off
 Option Explicit On
-Imports Interop
 Imports XlsReport
 Imports VB = Microsoft.VisualBasic
 

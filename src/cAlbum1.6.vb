@@ -503,7 +503,7 @@ Partial Module cAlbum1
         Call cAPIFunctions.SelectObject(hMemDCforClipedBitmap, OldhBitmap2)
         Call cAPIFunctions.DeleteDC(hMemDCforClipedBitmap)
 
-        g.ReleaseHdc(CType(dc, IntPtr))
+        g.ReleaseHdc(dc)
 
         g.Dispose()
 

@@ -90,7 +90,7 @@ Partial Module cAlbum1
                     HANDLE2 = 0
                 End If
             Next lastCatalogAlbumTab
-            pThumbNail.ReleaseHdc(New IntPtr(hDestDC))
+            pThumbNail.ReleaseHdc(hDestDC)
             pThumbNail.Dispose()
             MakeAlbumCatalogFile = True
         Catch
@@ -100,7 +100,7 @@ Partial Module cAlbum1
                 HANDLE2 = 0
             End If
             ' hDestDC is zero only if GetHdc never returned, and then there is nothing to release.
-            If hDestDC Then pThumbNail.ReleaseHdc(New IntPtr(hDestDC))
+            If hDestDC Then pThumbNail.ReleaseHdc(hDestDC)
             pThumbNail.Dispose()
             Try
                 ' Only the catalog of the tab being written when the error hit is removed.
@@ -301,7 +301,7 @@ Partial Module cAlbum1
                     .lblPercent.Text = "(" & CInt(i / NKosu * 100).ToString & "%)"
                     ' On abort, slots after the current picture keep whatever they held before.
                     If m_FlagBreak = True Then
-                        pThumbNail.ReleaseHdc(New IntPtr(hDestDC))
+                        pThumbNail.ReleaseHdc(hDestDC)
                         pThumbNail.Dispose()
                         .btnAbort.Visible = True
                         .Hide() : .Close()
@@ -312,7 +312,7 @@ Partial Module cAlbum1
             End If
         Next i
 
-        pThumbNail.ReleaseHdc(New IntPtr(hDestDC))
+        pThumbNail.ReleaseHdc(hDestDC)
         pThumbNail.Dispose()
 
         ' The dialog may already be closed by the abort path or was never shown, so it is checked

@@ -33,8 +33,12 @@ Partial Friend Module cAlbum1
     Public m_sPictureSize() As SizeF
     Public m_sMamezuSize() As SizeF
     Public m_PicRatio As Single
-    Public Declare Function SendMessage Lib "user32" Alias "SendMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
-    Private Declare Function GetParent Lib "user32" Alias "GetParent" (ByVal hwnd As Integer) As Integer
+    Public Function SendMessage(ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+        Return User32.SendMessageA(hWnd, wMsg, wParam, lParam)
+    End Function
+    Private Function GetParent(ByVal hwnd As Integer) As Integer
+        Return User32.GetParent(hwnd)
+    End Function
     Private Const WM_SETREDRAW As Integer = 11
     Public TempCopyReNameFolderName As String
     Public m_LastSelectedNum As Integer
@@ -452,13 +456,15 @@ Partial Friend Module cAlbum1
         SendMessage(hEdit, &HD3, &H1, pM)
     End Sub
 
-    Private Declare Auto Function AssocQueryString Lib "Shlwapi.dll" Alias "AssocQueryString" _
+    Private Function AssocQueryString _
            (ByVal flags As AssocF, _
            ByVal str As AssocStr, _
            ByVal pszAssoc As String, _
            ByVal pszExtra As String, _
-           <Out()> ByVal pszOut As StringBuilder, _
-           <[In](), Out()> ByRef pcchOut As UInteger) As UInteger '// S_OK = 0
+           ByVal pszOut As StringBuilder, _
+           ByRef pcchOut As UInteger) As UInteger '// S_OK = 0
+        Return CUInt(Shell32Api.AssocQueryString(flags, str, pszAssoc, pszExtra, pszOut, pcchOut) And &HFFFFFFFFL)
+    End Function
 
 
     'ロゴファイル一時ファイル保存

@@ -1,6 +1,5 @@
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
-Imports Interop.Excel
 Imports System.Drawing.Drawing2D
 Imports System.Runtime.InteropServices
 Namespace FreePhotomasterPro.NET
@@ -175,7 +174,7 @@ Partial Module cAlbum2
         cAPIFunctions.DeleteObject(APen)
 
         'DCの解放
-        g.ReleaseHdc(CType(hdc, IntPtr))
+        g.ReleaseHdc(hdc)
     End Sub
 
     'MouseDownのイベント内でのみ呼ばれる

@@ -1065,5 +1065,60 @@ Module cAlbumMamezuDraw
 
     End Function
 
+    ''' <summary>ENHMETAHEADER の先頭（GetEnhMetaFileHeader が満たす部分）。</summary>
+    <StructLayout(LayoutKind.Sequential)> _
+    Public Structure ENHMETAHEADER
+        Public iType As Integer
+        Public nSize As Integer
+        Public rclBoundsLeft As Integer
+        Public rclBoundsTop As Integer
+        Public rclBoundsRight As Integer
+        Public rclBoundsBottom As Integer
+        Public rclFrameLeft As Integer
+        Public rclFrameTop As Integer
+        Public rclFrameRight As Integer
+        Public rclFrameBottom As Integer
+        Public dSignature As Integer
+        Public nVersion As Integer
+        Public nBytes As Integer
+        Public nRecords As Integer
+        Public nHandles As Short
+        Public sReserved As Short
+        Public nDescription As Integer
+        Public offDescription As Integer
+        Public nPalEntries As Integer
+        Public szlDeviceCx As Integer
+        Public szlDeviceCy As Integer
+        Public szlMillimetersCx As Integer
+        Public szlMillimetersCy As Integer
+    End Structure
+
+    Public Function GetEnhMetaFileHeader(ByVal hemf As Integer, ByVal cbBuffer As Integer, ByRef lpemh As ENHMETAHEADER) As Integer
+        Return Gdi32.GetEnhMetaFileHeader(hemf, cbBuffer, lpemh)
+    End Function
+
+    ''' <summary>
+    ''' 拡張メタファイル hEMF の大きさ（ピクセル、rclBounds の幅と高さ）を Width, Height に返す。
+    ''' 読めないときは 0 を返す。
+    ''' </summary>
+    Public Sub GetEnhMetaFileSize(ByVal hEMF As Integer, ByRef Width As Integer, ByRef Height As Integer)
+        Dim emh As New ENHMETAHEADER
+        Width = 0
+        Height = 0
+        If hEMF = 0 Then Exit Sub
+        If GetEnhMetaFileHeader(hEMF, Marshal.SizeOf(GetType(ENHMETAHEADER)), emh) = 0 Then Exit Sub
+        Width = emh.rclBoundsRight - emh.rclBoundsLeft + 1
+        Height = emh.rclBoundsBottom - emh.rclBoundsTop + 1
+        If Width < 1 OrElse Height < 1 Then
+            ' 境界が空のときは枠（0.01mm）を装置の解像度で換算する
+            If emh.szlMillimetersCx > 0 AndAlso emh.szlMillimetersCy > 0 Then
+                Width = CInt((emh.rclFrameRight - emh.rclFrameLeft) / 100.0 * emh.szlDeviceCx / emh.szlMillimetersCx)
+                Height = CInt((emh.rclFrameBottom - emh.rclFrameTop) / 100.0 * emh.szlDeviceCy / emh.szlMillimetersCy)
+            End If
+        End If
+        If Width < 0 Then Width = 0
+        If Height < 0 Then Height = 0
+    End Sub
+
 End Module
 End Namespace

@@ -51,7 +51,7 @@ Partial Module cAlbumObjectArray
             ' This runs after the size and font are scaled, so the box is fitted to the new
             ' values.
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_YokoTextBox)
-            m_colYokoTextBox(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colYokoTextBox(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextYokoTextBox:
             ' Clearing tCol is required. If the next Item lookup fails under Resume Next, tCol
             ' would otherwise still hold this object, and it would be scaled a second time.
@@ -78,7 +78,7 @@ NextYokoTextBox:
                 tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_LineBalloon)
-            m_colLineBalloon(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colLineBalloon(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextLineBalloonTextBox:
             tCol = Nothing
         Next i
@@ -99,7 +99,7 @@ NextLineBalloonTextBox:
                 tCol.RectFontSize = retNearFontsize(.RectFontSize * sY)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_TateTextBox)
-            m_colTateTextBox(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colTateTextBox(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextTateTextBox:
             tCol = Nothing
         Next i
@@ -118,7 +118,7 @@ NextTateTextBox:
                 tCol.pX2 = .pX2 * sX
                 tCol.pY2 = .pY2 * sY
             End With
-            m_colArrow(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colArrow(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextArrowTextBox:
             tCol = Nothing
         Next i
@@ -143,7 +143,7 @@ NextArrowTextBox:
                 If .FlagTextBoxShow Then tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_Ellipse)
-            m_colEllipse(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colEllipse(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextEllipse:
             tCol = Nothing
         Next i
@@ -165,7 +165,7 @@ NextEllipse:
                 If .FlagTextBoxShow Then tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_Rect)
-            m_colRect(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colRect(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextRect:
             tCol = Nothing
         Next i
@@ -182,7 +182,7 @@ NextRect:
                 tCol.pX2 = .pX2 * sX
                 tCol.pY2 = .pY2 * sY
             End With
-            m_colLine(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colLine(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextLine:
             tCol = Nothing
         Next i
@@ -202,7 +202,7 @@ NextLine:
                 If .FlagTextBoxShow Then tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_Brackets)
-            m_colBrackets(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colBrackets(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextBrackets:
             tCol = Nothing
         Next i
@@ -222,7 +222,7 @@ NextBrackets:
                 If .FlagTextBoxShow Then tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_CurlyBrace)
-            m_colCurlyBrace(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colCurlyBrace(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextCurlyBrace:
             tCol = Nothing
         Next i
@@ -242,7 +242,7 @@ NextCurlyBrace:
                 If .FlagTextBoxShow Then tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_LeftBracket)
-            m_colLeftBracket(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colLeftBracket(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextLeftBracket:
             tCol = Nothing
         Next i
@@ -262,7 +262,7 @@ NextLeftBracket:
                     tCol.pX2 = .pX2 * sX
                     tCol.pY2 = .pY2 * sY
                 End With
-                m_colClipPic(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+                m_colClipPic(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextClipPic:
                 tCol = Nothing
             Else
@@ -298,7 +298,7 @@ NextClipPic:
                              size, AlignH, AlignV)
                 SetRect(m_Location, PX, PY, PX + w, PY + h)
                 SetBKLocationValue(tCol, m_Location, 1, PicW, PicH)
-                m_colClipPic(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+                m_colClipPic(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextClipPiccc:
                 tCol = Nothing
             End If
@@ -322,7 +322,7 @@ NextClipPiccc:
                 mPolygonObject.CalcCenter(tCol)
                 mPolygonObject.CalcBoundingBox(tCol)
             End With
-            m_colPolygon(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colPolygon(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextPolygon:
             tCol = Nothing
         Next i
@@ -339,7 +339,7 @@ NextPolygon:
                 tCol.pX2 = .pX2 * sX
                 tCol.pY2 = .pY2 * sY
             End With
-            m_colPole(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colPole(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextPole:
             tCol = Nothing
         Next i
@@ -356,7 +356,7 @@ NextPole:
                 tCol.pX2 = .pX2 * sX
                 tCol.pY2 = .pY2 * sY
             End With
-            m_colGroup(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colGroup(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextGroup:
             tCol = Nothing
         Next i
@@ -375,7 +375,7 @@ NextGroup:
                 ' A lead line scales its end points and font but gets no text box fitting.
                 tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
-            m_colLead(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colLead(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextLead:
             tCol = Nothing
         Next i
@@ -388,7 +388,7 @@ NextLead:
             m_colMeasure(Index).Remove(CStr((PicNum - 1) * ObjectNumPerPic + i))
             ' A measure keeps its position. Only its font follows the new scale.
             tCol.RectFontSize = retNearFontsize(tCol.RectFontSize * ObjectSize)
-            m_colMeasure(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colMeasure(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextMeasure:
             tCol = Nothing
         Next i
@@ -405,7 +405,7 @@ NextMeasure:
                 tCol.pX2 = .pX2 * sX
                 tCol.pY2 = .pY2 * sY
             End With
-            m_colAddLine(Index).Add(tCol, CStr((PicNum - 1) * ObjectNumPerPic + i))
+            m_colAddLine(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
 NextGuageLine:
             tCol = Nothing
         Next i

@@ -17,6 +17,7 @@ Partial Module cAlbumPageEdit
     End Enum
 
     Public Enum EnumPageEdit As Integer
+        None = -1
         MM_Move = 0
         MM_Cut = 1
         MM_Copy = 2

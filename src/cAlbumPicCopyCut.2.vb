@@ -3,7 +3,6 @@ Option Explicit On
 
 Imports VB = Microsoft.VisualBasic
 Imports Microsoft.WindowsAPICodePack.Shell
-Imports Interop = Microsoft.WindowsAPICodePack
 
 Namespace FreePhotomasterPro.NET
 Partial Module cAlbumPicCopyCut

@@ -149,6 +149,11 @@ Module cAlbumSizeChange
 	End Sub
 	
 	
+	' frmAlbum の LayoutChange(CP)：アルバムフォームのページを組み直すだけ（描き直しと元に戻すの予約はしない）
+	Public Sub LayoutChange(ByVal CP As Boolean)
+		m_AlbumForm.LayoutChange(CP)
+	End Sub
+
 	'レイアウト
 	Private Sub LayoutChange()
 		'レイアウトChangeの始まり

@@ -364,9 +364,9 @@ DOTNET_ROUTE:
         GetBppPallet(hBitmap, bitCount, hasAlpha, hPalette)
 
         If hPalette <> 0 Then
-            imageBmp = Bitmap.FromHbitmap(New IntPtr(hBitmap), New IntPtr(hPalette))
+            imageBmp = GdiHandles.ImageFromHbitmap(hBitmap, hPalette)
         Else
-            imageBmp = Bitmap.FromHbitmap(New IntPtr(hBitmap))
+            imageBmp = GdiHandles.ImageFromHbitmap(hBitmap)
         End If
 
         ' FromHbitmap has already built its own copy, so the palette can be freed here. hBitmap

@@ -566,7 +566,9 @@ Partial Module cDrawPicture
                 ' expect to start.
                 FileOpen(nFile, strPathFile, OpenMode.Input)
 
-                Input(nFile, strVersion)
+                ' FileSystem is named because Imports System.Windows makes a bare Input mean the
+                ' System.Windows.Input namespace.
+                FileSystem.Input(nFile, strVersion)
                 If IsVersionNameOver(strVersion, "Ver1.01", "Ver1.02") = True Then
 
                     If FirstReadLayoutSettingInitialFile(nFile, strVersion, True) = True Then

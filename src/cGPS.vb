@@ -3,6 +3,14 @@ Imports System.IO
 Namespace FreePhotomasterPro.NET
 Friend Module cGPS
 
+    ''' <summary>What DeleteGPSData strips the position data from, as chosen in frmGPSDeleteVerify.</summary>
+    Public Enum EnumGPSDeleteTarget
+        MM_ThisPic = 0
+        MM_ThisFolder = 1
+    End Enum
+
+    Public m_GPSDeleteTarget As EnumGPSDeleteTarget = EnumGPSDeleteTarget.MM_ThisPic
+
     ''' <summary>
     ''' Formats signed decimal degrees as degrees, minutes and seconds with a hemisphere letter and
     ''' a trailing space. Minutes are truncated, not rounded, e.g. 35.5 gives "35°30'00.00''N ".

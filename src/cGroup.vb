@@ -75,6 +75,56 @@ Friend Class cGroup
         End Set
     End Property
 
+    ''' <summary>MemberClass と同じ（メンバーの種類。版によって呼び名が違う）。</summary>
+    Public Property Member(ByVal Index As Integer) As EnumObjectSelect
+        Get
+            Return MemberClass(Index)
+        End Get
+        Set(ByVal Value As EnumObjectSelect)
+            MemberClass(Index) = Value
+        End Set
+    End Property
+
+    ''' <summary>MemberClass と同じ（メンバーの種類。版によって呼び名が違う）。</summary>
+    Public Property Item(ByVal Index As Integer) As EnumObjectSelect
+        Get
+            Return MemberClass(Index)
+        End Get
+        Set(ByVal Value As EnumObjectSelect)
+            MemberClass(Index) = Value
+        End Set
+    End Property
+
+    ''' <summary>MemberClass と同じ（メンバーの種類。版によって呼び名が違う）。</summary>
+    Public Property MemberObject(ByVal Index As Integer) As EnumObjectSelect
+        Get
+            Return MemberClass(Index)
+        End Get
+        Set(ByVal Value As EnumObjectSelect)
+            MemberClass(Index) = Value
+        End Set
+    End Property
+
+    ''' <summary>MemberClass と同じ（メンバーの種類。版によって呼び名が違う）。</summary>
+    Public Property MemberObjectType(ByVal Index As Integer) As EnumObjectSelect
+        Get
+            Return MemberClass(Index)
+        End Get
+        Set(ByVal Value As EnumObjectSelect)
+            MemberClass(Index) = Value
+        End Set
+    End Property
+
+    ''' <summary>MemberClass と同じ（メンバーの種類。版によって呼び名が違う）。</summary>
+    Public Property MemberObjIndex(ByVal Index As Integer) As EnumObjectSelect
+        Get
+            Return MemberClass(Index)
+        End Get
+        Set(ByVal Value As EnumObjectSelect)
+            MemberClass(Index) = Value
+        End Set
+    End Property
+
     Public Property MemberObjNum(ByVal Index As Integer) As Integer
         Get
             Return m_MemberObjNum(Index)

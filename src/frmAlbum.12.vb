@@ -143,7 +143,7 @@ Namespace FreePhotomasterPro.NET
             ' must then be released before e.Graphics is used again.
             SelectObject(hdc, hpenOld)
             DeleteObject(hpen)
-            e.Graphics.ReleaseHdc(New IntPtr(hdc))
+            e.Graphics.ReleaseHdc(hdc)
 
         End Sub
 

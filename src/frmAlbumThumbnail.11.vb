@@ -93,7 +93,7 @@ Partial Public Class frmAlbumThumbnail
         m = picThumbNailDetail.CreateGraphics
         X = m.GetHdc.ToInt32
         m_ThumbNailDC = CreateCompatibleDC(X)
-        m.ReleaseHdc(New System.IntPtr(X))
+        m.ReleaseHdc(X)
         m.Dispose()
         ' The previous bitmap is kept so it can be selected back before DeleteDC. Only the DC is
         ' deleted; the bitmap handle is stored in the layout info.

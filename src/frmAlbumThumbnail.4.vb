@@ -479,11 +479,11 @@ Partial Public Class frmAlbumThumbnail
             End If
 
             ' hDC is zeroed after release so the Catch block does not release it a second time.
-            picGraphics.ReleaseHdc(CType(hDC, IntPtr))
+            picGraphics.ReleaseHdc(hDC)
             hDC = 0
         Catch
             If hDC <> 0 Then
-                picGraphics.ReleaseHdc(CType(hDC, IntPtr))
+                picGraphics.ReleaseHdc(hDC)
             End If
         End Try
 

@@ -422,7 +422,7 @@ Partial Public Class frmAutoLevelCorrectCompare
             ' The HDC must be released before g is used again. GDI+ calls on a Graphics with an
             ' outstanding HDC fail, and under On Error Resume Next that failure would pass
             ' silently.
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
 
             If FlagMiddleMoveXBefore = True Or FlagMiddleMoveYBefore = True Then
                 NoMove2DCursorBefore.Draw(g, NoMoveRectangleBefore)
@@ -479,7 +479,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 ret = DeleteDC(MemDC)
             End If
 
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
 
             If FlagMiddleMoveXAfter = True Or FlagMiddleMoveYAfter = True Then
                 NoMove2DCursorAfter.Draw(g, NoMoveRectangleAfter)
@@ -514,7 +514,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 ret = DeleteDC(MemDC)
             End If
 
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
         End With
 
     End Sub

@@ -89,10 +89,10 @@ Partial Public Class frmAutoLevelCorrectCompare
                 If PicLeftBefore = 0 Then
                     ' When the picture is flush left it is scrolling, so the view centre in
                     ' picture pixels is the scroll value plus half the panel. Otherwise the
-                    ' picture was centred and half the BackPanel0 width is used.
+                    ' picture was centred and half the BackPanel2 width is used.
                     newHScrollvalue = CInt(HScrollValueBefore + MaxPictWBefore / 2)
                 Else
-                    newHScrollvalue = CInt(BackPanel0.ClientRectangle.Width / 2)
+                    newHScrollvalue = CInt(BackPanel2.ClientRectangle.Width / 2)
                 End If
                 ' Scaling the centre and subtracting half the panel keeps the same point in the
                 ' middle. Example: scroll 300, panel 400, ratio 1.21: (300 + 200) * 1.21 - 200 =
@@ -124,7 +124,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 If PicTopBefore = 0 Then
                     newVScrollvalue = CInt(VScrollvalueBefore + MaxPictHBefore / 2)
                 Else
-                    newVScrollvalue = CInt(BackPanel0.ClientRectangle.Height / 2)
+                    newVScrollvalue = CInt(BackPanel2.ClientRectangle.Height / 2)
                 End If
                 newVScrollvalue = CInt(newVScrollvalue * NewZoomRatio - MaxPictHBefore / 2)
 
@@ -289,7 +289,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 If PicLeftAfter = 0 Then
                     newHScrollvalue = CInt(HScrollValueAfter + MaxPictWAfter / 2)
                 Else
-                    newHScrollvalue = CInt(BackPanel0.ClientRectangle.Width / 2)
+                    newHScrollvalue = CInt(BackPanel3.ClientRectangle.Width / 2)
                 End If
                 newHScrollvalue = CInt(newHScrollvalue * NewZoomRatio - MaxPictWAfter / 2)
 
@@ -318,7 +318,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 If PicTopAfter = 0 Then
                     newVScrollvalue = CInt(VScrollvalueAfter + MaxPictHAfter / 2)
                 Else
-                    newVScrollvalue = CInt(BackPanel0.ClientRectangle.Height / 2)
+                    newVScrollvalue = CInt(BackPanel3.ClientRectangle.Height / 2)
                 End If
                 newVScrollvalue = CInt(newVScrollvalue * NewZoomRatio - MaxPictHAfter / 2)
 

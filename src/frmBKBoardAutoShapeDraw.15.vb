@@ -4,9 +4,6 @@ Namespace FreePhotomasterPro.NET
 Partial Friend Class frmBKBoardAutoShapeDraw
     Inherits System.Windows.Forms.Form
 
-    Private Declare Auto Function DestroyIcon Lib "user32.dll" (ByVal handle As IntPtr) As Boolean
-
-    Public Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
 
 
     ''' <summary>
@@ -27,7 +24,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     Private Sub ReleasepHDC()
         If g_Graphics Is Nothing = False Then
             If g_pHDC <> 0 Then
-                g_Graphics.ReleaseHdc(New IntPtr(g_pHDC))
+                g_Graphics.ReleaseHdc(g_pHDC)
                 g_pHDC = 0
             End If
             g_Graphics.Dispose()
@@ -106,7 +103,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         ' into a DC must not be deleted.
         Ret = cAPIFunctions.SelectObject(pHDC, PenOld)
         Ret = CInt(DeleteObject(New IntPtr(Pen)))
-        gg.ReleaseHdc(New IntPtr(pHDC))
+        gg.ReleaseHdc(pHDC)
 
     End Sub
     ''' <summary>

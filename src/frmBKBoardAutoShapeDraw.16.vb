@@ -43,11 +43,11 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             hDC = eventArgs.Graphics.GetHdc.ToInt32
             Index = GetSelectedIndex()
             mObjectDraw.DrawObjectMoveLine(Me.PicView, hDC, Index, cPublicVar.m_KeyValues, OldX, OldY, 0, 0, False, False)
-            eventArgs.Graphics.ReleaseHdc(New IntPtr(hDC))
+            eventArgs.Graphics.ReleaseHdc(hDC)
         ElseIf mObjectCommon.FlagObjectDraw = True And FlagEllipseDraw = True AndAlso mObjectCommon.DrawObjectClass = mObjectCommon.EnumObjectSelect.mm_Ellipse Then
             hDC = eventArgs.Graphics.GetHdc.ToInt32
             mEllipseObject.DrawEllipseBorderLine(hDC, cPublicVar.m_KeyValues, OldX, OldY)
-            eventArgs.Graphics.ReleaseHdc(New IntPtr(hDC))
+            eventArgs.Graphics.ReleaseHdc(hDC)
         ElseIf Me.emFlagMeasureSubLineAngleMode = True Then
             Dim StartX As Single
             Dim StartY As Single

@@ -196,7 +196,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 ' While the HDC from GetHdc is held, GDI+ calls on g fail, so it is released
                 ' before SetYokoTextBox draws through g and taken again for the handle routines
                 ' that use lhdc.
-                g.ReleaseHdc(CType(lhdc, IntPtr))
+                g.ReleaseHdc(lhdc)
                 Call SetYokoTextBox(PicView, g, objClass, ObjNum, X, Y, ObjNum)
                 lhdc = g.GetHdc.ToInt32
                 For cnt = 1 To cnt0
@@ -204,7 +204,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 Next
 
             Case mObjectCommon.EnumObjectSelect.mm_LineBalloon
-                g.ReleaseHdc(CType(lhdc, IntPtr))
+                g.ReleaseHdc(lhdc)
                 Call SetLineBalloon(PicView, g, objClass, ObjNum, X, Y, ObjNum)
                 lhdc = g.GetHdc.ToInt32
                 For cnt = 1 To cnt0
@@ -212,7 +212,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 Next
 
             Case mObjectCommon.EnumObjectSelect.mm_TateTextBox
-                g.ReleaseHdc(CType(lhdc, IntPtr))
+                g.ReleaseHdc(lhdc)
                 Call SetTateTextBox(PicView, g, objClass, ObjNum, X, Y, ObjNum)
                 lhdc = g.GetHdc.ToInt32
                 For cnt = 1 To cnt0
@@ -223,7 +223,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 ' Ellipses, rectangles and the bracket shapes are redrawn only while their text
                 ' box is shown.
                 If objClass.FlagTextBoxShow() Then
-                    g.ReleaseHdc(CType(lhdc, IntPtr))
+                    g.ReleaseHdc(lhdc)
                     Call SetEllipse(PicView, g, objClass, ObjNum, X, Y, ObjNum)
                     lhdc = g.GetHdc.ToInt32
                     For cnt = 1 To cnt0
@@ -234,7 +234,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
             Case mObjectCommon.EnumObjectSelect.mm_Rect
                 If objClass.FlagTextBoxShow() Then
-                    g.ReleaseHdc(CType(lhdc, IntPtr))
+                    g.ReleaseHdc(lhdc)
                     Call SetRectEx(PicView, g, objClass, ObjNum, X, Y, ObjNum)
                     lhdc = g.GetHdc.ToInt32
                     For cnt = 1 To cnt0
@@ -278,7 +278,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         objClass = Nothing
 
         'ピクチャー、オブジェクトの解放
-        g.ReleaseHdc(CType(lhdc, IntPtr))
+        g.ReleaseHdc(lhdc)
         g.Dispose()
         PicView.Refresh()
     End Sub

@@ -13,11 +13,6 @@ Namespace FreePhotomasterPro.NET
 Partial Friend Class frmBKBoardAutoShapeDraw
     Inherits System.Windows.Forms.Form
 
-    Private Structure PointFWithIndex
-        Dim Index As Integer
-        Dim X As Single
-        Dim Y As Single
-    End Structure
 
 #Region "Where From"
     ''' <summary>
@@ -226,14 +221,14 @@ NextNum:
 
     End Sub
 
-    Private Sub frmBKBoardAutoShapeDraw_MouseDown(sender As Object, e As MouseEventArgs)
+    Private Sub frmBKBoardAutoShapeDraw_MouseDown(sender As Object, e As MouseEventArgs) Handles Me.MouseDown
 
         Call PanelPenBrushVisibleFalse()
         Call PanelFontColorVisibleFalse()
 
     End Sub
 
-    Private Sub frmBKBoardAutoShapeDraw_Resize(sender As Object, e As EventArgs)
+    Private Sub frmBKBoardAutoShapeDraw_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
         ' Layout is skipped until Shown has run, so the form is not arranged before it first
         ' appears.
@@ -253,7 +248,7 @@ NextNum:
 
     End Sub
 
-    Private Sub frmBKBoardAutoShapeDraw_ResizeEnd(sender As Object, e As EventArgs)
+    Private Sub frmBKBoardAutoShapeDraw_ResizeEnd(sender As Object, e As EventArgs) Handles Me.ResizeEnd
 
         ' ResizeEnd also fires after a move, so both size and position are saved for the next time
         ' the form opens.
@@ -264,7 +259,7 @@ NextNum:
 
     End Sub
 
-    Private Sub frmBKBoardAutoShapeDraw_Shown(sender As Object, e As EventArgs)
+    Private Sub frmBKBoardAutoShapeDraw_Shown(sender As Object, e As EventArgs) Handles Me.Shown
 
         ' Controls are painted before the first shape drawing. The flag is set before drawing so
         ' that later resizes rearrange the view.
@@ -585,7 +580,7 @@ NextNum:
 
 #End Region
 
-    Private Sub frmBKBoardAutoShapeDraw_Paint(sender As Object, e As PaintEventArgs)
+    Private Sub frmBKBoardAutoShapeDraw_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
 
         Dim LinePen As New Pen(cAlbum2.ToColor(RGB(195, 195, 195)))
 

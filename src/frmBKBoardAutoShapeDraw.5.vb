@@ -2,7 +2,6 @@ Namespace FreePhotomasterPro.NET
 Partial Friend Class frmBKBoardAutoShapeDraw
     Inherits System.Windows.Forms.Form
 
-    Private Const PicViewBT As Single = 200.0!
 
     ''' <summary>
     ''' BackColor of the selected line weight or pen style. The MouseLeave handlers compare against
@@ -590,7 +589,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     ''' client area less PicViewBT, with the aspect ratio kept. When the free-section width already
     ''' reaches the fit width, the wheel does nothing.
     ''' </summary>
-    Private Sub frmBKBoardAutoShapeDraw_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs)
+    Private Sub frmBKBoardAutoShapeDraw_MouseWheel(sender As Object, e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
 
         Dim nDelta As Single
         Dim ZoomBT As Single

@@ -15,9 +15,6 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     'Publicに変更
 
     'unmanageリソース解放用
-    <DllImport("user32.dll", EntryPoint:="DestroyIcon", CharSet:=CharSet.Auto)>
-    Private Shared Function DestroyIcon(ByVal handle As IntPtr) As Boolean
-    End Function
 
     '実行処理*********************************************
     <System.Security.Permissions.UIPermission(System.Security.Permissions.SecurityAction.LinkDemand, Window:=System.Security.Permissions.UIPermissionWindow.AllWindows)>
@@ -126,7 +123,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
     End Sub
     'キープレス
-    Private Sub frmBKBoardAutoShapeDraw_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmBKBoardAutoShapeDraw_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         Dim KeyCode As Keys = e.KeyCode
 

@@ -305,7 +305,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     End Sub
 
     'クリックすると枠消える用
-    Private Sub PanelPenStyle_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub PanelPenStyle_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles PanelPenStyle.Click
         Me.PanelPenStyle.Visible = False
         ' The toolbar button is looked up by its key "線のスタイル", so its check mark is cleared when
         ' the panel closes by clicking on it.
@@ -378,7 +378,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Next
     End Sub
 
-    Private Sub PanelLineWeight_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PanelLineWeight_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PanelLineWeight.MouseMove
         Dim i As Integer
         Dim selObj As Object
         Dim Index2 As Integer
@@ -401,7 +401,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Next
     End Sub
 
-    Private Sub PanelPenStyle_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub PanelPenStyle_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PanelPenStyle.MouseMove
         Dim i As Integer
         Dim selObj As Object
         Dim Index2 As cPenStyle

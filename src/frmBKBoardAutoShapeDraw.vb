@@ -58,12 +58,16 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     ''' Pairs with CreateIconIndirect. A Cursor or Icon built from a raw handle does not take
     ''' ownership of it, so the handle is only freed if it is passed here.
     ''' </summary>
-    Private Declare Auto Function DestroyIcon Lib "user32.dll" (ByVal handle As IntPtr) As Boolean
+    Private Function DestroyIcon(ByVal handle As IntPtr) As Boolean
+        Return CBool(User32.DestroyIcon(New IntPtr(CLng(handle))))
+    End Function
     ''' <summary>
     ''' Frees GDI objects such as the mask and colour bitmaps used to build an icon. It returns
     ''' False if the handle is invalid or still selected into a device context.
     ''' </summary>
-    Public Declare Function DeleteObject Lib "gdi32.dll" (ByVal hObject As IntPtr) As Boolean
+    Public Function DeleteObject(ByVal hObject As IntPtr) As Boolean
+        Return CBool(Gdi32.DeleteObject(hObject))
+    End Function
     Private OrgWidth As Integer
     Private OrgHeight As Integer
     Dim emCommentInfoFontSetting As CommentInfoFontSetting

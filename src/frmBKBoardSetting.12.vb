@@ -76,7 +76,7 @@ Partial Friend Class frmBKBoardSetting
             If m_FlagMeasureSelected(i) = True Then
                 ReservedMeasureObject(i) = New cMeasure
                 ' Measure keys are 1-based strings: slot 0 reads key "1".
-                pMeasure = colMeasure.Item(Index).Item((i + 1).ToString)
+                pMeasure = colMeasure(Index).Item((i + 1).ToString)
                 If pMeasure IsNot Nothing Then
                     Call cMeasureCopy(pMeasure, ReservedMeasureObject(i))
                     ' The copy drops its line and arrow object numbers.

@@ -53,7 +53,7 @@ Partial Friend Class frmBKBoardSetting
 
     End Sub
 
-    Private Sub frmBKBoardSetting_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub frmBKBoardSetting_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Call DeleteemBKBoardClipPicObject()
 
         Call CommentInfo.EraseSelectedObjectClass()
@@ -91,7 +91,7 @@ Partial Friend Class frmBKBoardSetting
 
     End Sub
 
-    Private Sub frmBKBoardSetting_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmBKBoardSetting_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' FormClosing runs before FormClosed, so the window fades before the cleanup above.
         Call cAlbum1.DoOpacity(Me)
     End Sub

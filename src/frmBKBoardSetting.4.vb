@@ -12,7 +12,7 @@ Partial Friend Class frmBKBoardSetting
 	Inherits System.Windows.Forms.Form
 
 
-	Private Sub frmBKBoardSetting_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+	Private Sub frmBKBoardSetting_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Opacity = 100
 
         emFlagBKBoardAdded = False
@@ -85,15 +85,12 @@ Partial Friend Class frmBKBoardSetting
 
         Dim intClipPicIndex As Integer
         Dim intClipPicNum As Integer
-        With mBKBoard
-            intClipPicNum = .GetBKBoardClipPicNum(intClipPicIndex)
-        End With
+            intClipPicNum = mBKBoard.GetBKBoardClipPicNum(intClipPicIndex)
 
         Dim mCP As cClipPic
         If intClipPicNum > 0 Then
 
-            With mClipPicObject
-                mCP = CType(.colClipPic(intClipPicIndex).Item(CStr(intClipPicNum)), cClipPic)
+                mCP = CType(mClipPicObject.colClipPic(intClipPicIndex).Item(CStr(intClipPicNum)), cClipPic)
                 ' Index 0 is the main picture (PicView) and any other value is the Mamezu view.
                 ' This matches the Index used in AddBKBoard.
                 If mCP.Index = 0 Then
@@ -110,7 +107,6 @@ Partial Friend Class frmBKBoardSetting
                     ControlEnabledChange(False)
                 End If
 
-            End With
 
         Else
 
@@ -191,8 +187,7 @@ Partial Friend Class frmBKBoardSetting
 
         Dim intClipPicIndex As Integer
         Dim intClipPicNum As Integer
-        With mBKBoard
-            intClipPicNum = .GetBKBoardClipPicNum(intClipPicIndex)
+            intClipPicNum = mBKBoard.GetBKBoardClipPicNum(intClipPicIndex)
 
             'DTS2016051702436
             If FlagDirty Then
@@ -210,7 +205,6 @@ Partial Friend Class frmBKBoardSetting
                 System.Windows.Forms.Application.DoEvents()
             End If
 
-        End With
 
         cAlbum1.DoOpacity(Me)
         Me.Close()
@@ -365,8 +359,7 @@ Partial Friend Class frmBKBoardSetting
     Private Sub SetlblBKRefresh()
         Dim intClipPicIndex As Integer
         Dim intClipPicNum As Integer
-        With mBKBoard
-            intClipPicNum = .GetBKBoardClipPicNum(intClipPicIndex)
+            intClipPicNum = mBKBoard.GetBKBoardClipPicNum(intClipPicIndex)
             CheckClipPicIndex(intClipPicIndex, intClipPicNum)
 
             ' The red "dirty" text is shown only when the photo already has a board. Otherwise the
@@ -378,7 +371,6 @@ Partial Friend Class frmBKBoardSetting
                 lblBKRefresh.Text = vbNullString
             End If
             lblBKRefresh.Refresh()
-        End With
     End Sub
     ''' <summary>
     ''' Moves to another photo through CommentInfo's navigation buttons. If the current board was
@@ -404,8 +396,7 @@ Partial Friend Class frmBKBoardSetting
 
             Dim intClipPicIndex As Integer
             Dim intClipPicNum As Integer
-            With mBKBoard
-                intClipPicNum = .GetBKBoardClipPicNum(intClipPicIndex)
+                intClipPicNum = mBKBoard.GetBKBoardClipPicNum(intClipPicIndex)
                 CheckClipPicIndex(intClipPicIndex, intClipPicNum)
 
                 If intClipPicNum > 0 Then
@@ -421,7 +412,6 @@ Partial Friend Class frmBKBoardSetting
                         AddBKBoard(intIndex)
                     End If
                 End If
-            End With
         End If
 
         Call DeleteemBKBoardClipPicObject()
@@ -496,9 +486,7 @@ Partial Friend Class frmBKBoardSetting
         '画像番号を復旧
         Dim intClipPicIndex As Integer
         Dim intClipPicNum As Integer
-        With mBKBoard
-            intClipPicNum = .GetBKBoardClipPicNum(intClipPicIndex)
-        End With
+            intClipPicNum = mBKBoard.GetBKBoardClipPicNum(intClipPicIndex)
 
         'テンプレートの複写
         emFlagBKBoardAdded = False

@@ -94,7 +94,7 @@ Partial Friend Class frmBKBoardSetting
             cAPIFunctions.SetStretchBltMode(DsthDc, retValue)
             cAPIFunctions.SelectObject(SrchhDc, MemoryhDcPic)
             cAPIFunctions.DeleteDC(SrchhDc)
-            ImageGraphics.ReleaseHdc(New IntPtr(DsthDc))
+            ImageGraphics.ReleaseHdc(DsthDc)
         Else
             ' With no photo, the layout is computed from the size of CommentInfo's picture box, so
             ' the rectangle keeps that box's aspect and nothing is blitted.
@@ -360,7 +360,7 @@ Partial Friend Class frmBKBoardSetting
         scrnDC = CInt(g.GetHdc)
         ' 入力データが空であればメタファイルを書き込まない
         If MamezuExists() = False Then
-            g.ReleaseHdc(New IntPtr(scrnDC))
+            g.ReleaseHdc(scrnDC)
             Return False
         End If
 
@@ -371,7 +371,7 @@ Partial Friend Class frmBKBoardSetting
         My.Forms.CommentInfo.GetMamezuPicSizeLong(mamezu_w, mamezu_h)
         ' A zero width or height ends drawing with False before any DC or DIB is created.
         If mamezu_w = 0 Or mamezu_h = 0 Then
-            g.ReleaseHdc(New IntPtr(scrnDC))
+            g.ReleaseHdc(scrnDC)
             Return False
         End If
 
@@ -413,7 +413,7 @@ Partial Friend Class frmBKBoardSetting
         If My.Forms.CommentInfo.IsMamezuFileType = cAlbumMamezuArray.MamezuFileType.MM_MamezuBitmap Then
             ' 目印がビットマップであると仮定する
             If My.Forms.CommentInfo.hMamezuBitmap = Nothing Then
-                g.ReleaseHdc(New IntPtr(scrnDC))
+                g.ReleaseHdc(scrnDC)
                 Return False
             End If
             'target rect の計算
@@ -454,13 +454,13 @@ Partial Friend Class frmBKBoardSetting
             cAPIFunctions.SelectObject(hMamezuMemDC, hMamezuOldBitmap)
             cAPIFunctions.DeleteDC(hMamezuMemDC)
 
-            g.ReleaseHdc(New IntPtr(scrnDC))
+            g.ReleaseHdc(scrnDC)
             Return True
         End If
 
         ' 目印はベクトルデータであると仮定する
         If My.Forms.CommentInfo.hMamezuEMF = Nothing Then
-            g.ReleaseHdc(New IntPtr(scrnDC))
+            g.ReleaseHdc(scrnDC)
             Return False
         End If
         'target rect の計算
@@ -492,7 +492,7 @@ Partial Friend Class frmBKBoardSetting
             cAPIFunctions.DeleteDC(hMemDC)
             cAPIFunctions.DeleteObject(hDIB)
         End If
-        g.ReleaseHdc(New IntPtr(scrnDC))
+        g.ReleaseHdc(scrnDC)
         Return True
     End Function
 

@@ -444,29 +444,27 @@ Partial Public Class frmFormat
         '
         '*******************************************************************************
         Dim retpageNum As Integer
-        With cPublicVar
-            Select Case .m_PHFTCSelect
+            Select Case cPublicVar.m_PHFTCSelect
                 Case cPublicVar.EnumPHFTC.mm_TextHeader        'ヘッダー
-                    retpageNum = .m_PageNumL + .m_FlagHeaderSelectedIndex
+                    retpageNum = cPublicVar.m_PageNumL + cPublicVar.m_FlagHeaderSelectedIndex
                 Case cPublicVar.EnumPHFTC.mm_TextFooter        'フッダー
-                    retpageNum = .m_PageNumL + .m_FlagFooterSelectedIndex
+                    retpageNum = cPublicVar.m_PageNumL + cPublicVar.m_FlagFooterSelectedIndex
                 Case Else
-                    If (.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_None) Then
-                        retpageNum = .m_PageNumL
-                        .m_SelectedPicNum = cPageAttribute.GetTotalKosu(retpageNum)
+                    If (cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_None) Then
+                        retpageNum = cPublicVar.m_PageNumL
+                        cPublicVar.m_SelectedPicNum = cPageAttribute.GetTotalKosu(retpageNum)
                     Else
                         ' A selected picture number of 0 or less, or beyond the running count up
                         ' to the last page, is treated like no selection. m_SelectedPicNum is
                         ' overwritten, not only read.
-                        If (.m_SelectedPicNum <= 0 Or .m_SelectedPicNum > cPageAttribute.GetTotalKosu(.m_TotalpageNum)) Then
-                            retpageNum = .m_PageNumL
-                            .m_SelectedPicNum = cPageAttribute.GetTotalKosu(retpageNum)
+                        If (cPublicVar.m_SelectedPicNum <= 0 Or cPublicVar.m_SelectedPicNum > cPageAttribute.GetTotalKosu(cPublicVar.m_TotalpageNum)) Then
+                            retpageNum = cPublicVar.m_PageNumL
+                            cPublicVar.m_SelectedPicNum = cPageAttribute.GetTotalKosu(retpageNum)
                         Else
-                            retpageNum = cPageAttribute.GetPicPageNum(.m_SelectedPicNum)
+                            retpageNum = cPageAttribute.GetPicPageNum(cPublicVar.m_SelectedPicNum)
                         End If
                     End If
             End Select
-        End With
 
         If (retpageNum >= 1 And retpageNum <= cPublicVar.m_TotalpageNum) Then
             Return retpageNum

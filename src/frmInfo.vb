@@ -10,13 +10,27 @@ Namespace FreePhotomasterPro.NET
 Public Class frmInfo
 
 #Region "定数"
-  Private Declare Function GetWindowsDirectory Lib "kernel32" Alias "GetWindowsDirectoryA" (ByVal lpBuffer As String, ByVal nSize As Integer) As Integer
-  Private Declare Function CreateFileLong Lib "kernel32" Alias "CreateFileA" (<System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As Integer, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As Integer) As Integer
-  Private Declare Function ReadFile Lib "kernel32" (ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
-  Private Declare Function WriteFile Lib "kernel32" (ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
-  Private Declare Function FlushFileBuffers Lib "kernel32" (ByVal hFile As Integer) As Integer
-  Private Declare Sub MoveMemoryIntToByte Lib "kernel32" Alias "RtlMoveMemory" (ByRef Dest As Byte, ByRef Source As Integer, ByVal Length As Integer)
-  Private Declare Sub MoveMemoryByteToInt Lib "kernel32" Alias "RtlMoveMemory" (ByRef Dest As Integer, ByRef Source As Byte, ByVal Length As Integer)
+  Private Function GetWindowsDirectory(ByRef lpBuffer As String, ByVal nSize As Integer) As Integer
+      Return Kernel32.GetWindowsDirectoryA(lpBuffer, nSize)
+  End Function
+  Private Function CreateFileLong(ByVal lpFileName As String, ByVal dwDesiredAccess As Integer, ByVal dwShareMode As Integer, ByVal lpSecurityAttributes As Integer, ByVal dwCreationDisposition As Integer, ByVal dwFlagsAndAttributes As Integer, ByVal hTemplateFile As Integer) As Integer
+      Return Kernel32.CreateFileA(lpFileName, dwDesiredAccess, dwShareMode, lpSecurityAttributes, dwCreationDisposition, dwFlagsAndAttributes, hTemplateFile)
+  End Function
+  Private Function ReadFile(ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToRead As Integer, ByRef lpNumberOfBytesRead As Integer, ByVal lpOverlapped As Integer) As Integer
+      Return Kernel32.ReadFile(hFile, lpBuffer, nNumberOfBytesToRead, lpNumberOfBytesRead, lpOverlapped)
+  End Function
+  Private Function WriteFile(ByVal hFile As Integer, ByRef lpBuffer As Byte, ByVal nNumberOfBytesToWrite As Integer, ByRef lpNumberOfBytesWritten As Integer, ByVal lpOverlapped As Integer) As Integer
+      Return Kernel32.WriteFile(hFile, lpBuffer, nNumberOfBytesToWrite, lpNumberOfBytesWritten, lpOverlapped)
+  End Function
+  Private Function FlushFileBuffers(ByVal hFile As Integer) As Integer
+      Return Kernel32.FlushFileBuffers(hFile)
+  End Function
+  Private Sub MoveMemoryIntToByte(ByRef Dest As Byte, ByRef Source As Integer, ByVal Length As Integer)
+      Kernel32.MoveBetween(Dest, Source, Length)
+  End Sub
+  Private Sub MoveMemoryByteToInt(ByRef Dest As Integer, ByRef Source As Byte, ByVal Length As Integer)
+      Kernel32.MoveBetween(Dest, Source, Length)
+  End Sub
   Private DataArray() As Byte
   Private Const SYSFILELEN As Integer = 220000
   Private Const GENERIC_WRITE As Integer = &H40000000

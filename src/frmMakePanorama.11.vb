@@ -633,7 +633,7 @@ Namespace FreePhotomasterPro.NET
                     End If
                 End If
             Next i
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
             g.Dispose()
         End Sub
 

@@ -467,7 +467,7 @@ Partial Public Class frmMakePanorama
             hLPTMemDC = cAPIFunctions.SelectObject(hMemDC2, hBitmap)
             ' Only the memory DCs are used after this point, so the window DC is released before
             ' drawing.
-            g.ReleaseHdc(CType(hDc, System.IntPtr))
+            g.ReleaseHdc(hDc)
             hDc = 0
             g.Dispose()
 
@@ -600,7 +600,7 @@ Partial Public Class frmMakePanorama
             rtn = cAPIFunctions.StretchBlt(hDc, X, Y, tmpW, tmpH, hLPTMemDC, 0, 0, Dw, Dh, &HCC0020)
             Call cAPIFunctions.SelectObject(hLPTMemDC, hLPTMemDC2)
             Call cAPIFunctions.DeleteDC(hLPTMemDC)
-            g.ReleaseHdc(CType(hDc, System.IntPtr))
+            g.ReleaseHdc(hDc)
             hDc = 0
 
         Catch ex As Exception

@@ -411,7 +411,7 @@ DoNotMiddleButtonCursor:
             ' Vertex checks use picture coordinates, but the line is drawn in window coordinates,
             ' which are restored just below.
             If Not CanAddPolygonVertex(NewDrawClass, NewX, NewY) Then
-                Gr.ReleaseHdc(CType(hdc, System.IntPtr))
+                Gr.ReleaseHdc(hdc)
                 Gr.Dispose()
                 DrawPolygonBorderLine = False
                 Exit Function
@@ -437,7 +437,7 @@ DoNotMiddleButtonCursor:
         SelectObject(hdc, OldPen)
         DeleteObject(NewPen)
         SetROP2(hdc, oldDrawMode)
-        Gr.ReleaseHdc(CType(hdc, System.IntPtr))
+        Gr.ReleaseHdc(hdc)
         DrawPolygonBorderLine = True
     End Function
     Private Sub PicView1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicView1.MouseUp

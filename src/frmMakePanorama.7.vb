@@ -611,7 +611,7 @@ Partial Public Class frmMakePanorama
                 hBitmapArray(i) = SubMakeThumbNail(hDC, bmi, tmphBitmap, False)
 
                 ' The HDC taken with GetHdc must be released before the Graphics is disposed.
-                g.ReleaseHdc(CType(hDC, IntPtr))
+                g.ReleaseHdc(hDC)
                 g.Dispose()
 
                 '再描画
@@ -709,7 +709,7 @@ Partial Public Class frmMakePanorama
                 ThumbNailhBitmap = 0
             End If
 
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
             g.Dispose()
 
             '再描画

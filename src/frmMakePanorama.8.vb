@@ -271,7 +271,7 @@ Partial Public Class frmMakePanorama
 
             ' The HDC must be released before g is used again. A Graphics object cannot be drawn
             ' on while its HDC is held, so the cursor icon is drawn only after this.
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
             ' hDC is cleared so that the Catch block does not release the same HDC a second time.
             hDC = 0
             If PicViewKind = EnumPicViewKind.MM_One AndAlso
@@ -284,7 +284,7 @@ Partial Public Class frmMakePanorama
         Catch ex As Exception
             ' An exception may occur before or after GetHdc, so the HDC is released only if it is
             ' still held.
-            If hDC <> 0 Then g.ReleaseHdc(CType(hDC, IntPtr))
+            If hDC <> 0 Then g.ReleaseHdc(hDC)
             hDC = 0
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK,
                 MessageBoxIcon.Warning)
@@ -396,7 +396,7 @@ Partial Public Class frmMakePanorama
                     dwRop = cAPIFunctions.DeleteDC(hMDC)
                 End If
             End With
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
             hDC = 0
             If PicViewKind = EnumPicViewKind.MM_Two AndAlso
                (FlagMiddleMoveX Or FlagMiddleMoveY) Then
@@ -406,7 +406,7 @@ Partial Public Class frmMakePanorama
             End If
 
         Catch ex As Exception
-            If hDC <> 0 Then g.ReleaseHdc(CType(hDC, IntPtr))
+            If hDC <> 0 Then g.ReleaseHdc(hDC)
             hDC = 0
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK,
                 MessageBoxIcon.Warning)
@@ -666,7 +666,7 @@ Partial Public Class frmMakePanorama
         cAPIFunctions.SelectObject(hDC, prevBrush)
         cAPIFunctions.DeleteObject(hBrush)
 
-        g.ReleaseHdc(CType(hDC, IntPtr))
+        g.ReleaseHdc(hDC)
 
     End Sub
     ''' <summary>
@@ -838,7 +838,7 @@ Partial Public Class frmMakePanorama
 
         hDC = g.GetHdc
         Call TrimDrawLine(hDC, dx1, dy1, dx2, dy2)
-        g.ReleaseHdc(CType(hDC, IntPtr))
+        g.ReleaseHdc(hDC)
 
         ' TrimMoveRect is kept in scrolled view coordinates: the scroll offset removed above is
         ' added back. It is not reordered, so dragging a handle past the opposite edge leaves left
@@ -913,7 +913,7 @@ Partial Public Class frmMakePanorama
         ' top edge gives negative coordinates, which GDI clips.
         hDC = g.GetHdc
         Call TrimDrawLine(hDC, Xpoint1, Ypoint1, Xpoint2, Ypoint2)
-        g.ReleaseHdc(CType(hDC, IntPtr))
+        g.ReleaseHdc(hDC)
 
     End Sub
     ''' <summary>
@@ -1160,8 +1160,8 @@ Partial Public Class frmMakePanorama
                 ' Each vertex is hit-tested with a square reaching HandleBT on each side of it.
                 ' The lowest index wins, and a vertex hit sets only m_PolygonIndex and the cursor.
                 For i = 0 To .NumPoint - 1 ' 頂点数だけループ
-                    Rect_tlX = GetPicX(.get_PX(i), PicViewKind)
-                    Rect_tlY = GetPicY(.get_PY(i), PicViewKind)
+                    Rect_tlX = GetPicX(.PX(i), PicViewKind)
+                    Rect_tlY = GetPicY(.PY(i), PicViewKind)
                     cAPIFunctions.SetRect(rect, CInt(Rect_tlX - HandleBT), CInt(Rect_tlY - HandleBT), CInt(Rect_tlX + HandleBT), CInt(Rect_tlY + HandleBT))
                     If cAPIFunctions.PtInRect(rect, X, Y) Then
                         pic.Cursor = Cursors.Cross

@@ -231,7 +231,7 @@ Partial Public Class frmMakePanorama
                 TrimPolygonAllMove(hDC, objClass, samX, samY)
 			End If
 		End If
-		g.ReleaseHdc(CType(hDC, IntPtr))
+		g.ReleaseHdc(hDC)
 	End Sub
 
 	' 多角形の枠を描く

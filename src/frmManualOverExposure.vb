@@ -130,7 +130,7 @@ Public Class frmManualOverExposure
             If hBitmap <> Nothing Then
                 ' Ownership of the working copy passes to the preview here. Clearing hBitmap stops
                 ' FormClosing or a later SethBitmap from deleting a handle the preview now uses.
-                CommentInfo.SethBitmap(hBitmap, True)
+                CommentInfo.SethBitmap(hBitmap)
                 hBitmap = Nothing
             End If
         Else
@@ -245,7 +245,7 @@ Public Class frmManualOverExposure
 
         Me.Cursor = Cursors.WaitCursor
 
-        lngReturn = cDrawPicture.ManualOverExposureCorrect(hBitmap, cAlbum1.GetReverseTrimRect(hBitmap), arN(0), arN(1), arN(2), arP(0), arP(1), lngA1, lngA2, lngA3, lngA4, i)   '-----明るさの補正を行う
+        lngReturn = cDrawPicture.ManualOverExposureCorrect(hBitmap, cAlbum1.GetReverseTrimRect(hBitmap, CommentInfo), arN(0), arN(1), arN(2), arP(0), arP(1), lngA1, lngA2, lngA3, lngA4, i)   '-----明るさの補正を行う
         '-----キャンセルされた場合
         If lngReturn = 0 Then
             If hBitmap Then

@@ -57,7 +57,7 @@ Partial Public Class frmObjectFormat
                             lblDo.Enabled = True
                             ' The angle is shown to two decimals, so 30.456 becomes "30.46". -1000
                             ' leaves the box blank but editable, and 1000 disables it.
-                            txtAngle.Text = Math.Round(CDouble(emRotation), 2).ToString
+                            txtAngle.Text = Math.Round(CDbl(emRotation), 2).ToString
                         End If
 
                         FlagText = False

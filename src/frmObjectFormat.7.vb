@@ -162,7 +162,7 @@ Partial Public Class frmObjectFormat
                 BackBrush = cAlbum2.FromColor(SystemColors.Control)
         End Select
         DrawText(hDC, 900, FontBrush, BackBrush, FontRect)
-        e.Graphics.ReleaseHdc(CType(hDC, System.IntPtr))
+        e.Graphics.ReleaseHdc(hDC)
     End Sub
 
     Private Sub PicDownward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PicDownward.Click
@@ -191,7 +191,7 @@ Partial Public Class frmObjectFormat
                 BackBrush = cAlbum2.FromColor(SystemColors.Control)
         End Select
         DrawText(hDC, 2700, FontBrush, BackBrush, FontRect)
-        e.Graphics.ReleaseHdc(CType(hDC, System.IntPtr))
+        e.Graphics.ReleaseHdc(hDC)
     End Sub
 
     Private Sub DrawText(ByVal pHDC As Integer, ByVal OrientationAngle As Integer, ByVal emFontColor As Integer, ByVal emBackColor As Integer, ByVal lpRect As cAPIFunctions.RECTEx)

@@ -173,7 +173,7 @@ Partial Friend Class frmThumbNailPicEdit
         'ペン・オブジェクトを破棄する
         DeleteObject(NewPen)
 
-        objGraphics1.ReleaseHdc(CType(g_pHDC, System.IntPtr))
+        objGraphics1.ReleaseHdc(g_pHDC)
         objGraphics1.Dispose()
 
         '---これ以降からのメソッドを呼び出し可能

@@ -75,8 +75,8 @@ Partial Friend Class frmThumbNailPicEdit
                     ' the picture's origin and divide by ratio to get a bitmap pixel. For example,
                     ' with a 400 px view of an 800 px bitmap the ratio is 0.5, so a point at 150
                     ' with scale 1 and left 50 maps to (150 - 50) / 0.5 = 200.
-                    myPoint(i).X = CInt((.get_PX(i) * tmpPageScale - m_PicRect.intLeft) / ratio)
-                    myPoint(i).Y = CInt((.get_PY(i) * tmpPageScale - m_PicRect.intTop) / ratio)
+                    myPoint(i).X = CInt((.PX(i) * tmpPageScale - m_PicRect.intLeft) / ratio)
+                    myPoint(i).Y = CInt((.PY(i) * tmpPageScale - m_PicRect.intTop) / ratio)
                 Next i
             End With
         ElseIf FlagTrimLassoShown = True Then
@@ -84,8 +84,8 @@ Partial Friend Class frmThumbNailPicEdit
                 ReDim myPoint(.NumPoint - 1)
 
                 For i = 0 To .NumPoint - 1
-                    myPoint(i).X = CInt((.get_PX(i) * tmpPageScale - m_PicRect.intLeft) / ratio)
-                    myPoint(i).Y = CInt((.get_PY(i) * tmpPageScale - m_PicRect.intTop) / ratio)
+                    myPoint(i).X = CInt((.PX(i) * tmpPageScale - m_PicRect.intLeft) / ratio)
+                    myPoint(i).Y = CInt((.PY(i) * tmpPageScale - m_PicRect.intTop) / ratio)
                 Next i
             End With
         Else
@@ -104,7 +104,7 @@ Partial Friend Class frmThumbNailPicEdit
 
         tmphPreBitmap = cAPIFunctions.SelectObject(tmphDCMem, tmphCopyBitmap)
 
-        myGraphics.ReleaseHdc(New System.IntPtr(tmphWnd))
+        myGraphics.ReleaseHdc(tmphWnd)
 
         If tmpFillBorderOption.FlagFill = True Then
             If tmpFillBorderOption.FillStyle = EnumFillStyle.MM_SOLID Then

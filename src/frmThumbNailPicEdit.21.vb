@@ -796,7 +796,7 @@ DrawSelectedObjectNext:
 		End If
 		ReDrawObjectWithTextBox(True)
 	End Sub
-	Private Sub PanelBrush_Click(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs)
+	Private Sub PanelBrush_Click(ByVal sender As System.Object, ByVal eventArgs As System.EventArgs) Handles PanelBrush.Click
 		PanelBrush.Visible = False
 		FlagPanelBrushShow = False
 	End Sub

@@ -7,11 +7,6 @@ Partial Friend Class frmThumbNailPicEdit
 	' ﾀｲﾄﾙ:  画像付きコメントの編集フォーム
 	'
 	
-	''' <summary>
-	''' Each of the three channels is &amp;HC0 = 192, a light grey, so byte order does not change
-	''' the colour.
-	''' </summary>
-	Const PenMouseMoveColor As Integer = &HC0C0C0 '12632256
 	
 	Private Sub PanelLineWeight_MouseMove(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles PanelLineWeight.MouseMove
 		Dim ButtonNo As Integer

@@ -547,7 +547,7 @@ Partial Friend Class frmThumbNailPicEdit
         End If
 
         cAPIFunctions.SelectObject(hDC2, hOldPen)
-        Graphis.ReleaseHdc(New System.IntPtr(hDC2))
+        Graphis.ReleaseHdc(hDC2)
         cAPIFunctions.SelectObject(hDC, hOldBitmap)
         cAPIFunctions.DeleteDC(hDC)
         Return sBitmap

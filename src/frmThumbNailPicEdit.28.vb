@@ -87,7 +87,7 @@ Partial Friend Class frmThumbNailPicEdit
 			part = 0
 			DeleteObject(tmpObj)
 			tmpObj = 0
-			aGraphics.ReleaseHdc(CType(aDC, IntPtr))
+			aGraphics.ReleaseHdc(aDC)
 			
 			SetRect(m_TrimRect, TrimPastedPicRect.intLeft, TrimPastedPicRect.intTop, TrimPastedPicRect.intRight, TrimPastedPicRect.intBottom)
 			FlagTrimShown = True
@@ -228,7 +228,7 @@ Partial Friend Class frmThumbNailPicEdit
 			' A zero width or height makes CreateDIBSection fail, and the picture is left
 			' unchanged.
 			If dib = 0 Then
-				G.ReleaseHdc(CType(uLines, IntPtr))
+				G.ReleaseHdc(uLines)
 				Me.Cursor = Cursors.Default
 				Exit Sub
 			End If
@@ -265,7 +265,7 @@ Partial Friend Class frmThumbNailPicEdit
 			SelectObject(outtmpDC, outDrawPicObj)
 			Call DeleteDC(outtmpDC)
 			
-			G.ReleaseHdc(CType(uLines, IntPtr))
+			G.ReleaseHdc(uLines)
 			
 			m_FlagGasituChange = True
 			

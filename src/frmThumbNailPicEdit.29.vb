@@ -451,17 +451,17 @@ Partial Friend Class frmThumbNailPicEdit
     ''' <summary>
     ''' Menu commands forward to the toolbar buttons, so both paths share one click handler.
     ''' </summary>
-    Private Sub mnuUnDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuUnDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuUnDo.Click
 
         アンドゥToolStripButton4.PerformClick()
 
     End Sub
-    Private Sub mnuReDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuReDo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReDo.Click
 
         リドゥToolStripButton4.PerformClick()
 
     End Sub
-    Private Sub mnuReSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub mnuReSet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuReSet.Click
 
         リセットToolStripButton4.PerformClick()
 

@@ -277,7 +277,7 @@ Partial Class frmThumbNailPicEdit
     ''' Refresh and DoEvents let the form paint before the picture is loaded. FlagFormShown is set
     ''' only after loading.
     ''' </summary>
-    Private Sub frmThumbNailPicEdit_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmThumbNailPicEdit_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Me.Refresh()
         Application.DoEvents()
         ShowPicture(emTargetThumbNailNum)
@@ -569,7 +569,7 @@ Partial Class frmThumbNailPicEdit
         bmi.bmiHeader.biCompression = BI_RGB
         hDIB = CreateDIBSection(CType(hdc, IntPtr), bmi, DIB_RGB_COLORS, pvData, 0, 0)
         If hDIB = Nothing Then
-            PicView_cg.ReleaseHdc(CType(hdc, IntPtr))
+            PicView_cg.ReleaseHdc(hdc)
             PicView_cg.Dispose()
             Return hDIB
         End If
@@ -600,7 +600,7 @@ Partial Class frmThumbNailPicEdit
         ' form.
         SelectObject(TKdc, dOldObject)
         DeleteDC(TKdc)
-        PicView_cg.ReleaseHdc(CType(hdc, IntPtr))
+        PicView_cg.ReleaseHdc(hdc)
         PicView_cg.Dispose()
         Return hDIB
     End Function

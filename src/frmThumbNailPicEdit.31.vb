@@ -374,7 +374,7 @@ Partial Friend Class frmThumbNailPicEdit
         intReturnValue = cAPIFunctions.SHFileOperation(udtFileOp)
         ' This second copy runs after SHFileOperation whatever that call returned, and its own
         ' result is not used.
-        Dim ret As Boolean = cAlbum1.ReTryCopyFileByVBNET(strSrcFile, strDestFolderPath)
+        Call cAlbum1.ReTryCopyFileByVBNET(strSrcFile, strDestFolderPath)
     End Sub
 
 #End Region

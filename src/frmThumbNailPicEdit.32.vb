@@ -495,7 +495,7 @@ Partial Friend Class frmThumbNailPicEdit
 		I = DeleteObject(hPen)
 		
 		I = SetROP2(hDC, lngROP2)
-		Call p.ReleaseHdc(New IntPtr(hDC))
+		Call p.ReleaseHdc(hDC)
 		p.Dispose()
 	End Sub
 	

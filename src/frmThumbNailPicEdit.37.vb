@@ -8,7 +8,7 @@ Partial Friend Class frmThumbNailPicEdit
 	Inherits System.Windows.Forms.Form
 	
 	
-	Private Sub mnuClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuClose.Click
 		
 		Me.Close()
 		
@@ -327,12 +327,12 @@ NextShapeNum:
 		SetTrimEmpty()
 	End Sub
 	
-	Private Sub mnuDeleteAddLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuDeleteAddLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteAddLine.Click
 		
 		DeleteSelectedObject(0, -HScrollValue, -VScrollvalue, True)
 	End Sub
 	
-	Private Sub mnuAddLineSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuAddLineSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAddLineSetting.Click
 		
 		If SelectedObjectClassIncludeClass(EnumObjectSelect.mm_AddLine) = False Then Exit Sub
 		
@@ -518,14 +518,14 @@ NextShapeNum:
 		
 	End Sub
 	
-	Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSave.Click
 		
 		Application.DoEvents()
 		上書き保存ToolStripButton1.PerformClick()
 		
 	End Sub
 	
-	Private Sub mnuSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub mnuSaveAs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveAs.Click
 		
 		Application.DoEvents()
 		名前を付けて保存ToolStripButton1.PerformClick()

@@ -219,7 +219,7 @@ Partial Friend Class frmThumbNailPicEdit
     ''' <summary>
     ''' Preset(False) runs before the checks, so it also happens when the correction is refused.
     ''' </summary>
-    Private Sub AutoLevelToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub AutoLevelToolStripButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AutoLevelToolStripButton4.Click
 
         Preset(False)
 

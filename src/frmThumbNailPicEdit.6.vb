@@ -120,7 +120,7 @@ Partial Friend Class frmThumbNailPicEdit
     Private Sub TrimDrawLine(ByVal pHDC As Integer, ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single)
         Dim hPen As Integer, OldhPen As Integer
         Dim Old2ROP As Integer, pt As Point
-        hPen = SetPenStyle(mm_PS_DASH, 1, RGB(0, 0, 0))
+        hPen = mObjectCommon.SetPenStyle(mm_PS_DASH, 1, RGB(0, 0, 0))
         OldhPen = cAPIFunctions.SelectObject(pHDC, hPen)
         ' The previous mix mode is kept so it can be restored after the outline is drawn.
         Old2ROP = SetROP2NOT(pHDC)

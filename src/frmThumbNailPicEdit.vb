@@ -310,7 +310,7 @@ Partial Friend Class frmThumbNailPicEdit
     ''' Starts as Nothing. PoleLinkPointNum is a separate counter and is not tied to this array's
     ''' length by its declaration.
     ''' </summary>
-    Private PoleLinkPointF() As PointF
+    Friend PoleLinkPointF() As PointF
     Private FlagPoleLinkDrawMode As Boolean
 
     Private FlagPoleLinkPointFCompleted As Boolean

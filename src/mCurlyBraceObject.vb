@@ -614,7 +614,7 @@ Continue1:
         RectTop = OY1
         RectBottom = OY2
 
-        gr.ReleaseHdc(CType(hdc, IntPtr))
+        gr.ReleaseHdc(hdc)
 
     End Sub
 

@@ -722,7 +722,7 @@ Partial Module mFileOpenNew
                 m_BKBoardStyleInfo(N).tmRowItemFont.tmFontBold = CBool(buffer(k + 10))
                 m_BKBoardStyleInfo(N).tmRowItemFont.tmFontSizeIndex = CInt(Val(buffer(k + 11)))
                 m_BKBoardStyleInfo(N).tmRowItemFont.tmFontColorIndex = CInt(Val(buffer(k + 12)))
-                m_BKBoardStyleInfo(N).tmRowItemFont.tmBKItemAlignH = CType(CInt(Val(buffer(k + 13))), BKAlignH)
+                m_BKBoardStyleInfo(N).tmRowItemFont.tmBKItemAlignH = CType(CInt(Val(buffer(k + 13))), mObjectCommon.nAlignH)
                 m_BKBoardStyleInfo(N).tmRowItemFont.tmItem1Adjust = CInt(Val(buffer(k + 14)))
                 m_BKBoardStyleInfo(N).tmRowItemFont.tmItem2Adjust = CInt(Val(buffer(k + 15)))
 

@@ -87,11 +87,11 @@ Partial Module mFileOpenNew
             ' The 24 style and text fields at k to k + 23 are now consumed.
             k = k + 24
             For j = 0 To LineNum - 1
-                .set_LineObjNum(j, Val(strXDataLocal(k)))
+                .LineObjNum(j) = Val(strXDataLocal(k))
                 k = k + 1
             Next
             For j = 0 To ArrowNum - 1
-                .set_ArrowObjNum(j, Val(strXDataLocal(k)))
+                .ArrowObjNum(j) = Val(strXDataLocal(k))
                 k = k + 1
             Next
             .Angle = Val(strXDataLocal(k))

@@ -50,8 +50,12 @@ Module mListViewCompare
     ''' The A aliases make the list view exchange ANSI text, which is why item text is read into a
     ''' byte buffer.
     ''' </summary>
-    Public Declare Function SendMessageLVITEM Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As LVITEM) As Integer
-    Public Declare Sub MoveMemoryStr Lib "kernel32" Alias "RtlMoveMemory" (ByVal pDest As String, ByRef pSource As Byte, ByVal dwLength As Integer)
+    Public Function SendMessageLVITEM(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As LVITEM) As Integer
+        Return ListViews.ItemMessage(hwnd, wMsg, wParam, lParam)
+    End Function
+    Public Sub MoveMemoryStr(ByRef pDest As String, ByRef pSource As Byte, ByVal dwLength As Integer)
+        Kernel32.MoveMemoryStr(pDest, pSource, dwLength)
+    End Sub
 
     ''' <summary>
     ''' Passed by reference to SendMessage, so the field order must match the native LVITEM. Pointer
@@ -70,12 +74,20 @@ Module mListViewCompare
 		Dim iIndent As Integer
 	End Structure
 	
-	Private Declare Function SendMessageInteger Lib "user32"  Alias "SendMessageA"(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
-    Private Declare Function SendMessageDelegate Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As ListViewCompareProcDelegate) As Integer
+	Private Function SendMessageInteger(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
+	    Return User32.SendMessageA(hwnd, wMsg, wParam, lParam)
+	End Function
+    Private Function SendMessageDelegate(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As ListViewCompareProcDelegate) As Integer
+        Return ListViews.SortItems(hwnd, wParam, lParam)
+    End Function
 	
 	' Old School api calls
-	Private Declare Function lstrlenA Lib "kernel32"  (ByRef lpString As Byte) As Integer
-	Private Declare Function GetFocus Lib "user32"  () As Integer
+	Private Function lstrlenA(ByRef lpString As Byte) As Integer
+	    Return Kernel32.lstrlenA(lpString)
+	End Function
+	Private Function GetFocus() As Integer
+	    Return User32.GetFocus()
+	End Function
 
     Public newProcAddrListView As ListViewCompareProcDelegate
 
@@ -250,9 +262,9 @@ End Module
         Private _order As SortOrder
 
         ' Function Declarations for shlwapi.h
-        <DllImport("shlwapi.dll", CharSet:=CharSet.Unicode, ExactSpelling:=True)> _
         Private Shared Function StrCmpLogicalW(ByVal x As String, _
                                                ByVal y As String) As Integer
+            Return Shell32Api.StrCmpLogicalW(x, y)
         End Function
 
         Public Property Order() As SortOrder

@@ -731,7 +731,7 @@ NEXTStep15:
 
 		' The HDC must be released before the Graphics is disposed or reused. This also runs for a
 		' caller's Graphics, which stays locked until its HDC is released.
-		gdrImage.ReleaseHdc(New IntPtr(ogdiImage))
+		gdrImage.ReleaseHdc(ogdiImage)
 
 		'Exit from this sub if the value is not assigned in this module.
 		If IsValueAssigned = False Then Exit Sub

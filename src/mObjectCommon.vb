@@ -16,9 +16,15 @@ Partial Module mObjectCommon
     ''' is no user style). The next passes it by reference to the first element of a style array for
     ''' PS_USERSTYLE.
     ''' </summary>
-    Declare Function ExtCreatePenInt Lib "gdi32" Alias "ExtCreatePen" (ByVal dwPenStyle As Int32, ByVal dwWidth As Int32, ByRef lplb As LOGBRUSH, ByVal dwStyleCount As Int32, ByVal lpStyle As Int32) As Int32
-    Declare Function ExtCreatePenIntRef Lib "gdi32" Alias "ExtCreatePen" (ByVal dwPenStyle As Int32, ByVal dwWidth As Int32, ByRef lplb As LOGBRUSH, ByVal dwStyleCount As Int32, ByRef lpStyle As Int32) As Int32
-    Declare Function CreateBrushIndirect Lib "gdi32" (ByRef lpLogBrush As LOGBRUSH) As Int32
+    Function ExtCreatePenInt(ByVal dwPenStyle As Int32, ByVal dwWidth As Int32, ByRef lplb As LOGBRUSH, ByVal dwStyleCount As Int32, ByVal lpStyle As Int32) As Int32
+        Return Gdi32.ExtCreatePen(dwPenStyle, dwWidth, lplb.lbStyle, lplb.lbColor, lplb.lbHatch, Nothing)
+    End Function
+    Function ExtCreatePenIntRef(ByVal dwPenStyle As Int32, ByVal dwWidth As Int32, ByRef lplb As LOGBRUSH, ByVal dwStyleCount As Int32, ByRef lpStyle As Int32) As Int32
+        Return Gdi32.ExtCreatePen(dwPenStyle, dwWidth, lplb.lbStyle, lplb.lbColor, lplb.lbHatch, RefArray.Read(lpStyle, dwStyleCount))
+    End Function
+    Function CreateBrushIndirect(ByRef lpLogBrush As LOGBRUSH) As Int32
+        Return Gdi32.CreateBrushIndirect(lpLogBrush.lbStyle, lpLogBrush.lbColor, lpLogBrush.lbHatch)
+    End Function
 
 
     Public DrawObjectClass As EnumObjectSelect

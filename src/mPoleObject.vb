@@ -825,7 +825,7 @@ Module mPoleObject
 
         SetROP2(hDC, PreviousROP2)
 
-        gr.ReleaseHdc(CType(hDC, IntPtr))
+        gr.ReleaseHdc(hDC)
         gr.Dispose()
 
     End Sub

@@ -1007,17 +1007,16 @@ NewPathName:
 
 
             Try
-                With cPrinterSetting
                     VerName = tmpData(0)
-                    .PaperPrinterIntKen = Val(tmpData(1))
-                    If .PaperPrinterIntKen >= 1 Then
-                        ReDim .PaperPrinterNameArray(.PaperPrinterIntKen - 1)
-                        ReDim .PaperPrintQualityForA4(.PaperPrinterIntKen - 1)
-                        ReDim .PaperPrintQualityForA3(.PaperPrinterIntKen - 1)
-                        For i = 0 To .PaperPrinterIntKen - 1
-                            .PaperPrinterNameArray(i) = tmpData(3 * i + 2)
-                            .PaperPrintQualityForA4(i) = Val(tmpData(3 * i + 3))
-                            .PaperPrintQualityForA3(i) = Val(tmpData(3 * i + 4))
+                    cPrinterSetting.PaperPrinterIntKen = Val(tmpData(1))
+                    If cPrinterSetting.PaperPrinterIntKen >= 1 Then
+                        ReDim cPrinterSetting.PaperPrinterNameArray(cPrinterSetting.PaperPrinterIntKen - 1)
+                        ReDim cPrinterSetting.PaperPrintQualityForA4(cPrinterSetting.PaperPrinterIntKen - 1)
+                        ReDim cPrinterSetting.PaperPrintQualityForA3(cPrinterSetting.PaperPrinterIntKen - 1)
+                        For i = 0 To cPrinterSetting.PaperPrinterIntKen - 1
+                            cPrinterSetting.PaperPrinterNameArray(i) = tmpData(3 * i + 2)
+                            cPrinterSetting.PaperPrintQualityForA4(i) = Val(tmpData(3 * i + 3))
+                            cPrinterSetting.PaperPrintQualityForA3(i) = Val(tmpData(3 * i + 4))
                         Next
 
                     End If
@@ -1025,36 +1024,35 @@ NewPathName:
                     '存在しないデバイスを抽出
                     tmpintKen = 0
                     tmpDeletedPrinterName = Nothing
-                    For i = 0 To .PaperPrinterIntKen - 1
-                        If cPrinterSetting.IsPrinterExists(.PaperPrinterNameArray(i)) = False Then
+                    For i = 0 To cPrinterSetting.PaperPrinterIntKen - 1
+                        If cPrinterSetting.IsPrinterExists(cPrinterSetting.PaperPrinterNameArray(i)) = False Then
                             ReDim Preserve tmpDeletedPrinterName(tmpintKen)
                             tmpDeletedPrinterName(tmpintKen) = i
                             tmpintKen = tmpintKen + 1
                         End If
                     Next
                     'スペースを詰める
-                    tmpintKen = cDrawPicture.GetUbound(.PaperPrintQualityForA4, 0)
+                    tmpintKen = cDrawPicture.GetUbound(cPrinterSetting.PaperPrintQualityForA4, 0)
                     ' Same index-minus-i shift as the PDF list: each removal starts i places left
                     ' of its original index because earlier removals have already moved it.
                     For i = 0 To cDrawPicture.GetUbound(tmpDeletedPrinterName, 0)
                         For j = tmpDeletedPrinterName(i) - i To tmpintKen - 1
-                            .PaperPrinterNameArray(j) = .PaperPrinterNameArray(j + 1)
-                            .PaperPrintQualityForA4(j) = .PaperPrintQualityForA4(j + 1)
-                            .PaperPrintQualityForA3(j) = .PaperPrintQualityForA3(j + 1)
+                            cPrinterSetting.PaperPrinterNameArray(j) = cPrinterSetting.PaperPrinterNameArray(j + 1)
+                            cPrinterSetting.PaperPrintQualityForA4(j) = cPrinterSetting.PaperPrintQualityForA4(j + 1)
+                            cPrinterSetting.PaperPrintQualityForA3(j) = cPrinterSetting.PaperPrintQualityForA3(j + 1)
                         Next
                     Next
                     ' The old upper bound minus the number removed. A negative result means no
                     ' printer is left, and the list is reset.
                     If tmpintKen - (cDrawPicture.GetUbound(tmpDeletedPrinterName, 0) + 1) >= 0 Then
-                        ReDim Preserve .PaperPrinterNameArray(tmpintKen - (cDrawPicture.GetUbound(tmpDeletedPrinterName, 0) + 1))
-                        ReDim Preserve .PaperPrintQualityForA4(tmpintKen - (cDrawPicture.GetUbound(tmpDeletedPrinterName, 0) + 1))
-                        ReDim Preserve .PaperPrintQualityForA3(tmpintKen - (cDrawPicture.GetUbound(tmpDeletedPrinterName, 0) + 1))
-                        .PaperPrinterIntKen = cDrawPicture.GetUbound(.PaperPrinterNameArray, 0) + 1
+                        ReDim Preserve cPrinterSetting.PaperPrinterNameArray(tmpintKen - (cDrawPicture.GetUbound(tmpDeletedPrinterName, 0) + 1))
+                        ReDim Preserve cPrinterSetting.PaperPrintQualityForA4(tmpintKen - (cDrawPicture.GetUbound(tmpDeletedPrinterName, 0) + 1))
+                        ReDim Preserve cPrinterSetting.PaperPrintQualityForA3(tmpintKen - (cDrawPicture.GetUbound(tmpDeletedPrinterName, 0) + 1))
+                        cPrinterSetting.PaperPrinterIntKen = cDrawPicture.GetUbound(cPrinterSetting.PaperPrinterNameArray, 0) + 1
                     Else
                         GoTo NewPathName
                     End If
 
-                End With
             Catch
                 GoTo NewPathName
             End Try

@@ -1,20 +1,5 @@
 Namespace FreePhotomasterPro.NET
 Module mToolStripCombo
-    'フォント名のコンボボックス初期設定
-    Public Sub InitialSetComboFontName(ByVal ComboFontName As System.Windows.Forms.ToolStripComboBox)
-        With ComboFontName
-            .BeginUpdate()
-            .Items.Clear()
-            Dim i As Integer = 0
-            For i = 0 To cDrawPicture.GetUbound(FontNameArray, 0)
-                .Items.Add(FontNameArray(i))
-            Next
-            ' Throws unless FontNameArray gives at least one name.
-            .SelectedIndex = 0
-            .EndUpdate()
-            .Enabled = False
-        End With
-    End Sub
 
     'フォントサイズのコンボボックス初期設定
     Public Sub InitialSetComboFontSize(ByVal ComboFontSize As System.Windows.Forms.ToolStripComboBox)

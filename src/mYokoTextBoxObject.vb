@@ -157,7 +157,7 @@ Module mYokoTextBoxObject
 		
 		' The caller's HDC is released before g is disposed or replaced. g and pHDC come back
 		' through ByRef, so the caller must use the new pair afterwards.
-		g.ReleaseHdc(CType(pHDC, System.IntPtr))
+		g.ReleaseHdc(pHDC)
 		
 		If Pict.Image Is Nothing = False Then
 			g.Dispose()
@@ -821,7 +821,7 @@ Module mYokoTextBoxObject
 		Call SelectObject(pHDC, inOldPen)
 		Call DeleteObject(inNewPen)
 		
-		g.ReleaseHdc(CType(pHDC, System.IntPtr))
+		g.ReleaseHdc(pHDC)
 	End Sub
 	
 	''' <summary>

@@ -723,10 +723,10 @@ IconColProcess:
 		' A horizontal connector at CheckMamezu's vertical middle, from 6 pixels right of
 		' CheckComment's left edge to 3 pixels before CheckMamezu.
 		e.Graphics.DrawLine(New Pen(colLine), CheckComment.Left + 6, CheckMamezu.Top + _
-								(CheckMamezu.Height / 2) - 1, CheckMamezu.Left - 3, CheckMamezu.Top + (CheckMamezu.Height / 2) - 1)
+								(CheckMamezu.Height \ 2) - 1, CheckMamezu.Left - 3, CheckMamezu.Top + (CheckMamezu.Height \ 2) - 1)
 		' A vertical connector from the bottom of CheckComment down to the horizontal line above.
 		e.Graphics.DrawLine(New Pen(colLine), CheckComment.Left + 6, CheckComment.Top + CheckComment.Height, _
-			CheckComment.Left + 6, CheckMamezu.Top + (CheckMamezu.Height / 2) - 1)
+			CheckComment.Left + 6, CheckMamezu.Top + (CheckMamezu.Height \ 2) - 1)
 		' A separator 4 pixels below CheckFooter, spanning CheckPageNumber less 5 pixels on the
 		' left and 8 on the right.
 		e.Graphics.DrawLine(New Pen(colLine), CheckPageNumber.Left + 5, CheckFooter.Top + CheckFooter.Height + 4, _
