@@ -118,7 +118,7 @@ Partial Friend Class ImageView
         Dim Ret As Integer
         Dim strPath As String
 
-        strPath = GetstrFilePath()
+        strPath = mstrPath
         On Error Resume Next
 
         LabelMessage.Visible = False

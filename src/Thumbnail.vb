@@ -354,7 +354,7 @@ Partial Public Class Thumbnail
     Dim QEx() As Integer 'ｗ方向の構成比指数加工前（オリジナル）
     Dim FolderInitQ() As Integer 'ｗ方向の構成比指数フォルダ状態　リセット時に使用
 
-    Dim L() As Integer 'ｗ方向の分割位置
+    Friend L() As Integer 'ｗ方向の分割位置
 
     Dim strMyFileEx() As String
 

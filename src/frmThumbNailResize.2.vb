@@ -282,7 +282,7 @@ Partial Public Class frmThumbNailResize
                 cPublicVar.m_ThumbNailResizeSetting.PanoramaResizeSetting.FlagLockAspectRatio = chkLockAspectRatio1.Checked
             ElseIf OptSize110.Checked = True Then
                 cPublicVar.m_ThumbNailResizeSetting.PanoramaResizeSetting.OptionIndex = 10
-                cPublicVar.m_ThumbNailResizeSetting.PanoramaResizeSetting.IntRatioIndex = ComboSizeRatio0.SelectedIndex
+                cPublicVar.m_ThumbNailResizeSetting.PanoramaResizeSetting.IntRatioIndex = ComboSizeRatio1.SelectedIndex
             End If
 
             If OptFileSize10.Checked = True Then

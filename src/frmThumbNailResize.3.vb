@@ -283,22 +283,22 @@ Partial Public Class frmThumbNailResize
                 e.Handled = True  '入力された文字を無効にする
         End Select
     End Sub
-    Private Sub txtWidth0_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtWidth0_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtWidth0.KeyPress
         InputLimit(eventArgs)
     End Sub
-    Private Sub txtHeight0_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtHeight0_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtHeight0.KeyPress
         InputLimit(eventArgs)
     End Sub
-    Private Sub txtWidth1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtWidth1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtWidth1.KeyPress
         InputLimit(eventArgs)
     End Sub
-    Private Sub txtHeight1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtHeight1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtHeight1.KeyPress
         InputLimit(eventArgs)
     End Sub
     Private Sub txtSaveFileSize0_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtSaveFileSize0.KeyPress
         InputLimit(eventArgs)
     End Sub
-    Private Sub txtSaveFileSize1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub txtSaveFileSize1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles txtSaveFileSize1.KeyPress
         InputLimit(eventArgs)
     End Sub
 
@@ -569,13 +569,13 @@ Partial Public Class frmThumbNailResize
     Private Sub ComboSaveQuality0_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSaveQuality0.SelectedIndexChanged
         btnResizeVerify.Select()
     End Sub
-    Private Sub ComboSaveQuality1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ComboSaveQuality1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSaveQuality1.SelectedIndexChanged
         btnResizeVerify.Select()
     End Sub
-    Private Sub ComboSizeRatio0_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ComboSizeRatio0_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSizeRatio0.SelectedIndexChanged
         btnResizeVerify.Select()
     End Sub
-    Private Sub ComboSizeRatio1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ComboSizeRatio1_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ComboSizeRatio1.SelectedIndexChanged
         btnResizeVerify.Select()
     End Sub
 
@@ -656,7 +656,7 @@ Partial Public Class frmThumbNailResize
         GetFileNum(cDrawPicture.mstrPath)
     End Sub
 
-    Private Sub Label20_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs)
+    Private Sub Label20_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles Label20.Paint
         With CType(eventSender, System.Windows.Forms.Label)
             ' A 2-pixel white frame, inset by 1 so the whole stroke stays inside the label.
             eventArgs.Graphics.DrawRectangle(New Pen(Color.White, 2), 1, 1, .Width - 2, .Height - 2)
@@ -698,7 +698,7 @@ Partial Public Class frmThumbNailResize
 
     End Sub
 
-    Private Sub lblSavePath_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lblSavePath_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblSavePath.TextChanged
         If Not FlagFormShown Then '初めはグレーイベント
             Exit Sub
         End If
@@ -783,7 +783,7 @@ Partial Public Class frmThumbNailResize
         ResetDestSize()
     End Sub
 
-    Private Sub btnHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub btnHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnHelp.Click
         frmWhatisResize.ShowDialog()
     End Sub
 

@@ -18,7 +18,7 @@ Partial Public Class frmThumbNailResize
 
 #Region " Resize Settings "
 
-	Private Sub btnExclude_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+	Private Sub btnExclude_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExclude.Click
 
 		Dim blnFlagFromChange As Boolean
 

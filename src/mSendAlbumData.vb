@@ -1,5 +1,5 @@
 Namespace FreePhotomasterPro.NET
-Module mSendAlbumData
+Partial Module mSendAlbumData
     Public m_CompressedAlbumDataFolderPath As String
     Public m_rVal As ArrayList
 

@@ -1,0 +1,15 @@
+' owner: P3 (in progress)
+Option Strict Off
+Option Explicit On
+
+Namespace FreePhotomasterPro.NET
+    ''' <summary>
+    ''' アルバム一覧画面でページを削除するときの、対象のグループとページの範囲。
+    ''' </summary>
+    Public Structure structPageDeleteInfo
+        Public TabIndex As Integer
+        Public StartPageNum As Integer
+        Public EndPageNum As Integer
+    End Structure
+End Namespace
+' owner: P3 (in progress)
