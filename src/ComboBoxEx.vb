@@ -1,4 +1,4 @@
-' owner: P6 (in progress)
+' owner: P6 (done)
 Option Strict Off
 Option Explicit On
 

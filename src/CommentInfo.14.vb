@@ -69,7 +69,7 @@ Partial Friend Class CommentInfo
             ' current group members.
             MeasureMemberNum = Group.MemberNum  'グループクラスのオブジェクト数取得
             Group.Member(MeasureMemberNum) = EnumObjectSelect.mm_Arrow
-            Group.set_MemberObjNum(MeasureMemberNum, mArrowObject.ArrowNum(capCountI)) 'グループに所属するオブジェクト番号登録
+            Group.MemberObjNum(MeasureMemberNum) = mArrowObject.ArrowNum(capCountI) 'グループに所属するオブジェクト番号登録
 
 
             'セットされる選択オブジェクトクラス番号取得

@@ -116,7 +116,7 @@ Partial Friend Class CommentInfo
         Dim j As Integer
 
         For i = 0 To objClass.MaxIndex
-            ObjGroup = mGroupObject.colGroup.Item(Index).Item(objClass.GetGroupObjNum(i).ToString)
+            ObjGroup = mGroupObject.colGroup(Index).Item(objClass.GetGroupObjNum(i).ToString)
             If Not ObjGroup Is Nothing Then
                 If ObjGroup.MemberNum >= 1 Then
                     For j = 0 To CInt(ObjGroup.MemberNum - 1)

@@ -1,4 +1,4 @@
-' owner: P3 (in progress)
+' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -27,6 +27,25 @@ Partial Friend Module cAlbumAddPreview
 
     Public m_PicFromWhere As EnumPicFromWhere = EnumPicFromWhere.MM_TempFolder
 
+    ''' <summary>アルバムの貼付物の集合（写真用 0 とマメ図用 1）を空にする。</summary>
+    Private Sub FreeCollection()
+        For Each cols As Hashtable() In New Hashtable()() {cAlbumObjectDraw.m_colYokoTextBox, cAlbumObjectDraw.m_colTateTextBox, _
+                cAlbumObjectDraw.m_colArrow, cAlbumObjectDraw.m_colEllipse, cAlbumObjectDraw.m_colRect, cAlbumObjectDraw.m_colLine, _
+                cAlbumObjectDraw.m_colBrackets, cAlbumObjectDraw.m_colCurlyBrace, cAlbumObjectDraw.m_colLeftBracket, _
+                cAlbumObjectDraw.m_colClipPic, cAlbumObjectDraw.m_colLineBalloon, cAlbumObjectDraw.m_colPolygon, _
+                cAlbumObjectDraw.m_colPole, cAlbumObjectDraw.m_colGroup, cAlbumObjectDraw.m_colMeasure, _
+                cAlbumObjectDraw.m_colLead, cAlbumObjectDraw.m_colAddLine}
+            If cols Is Nothing Then Continue For
+            For i As Integer = 0 To Math.Min(1, cols.Length - 1)
+                If cols(i) Is Nothing Then
+                    cols(i) = New Hashtable
+                Else
+                    cols(i).Clear()
+                End If
+            Next
+        Next
+    End Sub
+
 End Module
 End Namespace
-' owner: P3 (in progress)
+' owner: P3 (done)

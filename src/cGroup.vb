@@ -125,6 +125,26 @@ Friend Class cGroup
         End Set
     End Property
 
+    ''' <summary>MemberClass と同じ（メンバーの種類。版によって呼び名が違う）。</summary>
+    Public Property MemberType(ByVal Index As Integer) As EnumObjectSelect
+        Get
+            Return MemberClass(Index)
+        End Get
+        Set(ByVal Value As EnumObjectSelect)
+            MemberClass(Index) = Value
+        End Set
+    End Property
+
+    ''' <summary>MemberClass と同じ（メンバーの種類。版によって呼び名が違う）。</summary>
+    Public Property MemberObjType(ByVal Index As Integer) As EnumObjectSelect
+        Get
+            Return MemberClass(Index)
+        End Get
+        Set(ByVal Value As EnumObjectSelect)
+            MemberClass(Index) = Value
+        End Set
+    End Property
+
     Public Property MemberObjNum(ByVal Index As Integer) As Integer
         Get
             Return m_MemberObjNum(Index)

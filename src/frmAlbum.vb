@@ -339,7 +339,7 @@ Partial Public Class frmAlbum
     ''' FolderEditFrom names a member with that value.
     ''' </summary>
     Public FlagDeleteSelect As EnumDeleteSelect
-    Public FlagFolderEditFrom As FolderEditFrom
+    Public FlagFolderEditFrom As Thumbnail.FolderEditFrom
 
     Public FlagCombo As Boolean     '20130604
 

@@ -1,4 +1,4 @@
-' owner: P4b (in progress)
+' owner: P4b (done)
 Option Strict Off
 Option Explicit On
 

@@ -526,7 +526,7 @@ Partial Public Class frmAlbumThumbnail
         m_AlbumForm.PageBackPanel.Visible = True
         FlagThumbnailNotRefresh = False
         picThumbNailDetailRefresh()
-        SetTabPageText(m_AlbumForm.TabControl2, m_AlbumTabIndex, m_FlagMode, True, False)
+        cAlbumMultiShow.SetTabPageText(m_AlbumForm.TabControl2, m_AlbumTabIndex, m_FlagMode, True, False)
         ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_PicDelete, 0, 0)
         Me.Cursor = Cursors.Default
     End Sub

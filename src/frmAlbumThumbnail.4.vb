@@ -859,7 +859,7 @@ Partial Public Class frmAlbumThumbnail
         ' There is one strip pair per picture column: the darker fill for the page number strip
         ' and the lighter fill for the picture number strip. For example, column 1 with a width of
         ' 300 starts at x = 300.
-        For i = 0 To CInt(Me.m_FlagColStyle) - 1
+        For i = 0 To CInt(m_FlagColStyle) - 1
 
 
             DefBrush = SelectObject(pHDC, colorOutBrush)

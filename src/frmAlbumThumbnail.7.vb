@@ -408,7 +408,7 @@ Partial Public Class frmAlbumThumbnail
                     ' Scrolls to the page of the lowest-numbered selected picture when it is off
                     ' screen.
                     If Not IsPicVisible(GetMinDetailNum()) Then
-                        Me.cAlbum1.ShowIndicatedPage(cPageAttribute.GetPicPageNum(GetMinDetailNum()), False, True)
+                        cAlbum1.ShowIndicatedPage(cPageAttribute.GetPicPageNum(GetMinDetailNum()), False, True)
                     End If
                 End If
                 ' With more than one picture selected, no single picture is marked as current.
@@ -419,14 +419,14 @@ Partial Public Class frmAlbumThumbnail
                 End If
             Else
                 If Not IsPageVisible(emNum) Then
-                    Me.cAlbum1.ShowIndicatedPage(emNum, True, True)
+                    cAlbum1.ShowIndicatedPage(emNum, True, True)
                 End If
                 ThisPicSelect(False, 0, True)
                 ThisPageSelect(True, emNum)
             End If
         Else
             If Not IsPageVisible(GetMinDetailNum()) Then
-                Me.cAlbum1.ShowIndicatedPage(GetMinDetailNum(), True, True)
+                cAlbum1.ShowIndicatedPage(GetMinDetailNum(), True, True)
             End If
             ThisPicSelect(False, 0, True)
             ThisPageSelect((SelectedDetailNum > 0), GetMinDetailNum())
@@ -604,7 +604,7 @@ Partial Public Class frmAlbumThumbnail
                                         SelectedDetailNum = 1
                                         ReDim SelectedDetailArray(0)
                                         SelectedDetailArray(0) = PicNum
-                                        Me.cAlbum1.m_LastSelectedNum = PicNum
+                                        cAlbum1.m_LastSelectedNum = PicNum
                                         Me.CopySelectedDetailArray()
                                         cAlbum1.PagePanelRefresh()
                                     End If
@@ -625,7 +625,7 @@ Partial Public Class frmAlbumThumbnail
                                         SelectedPageNum = 1
                                         ReDim SelectedPageArray(0)
                                         SelectedPageArray(0) = PicNum
-                                        Me.cAlbum1.m_LastSelectedNum = PicNum
+                                        cAlbum1.m_LastSelectedNum = PicNum
                                     End If
                                 End If
                                 picThumbNailDetail.Refresh()
@@ -646,7 +646,7 @@ Partial Public Class frmAlbumThumbnail
                                     SelectedDetailNum = SelectedDetailNum + 1
                                     ReDim Preserve SelectedDetailArray(SelectedDetailNum - 1)
                                     SelectedDetailArray(SelectedDetailNum - 1) = PicNum
-                                    Me.cAlbum1.m_LastSelectedNum = PicNum
+                                    cAlbum1.m_LastSelectedNum = PicNum
                                 Else
                                     '画素選択
                                     For ColCount = ColCount To SelectedDetailNum - 1
@@ -673,7 +673,7 @@ Partial Public Class frmAlbumThumbnail
                                     SelectedPageNum = SelectedPageNum + 1
                                     ReDim Preserve SelectedPageArray(SelectedPageNum - 1)
                                     SelectedPageArray(SelectedPageNum - 1) = PicNum
-                                    Me.cAlbum1.m_LastSelectedNum = PicNum
+                                    cAlbum1.m_LastSelectedNum = PicNum
                                 Else
                                     'ページ選択
                                     For ColCount = ColCount To SelectedPageNum - 1

@@ -31,7 +31,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Dim OldSubLineAngle As Single = MeasureObject.OldSubLineAngle
         If measureRow = EnumMeasureRow.MM_Double Then
 
-            Dim ArrowClass As Hashtable = colArrow.Item(Idx)
+            Dim ArrowClass As Hashtable = colArrow(Idx)
             ' In a double row, slot ArrowNum - 1 holds the outer-row arrow and slot ArrowNum - 2
             ' holds the last arrow of the first row.
             Dim KeyNum As Integer = MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 1)
@@ -40,13 +40,13 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             ' arrows have already been renewed above.
             If ALineObject Is Nothing Then Exit Sub
 
-            Dim LineClass As Hashtable = colLine.Item(Idx)
+            Dim LineClass As Hashtable = colLine(Idx)
             KeyNum = MeasureObject.LineObjNum(0)
             LineObj = CType(LineClass.Item(CStr(KeyNum)), cLine)
             If LineObj Is Nothing Then Exit Sub
 
 
-            ArrowClass = colArrow.Item(Idx)
+            ArrowClass = colArrow(Idx)
             KeyNum = MeasureObject.ArrowObjNum(0)
             AObject = CType(ArrowClass.Item(CStr(KeyNum)), cLine)
             If AObject Is Nothing Then Exit Sub
@@ -71,12 +71,12 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
             LineObj = Nothing
 
-            Dim LineClass2 As Hashtable = colLine.Item(Idx)
+            Dim LineClass2 As Hashtable = colLine(Idx)
             Dim KeyNum2 As Integer = MeasureObject.LineObjNum(MeasureObject.LineNum - 1)
             LineObj = CType(LineClass2.Item(CStr(KeyNum2)), cLine)
 
 
-            Dim ArrowClass2 As Hashtable = colArrow.Item(Idx)
+            Dim ArrowClass2 As Hashtable = colArrow(Idx)
             Dim KeyNum3 As Integer = MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 2)
             AObject = CType(ArrowClass2.Item(CStr(KeyNum3)), cLine)
             If AObject Is Nothing Then Exit Sub
@@ -129,7 +129,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Dim SubLineAngle As Single = MeasureObject.SubLineAngle
         Dim OldSubLineAngle As Single = MeasureObject.OldSubLineAngle
 
-        Dim LineObj As cLine = colLine.Item(Idx).Item(MeasureObject.LineObjNum(0).ToString)
+        Dim LineObj As cLine = colLine(Idx).Item(MeasureObject.LineObjNum(0).ToString)
         Dim PT1, PT2 As PointF
         PT2.X = LineObj.PX2
         PT2.Y = LineObj.PY2
@@ -152,11 +152,11 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Dim i As Integer
 
         For i = 0 To MeasureObject.LineNum - 1
-            LineObj = colLine.Item(Idx).Item(MeasureObject.LineObjNum(i).ToString)
+            LineObj = colLine(Idx).Item(MeasureObject.LineObjNum(i).ToString)
 
             If i < MeasureObject.LineNum - 1 Then
                 ' 中間線
-                ALine = colArrow.Item(Idx).Item(MeasureObject.ArrowObjNum(i).ToString)
+                ALine = colArrow(Idx).Item(MeasureObject.ArrowObjNum(i).ToString)
 
                 PT1.X = ALine.PX1 : PT1.Y = ALine.PY1
                 DX = ALine.PX1 - LineObj.PX2
@@ -171,7 +171,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
             Else
                 ' 最終線
-                ALine = colArrow.Item(Idx).Item(MeasureObject.ArrowObjNum(i - 1).ToString)
+                ALine = colArrow(Idx).Item(MeasureObject.ArrowObjNum(i - 1).ToString)
 
                 PT1.X = ALine.PX2 : PT1.Y = ALine.PY2
                 DX = ALine.PX2 - LineObj.PX2
@@ -262,7 +262,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         ' Arrow i runs between extension line i (its start) and line i + 1 (its end).
         For i = 0 To M_ArrowNum - 1
 
-            ALine = colArrow.Item(Idx).Item(MeasureObject.ArrowObjNum(i).ToString)
+            ALine = colArrow(Idx).Item(MeasureObject.ArrowObjNum(i).ToString)
             ' A missing arrow or line skips only that arrow and leaves it unchanged.
             If ALine Is Nothing Then Continue For
 
@@ -272,7 +272,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             Y2 = ALine.PY2
 
             '開始位置データ計算
-            LineObj = colLine.Item(Idx).Item(MeasureObject.LineObjNum(i).ToString)
+            LineObj = colLine(Idx).Item(MeasureObject.LineObjNum(i).ToString)
             If LineObj Is Nothing Then
                 Continue For
             End If
@@ -291,7 +291,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             LineObj = Nothing
 
 
-            LineObj = colLine.Item(Idx).Item(MeasureObject.LineObjNum(i + 1).ToString)
+            LineObj = colLine(Idx).Item(MeasureObject.LineObjNum(i + 1).ToString)
             If LineObj Is Nothing Then
                 Continue For
             End If
@@ -352,7 +352,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         OldSubLineAngle = MeasureObject.OldSubLineAngle
         SubLineAngle = MeasureObject.SubLineAngle
 
-        ALine = colLine.Item(Idx).Item(MeasureObject.LineObjNum(0).ToString)
+        ALine = colLine(Idx).Item(MeasureObject.LineObjNum(0).ToString)
         Dim ContPoint1, ContPoint2 As PointF
         ContPoint2.X = ALine.PX2
         ContPoint2.Y = ALine.PY2
@@ -379,13 +379,13 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
         If measureRow = EnumMeasureRow.MM_Double Then
 
-            ALine = colArrow.Item(Idx).Item((MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 1).ToString))
+            ALine = colArrow(Idx).Item((MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 1).ToString))
             If ALine Is Nothing Then Exit Sub
 
-            LineObj = colLine.Item(Idx).Item((MeasureObject.LineObjNum(0).ToString))
+            LineObj = colLine(Idx).Item((MeasureObject.LineObjNum(0).ToString))
             If LineObj Is Nothing Then Exit Sub
 
-            LineSub = colArrow.Item(Idx).Item(MeasureObject.ArrowObjNum(0).ToString)
+            LineSub = colArrow(Idx).Item(MeasureObject.ArrowObjNum(0).ToString)
             If LineSub Is Nothing Then Exit Sub
 
             '開始位置計算
@@ -413,10 +413,10 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             LineObj = Nothing
             '終了位置計算
 
-            LineObj = colLine.Item(Idx).Item((MeasureObject.LineObjNum(MeasureObject.LineNum - 1).ToString))
+            LineObj = colLine(Idx).Item((MeasureObject.LineObjNum(MeasureObject.LineNum - 1).ToString))
             If LineObj Is Nothing Then Exit Sub
 
-            LineSub = colArrow.Item(Idx).Item((MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 2).ToString))
+            LineSub = colArrow(Idx).Item((MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 2).ToString))
             If LineSub Is Nothing Then Exit Sub
 
             DX = LineSub.PX2 - LineObj.PX2
@@ -461,14 +461,14 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Dim i As Integer
         Dim Idx As Integer = GetSelectedIndex()
         Dim LineObj As cLine
-        Dim MeasureObject As cMeasure = colMeasure.Item(Idx).Item(ObjNum.ToString)
+        Dim MeasureObject As cMeasure = colMeasure(Idx).Item(ObjNum.ToString)
         If MeasureObject Is Nothing Then Exit Sub
 
 
-        LineObj = colLine.Item(Idx).Item(MeasureObject.LineObjNum(0).ToString)
+        LineObj = colLine(Idx).Item(MeasureObject.LineObjNum(0).ToString)
         If LineObj Is Nothing Then Exit Sub
 
-        Dim Gobj As cGroup = colGroup.Item(Idx).Item(LineObj.GroupObjNum.ToString)
+        Dim Gobj As cGroup = colGroup(Idx).Item(LineObj.GroupObjNum.ToString)
 
         If Gobj Is Nothing Then Exit Sub
 
@@ -518,7 +518,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Dim GroupNum As Integer
         Dim MemberNum, ArrowKeyNum, i As Integer
         Dim Idx As Integer = GetSelectedIndex()
-        Dim MeasureObject As cMeasure = colMeasure.Item(Idx).Item(MeasureObjNum.ToString)
+        Dim MeasureObject As cMeasure = colMeasure(Idx).Item(MeasureObjNum.ToString)
         Dim LineObj As cLine
         Dim NewZorder, StartLineNum, EndLineNum As Integer
 
@@ -529,9 +529,9 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
             '新しい矢視線の番号取得
             ArrowKeyNum = MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 1)
-            ALine = colArrow.Item(Idx).Item(ArrowKeyNum.ToString)
+            ALine = colArrow(Idx).Item(ArrowKeyNum.ToString)
             GroupNum = ALine.GroupObjNum '所属グループ
-            Gobj = colGroup.Item(Idx).Item(GroupNum.ToString)
+            Gobj = colGroup(Idx).Item(GroupNum.ToString)
             NewZorder = ALine.Zorder
             ALine = Nothing
 
@@ -551,7 +551,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             ALine.FlagBKBoard = True
 
 
-            colArrow.Item(Idx).Add(ArrowNum(Idx).ToString, ALine)
+            colArrow(Idx).Add(ArrowNum(Idx).ToString, ALine)
 
             MeasureObject.ArrowObjNum(MeasureObject.ArrowNum) = ArrowNum(Idx)
 
@@ -578,13 +578,13 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             'Double寸法 →→→ Single寸法へ
 
             ArrowKeyNum = MeasureObject.ArrowObjNum(MeasureObject.ArrowNum - 1)
-            ALine = colArrow.Item(Idx).Item(ArrowKeyNum.ToString)
+            ALine = colArrow(Idx).Item(ArrowKeyNum.ToString)
 
-            Gobj = colGroup.Item(Idx).Item(ALine.GroupObjNum.ToString)
+            Gobj = colGroup(Idx).Item(ALine.GroupObjNum.ToString)
             NewZorder = ALine.Zorder
             ALine = Nothing
 
-            colArrow.Item(Idx).Remove(ArrowKeyNum.ToString)
+            colArrow(Idx).Remove(ArrowKeyNum.ToString)
 
             MeasureObject.RemoveArrowMember(ArrowKeyNum)
             Gobj.RemoveMember(EnumObjectSelect.mm_Arrow, ArrowKeyNum)
@@ -595,12 +595,12 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             ' vacated it.
             For i = ArrowKeyNum + 1 To ArrowNum(Idx)
 
-                LineObj = colArrow.Item(Idx).Item(CStr(i))
+                LineObj = colArrow(Idx).Item(CStr(i))
                 If LineObj Is Nothing = False Then
 
                     ' Remove must come before Add, or the object would sit under two keys at once.
-                    colArrow.Item(Idx).Remove(CStr(i))
-                    colArrow.Item(Idx).Add(CStr(i - 1), LineObj)
+                    colArrow(Idx).Remove(CStr(i))
+                    colArrow(Idx).Add(CStr(i - 1), LineObj)
 
                     ' Updates the stored references to the old number i.
                     DecrementObjectNum(Idx, LineObj, i, EnumObjectSelect.mm_Arrow)

@@ -60,7 +60,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 						' alignment are never read for an arrow.
 						If ObjString.FlagMeasured Then
 							If ObjString.FlagGrouped Then
-								objMeasure = colMeasure.Item(GetSelectedIndex()).Item(ObjString.MeasureObjNum.ToString)
+								objMeasure = colMeasure(GetSelectedIndex()).Item(ObjString.MeasureObjNum.ToString)
 								If objMeasure IsNot Nothing Then
 									SetFontColor(objMeasure, tmpFormatInfo)
 									SetFontName(objMeasure, tmpFormatInfo)
@@ -133,7 +133,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 						ElseIf ObjSelect = EnumObjectSelect.mm_Arrow Then
 							If ObjString.FlagMeasured Then
 								If ObjString.FlagGrouped Then
-									objMeasure = colMeasure.Item(GetSelectedIndex()).Item(ObjString.MeasureObjNum.ToString)
+									objMeasure = colMeasure(GetSelectedIndex()).Item(ObjString.MeasureObjNum.ToString)
 									If objMeasure IsNot Nothing Then
 										If tmpFormatInfo.BackColorIndex = InitSetting Then
 											tmpFormatInfo.BackColorIndex = objMeasure.BackColorIndex

@@ -362,7 +362,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 ' The brush is deselected before DeleteObject for the same reason: a selected GDI
                 ' object cannot be deleted.
                 Call cAPIFunctions.SelectObject(pHDC, mOldBrush)
-                Call frmBKBoardAutoShapeDraw.DeleteObject(mBrush)
+                Call cAPIFunctions.DeleteObject(mBrush)
             Else
                 .Image = New Bitmap(.Width, .Height)
                 mG = Graphics.FromImage(.Image)
@@ -435,7 +435,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Call cAPIFunctions.FillRect(pHDC, rt, Brush)
         Call cAPIFunctions.SelectObject(pHDC, OldBrush)
 
-        Call frmBKBoardAutoShapeDraw.DeleteObject(Brush)
+        Call cAPIFunctions.DeleteObject(Brush)
 
         'ステップ7：
         BitBltRtn = cAPIFunctions.BitBlt(pHDC, 0, 0, nWidth, nHeight, _
@@ -446,7 +446,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Call cAPIFunctions.DeleteDC(NewHDC)
         Call cAPIFunctions.SetStretchBltMode(pHDC, PreviousStretchMode)
 
-        Call frmBKBoardAutoShapeDraw.DeleteObject(Bmp)
+        Call cAPIFunctions.DeleteObject(Bmp)
 
         Return mG
 

@@ -1,4 +1,4 @@
-' owner: P5b (in progress)
+' owner: P5b (done)
 Option Strict Off
 Option Explicit On
 

@@ -779,7 +779,14 @@ Partial Public Class frmPanoramaSave
                             ' トリミング領域を（投げ縄）を既に描いている時
                             If TrimPolygonHandlePos = EnumRectHandlePos.mm_None Then
                                 Timer2.Enabled = False
-                                Call InitDrawPolygonClass()
+                                ' A click outside drops the lasso; with the tool still on, a new
+                                ' one starts here.
+                                Dim blnLassoTool As Boolean = FlagTrimLassoDrawStart
+                                Call SetTrimLassoEmpty()
+                                If blnLassoTool Then
+                                    Call StartLassoDraw()
+                                    投げ縄ToolStripButton1.Checked = True
+                                End If
                             Else
                                 Timer2.Enabled = False
                                 FlagTrimLassoMoveReady = True

@@ -628,6 +628,9 @@ Partial Public Class frmPanoramaSave
 		Dim Yorg As Single
 
 		Dim L As Single = 10
+		' PicRect is in scrolled content coordinates and X, Y in control coordinates.
+		Xorg = HScrollValue
+		Yorg = VScrollvalue
 		PicRect = GetPicRect()
 		' mRate is the display scale. Example: PictW 500 and bW 2000 give 0.25, so the minimum
 		' kept strip is 2.5 view pixels.

@@ -1,4 +1,4 @@
-' owner: P3 (in progress)
+' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -33,4 +33,4 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 End Namespace
-' owner: P3 (in progress)
+' owner: P3 (done)

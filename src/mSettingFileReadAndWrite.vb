@@ -2480,7 +2480,7 @@ NewPathName:
                         .WriteLine(tmStyle(P, Q, R).tmMamezuFont.tmStyle1.ToString)
                         .WriteLine(tmStyle(P, Q, R).tmMamezuFont.tmStyle2.ToString)
                         .WriteLine(tmStyle(P, Q, R).tmMamezuFont.tmStyleColor.ToString)
-                        .WriteLine(tmStyle(P, Q, R).tmMamezuFont.tmAlignH.ToString)
+                        .WriteLine(CInt(tmStyle(P, Q, R).tmMamezuFont.tmAlignH).ToString)
                     Next
                     For Q = 0 To 5
                         .WriteLine(tmStyle(P, Q, R).tmMamezuShow.ToString)
@@ -2618,7 +2618,7 @@ NewPathName:
             .WriteLine(tmpLayoutFont.tmFontSize.ToString)
             .WriteLine(tmpLayoutFont.tmFontColor.ToString)
             .WriteLine(CStr(tmpLayoutFont.tmAlignH), .ToString)
-            .WriteLine(tmpLayoutFont.tmAlignV.ToString)
+            .WriteLine(CInt(tmpLayoutFont.tmAlignV).ToString)
             .WriteLine(tmpLayoutFont.tmULine.ToString)
             .WriteLine(tmpLayoutFont.tmStyle1.ToString)
             .WriteLine(tmpLayoutFont.tmStyle2.ToString)

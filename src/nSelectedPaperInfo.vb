@@ -1,4 +1,4 @@
-' owner: P3 (in progress)
+' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -19,4 +19,4 @@ Namespace FreePhotomasterPro.NET
         UserPaperY = 9
     End Enum
 End Namespace
-' owner: P3 (in progress)
+' owner: P3 (done)

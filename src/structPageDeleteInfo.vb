@@ -1,4 +1,4 @@
-' owner: P3 (in progress)
+' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -12,4 +12,4 @@ Namespace FreePhotomasterPro.NET
         Public EndPageNum As Integer
     End Structure
 End Namespace
-' owner: P3 (in progress)
+' owner: P3 (done)

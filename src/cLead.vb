@@ -1,0 +1,469 @@
+' owner: P2 (done)
+Option Strict Off
+Option Explicit On
+Namespace FreePhotomasterPro.NET
+''' <summary>
+''' A slanted label (傾斜文字) with a leader line: the leader runs from (PX1, PY1) to (PX2, PY2),
+''' where the text starts and runs at Angle degrees. W1, W2 and T are the text box margins.
+''' </summary>
+Class cLead
+
+    Private m_ClassName As String = "cLead"
+
+    Public ReadOnly Property ClassName() As String
+        Get
+            Return m_ClassName
+        End Get
+    End Property
+
+    Private m_PX1 As Single
+    Public Property PX1() As Single
+        Get
+            Return m_PX1
+        End Get
+        Set(ByVal Value As Single)
+            m_PX1 = Value
+        End Set
+    End Property
+
+    Private m_PY1 As Single
+    Public Property PY1() As Single
+        Get
+            Return m_PY1
+        End Get
+        Set(ByVal Value As Single)
+            m_PY1 = Value
+        End Set
+    End Property
+
+    Private m_PX2 As Single
+    Public Property PX2() As Single
+        Get
+            Return m_PX2
+        End Get
+        Set(ByVal Value As Single)
+            m_PX2 = Value
+        End Set
+    End Property
+
+    Private m_PY2 As Single
+    Public Property PY2() As Single
+        Get
+            Return m_PY2
+        End Get
+        Set(ByVal Value As Single)
+            m_PY2 = Value
+        End Set
+    End Property
+
+    Private m_Angle As Single = 0
+    Public Property Angle() As Single
+        Get
+            Return m_Angle
+        End Get
+        Set(ByVal Value As Single)
+            m_Angle = Value
+        End Set
+    End Property
+
+    Private m_W1 As Single = 2
+    Public Property W1() As Single
+        Get
+            Return m_W1
+        End Get
+        Set(ByVal Value As Single)
+            m_W1 = Value
+        End Set
+    End Property
+
+    Private m_W2 As Single = 2
+    Public Property W2() As Single
+        Get
+            Return m_W2
+        End Get
+        Set(ByVal Value As Single)
+            m_W2 = Value
+        End Set
+    End Property
+
+    Private m_T As Single = 0
+    Public Property T() As Single
+        Get
+            Return m_T
+        End Get
+        Set(ByVal Value As Single)
+            m_T = Value
+        End Set
+    End Property
+
+    Private m_BackColorIndex As Integer = -1
+    Public Property BackColorIndex() As Integer
+        Get
+            Return m_BackColorIndex
+        End Get
+        Set(ByVal Value As Integer)
+            m_BackColorIndex = Value
+        End Set
+    End Property
+
+    Private m_strText As String = String.Empty
+    Public Property strText() As String
+        Get
+            Return m_strText
+        End Get
+        Set(ByVal Value As String)
+            m_strText = Value
+        End Set
+    End Property
+
+    Private m_RectFontName As Integer = 2
+    Public Property RectFontName() As Integer
+        Get
+            Return m_RectFontName
+        End Get
+        Set(ByVal Value As Integer)
+            m_RectFontName = Value
+        End Set
+    End Property
+
+    Private m_RectFontBold As Boolean = False
+    Public Property RectFontBold() As Boolean
+        Get
+            Return m_RectFontBold
+        End Get
+        Set(ByVal Value As Boolean)
+            m_RectFontBold = Value
+        End Set
+    End Property
+
+    Private m_RectFontSize As Single = 11
+    Public Property RectFontSize() As Single
+        Get
+            Return m_RectFontSize
+        End Get
+        Set(ByVal Value As Single)
+            m_RectFontSize = Value
+        End Set
+    End Property
+
+    Private m_RectFontColorIndex As Integer = 16
+    Public Property RectFontColorIndex() As Integer
+        Get
+            Return m_RectFontColorIndex
+        End Get
+        Set(ByVal Value As Integer)
+            m_RectFontColorIndex = Value
+        End Set
+    End Property
+
+    Private m_RectAlignH As mObjectCommon.nAlignH = mObjectCommon.nAlignH.mm_hLeft
+    Public Property RectAlignH() As mObjectCommon.nAlignH
+        Get
+            Return m_RectAlignH
+        End Get
+        Set(ByVal Value As mObjectCommon.nAlignH)
+            m_RectAlignH = Value
+        End Set
+    End Property
+
+    Private m_RectAlignV As mObjectCommon.nAlignV = mObjectCommon.nAlignV.mm_vCenter
+    Public Property RectAlignV() As mObjectCommon.nAlignV
+        Get
+            Return m_RectAlignV
+        End Get
+        Set(ByVal Value As mObjectCommon.nAlignV)
+            m_RectAlignV = Value
+        End Set
+    End Property
+
+    Private m_RectULine As Boolean = False
+    Public Property RectULine() As Boolean
+        Get
+            Return m_RectULine
+        End Get
+        Set(ByVal Value As Boolean)
+            m_RectULine = Value
+        End Set
+    End Property
+
+    Private m_AutoSize As Boolean = True
+    Public Property AutoSize() As Boolean
+        Get
+            Return m_AutoSize
+        End Get
+        Set(ByVal Value As Boolean)
+            m_AutoSize = Value
+        End Set
+    End Property
+
+    Private m_Orientation As mYokoTextBoxObject.EnumOrientation = mYokoTextBoxObject.EnumOrientation.mm_Horizontal
+    Public Property Orientation() As mYokoTextBoxObject.EnumOrientation
+        Get
+            Return m_Orientation
+        End Get
+        Set(ByVal Value As mYokoTextBoxObject.EnumOrientation)
+            m_Orientation = Value
+        End Set
+    End Property
+
+    Private m_LineColorIndex As Integer = 16
+    Public Property LineColorIndex() As Integer
+        Get
+            Return m_LineColorIndex
+        End Get
+        Set(ByVal Value As Integer)
+            m_LineColorIndex = Value
+        End Set
+    End Property
+
+    Private m_LineWeightIndex As Integer = 3
+    Public Property LineWeightIndex() As Integer
+        Get
+            Return m_LineWeightIndex
+        End Get
+        Set(ByVal Value As Integer)
+            m_LineWeightIndex = Value
+        End Set
+    End Property
+
+    Private m_PenStyle As mObjectCommon.cPenStyle = mObjectCommon.InitPenStyle
+    Public Property PenStyle() As mObjectCommon.cPenStyle
+        Get
+            Return m_PenStyle
+        End Get
+        Set(ByVal Value As mObjectCommon.cPenStyle)
+            m_PenStyle = Value
+        End Set
+    End Property
+
+    Private m_BeginArrowHeadStyle As mArrowObject.EnumArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_Triangle
+    Public Property BeginArrowHeadStyle() As mArrowObject.EnumArrowHeadStyle
+        Get
+            Return m_BeginArrowHeadStyle
+        End Get
+        Set(ByVal Value As mArrowObject.EnumArrowHeadStyle)
+            m_BeginArrowHeadStyle = Value
+        End Set
+    End Property
+
+    Private m_BeginArrowHeadSize As mArrowObject.EnumArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
+    Public Property BeginArrowHeadSize() As mArrowObject.EnumArrowHeadSize
+        Get
+            Return m_BeginArrowHeadSize
+        End Get
+        Set(ByVal Value As mArrowObject.EnumArrowHeadSize)
+            m_BeginArrowHeadSize = Value
+        End Set
+    End Property
+
+    Private m_EndArrowHeadStyle As mArrowObject.EnumArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_None
+    Public Property EndArrowHeadStyle() As mArrowObject.EnumArrowHeadStyle
+        Get
+            Return m_EndArrowHeadStyle
+        End Get
+        Set(ByVal Value As mArrowObject.EnumArrowHeadStyle)
+            m_EndArrowHeadStyle = Value
+        End Set
+    End Property
+
+    Private m_EndArrowHeadSize As mArrowObject.EnumArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
+    Public Property EndArrowHeadSize() As mArrowObject.EnumArrowHeadSize
+        Get
+            Return m_EndArrowHeadSize
+        End Get
+        Set(ByVal Value As mArrowObject.EnumArrowHeadSize)
+            m_EndArrowHeadSize = Value
+        End Set
+    End Property
+
+    Private m_Zorder As Integer
+    Public Property Zorder() As Integer
+        Get
+            Return m_Zorder
+        End Get
+        Set(ByVal Value As Integer)
+            m_Zorder = Value
+        End Set
+    End Property
+
+    Private m_FlagLineShow As Boolean = True
+    Public Property FlagLineShow() As Boolean
+        Get
+            Return m_FlagLineShow
+        End Get
+        Set(ByVal Value As Boolean)
+            m_FlagLineShow = Value
+        End Set
+    End Property
+
+    Private m_FlagAlphaBlend As Boolean = False
+    Public Property FlagAlphaBlend() As Boolean
+        Get
+            Return m_FlagAlphaBlend
+        End Get
+        Set(ByVal Value As Boolean)
+            m_FlagAlphaBlend = Value
+        End Set
+    End Property
+
+    Private m_AlphaBlendPercent As Single = 60
+    Public Property AlphaBlendPercent() As Single
+        Get
+            Return m_AlphaBlendPercent
+        End Get
+        Set(ByVal Value As Single)
+            m_AlphaBlendPercent = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The rectangle of the text, unrotated, in page units multiplied by Scale. The text starts at
+    ''' the end point (PX2, PY2) and runs along the angle; W1 and W2 are the gaps (in points) before
+    ''' and after it and T the gap above and below, so the box is W1 + text width + W2 wide and
+    ''' the text height + 2 T high, centred on PY2.
+    ''' </summary>
+    Public Function GetTextRectF(ByVal Scale As Single) As RectangleF
+        Dim sz As SizeF
+        Dim strFontName As String
+        Dim fs As FontStyle = FontStyle.Regular
+        If m_RectFontBold Then fs = fs Or FontStyle.Bold
+        If m_RectULine Then fs = fs Or FontStyle.Underline
+        strFontName = GetFontNameArray(m_RectFontName)
+        Dim fSize As Single = m_RectFontSize * Scale
+        If fSize <= 0 Then fSize = 1
+        Using bmp As New Bitmap(1, 1)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.PageUnit = GraphicsUnit.Pixel
+                Using f As New Font(strFontName, fSize, fs, GraphicsUnit.Point)
+                    Dim s As String = m_strText
+                    If s = String.Empty Then s = " "
+                    sz = g.MeasureString(s, f, New PointF(0, 0), StringFormat.GenericTypographic)
+                    If sz.Height < f.GetHeight(g) Then sz.Height = f.GetHeight(g)
+                End Using
+            End Using
+        End Using
+        Dim w1 As Single = m_W1 * Scale * CPointToPixelX
+        Dim w2 As Single = m_W2 * Scale * CPointToPixelX
+        Dim t As Single = m_T * Scale * CPointToPixelY
+        Dim x As Single = m_PX2 * Scale
+        Dim y As Single = m_PY2 * Scale
+        Return New RectangleF(x, y - sz.Height / 2 - t, w1 + sz.Width + w2, sz.Height + 2 * t)
+    End Function
+
+
+    ''' <summary>
+    ''' The group-number setter sets this flag, and emptying the list clears it. Setting it directly
+    ''' does not touch the list.
+    ''' </summary>
+    Private m_FlagGrouped As Boolean = False
+    Public Property FlagGrouped() As Boolean
+        Get
+            Return m_FlagGrouped
+        End Get
+        Set(ByVal Value As Boolean)
+            m_FlagGrouped = Value
+        End Set
+    End Property
+    ''' <summary>
+    ''' m_MaxIndex is the last valid index into m_GroupObjNum. -1 means the list is empty and the
+    ''' array may be Nothing.
+    ''' </summary>
+    Private m_MaxIndex As Integer = -1
+    Public ReadOnly Property MaxIndex() As Integer
+        Get
+            Return m_MaxIndex
+        End Get
+    End Property
+    ''' <summary>
+    ''' With m_MaxIndex at -1 the loop never reads the array, so an erased array raises no error.
+    ''' </summary>
+    Private Function Contain(ByVal Value As Integer) As Boolean
+        Dim i As Integer
+        For i = 0 To m_MaxIndex
+            If Value = m_GroupObjNum(i) Then Return True
+        Next i
+        Return False
+    End Function
+    Private m_GroupObjNum() As Integer
+    ''' <summary>
+    ''' Reading returns the most recently added group number, or 0 when there is none. Writing
+    ''' appends rather than replaces, and values below 1 or numbers already present are ignored, so
+    ''' 0 never enters the list. Setting 3, 5, 3 leaves [3, 5] and reads back 5.
+    ''' </summary>
+    Public Property GroupObjNum() As Integer
+        Get
+            If m_MaxIndex >= 0 Then
+                Return m_GroupObjNum(m_MaxIndex)
+            Else
+                Return 0
+            End If
+        End Get
+        Set(ByVal Value As Integer)
+            If Value < 1 Then
+                Exit Property
+            End If
+            If Contain(Value) Then Exit Property
+            m_MaxIndex = m_MaxIndex + 1
+            ReDim Preserve m_GroupObjNum(m_MaxIndex)
+            m_GroupObjNum(m_MaxIndex) = Value
+            m_FlagGrouped = True
+        End Set
+    End Property
+    ''' <summary>
+    ''' Removes only the last added number, like a stack pop. Removing the final one erases the
+    ''' array and clears FlagGrouped, and on an empty list it just resets.
+    ''' </summary>
+    Public Sub DeleteGroupObjNum()
+        If m_MaxIndex >= 1 Then
+            m_MaxIndex = m_MaxIndex - 1
+            ReDim Preserve m_GroupObjNum(m_MaxIndex)
+        Else
+            Erase m_GroupObjNum
+            m_MaxIndex = -1
+            m_FlagGrouped = False
+        End If
+
+    End Sub
+    Public Sub AllDeleteGroupObjNum()
+        Erase m_GroupObjNum
+        m_MaxIndex = -1
+        m_FlagGrouped = False
+    End Sub
+    ''' <summary>
+    ''' No bounds check is done here. Index must be 0 to MaxIndex, and any call on an empty list
+    ''' throws because the array is Nothing.
+    ''' </summary>
+    Public Function GetGroupObjNum(ByVal Index As Integer) As Integer
+        Return m_GroupObjNum(Index)
+    End Function
+
+    ''' <summary>
+    ''' Replaces every occurrence. Unlike the setter it skips the duplicate and below-1 checks, so
+    ''' NewGroupObjNum can end up in the list twice.
+    ''' </summary>
+    Public Sub ExchangeGroupObjNum(ByVal OldGroupObjNum As Integer, ByVal NewGroupObjNum As Integer)
+        Dim d As Integer
+        For d = 0 To m_MaxIndex
+            If m_GroupObjNum(d) = OldGroupObjNum Then
+                m_GroupObjNum(d) = NewGroupObjNum
+            End If
+        Next d
+
+    End Sub
+
+    Private m_FlagBKBoard As Boolean = False
+    ''' <summary>
+    ''' True for an object that belongs to an electronic blackboard (drawn and edited with the
+    ''' blackboard, not on its own).
+    ''' </summary>
+    Public Property FlagBKBoard() As Boolean
+        Get
+            Return m_FlagBKBoard
+        End Get
+        Set(ByVal value As Boolean)
+            m_FlagBKBoard = value
+        End Set
+    End Property
+
+End Class
+End Namespace
