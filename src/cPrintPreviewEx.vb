@@ -1,4 +1,4 @@
-' owner: P8 (in progress)
+' owner: P8 (done)
 Option Strict Off
 Option Explicit On
 
@@ -104,8 +104,8 @@ Module cPrintPreviewEx
     End Function
 
     ''' <summary>
-    ''' RTF（1 文字分の SelectedRtf）の文字の色（RGB 値、cAlbum1.GetAlbumRGBColor と同じ並び）。色表（\colortbl）の
-    ''' 最後の \cfN の色。色の指定がない（\cf0 を含む）ときは 0（黒）。
+    ''' RTF（1 文字分の SelectedRtf）の文字の色（RGB 値、cAlbum1.GetAlbumRGBColor と同じ並び）：本文の最初の \cfN が指す
+    ''' 色表（\colortbl）の色。色の指定がない（\cf0 を含む）ときは 0（黒）。
     ''' </summary>
     Public Function GetFontColor(ByVal strRTF As String) As Integer
         If strRTF Is Nothing OrElse strRTF = String.Empty Then Return 0
@@ -132,9 +132,8 @@ Module cPrintPreviewEx
                 End If
             End If
             Dim n As Integer = 0
-            For Each mc As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(body, "\\cf(\d+)")
-                n = CInt(mc.Groups(1).Value)
-            Next
+            Dim mc As System.Text.RegularExpressions.Match = System.Text.RegularExpressions.Regex.Match(body, "\\cf(\d+)")
+            If mc.Success Then n = CInt(mc.Groups(1).Value)
             If n >= 0 AndAlso n < colors.Count Then Return colors(n)
         Catch
         End Try
@@ -308,6 +307,9 @@ Module cPrintPreviewEx
 
     Private m_PicFileCounter As Integer
 
+    ''' <summary>この出力で作った画像ファイル（印刷・プレビューでは出力のあと消す。レポートは貼るときに読み込んでいる）。</summary>
+    Private m_CreatedFiles As New List(Of String)
+
     ''' <summary>作業フォルダの中の新しい画像ファイルのパス。</summary>
     Private Function NewWorkFilePath(ByVal strPrefix As String, ByVal strExt As String) As String
         If Not IO.Directory.Exists(m_strWorkFolder) Then IO.Directory.CreateDirectory(m_strWorkFolder)
@@ -328,6 +330,7 @@ Module cPrintPreviewEx
         Else
             img.Save(strPath, Imaging.ImageFormat.Png)
         End If
+        m_CreatedFiles.Add(strPath)
         Return strPath
     End Function
 
@@ -639,7 +642,7 @@ Module cPrintPreviewEx
         End If
 
         m_strWorkFolder = cPublicVar.m_AlbumTempDataFolderPath & cAlbumMamezuArray.MamezuWorkFolder
-        If Not FlagExcel Then DeleteWorkFolder(m_strWorkFolder)
+        m_CreatedFiles.Clear()
         If m_ExcelSavePicInfoArrayList Is Nothing Then m_ExcelSavePicInfoArrayList = New ArrayList
 
         cAlbumLayout.m_FlagPrePrint = True
@@ -818,6 +821,15 @@ Module cPrintPreviewEx
             cPrintAttr.m_Report = Nothing
             cPrintAttr.m_LastFrame = Nothing
             cAlbumLayout.m_FlagPrePrint = False
+            If Not FlagExcel Then
+                For Each strPath As String In m_CreatedFiles
+                    Try
+                        IO.File.Delete(strPath)
+                    Catch
+                    End Try
+                Next
+            End If
+            m_CreatedFiles.Clear()
         End Try
 
         Select Case OutPut

@@ -1,4 +1,4 @@
-' owner: P8 (in progress)
+' owner: P8 (done)
 Option Strict Off
 Option Explicit On
 

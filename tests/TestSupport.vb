@@ -1,0 +1,139 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Threading
+Imports System.Windows.Forms
+
+' The program's state lives in modules and default form instances: tests run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>
+    ''' What the tests share: one UI thread with a message loop on which all program code runs,
+    ''' answering the message boxes and dialogs that pop up, fresh folders, and starting the main
+    ''' window the way the program does (behind the trial check).
+    ''' </summary>
+    Public Module TestSupport
+
+        Private uiThread As Thread
+        Private uiHost As Form
+        Private ReadOnly ready As New ManualResetEvent(False)
+
+        ''' <summary>Texts of the message boxes answered so far (title and text).</summary>
+        Public ReadOnly Answered As New List(Of String)
+
+        ''' <summary>Answers the next dialogs: returns True when it has closed the form.</summary>
+        Public Answer As Func(Of Form, Boolean)
+
+        ''' <summary>Runs the action on the UI thread and waits for it; its exception comes back here.</summary>
+        Public Sub Ui(ByVal action As Action)
+            EnsureUiThread()
+            Dim err As Exception = Nothing
+            uiHost.Invoke(New MethodInvoker(Sub()
+                                                 Try
+                                                     action()
+                                                 Catch ex As Exception
+                                                     err = ex
+                                                 End Try
+                                             End Sub))
+            If err IsNot Nothing Then Throw New Exception(err.Message, err)
+        End Sub
+
+        Public Function Ui(Of T)(ByVal f As Func(Of T)) As T
+            Dim result As T
+            Ui(Sub() result = f())
+            Return result
+        End Function
+
+        Private Sub EnsureUiThread()
+            If uiThread IsNot Nothing Then Return
+            uiThread = New Thread(Sub()
+                                      uiHost = New Form() With {.ShowInTaskbar = False, .Opacity = 0}
+                                      uiHost.CreateControl()
+                                      Dim h = uiHost.Handle
+                                      Dim t As New System.Windows.Forms.Timer() With {.Interval = 100}
+                                      AddHandler t.Tick, AddressOf AnswerDialogs
+                                      t.Start()
+                                      ready.Set()
+                                      Application.Run()
+                                  End Sub)
+            uiThread.SetApartmentState(ApartmentState.STA)
+            uiThread.IsBackground = True
+            uiThread.Start()
+            ready.WaitOne()
+        End Sub
+
+        ' Closes message boxes (OK / Yes by default) and, through Answer, the program's own dialogs.
+        Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+            For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                If f Is uiHost OrElse Not f.Visible Then Continue For
+                If Answer IsNot Nothing AndAlso Answer(f) Then Continue For
+                If f.GetType().Name = "MessageBoxForm" Then
+                    Answered.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                    Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.DialogResult = DialogResult.OK OrElse x.DialogResult = DialogResult.Yes)
+                    If b IsNot Nothing Then b.PerformClick() Else f.Close()
+                End If
+            Next
+        End Sub
+
+        ''' <summary>Lets the UI thread work for a while (timers, paints, posted messages).</summary>
+        Public Sub Pump(Optional ByVal ms As Integer = 200)
+            Dim until = Date.Now.AddMilliseconds(ms)
+            Ui(Sub()
+                   Do While Date.Now < until
+                       Application.DoEvents()
+                       Thread.Sleep(10)
+                   Loop
+               End Sub)
+        End Sub
+
+        ''' <summary>A new empty folder under the system temp folder.</summary>
+        Public Function NewFolder(Optional ByVal name As String = "t") As String
+            Dim p = IO.Path.Combine(IO.Path.GetTempPath(), "albumtest-" & name & "-" & Guid.NewGuid().ToString("N").Substring(0, 8))
+            IO.Directory.CreateDirectory(p)
+            Return p
+        End Function
+
+        ''' <summary>A picture file drawn by the test: a colour field with a darker square at its top left.</summary>
+        Public Function MakePicture(ByVal path As String, ByVal w As Integer, ByVal h As Integer, ByVal color As Drawing.Color) As String
+            Using b As New Drawing.Bitmap(w, h)
+                Using g = Drawing.Graphics.FromImage(b)
+                    g.Clear(color)
+                    g.FillRectangle(Drawing.Brushes.Black, 0, 0, w \ 4, h \ 4)
+                End Using
+                Dim fmt = Drawing.Imaging.ImageFormat.Jpeg
+                Select Case IO.Path.GetExtension(path).ToLower
+                    Case ".bmp" : fmt = Drawing.Imaging.ImageFormat.Bmp
+                    Case ".png" : fmt = Drawing.Imaging.ImageFormat.Png
+                    Case ".tif", ".tiff" : fmt = Drawing.Imaging.ImageFormat.Tiff
+                    Case ".gif" : fmt = Drawing.Imaging.ImageFormat.Gif
+                End Select
+                b.Save(path, fmt)
+            End Using
+            Return path
+        End Function
+
+        ''' <summary>
+        ''' Starts the main window the way the program does: the password window continues as trial,
+        ''' the trial notice is confirmed, and Thumbnail opens and loads.
+        ''' </summary>
+        Public Function StartMainWindow() As Thumbnail
+            If My.MyProject.Forms.Thumbnail.Visible Then Return My.MyProject.Forms.Thumbnail
+            Ui(Sub()
+                   My.MyProject.Forms.frmPassword.Show()
+                   My.MyProject.Forms.frmPassword.btnTrial.PerformClick()
+               End Sub)
+            Pump(300)
+            Ui(Sub() My.MyProject.Forms.Limit.btnOK.PerformClick())
+            Dim until = Date.Now.AddSeconds(60)
+            Do Until Ui(Function() My.MyProject.Forms.Thumbnail.Visible) OrElse Date.Now > until
+                Pump(200)
+            Loop
+            Pump(500)
+            Return My.MyProject.Forms.Thumbnail
+        End Function
+
+    End Module
+
+End Namespace
