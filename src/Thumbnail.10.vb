@@ -225,7 +225,7 @@ Partial Public Class Thumbnail
       End If
       If My.Computer.FileSystem.FileExists(strPrinterIniFilePath) = True Then
         Try
-          My.Computer.FileSystem.DeleteFile(strPrinterIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+          FileIO.FileSystem.DeleteFile(strPrinterIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         Catch ex As Exception
         End Try
       End If
@@ -258,7 +258,7 @@ Partial Public Class Thumbnail
         End If
         If My.Computer.FileSystem.FileExists(strPDFPrinterIniFilePath) = True Then
           Try
-            My.Computer.FileSystem.DeleteFile(strPDFPrinterIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            FileIO.FileSystem.DeleteFile(strPDFPrinterIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
           Catch ex As Exception
           End Try
         End If
@@ -286,7 +286,7 @@ Partial Public Class Thumbnail
         End If
         If My.Computer.FileSystem.FileExists(strPaperPrinterIniFilePath) = True Then
           Try
-            My.Computer.FileSystem.DeleteFile(strPaperPrinterIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            FileIO.FileSystem.DeleteFile(strPaperPrinterIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
           Catch ex As Exception
           End Try
         End If
@@ -327,7 +327,7 @@ Partial Public Class Thumbnail
       End If
       If My.Computer.FileSystem.FileExists(strFavoriteFolderIniFilePath) = True Then
         Try
-          My.Computer.FileSystem.DeleteFile(strFavoriteFolderIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+          FileIO.FileSystem.DeleteFile(strFavoriteFolderIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         Catch ex As Exception
         End Try
       End If
@@ -374,7 +374,7 @@ Partial Public Class Thumbnail
       End If
       If My.Computer.FileSystem.FileExists(strRecentFolderIniFilePath) = True Then
         Try
-          My.Computer.FileSystem.DeleteFile(strRecentFolderIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+          FileIO.FileSystem.DeleteFile(strRecentFolderIniFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         Catch ex As Exception
         End Try
       End If

@@ -441,8 +441,10 @@ AddressOf SystemEvents_UserPreferencesChanged
 
         SetBounds(cPublicVar.m_ThumbnailLeft, cPublicVar.m_ThumbnailTop, cPublicVar.m_ThumbnailWidth, cPublicVar.m_ThumbnailHeight)
 
-        WindowState = cPublicVar.m_ThumbnailWindowState
+        ' Shown before the saved state is applied: on Mono, showing a form hidden in its Load
+        ' after it was set maximized never returns (it waits for a map that does not come).
         Me.Visible = True
+        WindowState = cPublicVar.m_ThumbnailWindowState
 
         Me.Refresh()
 
@@ -467,9 +469,13 @@ AddressOf SystemEvents_UserPreferencesChanged
         'コンボックスの幅を拡張
         Dim ToolTipHandle As Object
         ' ToolTip has no public Handle, so the non-public property is read through reflection to
-        ' get the native window to send the message to.
-        ToolTipHandle = GetType(ToolTip).InvokeMember("Handle", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.GetProperty, Nothing, ToolTipComboAddress, Nothing)
-        cAlbum1.SendMessage(CType(ToolTipHandle, IntPtr), 1048, 0, ToolTipWidth)
+        ' get the native window to send the message to. Mono's ToolTip has no such property
+        ' (MissingMethodException): the tip then keeps its own width.
+        Try
+            ToolTipHandle = GetType(ToolTip).InvokeMember("Handle", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.GetProperty, Nothing, ToolTipComboAddress, Nothing)
+            cAlbum1.SendMessage(CType(ToolTipHandle, IntPtr), 1048, 0, ToolTipWidth)
+        Catch ex As MissingMethodException
+        End Try
 
         PictureBox1.Visible = True
         PictureBox1.Refresh()

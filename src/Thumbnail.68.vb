@@ -641,7 +641,7 @@ Partial Public Class Thumbnail
             If My.Computer.FileSystem.FileExists(strCatalogFolderPath) Then
                 ' The file goes to the recycle bin rather than being removed for good. Only error
                 ' dialogs from the file system are shown.
-                My.Computer.FileSystem.DeleteFile(strCatalogFolderPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
+                FileIO.FileSystem.DeleteFile(strCatalogFolderPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
                 If FlagShowMessage Then MessageBox.Show("このフォルダの一時ファイルを削除しました。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
                 If FlagShowMessage Then MessageBox.Show("一時ファイルがありません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

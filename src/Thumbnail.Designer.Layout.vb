@@ -2762,6 +2762,7 @@ Partial Public Class Thumbnail
         Me.ComboSortItem.Size = New System.Drawing.Size(100, 20)
         Me.ComboSortItem.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ComboSortItem.Name = "ComboSortItem"
+        Me.ComboSortItem.Items.AddRange(New Object() {"名前順", "撮影日順", "更新日順", "サイズ順", "拡張子順", "ソートなし"})
         '
         'ComboSortOrder
         '
@@ -2769,6 +2770,7 @@ Partial Public Class Thumbnail
         Me.ComboSortOrder.Size = New System.Drawing.Size(80, 20)
         Me.ComboSortOrder.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.ComboSortOrder.Name = "ComboSortOrder"
+        Me.ComboSortOrder.Items.AddRange(New Object() {"昇順", "降順"})
         '
         'CheckThumbNailMode1
         '

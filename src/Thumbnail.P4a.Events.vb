@@ -788,9 +788,33 @@ Partial Public Class Thumbnail
         tsbR = リドゥToolStripButton
     End Sub
 
-    ''' <summary>Saves the selected album picture with its drawn objects under a new name.</summary>
+    ''' <summary>
+    ''' Saves the selected album picture with its drawn objects under a name chosen in a save
+    ''' dialog that opens in the extraction folder (which then follows the chosen folder).
+    ''' </summary>
     Private Sub SaveAlbumPictureWithAutoShape()
-        mnuPicturePLusObjectSave.PerformClick()
+        Dim PicNum As Integer = m_SelectedPicNum
+        If PicNum < 1 OrElse PicNum > cDrawPicture.GetUbound(PicArray, 0) OrElse PicArray(PicNum) = String.Empty Then
+            MessageBox.Show("保存する写真がありません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+        End If
+        Using dlg As New SaveFileDialog
+            dlg.Title = "画像を別名で保存(オブジェクトを含む)"
+            dlg.Filter = "JPEGファイル (*.jpg)|*.jpg|ビットマップファイル (*.bmp)|*.bmp|PNGファイル (*.png)|*.png|TIFFファイル (*.tif)|*.tif"
+            dlg.FilterIndex = Math.Max(1, Array.IndexOf(New String() {".jpg", ".bmp", ".png", ".tif"}, cAlbumObjectDraw.m_AlbumSaveExt.ToLower) + 1)
+            If IO.Directory.Exists(cAlbumObjectDraw.m_AlbumExtractSaveFolderPath) Then dlg.InitialDirectory = cAlbumObjectDraw.m_AlbumExtractSaveFolderPath
+            dlg.FileName = IO.Path.GetFileNameWithoutExtension(PicArray(PicNum))
+            If dlg.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Me.Cursor = Cursors.WaitCursor
+            Dim ok As Boolean = cAlbumObjectDraw.SaveAlbumPictureWithObjects(PicNum, dlg.FileName)
+            Me.Cursor = Cursors.Default
+            If ok Then
+                cAlbumObjectDraw.m_AlbumExtractSaveFolderPath = IO.Path.GetDirectoryName(dlg.FileName)
+                cAlbumObjectDraw.m_AlbumSaveExt = IO.Path.GetExtension(dlg.FileName).ToLower
+            Else
+                MessageBox.Show("画像を保存できませんでした。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+        End Using
     End Sub
 
     ''' <summary>The move cursor of the group tabs is released at closing.</summary>

@@ -156,6 +156,29 @@ Partial Public Class Thumbnail
         AddHandler mnuRecentAlbumFolderReset.Click, AddressOf mnuRecentAlbumFolderReset_Click
         mnuAlbumFolder.DropDownItems.Add(mnuRecentAlbumFolderReset)
 
+        ' 登録単語（CommentInfo と同じく 20 項目: 15 項目はメニューに、16～20 はその下に。文字は SetmnuRegWord が書く）
+        ReDim mnuRegWord(19)
+        ReDim mnuHFRegWord(19)
+        mnuOtherRegWord = New ToolStripMenuItem("16～20 その他")
+        mnuHFOtherRegWord = New ToolStripMenuItem("16～20 その他")
+        For i = 0 To 19
+            mnuRegWord(i) = New ToolStripMenuItem
+            mnuRegWord(i).Tag = i
+            AddHandler mnuRegWord(i).Click, AddressOf mnuRegWord_Click
+            mnuHFRegWord(i) = New ToolStripMenuItem
+            mnuHFRegWord(i).Tag = i
+            AddHandler mnuHFRegWord(i).Click, AddressOf mnuHFRegWord_Click
+            If i < 15 Then
+                mnuTextEdit.Items.Add(mnuRegWord(i))
+                mnuHeaderFooter.Items.Add(mnuHFRegWord(i))
+            Else
+                mnuOtherRegWord.DropDownItems.Add(mnuRegWord(i))
+                mnuHFOtherRegWord.DropDownItems.Add(mnuHFRegWord(i))
+            End If
+        Next
+        mnuTextEdit.Items.Add(mnuOtherRegWord)
+        mnuHeaderFooter.Items.Add(mnuHFOtherRegWord)
+
         ' 終了
         mnuSeparator = New ToolStripSeparator
         mnuFile.DropDownItems.Add(mnuSeparator)
@@ -231,6 +254,16 @@ Partial Public Class Thumbnail
     ''' the page canvas goes into its tab.
     ''' </summary>
     Private Sub AlbumPageInitialSetting()
+        ' The control arrays exist (slots empty) before Load reads the settings: InitialSetting's
+        ' PublicVarInput refreshes PagePanel(0)/(1) when they are there (cAlbum1.PagePanelRefresh),
+        ' and PublicVarSetting sizes the catalog columns (SetThumbNailSize) before ControlSetting.
+        If PagePanel Is Nothing Then ReDim PagePanel(1)
+        If LabelPageNum Is Nothing Then ReDim LabelPageNum(1)
+        If TextHeader Is Nothing Then ReDim TextHeader(1)
+        If TextFooter Is Nothing Then ReDim TextFooter(1)
+        If PageStripe Is Nothing Then ReDim PageStripe(1)
+        If CatalogModeColWidth1 Is Nothing Then ReDim CatalogModeColWidth1(1)
+        If CatalogModeColWidth2 Is Nothing Then ReDim CatalogModeColWidth2(5)
         FlagTab = True
         For i As Integer = 0 To TabControl2.TabPages.Count - 1
             TabControl2.TabPages(i).BackColor = Color.Gray
@@ -257,8 +290,8 @@ Partial Public Class Thumbnail
 
     ''' <summary>
     ''' Shows group TabIndex: the tab is selected without running the tab-change handler, the canvas
-    ''' moves into it and the pages are laid out again. The group's data must already be restored
-    ''' (AlbumMultiShowRestoreData). OldTabIndex -1: the canvas is taken from whatever tab holds it.
+    ''' moves into it and the pages are laid out again. The group's data must already be loaded
+    ''' (AlbumMultiShowSetData). OldTabIndex -1: the canvas is taken from whatever tab holds it.
     ''' </summary>
     Public Sub SetTabIndex(ByVal TabIndex As Integer, ByVal OldTabIndex As Integer, ByVal FlagRenewal As Boolean)
         If TabControl2 Is Nothing Then Exit Sub
@@ -289,9 +322,10 @@ Partial Public Class Thumbnail
         If NewIndex < 0 Or NewIndex = emOldAlbumTabIndex Then Exit Sub
         FlagTabControl2Changed = False
         cAlbum1.ReSetAlbumSelectedFlag()
-        cAlbumMultiShow.AlbumMultiShowSetData(emOldAlbumTabIndex)
+        ' RestoreData stores the shown group's public variables, SetData loads a group into them.
+        cAlbumMultiShow.AlbumMultiShowRestoreData(emOldAlbumTabIndex, True)
         cAlbumMultiShow.m_AlbumTabIndex = NewIndex
-        cAlbumMultiShow.AlbumMultiShowRestoreData(NewIndex, True)
+        cAlbumMultiShow.AlbumMultiShowSetData(NewIndex)
         SetTabIndex(NewIndex, emOldAlbumTabIndex, True)
         If cAlbum1.IsFormShown("frmAlbumThumbNail") Then
             frmAlbumThumbnail.TabControl2.SelectedIndex = NewIndex

@@ -319,7 +319,7 @@ Partial Module cAlbum1
                 If System.IO.File.Exists(strTempFolderPath & str2) = False Then
                     'VB関数のコピーでも失敗した場合、エラーメッセージを表示して終了
                     If System.IO.File.Exists(str1 & str2) Then
-                        My.Computer.FileSystem.DeleteFile(str1 & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                        FileIO.FileSystem.DeleteFile(str1 & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                     End If
                     ' The resource bitmap is disposed on each exit path, because the second stage
                     ' would otherwise still use it.
@@ -331,17 +331,17 @@ Partial Module cAlbum1
 
             End If
             If System.IO.File.Exists(str1 & str2) Then
-                My.Computer.FileSystem.DeleteFile(str1 & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(str1 & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
             If System.IO.File.Exists(strTempFolderPath & str2) Then
-                My.Computer.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
         Catch
             If System.IO.File.Exists(str1 & str2) Then
-                My.Computer.FileSystem.DeleteFile(str1 & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(str1 & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
             If System.IO.File.Exists(strTempFolderPath & str2) Then
-                My.Computer.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
         End Try
 
@@ -352,7 +352,7 @@ Partial Module cAlbum1
             bmpPic.Save(strTempFolderPath & str2, System.Drawing.Imaging.ImageFormat.Bmp)
             If Not bmpPic Is Nothing Then bmpPic.Dispose()
             If System.IO.File.Exists(strTempFolderPath & str2) Then
-                My.Computer.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             Else
                 MessageBox.Show(strMsg, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Application.DoEvents()
@@ -362,7 +362,7 @@ Partial Module cAlbum1
         Catch
             If Not bmpPic Is Nothing Then bmpPic.Dispose()
             If System.IO.File.Exists(strTempFolderPath & str2) Then
-                My.Computer.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(strTempFolderPath & str2, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             End If
             MessageBox.Show(strMsg, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Application.DoEvents()

@@ -310,6 +310,72 @@ Module cAlbumObjectDraw
     End Sub
 
     ''' <summary>
+    ''' Draws the drawing objects of album picture PicNum in z-order on g, at scale tmpPageScale
+    ''' from the picture's frame, whose top left lies at (Xorg, Yorg); W and H are the size of the
+    ''' surface drawn on.
+    ''' </summary>
+    Public Sub DrawPictureObjects(ByVal g As Graphics, ByVal PicNum As Integer, ByVal tmpPageScale As Single, _
+                                  ByVal Xorg As Single, ByVal Yorg As Single, ByVal W As Integer, ByVal H As Integer)
+        If Not IsObjectExists(EnumObjectKind.otPicture, PicNum) Then Exit Sub
+        Dim n As Integer = GetMaxZorder(EnumObjectKind.otPicture, PicNum)
+        If n < 1 Then Exit Sub
+        Dim keys(n - 1) As Integer
+        Dim kinds(n - 1) As EnumObjectSelect
+        MakeObjectDrawOrder(EnumObjectKind.otPicture, PicNum, keys, kinds)
+        Dim rc As RECTEx
+        cAPIFunctions.SetRect(rc, 0, 0, W, H)
+        mObjectCommon.SetAntiAlias(g)
+        Dim pHDC As Integer = g.GetHdc().ToInt32
+        Try
+            For i As Integer = 0 To n - 1
+                DrawAlbumObjectByZorder(EnumObjectKind.otPicture, PicNum, g, pHDC, tmpPageScale, PicNum - 1, keys(i), kinds(i), rc, Xorg, Yorg)
+            Next i
+        Finally
+            g.ReleaseHdc(pHDC)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Saves album picture PicNum with its drawing objects on it as strSavePath, at the picture's
+    ''' own size: the objects lie on the picture's frame as the album shows them, the frame scaled
+    ''' so that the picture in it has its own size (what lies outside the picture is cut off). The
+    ''' extension of strSavePath gives the format; a JPEG takes the extraction quality and
+    ''' subsampling and the picture's EXIF. True when the file was written.
+    ''' </summary>
+    Public Function SaveAlbumPictureWithObjects(ByVal PicNum As Integer, ByVal strSavePath As String) As Boolean
+        Dim strFile As String = cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(PicNum)
+        Dim hBitmap, bW, bH As Integer
+        If cDrawPicture.DrawPic(strFile, hBitmap, 0, 0, False, bW, bH) <> 0 Or hBitmap = 0 Then Return False
+        Dim hSave As Integer = 0
+        Try
+            Dim frame As SizeF
+            GetAlbumPictureSize(cPageAttribute.GetPicPageNum(PicNum), frame, cPublicVar.m_FlagPaperSize, True)
+            If frame.Width <= 0 Or frame.Height <= 0 Then frame = New SizeF(bW, bH)
+            Dim L, T, PW, PH As Single
+            cPictureShow.PicRectPictureShow(L, PW, T, PH, bW, bH, frame.Height, frame.Width, 1.0F)
+            If cDrawPicture.GetUbound(cPicSizeRate.m_PicSizeRates, 0) >= PicNum AndAlso cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= PicNum _
+               AndAlso cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= PicNum Then
+                cPicSizeRate.GetPicSizeRateLocation(L, T, PW, PH, frame.Width, frame.Height, cPicSizeRate.m_PicSizeRates(PicNum), cPicSizeRate.m_PicAlignH(PicNum), cPicSizeRate.m_PicAlignV(PicNum))
+            End If
+            Dim s As Single = If(PW > 0, bW / PW, 1.0F)
+            Using src As Bitmap = cDrawPicture.GetBitmapImage(hBitmap), canvas As New Bitmap(bW, bH, Imaging.PixelFormat.Format24bppRgb)
+                canvas.SetResolution(src.HorizontalResolution, src.VerticalResolution)
+                Using g As Graphics = Graphics.FromImage(canvas)
+                    g.DrawImage(src, 0, 0, bW, bH)
+                    DrawPictureObjects(g, PicNum, s, -L * s, -T * s, bW, bH)
+                End Using
+                Dim w, h, bc As Integer
+                hSave = cDrawPicture.GethBitmapFromImage(canvas, w, h, bc)
+            End Using
+            If hSave = 0 Then Return False
+            Return cDrawPicture.ViewSaveOverWriteEx(hSave, strFile, strSavePath, m_AlbumExtractSaveQuality, m_AlbumExtractSubSampling, True, False, False, 0)
+        Finally
+            cAPIFunctions.DeleteObject(hBitmap)
+            If hSave <> 0 Then cAPIFunctions.DeleteObject(hSave)
+        End Try
+    End Function
+
+    ''' <summary>
     ''' Paper width and height in mm of paper kind PaperKind (portrait; a landscape kind swaps
     ''' them).
     ''' </summary>

@@ -192,27 +192,11 @@ Module cPictureShow
     ''' z-order, scaled from the frame size of its page.
     ''' </summary>
     Private Sub DrawPictureObjects(ByVal g As Graphics, ByVal PicNum As Integer, ByVal W As Integer, ByVal H As Integer)
-        If Not cAlbumObjectDraw.IsObjectExists(cAlbumObjectDraw.EnumObjectKind.otPicture, PicNum) Then Exit Sub
-        Dim n As Integer = cAlbumObjectDraw.GetMaxZorder(cAlbumObjectDraw.EnumObjectKind.otPicture, PicNum)
-        If n < 1 Then Exit Sub
-        Dim keys(n - 1) As Integer
-        Dim kinds(n - 1) As EnumObjectSelect
-        cAlbumObjectDraw.MakeObjectDrawOrder(cAlbumObjectDraw.EnumObjectKind.otPicture, PicNum, keys, kinds)
         Dim frame As SizeF
         cAlbumObjectDraw.GetAlbumPictureSize(cPageAttribute.GetPicPageNum(PicNum), frame, cPublicVar.m_FlagPaperSize, True)
         Dim scale As Single = 1
         If frame.Width > 0 Then scale = W / frame.Width
-        Dim rc As RECTEx
-        cAPIFunctions.SetRect(rc, 0, 0, W, H)
-        mObjectCommon.SetAntiAlias(g)
-        Dim pHDC As Integer = g.GetHdc().ToInt32
-        Try
-            For i As Integer = 0 To n - 1
-                cAlbumObjectDraw.DrawAlbumObjectByZorder(cAlbumObjectDraw.EnumObjectKind.otPicture, PicNum, g, pHDC, scale, PicNum - 1, keys(i), kinds(i), rc, 0, 0)
-            Next i
-        Finally
-            g.ReleaseHdc(pHDC)
-        End Try
+        cAlbumObjectDraw.DrawPictureObjects(g, PicNum, scale, 0, 0, W, H)
     End Sub
 
 End Module

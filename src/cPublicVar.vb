@@ -184,13 +184,15 @@ Public Module cPublicVar
     End Enum
 
     'フォルダ内の写真の並べ方
+    ' In the order of the sort menu (mnuSortItem0名前順 … mnuSortItem5ソートなし) and of
+    ' ComboSortItem, which the value indexes (Thumbnail.CheckMenuSortBy).
     Public Enum EnumSortMethod
-        mm_SortNone = 0
-        mm_SortbyFileName = 1
+        mm_SortbyFileName = 0
+        mm_SortbyPictureDate = 1
         mm_SortbyFileDate = 2
         mm_SortbyFileSize = 3
         mm_SortbyFileExt = 4
-        mm_SortbyPictureDate = 5
+        mm_SortNone = 5
     End Enum
 
     'JPEG の色差サンプリング

@@ -446,7 +446,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             mPolygonObject.Polyline(hdc, BorderLinelppt(0), poly.NumPoint)
             cAPIFunctions.SelectObject(hdc, oldPen)
             cAPIFunctions.DeleteObject(newPen)
-            g.ReleaseHdc(CType(hdc, IntPtr))
+            g.ReleaseHdc(hdc)
         End Using
     End Sub
 
@@ -507,7 +507,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             cAPIFunctions.DeleteObject(lPen)
             cAPIFunctions.SetROP2(pDC, rop2Old)
         Finally
-            g.ReleaseHdc(CType(pDC, IntPtr))
+            g.ReleaseHdc(pDC)
         End Try
     End Sub
 #End Region

@@ -688,7 +688,7 @@ Partial Public Class frmMakePanorama
 
         Picratio = GetPicratio()
 
-        ' When r1 equals r2, neither branch runs and no bitmap is made here.
+        ' Equal spans take the second branch: photo 1 is kept at ratio 1.
         If r1 < r2 Then
             '２枚目を優先
             r1 = r1 / r2
@@ -737,7 +737,7 @@ Partial Public Class frmMakePanorama
                 ResizedPicview2PointF(1).X = OrgPicView2PointF(1).X * r1
                 ResizedPicview2PointF(1).Y = OrgPicView2PointF(1).Y * r1
             End If
-        ElseIf r1 > r2 Then
+        Else
             '1枚目を優先
             r1 = r2 / r1
             hBitmap1 = MakehBitmap1(tmpPanoramaSize, tmphBitmap, Picratio)

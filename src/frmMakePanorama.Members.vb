@@ -635,7 +635,7 @@ Partial Public Class frmMakePanorama
                 End If
                 hBitmapArray(i) = MakeThumbNail(hDC, bmi, emstrParentFolderPath & ThumbNailThisShowFolderName & emstrFileNameArray(i))
             Next
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
             g.Dispose()
         End If
         Call ArrangeThumbNailScroll()
@@ -805,7 +805,7 @@ Partial Public Class frmMakePanorama
                 hBitmapArray(n) = MakeThumbNail(hDC, bmi, emstrParentFolderPath & ThumbNailThisShowFolderName & name)
             Next
         Finally
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
             g.Dispose()
             Me.Cursor = Cursors.Default
         End Try

@@ -145,7 +145,7 @@ Partial Public Class frmPanoramaSave
             cAPIFunctions.SelectObject(hDC, prevBrush)
             cAPIFunctions.DeleteObject(hBrush)
         Finally
-            g.ReleaseHdc(CType(hDC, IntPtr))
+            g.ReleaseHdc(hDC)
         End Try
     End Sub
 
@@ -198,7 +198,7 @@ Partial Public Class frmPanoramaSave
         End Select
         Dim hDC As Integer = CInt(g.GetHdc())
         Call TrimDrawLine(hDC, dx1, dy1, dx2, dy2)
-        g.ReleaseHdc(CType(hDC, IntPtr))
+        g.ReleaseHdc(hDC)
         cAPIFunctions.SetRect(TrimMoveRect, CInt(dx1 + HScrollValue), CInt(dy1 + VScrollvalue), CInt(dx2 + HScrollValue), CInt(dy2 + VScrollvalue))
     End Sub
 
@@ -222,7 +222,7 @@ Partial Public Class frmPanoramaSave
         If y2 > Pict.ClientRectangle.Height Then y2 = Pict.ClientRectangle.Height
         Dim hDC As Integer = CInt(g.GetHdc())
         Call TrimDrawLine(hDC, x1, y1, x2, y2)
-        g.ReleaseHdc(CType(hDC, IntPtr))
+        g.ReleaseHdc(hDC)
     End Sub
 
     ''' <summary>矩形を黒の点線（1ピクセル）で描く。</summary>
@@ -519,7 +519,7 @@ Partial Public Class frmPanoramaSave
                 cAPIFunctions.SelectObject(hSrcDC, hOldSrc)
                 cAPIFunctions.DeleteDC(hSrcDC)
             End If
-            g.ReleaseHdc(CType(hdc, IntPtr))
+            g.ReleaseHdc(hdc)
             g.Dispose()
             If newBmp <> 0 Then RenewalPict(newBmp, hBitmap, "トリミング")
         Catch ex As Exception

@@ -328,11 +328,8 @@ Public Class frmPrintSetting
     End Function
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        If ComboPrinter.SelectedIndex < 0 Then
-            MessageBox.Show("プリンタがインストールされていません", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Exit Sub
-        End If
-
+        ' プリンタが無いときも閉じる（アルバムの印刷・プレビューは開く前にプリンタを確かめている。サムネイルの
+        ' 印刷はプレビューまでできる）。プリンタ名は空になる。
         If cPrinterSetting.m_FlagPrintFolderSelect Then
             If OptIndicatedPage.Checked AndAlso IsPageRangeValid(txtPageRange.Text) = False Then
                 MessageBox.Show("ページの指定が正しくありません。1～" & cPublicVar.m_TotalpageNum.ToString() & " のページを「3」や「2-5」のように入力してください。", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

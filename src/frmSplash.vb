@@ -95,18 +95,23 @@ Namespace FreePhotomasterPro.NET
         ''' <summary>The password window or the trial notice closed: the start goes on only if it opened the next window.</summary>
         Friend Sub StartWindow_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs)
             RemoveHandler CType(sender, Form).FormClosed, AddressOf StartWindow_FormClosed
-            ' The next window is shown just after the closing one's Close returns, so look once the
-            ' pending messages have run.
-            If Me.IsHandleCreated AndAlso Not Me.IsDisposed Then Me.BeginInvoke(New MethodInvoker(AddressOf CloseIfStartStopped))
+            ' A window that goes on fades out first (DoOpacity) and shows the next one just after its
+            ' Close returns (frmPassword: Limit at once; Limit, frmPassword: Thumbnail after a
+            ' DoEvents), so look once the pending messages have run. Until the main window is shown
+            ' the splash stays: it is the application's main form, which owns every drop-down menu.
+            Dim blnGoOn As Boolean = (CType(sender, Form).Opacity = 0)
+            If Me.IsHandleCreated AndAlso Not Me.IsDisposed Then Me.BeginInvoke(New Action(Of Boolean)(AddressOf CloseIfStartStopped), blnGoOn)
         End Sub
 
-        Private Sub CloseIfStartStopped()
+        Private Sub CloseIfStartStopped(ByVal blnGoOn As Boolean)
             If cAlbum1.IsFormShown("Thumbnail") Then Exit Sub
             If cAlbum1.IsFormShown("Limit") Then
                 AddHandler Limit.FormClosed, AddressOf StartWindow_FormClosed
                 Exit Sub
             End If
             If cAlbum1.IsFormShown("frmPassword") Then Exit Sub
+            ' The main window is opening: it closes the splash once shown (Thumbnail_Shown).
+            If blnGoOn Then Exit Sub
             Me.Close()
         End Sub
     End Class

@@ -259,6 +259,8 @@ Partial Friend Class frmThumbNailPicEdit
         CanvasInfo = emPicInfo
 
         RenewalControlArrange(OldPicNum)
+        ' ControlArrange repaints only once the form is shown; the first picture is painted here.
+        If Not FlagFormShown Then CommentInfoPictureShow()
         StatusBarPicInfoShow()
         SetReDoUnDoButtons()
     End Sub

@@ -342,7 +342,7 @@ Partial Friend Class frmThumbNailPicEdit
             If hDIBitmap = 0 Then
                 cAPIFunctions.SelectObject(capDC, OldBmap)
                 cAPIFunctions.DeleteDC(capDC)
-                g.ReleaseHdc(New IntPtr(readDC))
+                g.ReleaseHdc(readDC)
                 g.Dispose()
                 Exit Sub
             End If
@@ -381,7 +381,7 @@ Partial Friend Class frmThumbNailPicEdit
             End If
             PicViewhBitmap = hDIBitmap
 
-            g.ReleaseHdc(New IntPtr(readDC))
+            g.ReleaseHdc(readDC)
             g.Dispose()
             g = Nothing
 
@@ -446,7 +446,7 @@ Partial Friend Class frmThumbNailPicEdit
         cAPIFunctions.SetStretchBltMode(readDC, oldStretchBltMode)
         cAPIFunctions.SelectObject(capDC, OldBmap)
         cAPIFunctions.DeleteDC(capDC)
-        g.ReleaseHdc(New IntPtr(readDC))
+        g.ReleaseHdc(readDC)
 
         Call DrawPicObject(PicView, 0, -HScrollValue, -VScrollvalue, g)
 
@@ -1337,7 +1337,7 @@ Partial Friend Class frmThumbNailPicEdit
             Case EnumObjectSelect.mm_ClipPic
                 DrawClipPic(pHDC, tmpPageScale, obj, x, y)
             Case Else
-                g.ReleaseHdc(New IntPtr(pHDC))
+                g.ReleaseHdc(pHDC)
                 mObjectCommon.SetAntiAlias(g)
                 DrawObjectGDIPlus(g, Index, tmpPageScale, KeyOrder, ObjectSelect, obj, x, y)
                 pHDC = g.GetHdc().ToInt32
@@ -1388,7 +1388,7 @@ Partial Friend Class frmThumbNailPicEdit
                             Case EnumObjectSelect.mm_LeftBracket : DrawLeftBracket(hdc, 1.0F, obj, r, x, y)
                             Case Else : DrawClipPic(hdc, 1.0F, obj, x, y)
                         End Select
-                        g.ReleaseHdc(New IntPtr(hdc))
+                        g.ReleaseHdc(hdc)
                     Case Else
                         DrawObjectGDIPlus(g, Index, 1.0F, num, kind, obj, x, y)
                 End Select

@@ -113,16 +113,22 @@ Namespace FreePhotomasterPro.NET
             Dim strReDo As String = "やり直し"
             If CanUnDo Then strUnDo = strUnDo & "(" & GetKindName(mAlbumReDoUnDo.GetUnDoKind(n)) & ")"
             If CanReDo Then strReDo = strReDo & "(" & GetKindName(mAlbumReDoUnDo.GetReDoKind(n)) & ")"
-            For Each frm As Object In New Object() {cAlbum1.m_AlbumForm}
-                If frm Is Nothing Then Continue For
-                Try
-                    frm.アンドゥToolStripButton.Enabled = CanUnDo
-                    frm.アンドゥToolStripButton.ToolTipText = strUnDo
-                    frm.リドゥToolStripButton.Enabled = CanReDo
-                    frm.リドゥToolStripButton.ToolTipText = strReDo
-                Catch
-                End Try
-            Next
+            ' The buttons are Friend, which late binding does not reach: the form's type is named.
+            Dim tsb As ToolStripButton = Nothing
+            Dim tsbR As ToolStripButton = Nothing
+            If TypeOf cAlbum1.m_AlbumForm Is Thumbnail Then
+                tsb = DirectCast(cAlbum1.m_AlbumForm, Thumbnail).アンドゥToolStripButton
+                tsbR = DirectCast(cAlbum1.m_AlbumForm, Thumbnail).リドゥToolStripButton
+            ElseIf TypeOf cAlbum1.m_AlbumForm Is frmAlbum Then
+                tsb = DirectCast(cAlbum1.m_AlbumForm, frmAlbum).アンドゥToolStripButton
+                tsbR = DirectCast(cAlbum1.m_AlbumForm, frmAlbum).リドゥToolStripButton
+            End If
+            If tsb IsNot Nothing Then
+                tsb.Enabled = CanUnDo
+                tsb.ToolTipText = strUnDo
+                tsbR.Enabled = CanReDo
+                tsbR.ToolTipText = strReDo
+            End If
         End Sub
 
         Public Function GetKindName(ByVal Kind As EnumAlbumReDoUnDoKind) As String

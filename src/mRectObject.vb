@@ -257,21 +257,23 @@ Module mRectObject
         UnRotatePoint(X, Y, Rect.Left + Rect.Width / 2, Rect.Top + Rect.Height / 2, Angle, rx, ry)
         Dim sl As Single = Rect.Left, st As Single = Rect.Top, sr As Single = Rect.Right, sb As Single = Rect.Bottom
         Dim h As RECTEx
-        h = No1HandleRect(sl - HandleBT, st - HandleBT, sr, sb)
+        ' The handles are taken where DrawRectHandle draws them: squares centred on the corners
+        ' and on the middles of the sides.
+        h = No1HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No1Handle
-        h = No2HandleRect(sl, st - HandleBT, sr, sb)
+        h = No2HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No2Handle
-        h = No3HandleRect(sl, st - HandleBT, sr + HandleBT, sb)
+        h = No3HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No3Handle
-        h = No4HandleRect(sl, st, sr + HandleBT, sb)
+        h = No4HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No4Handle
-        h = No5HandleRect(sl, st, sr + HandleBT, sb + HandleBT)
+        h = No5HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No5Handle
-        h = No6HandleRect(sl, st, sr, sb + HandleBT)
+        h = No6HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No6Handle
-        h = No7HandleRect(sl - HandleBT, st, sr, sb + HandleBT)
+        h = No7HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No7Handle
-        h = No8HandleRect(sl - HandleBT, st, sr, sb)
+        h = No8HandleRect(sl, st, sr, sb)
         If PtInRect(h, CInt(rx), CInt(ry)) Then Return EnumRectHandlePos.mm_No8Handle
         If Rect.Contains(rx, ry) Then Return EnumRectHandlePos.mm_InRect
         Dim band As RectangleF = Rect

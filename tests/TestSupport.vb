@@ -56,7 +56,11 @@ Namespace FreePhotomasterPro.NET
                                       AddHandler t.Tick, AddressOf AnswerDialogs
                                       t.Start()
                                       ready.Set()
-                                      Application.Run()
+                                      ' Application.Exit (the program's error handler, the start's checks) ends the
+                                      ' loop: it runs again, so the tests go on (and fail) instead of waiting for ever.
+                                      Do
+                                          Application.Run()
+                                      Loop
                                   End Sub)
             uiThread.SetApartmentState(ApartmentState.STA)
             uiThread.IsBackground = True
@@ -69,7 +73,11 @@ Namespace FreePhotomasterPro.NET
             For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                 If f Is uiHost OrElse Not f.Visible Then Continue For
                 If Answer IsNot Nothing AndAlso Answer(f) Then Continue For
-                If f.GetType().Name = "MessageBoxForm" Then
+                If f.Name = "frmExceptionDialog" Then
+                    ' The program's error dialog (Thumbnail.ErrorHandle): recorded with its details and closed.
+                    Answered.Add(f.Text & ": " & String.Join(" ", f.Controls.OfType(Of TextBox)().Select(Function(c) c.Text)))
+                    f.Close()
+                ElseIf f.GetType().Name = "MessageBoxForm" Then
                     Answered.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                     Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.DialogResult = DialogResult.OK OrElse x.DialogResult = DialogResult.Yes)
                     If b IsNot Nothing Then b.PerformClick() Else f.Close()
@@ -93,6 +101,17 @@ Namespace FreePhotomasterPro.NET
             Dim p = IO.Path.Combine(IO.Path.GetTempPath(), "albumtest-" & name & "-" & Guid.NewGuid().ToString("N").Substring(0, 8))
             IO.Directory.CreateDirectory(p)
             Return p
+        End Function
+
+        ''' <summary>
+        ''' Points the program's settings (ApplicationData, which Mono takes from XDG_CONFIG_HOME at each
+        ''' call) at a new empty folder, for the windows started after it; returns the folder the program
+        ''' keeps its settings files in (…/PhotomasterPro/SettingPro).
+        ''' </summary>
+        Public Function FreshSettings() As String
+            Dim p = NewFolder("config")
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", p)
+            Return IO.Path.Combine(p, "PhotomasterPro", "SettingPro")
         End Function
 
         ''' <summary>A picture file drawn by the test: a colour field with a darker square at its top left.</summary>
@@ -119,7 +138,11 @@ Namespace FreePhotomasterPro.NET
         ''' the trial notice is confirmed, and Thumbnail opens and loads.
         ''' </summary>
         Public Function StartMainWindow() As Thumbnail
-            If My.MyProject.Forms.Thumbnail.Visible Then Return My.MyProject.Forms.Thumbnail
+            ' Looked at on the UI thread, without creating the default instance (m_Thumbnail is its field):
+            ' a form created on the test thread is not the one the program shows.
+            If Ui(Function() My.MyProject.Forms.m_Thumbnail IsNot Nothing AndAlso Not My.MyProject.Forms.m_Thumbnail.IsDisposed AndAlso My.MyProject.Forms.m_Thumbnail.Visible) Then
+                Return Ui(Function() My.MyProject.Forms.Thumbnail)
+            End If
             Ui(Sub()
                    My.MyProject.Forms.frmPassword.Show()
                    My.MyProject.Forms.frmPassword.btnTrial.PerformClick()
@@ -131,7 +154,7 @@ Namespace FreePhotomasterPro.NET
                 Pump(200)
             Loop
             Pump(500)
-            Return My.MyProject.Forms.Thumbnail
+            Return Ui(Function() My.MyProject.Forms.Thumbnail)
         End Function
 
     End Module

@@ -38,6 +38,7 @@ Namespace XlsxReport
         Friend CurrentPage As ReportPageData
         Friend OutFileName As String = String.Empty
         Friend Previewing As Boolean
+        Friend PrintDoc As PrintDocument
 
         Private _ErrorNo As Integer
         Private _ErrorMessage As String = String.Empty
@@ -251,37 +252,41 @@ Namespace XlsxReport
                 SetError(32, "印刷範囲が正しくありません: " & pageRange)
                 Exit Sub
             End If
-            Using doc As New PrintDocument
-                doc.DocumentName = If(docName, String.Empty)
-                If Not String.IsNullOrEmpty(_Printer.PrinterName) Then doc.PrinterSettings.PrinterName = _Printer.PrinterName
-                If copies < 1 Then copies = 1
-                doc.PrinterSettings.Copies = CShort(Math.Min(copies, Short.MaxValue))
-                _Printer.ApplyTo(doc)
-                If _Option.ProgressDialog Then
-                    doc.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController, "印刷中")
-                Else
-                    doc.PrintController = New StandardPrintController
-                End If
-                Dim cursor As Integer = 0
-                AddHandler doc.QueryPageSettings,
-                    Sub(s As Object, qe As QueryPageSettingsEventArgs)
-                        Dim pg As ReportPageData = Book.Pages(pages(cursor) - 1)
-                        qe.PageSettings.Landscape = (pg.PageSetup.Orientation = XLSX_ORIENTATION.XLSX_ORI_LANDSCAPE)
-                        Dim want As PaperSize = FindPaper(qe.PageSettings.PrinterSettings, pg.PageSetup.PaperSize)
-                        If want IsNot Nothing Then qe.PageSettings.PaperSize = want
-                    End Sub
-                AddHandler doc.PrintPage,
-                    Sub(s As Object, pe As PrintPageEventArgs)
-                        Dim pg As ReportPageData = Book.Pages(pages(cursor) - 1)
-                        ' The printer draws from its hard margin; the page is placed from the paper's edge.
-                        Dim hx As Single = pe.PageSettings.HardMarginX * 0.72F
-                        Dim hy As Single = pe.PageSettings.HardMarginY * 0.72F
-                        ReportRenderer.RenderPage(pe.Graphics, pg, New PointF(-hx, -hy), 1.0F, False, False)
-                        cursor += 1
-                        pe.HasMorePages = cursor < pages.Count
-                    End Sub
-                doc.Print()
-            End Using
+            ' The document stays with the control after printing (Out.Document): its PrintPage handler
+            ' draws the chosen pages in order, from the first again on each BeginPrint.
+            If PrintDoc IsNot Nothing Then PrintDoc.Dispose()
+            Dim doc As New PrintDocument
+            PrintDoc = doc
+            doc.DocumentName = If(docName, String.Empty)
+            If Not String.IsNullOrEmpty(_Printer.PrinterName) Then doc.PrinterSettings.PrinterName = _Printer.PrinterName
+            If copies < 1 Then copies = 1
+            doc.PrinterSettings.Copies = CShort(Math.Min(copies, Short.MaxValue))
+            _Printer.ApplyTo(doc)
+            If _Option.ProgressDialog Then
+                doc.PrintController = New PrintControllerWithStatusDialog(New StandardPrintController, "印刷中")
+            Else
+                doc.PrintController = New StandardPrintController
+            End If
+            Dim cursor As Integer = 0
+            AddHandler doc.BeginPrint, Sub(s As Object, be As PrintEventArgs) cursor = 0
+            AddHandler doc.QueryPageSettings,
+                Sub(s As Object, qe As QueryPageSettingsEventArgs)
+                    Dim pg As ReportPageData = Book.Pages(pages(cursor) - 1)
+                    qe.PageSettings.Landscape = (pg.PageSetup.Orientation = XLSX_ORIENTATION.XLSX_ORI_LANDSCAPE)
+                    Dim want As PaperSize = FindPaper(qe.PageSettings.PrinterSettings, pg.PageSetup.PaperSize)
+                    If want IsNot Nothing Then qe.PageSettings.PaperSize = want
+                End Sub
+            AddHandler doc.PrintPage,
+                Sub(s As Object, pe As PrintPageEventArgs)
+                    Dim pg As ReportPageData = Book.Pages(pages(cursor) - 1)
+                    ' The printer draws from its hard margin; the page is placed from the paper's edge.
+                    Dim hx As Single = pe.PageSettings.HardMarginX * 0.72F
+                    Dim hy As Single = pe.PageSettings.HardMarginY * 0.72F
+                    ReportRenderer.RenderPage(pe.Graphics, pg, New PointF(-hx, -hy), 1.0F, False, False)
+                    cursor += 1
+                    pe.HasMorePages = cursor < pages.Count
+                End Sub
+            doc.Print()
         End Sub
 
         Private Shared Function FindPaper(ps As PrinterSettings, paperCode As Integer) As PaperSize
@@ -715,6 +720,16 @@ Namespace XlsxReport
             If _Owner.CurrentPage IsNot Nothing Then _Owner.Page.End()
             _Owner.Guard(33, Sub() _Owner.PrintPages(docName, pageRange, copies))
         End Sub
+
+        ''' <summary>
+        ''' The print document of the last DoPrint (Nothing before): its PrintPage handler draws the
+        ''' printed pages one after another, also when the printer was missing.
+        ''' </summary>
+        Public ReadOnly Property Document As PrintDocument
+            Get
+                Return _Owner.PrintDoc
+            End Get
+        End Property
 
         ''' <summary>Saves the book to fileName now.</summary>
         Public Sub Save(fileName As String)

@@ -1,0 +1,55 @@
+Option Strict Off
+Option Explicit On
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>J78, J01: the start behind the trial check opens the main window.</summary>
+    Public Class StartTests
+
+        <Fact>
+        Public Sub TrialStartOpensTheMainWindow()
+            Dim main = TestSupport.StartMainWindow()
+            Assert.True(TestSupport.Ui(Function() main.Visible))
+            Assert.False(cPublicVar.m_FlagPassWord)
+            Assert.Contains("【フリー版】", TestSupport.Ui(Function() main.Text))
+            ' Load registered the main window as the album form the modules draw on.
+            Assert.Same(main, cAlbum1.m_AlbumForm)
+            Assert.DoesNotContain(TestSupport.Answered, Function(a) a.Contains("エラー"))
+        End Sub
+
+    End Class
+
+    ''' <summary>J04, J01: closing the main window writes the settings files; the next start reads them.</summary>
+    Public Class ExitAndRestartTests
+
+        ''' <summary>Closes the main window as the user does (the exit question is answered Yes).</summary>
+        Friend Shared Sub CloseMainWindow(ByVal main As Thumbnail)
+            TestSupport.Ui(Sub() main.Close())
+            TestSupport.Pump(300)
+        End Sub
+
+        <Fact>
+        Public Sub ClosingWritesOptionIniAndTheNextStartReadsItBack()
+            Dim settings = TestSupport.FreshSettings()
+            Dim main = TestSupport.StartMainWindow()
+            CloseMainWindow(main)
+            ' a fresh settings folder: the window that was open wrote into the old one
+            main = TestSupport.StartMainWindow()
+            TestSupport.Ui(Sub() cPublicVar.m_SlideShowInterval = 3500)
+            CloseMainWindow(main)
+            Assert.True(TestSupport.Ui(Function() main.IsDisposed))
+            For Each f In {"Option.ini", "RecentFolder.ini", "FavoriteFolderFile.ini", "PrinterStatus.ini"}
+                Assert.True(IO.File.Exists(IO.Path.Combine(settings, f)), f)
+            Next
+            Assert.StartsWith(mFileSave.NewVersion, IO.File.ReadAllLines(IO.Path.Combine(settings, "Option.ini"))(0))
+
+            ' a new start sets the default (2000) before it reads Option.ini
+            cPublicVar.m_SlideShowInterval = 0
+            Dim main2 = TestSupport.StartMainWindow()
+            Assert.NotSame(main, main2)
+            Assert.Equal(3500.0!, cPublicVar.m_SlideShowInterval)
+        End Sub
+
+    End Class
+
+End Namespace
