@@ -1,4 +1,3 @@
-' owner: P6 (done)
 Option Strict Off
 Option Explicit On
 

@@ -1,4 +1,3 @@
-' owner: P2 (done)
 Option Strict Off
 Option Explicit On
 Imports System.Drawing.Drawing2D
@@ -67,7 +66,7 @@ Module GDIPlusmEllipseDraw
                 If .rotation <> 0 Then
                     Dim c As New PointF(rf.Left + rf.Width / 2, rf.Top + rf.Height / 2)
                     g.TranslateTransform(c.X, c.Y)
-                    g.RotateTransform(.rotation)
+                    g.RotateTransform(CSng(.rotation * 180.0 / Math.PI))
                     g.TranslateTransform(-c.X, -c.Y)
                 End If
                 GDIPlusDrawBox(g, rf, tmpPageScale, .BackColorIndex, .LineColorIndex, .LineWeightIndex, .PenStyle, .FlagAlphaBlend, .AlphaBlendPercent)

@@ -1,4 +1,3 @@
-' owner: F1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -489,6 +489,9 @@ Partial Public Class Thumbnail
 
             If cPublicVar.LayoutType = cPublicVar.LayoutPage.SinglePage Then
                 cAlbumLayout.LayoutChangeL()
+                ' The right page is never shown in SinglePage (as AlbumPageVisibleChange has it).
+                If PagePanel(1) IsNot Nothing Then PagePanel(1).Visible = False
+                If PageStripe(1) IsNot Nothing Then PageStripe(1).Visible = False
                 PageBackPanel.Visible = True
                 PageBackPanel.Refresh()
 

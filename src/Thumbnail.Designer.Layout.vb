@@ -1,4 +1,3 @@
-' owner: P4a (done)
 Option Strict Off
 Option Explicit On
 
@@ -2854,7 +2853,6 @@ Partial Public Class Thumbnail
         Me.btnReName.Size = New System.Drawing.Size(24, 24)
         Me.btnReName.Text = "名前"
         Me.btnReName.UseVisualStyleBackColor = True
-        Me.btnReName.Visible = False
         Me.btnReName.Name = "btnReName"
         '
         'Split6
@@ -4114,6 +4112,7 @@ Partial Public Class Thumbnail
         AddHandler Me.印刷ToolStripButton1.Click, AddressOf Me.印刷ToolStripButton1_Click
         AddHandler Me.サムネイル一覧印刷ToolStripButton1.Click, AddressOf Me.サムネイル一覧印刷ToolStripButton1_Click
         AddHandler Me.btnAllReset.Click, AddressOf Me.btnAllReset_Click
+        AddHandler Me.btnAllSelect.Click, AddressOf Me.btnAllSelect_Click
         AddHandler Me.btnThumbNailRefresh.Click, AddressOf Me.btnThumbNailRefresh_Click
         AddHandler Me.btnSmaller.Click, AddressOf Me.btnSmaller_Click
         AddHandler Me.btnBigger.Click, AddressOf Me.btnLarger_Click

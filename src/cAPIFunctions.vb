@@ -1,4 +1,3 @@
-' owner: F2 (done)
 Option Strict Off
 Option Explicit On
 

@@ -422,6 +422,9 @@ Partial Module cAlbumAddPreview
 		ReDim tempPicAlignV(tempMax)
 
 		ReDim tempPicInfo(tempMax)
+		' The picture infos are grown only where a picture gets one (PseudAddAlbumArray): kept as long
+		' as PicArray here, as RestorePublicVarForSort sizes them to the slot count.
+		ReDim Preserve cPublicVar.m_AlbumPicInfo(tempMax)
 
 
 		For i = 0 To tempMax

@@ -1,4 +1,3 @@
-' owner: P2 (done)
 Option Strict Off
 Option Explicit On
 Imports System.IO
@@ -359,7 +358,7 @@ Module cAlbumObjectDraw
             End If
             Dim s As Single = If(PW > 0, bW / PW, 1.0F)
             Using src As Bitmap = cDrawPicture.GetBitmapImage(hBitmap), canvas As New Bitmap(bW, bH, Imaging.PixelFormat.Format24bppRgb)
-                canvas.SetResolution(src.HorizontalResolution, src.VerticalResolution)
+                If src.HorizontalResolution > 0 And src.VerticalResolution > 0 Then canvas.SetResolution(src.HorizontalResolution, src.VerticalResolution)
                 Using g As Graphics = Graphics.FromImage(canvas)
                     g.DrawImage(src, 0, 0, bW, bH)
                     DrawPictureObjects(g, PicNum, s, -L * s, -T * s, bW, bH)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -382,4 +381,3 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P2 (done)
 Option Strict Off
 Option Explicit On
 Namespace FreePhotomasterPro.NET
@@ -54,6 +53,32 @@ Class cLead
         Set(ByVal Value As Single)
             m_PY2 = Value
         End Set
+    End Property
+
+    ' The box round the leader line (left, top, width, height): CommentInfo.IsObjectInPicRect
+    ' tests it against the picture's rectangle as it does a text box's PL/pT/pW/pH.
+    Public ReadOnly Property PL() As Single
+        Get
+            Return Math.Min(m_PX1, m_PX2)
+        End Get
+    End Property
+
+    Public ReadOnly Property pT() As Single
+        Get
+            Return Math.Min(m_PY1, m_PY2)
+        End Get
+    End Property
+
+    Public ReadOnly Property pW() As Single
+        Get
+            Return Math.Abs(m_PX2 - m_PX1)
+        End Get
+    End Property
+
+    Public ReadOnly Property pH() As Single
+        Get
+            Return Math.Abs(m_PY2 - m_PY1)
+        End Get
     End Property
 
     Private m_Angle As Single = 0

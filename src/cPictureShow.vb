@@ -1,4 +1,3 @@
-' owner: P2 (done)
 Option Strict Off
 Option Explicit On
 Namespace FreePhotomasterPro.NET
@@ -36,7 +35,9 @@ Module cPictureShow
 
     ''' <summary>
     ''' Fits a picture of bW by bH pixels into a frame of PictW by PictH keeping its proportions,
-    ''' centred; L, W, T, H receive its place, multiplied by Scale.
+    ''' centred; L, W, T, H receive its place in the frame's units. Every caller gives the frame
+    ''' in the pixels it draws in (CommentInfo its zoomed page, frmBKBoardSetting its picture
+    ''' box), so Scale, the caller's zoom, leaves the place as it is.
     ''' </summary>
     Public Sub PicRectPictureShow(ByRef L As Single, ByRef W As Single, ByRef T As Single, ByRef H As Single, _
                                   ByVal bW As Single, ByVal bH As Single, ByVal PictH As Single, ByVal PictW As Single, ByVal Scale As Single)
@@ -49,7 +50,6 @@ Module cPictureShow
         H = bH * r
         L = (PictW - W) / 2
         T = (PictH - H) / 2
-        L *= Scale : T *= Scale : W *= Scale : H *= Scale
     End Sub
 
     ''' <summary>

@@ -1,4 +1,3 @@
-' owner: P8 (done)
 Option Strict Off
 Option Explicit On
 

@@ -1,4 +1,3 @@
-' owner: F1 (done)
 Option Strict Off
 Option Explicit On
 
@@ -39,14 +38,16 @@ Public Module cPublicVar
     End Enum
 
     'アルバム欄のどこが選択されているか（写真・ヘッダー・フッター・タイトル・コメント・豆図）
+    ' 写真・タイトル・コメント・ヘッダー・フッターは書式設定(frmFormat)のタブの順番 0-4 と同じ値
+    ' （frmFormat は選択をそのままタブの番号として使う）。何も選ばれていないときは負。
     Public Enum EnumPHFTC
-        mm_None = 0
-        mm_ExPic = 1
-        mm_TextHeader = 2
-        mm_TextFooter = 3
-        mm_ExTitle = 4
-        mm_ExComment = 5
-        mm_ExMamezu = 6
+        mm_None = -1
+        mm_ExPic = 0
+        mm_ExTitle = 1
+        mm_ExComment = 2
+        mm_TextHeader = 3
+        mm_TextFooter = 4
+        mm_ExMamezu = 5
     End Enum
 
     'アルバムのテキスト欄の種類

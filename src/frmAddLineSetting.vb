@@ -1,4 +1,3 @@
-' owner: P5a (done)
 Option Strict Off
 Option Explicit On
 

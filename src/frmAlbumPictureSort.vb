@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -114,4 +113,3 @@ Friend Class frmAlbumPictureSort
 
 End Class
 End Namespace
-' owner: P3 (done)

@@ -54,7 +54,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     End Function
     'フォームクローズ
     Private Sub frmBKBoardAutoShapeDraw_FormClosed(ByVal sender As Object, _
-    ByVal e As System.Windows.Forms.FormClosedEventArgs)
+    ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
         Call DeletePastedObject() '貼り付けられた一度しかない寿命オブジェクトを削除
 
@@ -89,7 +89,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
     'フォームクロージング
     Private Sub frmBKBoardAutoShapeDraw_FormClosing(ByVal sender As Object, _
-    ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         ' Only on Cancel is the temporary background shape deleted; after OK it stays on the
         ' board.
@@ -298,7 +298,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     End Sub
 
     Private Sub frmBKBoardDraw_Load(ByVal sender As Object, _
-   ByVal e As System.EventArgs)
+   ByVal e As System.EventArgs) Handles Me.Load
 
         ' Opacity is a fraction from 0 to 1, and 100 is clamped to 1.0, fully opaque.
         Me.Opacity = 100

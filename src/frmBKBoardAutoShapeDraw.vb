@@ -72,16 +72,16 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     Private OrgHeight As Integer
     Dim emCommentInfoFontSetting As CommentInfoFontSetting
     '---PicBrushの設定
-    Dim LabelColor() As Label
-    Dim lblBrush() As Label
-    Dim lblName() As Label
+    Dim LabelColor(39) As Label
+    Dim lblBrush(39) As Label
+    Dim lblName(9) As Label
     ''' <summary>
     ''' The designer declares LineWeight0 to LineWeight9, lblName0 to lblName9 and PenStyle0 to
     ''' PenStyle3 as separate fields. Arrays like this one let code reach them by number instead of
     ''' by name.
     ''' </summary>
-    Dim LineWeight() As PictureBox
-    Dim PenStyle() As PictureBox
+    Dim LineWeight(9) As PictureBox
+    Dim PenStyle(3) As PictureBox
     Public FlagText As Boolean
     Private FlagObjectMove As Boolean
     Private FlagObjectMoveReady As Boolean

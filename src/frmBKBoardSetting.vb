@@ -125,14 +125,13 @@ Partial Friend Class frmBKBoardSetting
     Private PageScale As Single
 
     ''' <summary>
-    ''' These four arrays are declared without a size, so each is Nothing until allocated. Indexing
-    ''' one before that throws a NullReferenceException. They are separate from the ComboItem10 to
-    ''' ComboItem26 and TextItem10 to TextItem26 controls declared above.
+    ''' These four arrays hold the seven rows (0 to 6) that ControlSetting fills with the
+    ''' ComboItem10 to ComboItem26 and TextItem10 to TextItem26 controls declared above.
     ''' </summary>
-    Private ComboItem1() As ComboBox
-    Private ComboItem2() As ComboBox
-    Private TextItem1() As TextBox
-    Private TextItem2() As TextBox
+    Private ComboItem1(6) As ComboBox
+    Private ComboItem2(6) As ComboBox
+    Private TextItem1(6) As TextBox
+    Private TextItem2(6) As TextBox
 
     ''' <summary>
     ''' All Boolean flags below start False when the form is created.

@@ -1,4 +1,3 @@
-' owner: P5b (done)
 Option Strict Off
 Option Explicit On
 

@@ -1,4 +1,3 @@
-' owner: P4b (done)
 Option Strict Off
 Option Explicit On
 

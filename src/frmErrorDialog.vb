@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -122,4 +121,3 @@ Friend Class frmErrorDialog
 
 End Class
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -49,4 +48,3 @@ Friend Class frmErrorMessage
 
 End Class
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P4a (done)
 Option Strict Off
 Option Explicit On
 

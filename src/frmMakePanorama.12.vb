@@ -267,7 +267,7 @@ Partial Public Class frmMakePanorama
 		strFileName = emstrParentFolderPath & ThisShowFolderName & TempPanoramaThisShowFileName
 		If My.Computer.FileSystem.FileExists(strFileName) Then
 			Try
-				My.Computer.FileSystem.DeleteFile(strFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
+				FileIO.FileSystem.DeleteFile(strFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
 					Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
 			Catch
 			End Try
@@ -313,7 +313,7 @@ Partial Public Class frmMakePanorama
 		Dim strFileName As String = (emstrParentFolderPath & ThisShowFolderName & PanoramaThisShowFileName)
 		If My.Computer.FileSystem.FileExists(strFileName) Then
 			Try
-				My.Computer.FileSystem.DeleteFile(strFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
+				FileIO.FileSystem.DeleteFile(strFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
 					Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
 			Catch
 			End Try
@@ -615,7 +615,7 @@ Partial Public Class frmMakePanorama
 			strFileName = emstrParentFolderPath & ThisShowFolderName & PanoramaThisShowFileName
 			If My.Computer.FileSystem.FileExists(strFileName) Then
 				Try
-					My.Computer.FileSystem.DeleteFile(strFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
+					FileIO.FileSystem.DeleteFile(strFileName, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
 						Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
 				Catch
 				End Try

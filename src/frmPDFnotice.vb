@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -69,4 +68,3 @@ Friend Class frmPDFnotice
 
 End Class
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -111,4 +110,3 @@ Friend Class frmPageMoveSetting
 
 End Class
 End Namespace
-' owner: P3 (done)

@@ -132,7 +132,7 @@ Partial Public Class frmPanoramaSave
                     Try
                         ' Only top-level files are deleted; subfolders stay, and a file that
                         ' cannot be deleted is skipped.
-                        My.Computer.FileSystem.DeleteFile(buf(i), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                        FileIO.FileSystem.DeleteFile(buf(i), FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
                     Catch
                     End Try
                 Next

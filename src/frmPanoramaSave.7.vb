@@ -622,7 +622,7 @@ Partial Public Class frmPanoramaSave
             msg = "写真のExif情報の書き換えができません。写真を参照しているソフトがあれば閉じたうえで再試行して下さい。"
             Call MessageBox.Show(msg, "Mapget", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Try
-                My.Computer.FileSystem.DeleteFile(strCopiedFilePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                FileIO.FileSystem.DeleteFile(strCopiedFilePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
             Catch
             End Try
             Exit Sub

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -164,4 +163,3 @@ Friend Class frmPicReg
 
 End Class
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -161,4 +160,3 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -57,4 +56,3 @@ Friend Class frmResizeResult
 
 End Class
 End Namespace
-' owner: P3 (done)

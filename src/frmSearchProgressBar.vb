@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -55,4 +54,3 @@ Friend Class frmSearchProgressBar
 
 End Class
 End Namespace
-' owner: P3 (done)

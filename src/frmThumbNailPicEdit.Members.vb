@@ -1,4 +1,3 @@
-' owner: P5b (done)
 Option Strict Off
 Option Explicit On
 
@@ -1524,7 +1523,7 @@ Partial Friend Class frmThumbNailPicEdit
     ''' JPEG に保存するときのサブサンプリングとプログレッシブ形式（1）
     ''' （frmThumbNailPicEditJPEGSaveCondition が決める）。
     ''' </summary>
-    Friend Sub SetJPEGSaveCondition(ByVal SubSampling As cPublicVar.EnumSubSampling, ByVal JPEGProgressive As Integer)
+    Public Sub SetJPEGSaveCondition(ByVal SubSampling As cPublicVar.EnumSubSampling, ByVal JPEGProgressive As Integer)
         emSubSampling = SubSampling
         emJPEGProgressive = JPEGProgressive
     End Sub

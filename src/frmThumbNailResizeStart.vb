@@ -1,4 +1,3 @@
-' owner: P7 (done)
 Option Strict Off
 Option Explicit On
 

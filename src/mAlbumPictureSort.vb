@@ -10,7 +10,7 @@ Module mAlbumPictureSort
     ''' sorts. The max string is used in ascending order, the string of NUL characters in descending
     ''' order. Both are 126 characters long.
     ''' </summary>
-    Dim emMaxString As String = New String((Chr(&HFC4B)), 126)
+    Dim emMaxString As String = New String((ChrW(&H9ED1)), 126)
     Dim emMinString As String = New String((Chr(0)), 126)
 
     ''' <summary>

@@ -1,4 +1,3 @@
-' owner: P2 (done)
 Option Strict Off
 Option Explicit On
 Imports System.Drawing.Drawing2D
@@ -82,8 +81,8 @@ Module mEllipseObject
     End Function
 
     ''' <summary>
-    ''' The angle in degrees (0 to under 360, clockwise from the upward direction) of (X, Y) seen
-    ''' from Center; with Shift it snaps to steps of 15 degrees.
+    ''' The angle in radians (0 to under 2π, clockwise from the upward direction) of (X, Y) seen
+    ''' from Center, the unit of the objects' rotation; with Shift it snaps to steps of 15 degrees.
     ''' </summary>
     Public Function GetRotateAngle(ByVal X As Single, ByVal Y As Single, ByVal Center As PointF, ByVal KeyValues As Keys) As Single
         Dim ang As Double = Math.Atan2(X - Center.X, -(Y - Center.Y)) * 180.0 / Math.PI
@@ -92,18 +91,18 @@ Module mEllipseObject
             ang = Math.Round(ang / 15.0) * 15.0
             If ang >= 360 Then ang -= 360
         End If
-        Return CSng(ang)
+        Return CSng(ang * Math.PI / 180.0)
     End Function
 
     ''' <summary>
     ''' Adds to Path an ellipse with half-axes RadiusX and RadiusY about Center, turned by Angle
-    ''' degrees.
+    ''' radians.
     ''' </summary>
     Public Sub CreateGDIPlusEllipsePath(ByVal Path As GraphicsPath, ByVal Center As PointF, ByVal RadiusX As Single, ByVal RadiusY As Single, ByVal Angle As Single)
         Path.AddEllipse(Center.X - RadiusX, Center.Y - RadiusY, 2 * RadiusX, 2 * RadiusY)
         If Angle <> 0 Then
             Using m As New Matrix
-                m.RotateAt(Angle, Center)
+                m.RotateAt(CSng(Angle * 180.0 / Math.PI), Center)
                 Path.Transform(m)
             End Using
         End If
@@ -115,7 +114,7 @@ Module mEllipseObject
     Private Function GetRotatedEllipsePoints(ByVal Center As PointF, ByVal RadiusX As Single, ByVal RadiusY As Single, ByVal Angle As Single) As Point()
         Dim n As Integer = 72
         Dim pts(n - 1) As Point
-        Dim t As Double = Angle * Math.PI / 180.0
+        Dim t As Double = Angle
         For i As Integer = 0 To n - 1
             Dim a As Double = 2 * Math.PI * i / n
             Dim ex As Double = RadiusX * Math.Cos(a)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -848,4 +847,3 @@ Partial Module mFileOpenNew
 
 End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -320,4 +319,3 @@ Partial Module mFileOpenNew
 
 End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -186,4 +185,3 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -497,12 +496,8 @@ Partial Module mFileSave
             Dim strFolder As String = strAlbumFolderPathArray(t)
             If strFolder Is Nothing OrElse strFolder = String.Empty Then Continue For
             If Not strFolder.EndsWith(cPublicVar.m_strPathSeparatorChar) Then strFolder = strFolder & cPublicVar.m_strPathSeparatorChar
-            Dim arr() As String
-            If t = cAlbumMultiShow.m_AlbumTabIndex Then
-                arr = cPublicVar.PicArray
-            Else
-                arr = cAlbumMultiShow.tempAlbumPicArray(cAlbumMultiShow.GetAlbumIndex(t))
-            End If
+            ' 保存ループのあとの公開変数は最後に書いたグループのものなので、どのグループも格納配列から見る
+            Dim arr() As String = cAlbumMultiShow.tempAlbumPicArray(cAlbumMultiShow.GetAlbumIndex(t))
             If arr Is Nothing Then Continue For
             For k As Integer = 1 To UBound(arr)
                 If arr(k) Is Nothing OrElse arr(k) = String.Empty Then Continue For
@@ -848,4 +843,3 @@ Partial Module mFileSave
 
 End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P2 (done)
 Option Strict Off
 Option Explicit On
 Imports System.Drawing.Drawing2D
@@ -133,7 +132,7 @@ Module mPolygonObject
     End Sub
 
     ''' <summary>
-    ''' Vertex (X, Y) of objClass turned by Rotation degrees about the shape's centre.
+    ''' Vertex (X, Y) of objClass turned by Rotation radians about the shape's centre.
     ''' </summary>
     Public Sub GetPolygonRotatedXY(ByVal X As Single, ByVal Y As Single, ByRef RX As Single, ByRef RY As Single, ByVal objClass As cPolygon, ByVal Rotation As Single)
         If Rotation = 0 Then
@@ -632,7 +631,7 @@ Module mPolygonObject
             m_PolygonPoint(i).y = Yorg + pr.PY(i) * pg
         Next i
         If RectHandlePos = EnumRectHandlePos.mm_RotateHandle And Not pr.FlagGrouped Then
-            RectRotation = pr.rotation + m_IncrementRotateAngle
+            RectRotation = NormalizeRotation(pr.rotation + m_IncrementRotateAngle)
             Exit Sub
         End If
         If m_PolygonMove = EnumPolygonMoveMode.mm_MoveOnePoint And Not pr.FlagGrouped And _

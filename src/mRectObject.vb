@@ -1,4 +1,3 @@
-' owner: P2 (done)
 Option Strict Off
 Option Explicit On
 Namespace FreePhotomasterPro.NET
@@ -45,7 +44,8 @@ Module mRectObject
     Public RectRight As Single
     Public RectBottom As Single
     ''' <summary>
-    ''' The rotation in degrees that the last drag gives the shape.
+    ''' The rotation in radians (0 to under 2π, the unit of the objects' rotation) that the last
+    ''' drag gives the shape.
     ''' </summary>
     Public RectRotation As Single
 
@@ -55,7 +55,7 @@ Module mRectObject
     ''' </summary>
     Public GroupRectHandlePos As EnumRectHandlePos
     ''' <summary>
-    ''' The angle in degrees added while the rotation handle is dragged.
+    ''' The angle in radians added while the rotation handle is dragged.
     ''' </summary>
     Public m_IncrementRotateAngle As Single
 
@@ -101,21 +101,30 @@ Module mRectObject
     End Function
 
     ''' <summary>
-    ''' Turns (X, Y) by -Angle degrees about (Xc, Yc): a point on a shape turned by Angle comes back
+    ''' Turns (X, Y) by -Angle radians about (Xc, Yc): a point on a shape turned by Angle comes back
     ''' to where it lies on the unturned shape.
     ''' </summary>
     Public Sub UnRotatePoint(ByVal X As Single, ByVal Y As Single, ByVal Xc As Single, ByVal Yc As Single, ByVal Angle As Single, ByRef RX As Single, ByRef RY As Single)
-        Dim t As Double = -Angle * Math.PI / 180.0
+        Dim t As Double = -Angle
         RX = CSng(Xc + (X - Xc) * Math.Cos(t) - (Y - Yc) * Math.Sin(t))
         RY = CSng(Yc + (X - Xc) * Math.Sin(t) + (Y - Yc) * Math.Cos(t))
     End Sub
 
     ''' <summary>
-    ''' Turns (X, Y) by Angle degrees about (Xc, Yc).
+    ''' Turns (X, Y) by Angle radians about (Xc, Yc).
     ''' </summary>
     Public Sub RotatePoint(ByVal X As Single, ByVal Y As Single, ByVal Xc As Single, ByVal Yc As Single, ByVal Angle As Single, ByRef RX As Single, ByRef RY As Single)
         UnRotatePoint(X, Y, Xc, Yc, -Angle, RX, RY)
     End Sub
+
+    ''' <summary>
+    ''' A rotation brought into 0 to under 2π radians.
+    ''' </summary>
+    Public Function NormalizeRotation(ByVal Angle As Single) As Single
+        Dim r As Double = Angle Mod (2 * Math.PI)
+        If r < 0 Then r += 2 * Math.PI
+        Return CSng(r)
+    End Function
 
     ''' <summary>
     ''' The rotation of a box-shaped object, 0 for the kinds that cannot be turned.
@@ -231,7 +240,7 @@ Module mRectObject
     End Function
 
     ''' <summary>
-    ''' The centre of the rotation handle of frame Rect (pixels) turned by Angle degrees.
+    ''' The centre of the rotation handle of frame Rect (pixels) turned by Angle radians.
     ''' </summary>
     Public Function GetRotateHandleCenter(ByVal Rect As RectangleF, ByVal Angle As Single) As PointF
         Dim cx As Single = Rect.Left + Rect.Width / 2
@@ -355,7 +364,7 @@ Module mRectObject
         Dim HandlePos As EnumRectHandlePos = RectHandlePos
         If pcObj.FlagGrouped And GroupRectHandlePos <> EnumRectHandlePos.mm_None Then HandlePos = GroupRectHandlePos
         If HandlePos = EnumRectHandlePos.mm_RotateHandle Then
-            RectRotation = RectRotation + m_IncrementRotateAngle
+            RectRotation = NormalizeRotation(RectRotation + m_IncrementRotateAngle)
         Else
             If HandlePos <> EnumRectHandlePos.mm_InRect And HandlePos <> EnumRectHandlePos.mm_Trim And RectRotation <> 0 Then
                 ' A drag on a turned shape is measured along the shape's own axes.
@@ -473,7 +482,7 @@ Module mRectObject
     End Sub
 
     ''' <summary>
-    ''' Draws the outline of rectangle Rect turned by Angle degrees about its centre, with the pen
+    ''' Draws the outline of rectangle Rect turned by Angle radians about its centre, with the pen
     ''' selected into pHDC.
     ''' </summary>
     Public Sub DrawAPIRotatedRect(ByVal pHDC As Integer, ByVal Rect As RectangleF, ByVal Angle As Single)
@@ -486,7 +495,7 @@ Module mRectObject
     End Sub
 
     ''' <summary>
-    ''' The corners (top-left, top-right, bottom-right, bottom-left) of Rect turned by Angle degrees
+    ''' The corners (top-left, top-right, bottom-right, bottom-left) of Rect turned by Angle radians
     ''' about its centre.
     ''' </summary>
     Public Function GetRotatedRectCorners(ByVal Rect As RectangleF, ByVal Angle As Single) As PointF()

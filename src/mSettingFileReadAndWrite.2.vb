@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -310,4 +309,3 @@ Partial Module mSettingFileReadAndWrite
 
 End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

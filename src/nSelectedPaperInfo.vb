@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -19,4 +18,3 @@ Namespace FreePhotomasterPro.NET
         UserPaperY = 9
     End Enum
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -12,4 +11,3 @@ Namespace FreePhotomasterPro.NET
         Public EndPageNum As Integer
     End Structure
 End Namespace
-' owner: P3 (done)

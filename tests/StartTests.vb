@@ -8,13 +8,14 @@ Namespace FreePhotomasterPro.NET
 
         <Fact>
         Public Sub TrialStartOpensTheMainWindow()
-            Dim main = TestSupport.StartMainWindow()
+            Dim n = TestSupport.Answered.Count
+            Dim main = MainWindow()
             Assert.True(TestSupport.Ui(Function() main.Visible))
             Assert.False(cPublicVar.m_FlagPassWord)
             Assert.Contains("【フリー版】", TestSupport.Ui(Function() main.Text))
             ' Load registered the main window as the album form the modules draw on.
             Assert.Same(main, cAlbum1.m_AlbumForm)
-            Assert.DoesNotContain(TestSupport.Answered, Function(a) a.Contains("エラー"))
+            Assert.DoesNotContain(TestSupport.Answered.Skip(n), Function(a) a.Contains("エラー"))
         End Sub
 
     End Class

@@ -6,6 +6,9 @@ Imports System.Windows.Forms
 
 ' The program's state lives in modules and default form instances: tests run one at a time.
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+' ... and always in the same order, by name, so that a run can be repeated.
+<Assembly: TestCollectionOrderer("FreePhotomasterPro.NET.ByName", "Tests")>
+<Assembly: TestCaseOrderer("FreePhotomasterPro.NET.ByName", "Tests")>
 
 Namespace FreePhotomasterPro.NET
 
@@ -78,7 +81,9 @@ Namespace FreePhotomasterPro.NET
                     Answered.Add(f.Text & ": " & String.Join(" ", f.Controls.OfType(Of TextBox)().Select(Function(c) c.Text)))
                     f.Close()
                 ElseIf f.GetType().Name = "MessageBoxForm" Then
-                    Answered.Add(f.Text & ": " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
+                    ' Mono's message box draws its text itself: the text is in its field msgbox_text
+                    Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(f)
+                    Answered.Add(f.Text & ": " & CStr(text) & " " & String.Join(" ", f.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
                     Dim b = f.Controls.OfType(Of Button)().FirstOrDefault(Function(x) x.DialogResult = DialogResult.OK OrElse x.DialogResult = DialogResult.Yes)
                     If b IsNot Nothing Then b.PerformClick() Else f.Close()
                 End If
@@ -153,10 +158,65 @@ Namespace FreePhotomasterPro.NET
             Do Until Ui(Function() My.MyProject.Forms.Thumbnail.Visible) OrElse Date.Now > until
                 Pump(200)
             Loop
-            Pump(500)
+            ' the rest of the start is posted from Shown (Thumbnail_Shown): until it has run, menus do nothing
+            Do Until Ui(Function() My.MyProject.Forms.Thumbnail.FlagFormShown) OrElse Date.Now > until
+                Pump(100)
+            Loop
+            Pump(300)
+            WaitUntilDrawn()
             Return Ui(Function() My.MyProject.Forms.Thumbnail)
         End Function
 
+        ''' <summary>Waits until the album pane has been drawn and no album is being read or saved (the main
+        ''' window's menus ignore clicks meanwhile).</summary>
+        Public Sub WaitUntilDrawn()
+            Dim until = Date.Now.AddSeconds(20)
+            Do While Ui(Function() cAlbumLayout.m_FlagDraw OrElse cPublicVar.m_FlagAlbumSaveOrOpenBusy) AndAlso Date.Now < until
+                Pump(100)
+            Loop
+        End Sub
+
+        ''' <summary>Starts the main window and chooses folder dir in its folder tree as a click there does;
+        ''' returns when its thumbnails are shown.</summary>
+        Public Function ShowFolderThumbnails(ByVal dir As String) As Thumbnail
+            Dim main = StartMainWindow()
+            dir = dir.TrimEnd(IO.Path.DirectorySeparatorChar)
+            Ui(Sub() main.Tv1.SelectedNode = FindFolderNode(main.Tv1.Nodes, dir))
+            Dim until = Date.Now.AddSeconds(20)
+            Do Until Ui(Function() cDrawPicture.mstrPath = dir & IO.Path.DirectorySeparatorChar AndAlso main.intFileKen > 0) OrElse Date.Now > until
+                Pump(200)
+            Loop
+            WaitUntilDrawn()
+            Return main
+        End Function
+
+        Private Function FindFolderNode(ByVal nodes As TreeNodeCollection, ByVal dir As String) As TreeNode
+            For Each n As TreeNode In nodes
+                Dim p = If(TryCast(n.Tag, cShItem)?.Path, "")
+                If p.TrimEnd("/"c) = dir Then Return n
+                ' the virtual folders (desktop, computer) and the real folders on the way down
+                If n.Level = 0 OrElse Not p.StartsWith("/") OrElse p = "/" OrElse dir.StartsWith(p.TrimEnd("/"c) & "/") Then
+                    n.Expand()
+                    Dim r = FindFolderNode(n.Nodes, dir)
+                    If r IsNot Nothing Then Return r
+                End If
+            Next
+            Return Nothing
+        End Function
+
     End Module
+
+    ''' <summary>Orders the test classes and the tests in a class by name.</summary>
+    Public Class ByName
+        Implements ITestCollectionOrderer, Sdk.ITestCaseOrderer
+
+        Public Function OrderTestCollections(ByVal collections As IEnumerable(Of Abstractions.ITestCollection)) As IEnumerable(Of Abstractions.ITestCollection) Implements ITestCollectionOrderer.OrderTestCollections
+            Return collections.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
+        End Function
+
+        Public Function OrderTestCases(Of TTestCase As Abstractions.ITestCase)(ByVal testCases As IEnumerable(Of TTestCase)) As IEnumerable(Of TTestCase) Implements Sdk.ITestCaseOrderer.OrderTestCases
+            Return testCases.OrderBy(Function(c) c.DisplayName, StringComparer.Ordinal)
+        End Function
+    End Class
 
 End Namespace

@@ -1,4 +1,3 @@
-' owner: RS (done)
 ' My.Resources: the items of My Project/Resources.resx (embedded as FreePhotomasterPro.NET.Resources),
 ' one typed property each, as the resource designer writes them.
 Option Strict On

@@ -2,7 +2,6 @@
 ' AxReport.AxXlsReport for the program's PrintPreviewForm.XlsReport1 (Thumbnail.41.vb uses it when the
 ' Excel version is before 2007). It is the report control of XlsxReport.dll saving Excel 97-2003 books
 ' (.xls) through XlsReport.dll; every member is the report control's.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

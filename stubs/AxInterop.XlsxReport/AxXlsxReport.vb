@@ -2,7 +2,6 @@
 ' AxXlsxReport.AxXlsxReport that the program's PrintPreviewForm holds as XlsxReport1 and that
 ' cVirtualPrint.IsVirtualPrinter takes. It is the report control of XlsxReport.dll saving Excel 2007
 ' books (.xlsx); every member is the report control's (Start, Page, Cell, Out, Option, Printer, ErrorNo).
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -2,7 +2,6 @@
 ' checked next to the exe by Thumbnail.New): a TabControl that draws its own tabs with the colours of
 ' its DisplayStyleProvider, and can hold back repainting while its owner resizes it.
 ' Written from its callers (frmAlbumThumbnail, Thumbnail, frmAlbum, cAlbumGroupNum, cAlbumPageEdit).
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -1,7 +1,6 @@
 ' Stand-in for the Windows Portable Devices API interop (Interop.PortableDeviceApiLib.dll): the
 ' device manager that the program's mWPD module asks for the attached cameras and phones. This
 ' machine has no Windows Portable Devices service, so the list is always empty.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

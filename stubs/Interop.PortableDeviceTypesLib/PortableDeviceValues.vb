@@ -2,7 +2,6 @@
 ' Thumbnail.New requires next to the exe. Its types (property values passed to a device when it is
 ' opened) are used only with an attached device; the device manager stand-in
 ' (Interop.PortableDeviceApiLib.dll) reports none, so the program calls no member of it.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

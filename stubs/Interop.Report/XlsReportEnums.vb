@@ -1,7 +1,6 @@
 ' Stand-in for the type library of VB-Report's Excel 97 report control (Interop.Report.dll): the file
 ' format its Start.Create takes. The rest of the Excel 97 control's members are those of the report
 ' control in XlsxReport.dll (its enumerations are in Interop.XlsxReport.dll).
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -2,7 +2,6 @@
 ' that mFileSave.2.vb ExploreOpenWithOverWriteFolderPath looks through (ShellWindows, the
 ' InternetExplorer window object with LocationURL, HWND, Quit, Document). This machine has no
 ' Windows shell, so no Explorer window is ever open: the list is empty.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

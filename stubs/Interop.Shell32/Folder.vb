@@ -2,7 +2,6 @@
 ' that cAlbum1.5.vb GetShell32NameSpace returns, with the members used on it (ParseName, GetDetailsOf,
 ' Items). The program makes such a folder through the "Shell.Application" COM class, which does not
 ' exist on this machine; nothing here creates one.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -6,7 +6,6 @@
 ' library used by different pieces of the program; both stand for the same value.
 ' The cell alignment, border and line codes are what the report control stand-in takes for its
 ' cell attributes (ReportCellAttr).
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -4,7 +4,6 @@
 ' as COM does when the class is not registered, and GetExcelPath then returns an empty string.
 ' The program names these types as Excel.Application / Excel.ApplicationClass, through the project
 ' import alias Excel = Microsoft.Office.Interop.Excel.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

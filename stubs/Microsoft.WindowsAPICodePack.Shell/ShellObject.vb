@@ -2,7 +2,6 @@
 ' program imports its namespaces in many files (Microsoft.WindowsAPICodePack.Shell, .Dialogs,
 ' .Shell.PropertySystem, .Taskbar) but calls none of their members; only ShellObject is named (in a
 ' comment of Thumbnail.3.vb's imports). The namespace therefore holds just that type, with no members.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -1,7 +1,6 @@
 ' Stand-in for the HTML document interop assembly (Microsoft.mshtml.dll). Thumbnail.12.vb imports its
 ' namespace mshtml but names none of its types or members; the namespace holds just the document type,
 ' with no members, so that the import resolves.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -5,7 +5,6 @@
 ' and the flags and structure they take. Written from those callers.
 ' Icons: this machine has no shell icons, so a request for an icon handle (SHGFI_ICON) gives none
 ' (hIcon 0, result 0); the callers then draw no icon.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -12,7 +12,6 @@
 ' a block it mapped itself, so that FreeCoTaskMem releases it.
 ' The Win32 and album*.dll stand-ins (SHGetSpecialFolderLocation, SHGetPathFromIDList,
 ' SHBrowseForFolder, GetItemIdListFromPath, IsEqualItemID) make and read PIDLs through ShellTree.ShellPidl.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

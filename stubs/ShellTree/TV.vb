@@ -4,7 +4,6 @@
 ' virtual path from the desktop joined by PathSeparator (as the program's GetPIDLNames writes it).
 ' Choosing a folder raises ExpTreeNodeSelected(path, node, item) unless TVSelectedCancel is set.
 ' Written from its callers (Thumbnail.*, cDrawPicture.15.vb).
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -4,7 +4,6 @@
 ' the program sets on it, and the PIDL helpers the program calls (PIDLClone, concatPidls, TrimPidl,
 ' PidlCount, DecomposePIDL). Written from its callers (Thumbnail.*, cAlbum1.vb, cAlbum1.7.vb,
 ' cDrawPicture.15.vb). PIDLs are those of ShellPidl.vb; each returned PIDL is new and the caller frees it.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

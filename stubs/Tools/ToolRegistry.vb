@@ -3,7 +3,6 @@
 ' InstallPath = its folder with a trailing separator), which is where the album program looks for it
 ' (cRegisterAlbum.GetOtherApplicationInstalledPath with the keys of cDrawPicture.18.vb and
 ' mGPSThumbNail.vb). Used by each program's Main.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

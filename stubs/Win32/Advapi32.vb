@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for advapi32.dll's registry functions as the program calls them (RegOpenKeyEx,
 ' RegQueryInfoKey, RegEnumValue, RegCloseKey), over Microsoft.Win32.Registry (under Mono the
 ' registry kept in ~/.mono/registry). Keys opened here get handles of the GDI stand-in table.

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for gdi32.dll (and msimg32's AlphaBlend) as the program calls it: pens, brushes, fonts,
 ' regions, bitmaps and DIB sections, memory device contexts, lines, rectangles, ellipses, arcs,
 ' polygons, text, flood fill, blits and stretch blits, ROP2 and the other DC modes, enhanced

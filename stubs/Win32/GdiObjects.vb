@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for the objects that Windows GDI keeps behind its handles (bitmaps and DIB sections,
 ' pens, brushes, fonts, regions, palettes, enhanced metafiles, memory): the Win32 and album*.dll
 ' stand-ins keep them here as System.Drawing objects, under small Integer handles of their own,

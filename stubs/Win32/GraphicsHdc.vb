@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for Graphics.ReleaseHdc(IntPtr) where the program passes back the hdc it kept in an
 ' Integer: on Mono 64-bit that Integer holds only the low 32 bits of the pointer GetHdc gave, and
 ' Graphics.ReleaseHdc(IntPtr) refuses a value that differs from it. This overload (an extension

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for kernel32.dll as the program calls it: memory moves
 ' between the program's buffers and the memory the stand-ins hand out (DIB sections, pointer
 ' handles), ANSI string length and copy, file find (FindFirstFile / FindNextFile over System.IO),

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for the list view messages (LVM_) that the program sends through SendMessage: item and
 ' sub-item text (LVITEM with its text in memory that PointerOfByte names), item state (selected,
 ' focused) and sorting with the program's compare procedure; on a Windows Forms ListView. Also the

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for what a 32-bit Windows process has for free: native addresses that fit an Integer.
 ' Under Mono on 64-bit Linux the program keeps the values of Graphics.GetHdc, Bitmap.GetHbitmap and
 ' BitmapData.Scan0 in Integer variables (CInt / ToInt32 keep only the low 32 bits). The Win32 and

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for what a native DLL does with an array passed as its first element by reference
 ' (Polygon(hdc, pts(0), n), AdjustGamma(..., n, aPoint(0), ...)): it reads n elements from that
 ' address. A managed stand-in receives only a reference to the first element, so this reads the

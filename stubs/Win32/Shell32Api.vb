@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for shell32.dll, shlwapi.dll and mpr.dll as the program calls them: the folder picker
 ' (SHBrowseForFolder, with its callback and BFFM_SETSELECTION), file operations (SHFileOperation:
 ' copy, move, delete - to the desktop's trash when undo is allowed - and rename, over System.IO),

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for the TIFF / EXIF structure code inside albumtif.dll and albumjpegNET1.dll: reads the
 ' image file directories (IFDs) of a TIFF file or of a JPEG's EXIF block (with the EXIF, GPS and
 ' interoperability sub-directories and the EXIF thumbnail), lets entries be read and changed, and

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for user32.dll as the program calls it: rectangle helpers, window position and size,
 ' window and screen DCs (GetDC / ReleaseDC), SendMessage / PostMessage to the Windows Forms
 ' controls the code targets (edit and rich edit boxes, list views, the folder dialog), cursor and
@@ -285,11 +284,9 @@ Namespace FreePhotomasterPro.NET
             Return 1
         End Function
 
+        ''' <summary>The sound device is not rebuilt here (Mono's SystemSounds leaves a thread spinning on
+        ''' every beep where no sound card answers): the beep is silent.</summary>
         Public Shared Function MessageBeep(ByVal wType As Integer) As Integer
-            Try
-                Media.SystemSounds.Beep.Play()
-            Catch
-            End Try
             Return 1
         End Function
 

@@ -3,7 +3,6 @@
 ' NPOI (HSSF): values, fonts, fills, alignment, borders, merged ranges, column widths, row heights,
 ' pictures, page setup, print area and page breaks. Used by the Excel 97 report control
 ' AxReport.AxXlsReport (AxInterop.Report.dll) when the program saves for Excel 2003 and earlier.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

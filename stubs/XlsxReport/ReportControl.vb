@@ -9,7 +9,6 @@
 '   .Option.*, .Printer.*, .ErrorNo         as Thumbnail.41/46/47.vb, frmCover.5/6.vb, cVirtualPrint.vb use them
 ' Like the real control, a failing call does not throw: it sets ErrorNo (0 = no error) and
 ' ErrorMessage, which the program reads after each output.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

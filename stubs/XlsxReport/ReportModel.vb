@@ -3,7 +3,6 @@
 ' borders, merged ranges, column widths, row heights, pictures, page setup) and the list of report
 ' pages (one per Page.Begin ... Page.End). The .xlsx writer (XlsxWriter.vb), the .xls writer
 ' (XlsReport.dll) and the page renderer (ReportRenderer.vb) read it.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -1,7 +1,6 @@
 ' Stand-in for the VB-Report report engine (XlsxReport.dll): draws one report page (its cells with
 ' their fills, texts and borders, and its pictures) on a Graphics, for the control's preview and for
 ' printing through System.Drawing.Printing.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

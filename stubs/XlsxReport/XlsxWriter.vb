@@ -2,7 +2,6 @@
 ' workbook (.xlsx), handing the file format to the NuGet package ClosedXML: one worksheet per sheet of
 ' the book with its values, fonts, fills, alignment, borders, merged ranges, column widths, row
 ' heights, pictures, page setup, print area and page breaks.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

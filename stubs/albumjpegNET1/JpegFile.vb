@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for the JPEG file handling inside albumjpegNET1.dll: splits a JPEG into its marker
 ' segments (JFIF, EXIF, quantization tables, frame header) and its coded data, reads size, bits,
 ' density, quality and the EXIF block, and puts a JPEG back together with another JFIF / EXIF.

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for the thumbnail cache files of albumjpegNET1.dll (Catalog.phm and the list
 ' catalog), in a format of this stand-in's own: a header (mark, folder, thumbnail size) and then
 ' one record per picture (name, file size and time, picture size, bits, date text, size text and,

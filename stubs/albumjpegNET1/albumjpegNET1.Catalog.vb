@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for the thumbnail cache entry points of albumjpegNET1.dll: the thumbnail catalog
 ' (Catalog.phm: WriteOpen / SaveThumbnail / WriteClose, append, read, delete, rewrite, info) and
 ' the list catalog (picture size, date and file size per file). The files are in PhmCatalog's own

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for albumjpegNET1.dll, the program's native JPEG library: loading a JPEG into a bitmap
 ' handle (or its EXIF thumbnail), saving a bitmap as JPEG with a quality, resolution and the EXIF
 ' of another file, reading picture size, density, quality, shooting date, orientation and the EXIF

@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for albumpng.dll, the program's native PNG / GIF library: size, bits per pixel and
 ' density of a PNG (from its IHDR and pHYs chunks) and the size of a GIF (from its logical screen
 ' descriptor). Each Shared function is one entry point under its exported name; the Declares in

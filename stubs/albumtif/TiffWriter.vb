@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for the TIFF writer inside albumtif.dll: writes one or more pictures as the pages of a
 ' baseline TIFF (RGB, 8 bits per sample, uncompressed, with its resolution), since GDI+ under Mono
 ' neither writes the resolution nor adds pages.

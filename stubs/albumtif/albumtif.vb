@@ -1,4 +1,3 @@
-' owner: ST2 (done)
 ' Stands in for albumtif.dll, the program's native image library (rotation and flips, cutting,
 ' tone and colour corrections, histograms, filters, TIFF read and write, palette and memory
 ' helpers). Each Shared function here is one entry point of the DLL under its exported name; the

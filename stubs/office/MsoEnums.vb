@@ -1,7 +1,6 @@
 ' Stand-in for the Office interop assembly (office.dll, namespace Microsoft.Office.Core): the line dash
 ' styles that cAlbum1.15.vb GetExcelKeisenStyle2 returns (as Office.MsoLineDashStyle, through the
 ' project import alias Office = Microsoft.Office.Core). The values are those of the Office type library.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -2,7 +2,6 @@
 ' photos (mGPSThumbNail.vb BootMapgetPro: "Photomaster", "GPS" or "ALL", the folder). There is no map
 ' program here: it records the arguments it got ("Mapget Pro.args.txt" and "Mapget Pro.log" beside it).
 ' "/register" is its install step.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -3,7 +3,6 @@
 ' file names). There is no map viewer here: it records the arguments it got (Sky-eye2.args.txt and
 ' Sky-eye2.log beside it). Its file version (2.3.0.0) is what BootSky_Eye reads. "/register" is its
 ' install step.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -3,7 +3,6 @@
 ' file to make, the album folder to pack and its number of files. It makes that zip (the folder, under
 ' its own name, with everything in it) and then removes the folder, which the album program made only
 ' for packing (it removes it itself when the compressor is missing). "/register" is its install step.
-' owner: ST1 (done)
 Option Strict Off
 Option Explicit On
 

@@ -1,4 +1,3 @@
-' owner: P4a (done)
 Option Strict Off
 Option Explicit On
 
@@ -13,6 +12,12 @@ Partial Public Class Thumbnail
     ''' the splash goes, and the start is recorded as complete.
     ''' </summary>
     Private Sub Thumbnail_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
+        ' .NET raises Shown once Load has returned (a posted message); Mono raises it inside Load,
+        ' where Load shows the form (Thumbnail.12.vb), so the work is posted here the same way.
+        BeginInvoke(New MethodInvoker(AddressOf ThumbnailShown))
+    End Sub
+
+    Private Sub ThumbnailShown()
         If emFlagLoadCompleted = False Then Exit Sub
         FlagFormLoad = True
         MainFormControlInitialize()
@@ -25,6 +30,23 @@ Partial Public Class Thumbnail
             If cAlbum1.IsFormShown("frmSplash") Then frmSplash.Close()
             cPublicVar.m_FlagfrmSplashShow = False
         End If
+        ' The start folder, on which MainFormControlInitialize put the tree without showing it
+        ' (m_FlagTVSelected), is shown once, as choosing it in the tree does.
+        TV1DoSelect(cPublicVar.m_Tree1LastVirtualPath, True, False)
+        ' J02: a file given on the command line (cDrawPicture.IsBootFromFile, during Load).
+        Select Case cPublicVar.m_FlagBootFromFile
+            Case cPublicVar.BootFileType.MM_PICTYPE
+                ' its folder is the one shown: the picture is selected
+                Dim n As Integer = GetBootFileNum(cDrawPicture.m_BootFilePath)
+                If n >= 0 Then
+                    SelectOneThumbNail(n)
+                    FlagThumbnailSelected = True
+                    PicPanel.Refresh()
+                    StatusStripRefresh(StatusStrip1)
+                End If
+            Case cPublicVar.BootFileType.MM_ALBUMTYPE
+                OpenBootAlbumFile(cDrawPicture.m_BootFilePath)
+        End Select
         ' A downloaded update notice waits until the window is shown.
         If FlagUpDateInfoFileDownLoaded And FlagDownLoadFileChecked = False Then
             CheckDownLoadedUpDateInfoFile()
@@ -32,6 +54,25 @@ Partial Public Class Thumbnail
         End If
         ' The start finished: the next start does not warn (ReadLastBootKeyAndReturnSuccessOrNot).
         cDrawPicture.DeleteLastBootKeyValue()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the album (.alm) or template (.almt) the program was started with, as the open dialog
+    ''' does with a chosen file (mFileOpenNew.AlbumOpenDialog): the kind follows the extension.
+    ''' </summary>
+    Private Sub OpenBootAlbumFile(ByVal strFilePath As String)
+        If System.IO.Path.GetExtension(strFilePath).ToUpper = ".ALMT" Then
+            cPublicVar.m_AlbumDataKind = cPublicVar.EnumAlbumDataKind.MM_AlbumTemplate
+            OptAlbumTemplate.Checked = True
+        Else
+            cPublicVar.m_AlbumDataKind = cPublicVar.EnumAlbumDataKind.MM_AlbumData
+            OptAlbumData.Checked = True
+        End If
+        Dim strFolderPath As String = cDrawPicture.GetParentFolderPath(strFilePath)
+        If strFolderPath.Substring(strFolderPath.Length - 1, 1) <> cPublicVar.m_strPathSeparatorChar Then
+            strFolderPath = strFolderPath & cPublicVar.m_strPathSeparatorChar
+        End If
+        ReadAlbumFile(strFilePath, strFolderPath, System.IO.Path.GetFileNameWithoutExtension(strFilePath))
     End Sub
 
     ''' <summary>The panes follow the window's size (not while it is minimized or being dragged).</summary>
@@ -90,6 +131,21 @@ Partial Public Class Thumbnail
     ''' <summary>Leaving the window closes the colour palette.</summary>
     Private Sub Thumbnail_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Leave
         PanelColorVisibleFalse()
+    End Sub
+
+    ''' <summary>Load makes the folder / album-data tabs owner-drawn: their text, the selected one on white.</summary>
+    Private Sub TabControl1_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs) Handles TabControl1.DrawItem
+        Dim r As Rectangle = TabControl1.GetTabRect(e.Index)
+        If e.Index = TabControl1.SelectedIndex Then
+            e.Graphics.FillRectangle(Brushes.White, r)
+        Else
+            e.Graphics.FillRectangle(SystemBrushes.Control, r)
+        End If
+        Using sf As New StringFormat
+            sf.Alignment = StringAlignment.Center
+            sf.LineAlignment = StringAlignment.Center
+            e.Graphics.DrawString(TabControl1.TabPages(e.Index).Text, TabControl1.Font, SystemBrushes.ControlText, New RectangleF(r.X, r.Y, r.Width, r.Height), sf)
+        End Using
     End Sub
 #End Region
 
@@ -215,6 +271,21 @@ Partial Public Class Thumbnail
         If pos < 0 Or pos > intTotalKen - 1 Then Return -1
         Return pos
     End Function
+
+    ''' <summary>全選択 (also mnuAllSelect): every file of the folder is selected, as Shift-clicks from the first to the last do.</summary>
+    Friend Sub btnAllSelect_Click(ByVal sender As Object, ByVal e As EventArgs)
+        If intFileKen = 0 Then Exit Sub
+        EnsurePicNumStorage(intFileKen)
+        For i As Integer = 0 To intFileKen - 1
+            cPublicVar.PicNumStorage(i + 1) = i
+        Next
+        cPublicVar.m_SelectedTotalNum = intFileKen
+        FlagThumbnailSelected = True
+        FlagFolderLabelNameSelected = False
+        cAlbum1.写真追加EnabledChange(True)
+        PicPanel.Refresh()
+        StatusStripRefresh(StatusStrip1)
+    End Sub
 
     Private Sub EnsurePicNumStorage(ByVal n As Integer)
         If cPublicVar.PicNumStorage Is Nothing OrElse cPublicVar.PicNumStorage.Length <= n Then

@@ -1,4 +1,3 @@
-' owner: P6 (done)
 Option Strict Off
 Option Explicit On
 
@@ -23,6 +22,21 @@ Partial Public Class frmAlbum
         AddHandler Me.ToolStrip2.MouseDown, AddressOf Me.ToolStrip2_MouseDown
         AddHandler Me.ToolStrip3.MouseDown, AddressOf Me.ToolStrip3_MouseDown
         AddHandler Me.写真追加.MouseDown, AddressOf Me.写真追加_MouseDown
+        ' These commands work on the album alone (the public variables and cAlbum1.m_AlbumForm), the
+        ' same in both windows: the main window's handler of the same name runs them.
+        For Each item As String In New String() {"btnPageMove", "mnuAlbumPicTagCut", "mnuAllPicTagDelete", "mnuAllTagDelete", "mnuAllTagSmall", "mnuAllTagStandard",
+                "mnuBottomVAllPic", "mnuBottomVSelectedPic", "mnuCenterHAllPic", "mnuCenterHSelectedPic", "mnuDeleteThisPicTag", "mnuDeleteThisTag",
+                "mnuLeftHAllPic", "mnuLeftHSelectedPic", "mnuLogoFormat", "mnuMiddleVAllPic", "mnuMiddleVSelectedPic", "mnuPageCopy", "mnuPageCopy2",
+                "mnuPageCut", "mnuPageCut2", "mnuPageInsertBackward", "mnuPageMove", "mnuPageMove2", "mnuPasteBackward", "mnuPasteBackward2",
+                "mnuPasteForward", "mnuPasteForward2", "mnuPicReSetSelect", "mnuPicTagCopy", "mnuPicTagEdit", "mnuPicTagPaste", "mnuPicTagRed",
+                "mnuPicTagSmallSize", "mnuPicTagStandardSize", "mnuPicTagYellow", "mnuRightHAllPic", "mnuRightHSelectedPic", "mnuSelectedLayout",
+                "mnuTagCopy", "mnuTagPaste", "mnuTopVAllPic", "mnuTopVSelectedPic", "アンドゥToolStripButton", "リドゥToolStripButton",
+                "有効にする撮影時の向きに合わせて自動回転ToolStripMenuItem", "無効にする自動回転しないToolStripMenuItem"}
+            Const Members As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+            Dim handler = GetType(Thumbnail).GetMethod(item & "_Click", Members)
+            Dim source As Object = GetType(frmAlbum).GetProperty(item, Members).GetValue(Me, Nothing)
+            source.GetType().GetEvent("Click").AddEventHandler(source, New EventHandler(Sub(s As Object, e As EventArgs) handler.Invoke(My.MyProject.Forms.Thumbnail, New Object() {s, e})))
+        Next
     End Sub
 
     ''' <summary>
@@ -62,6 +76,7 @@ Partial Public Class frmAlbum
         ReDim PageStripe(1)
 
         ControlSetting()
+        CreateSelectedRects()
 
         CreateTabControl2()
         AlbumPageInitialSetting()
@@ -74,6 +89,32 @@ Partial Public Class frmAlbum
         FlagOldWindowStateMinimized = False
         SetTitle()
     End Sub
+
+    ''' <summary>
+    ''' The blue selection frames of the headers and footers (slot 0: left page, 1: right page) and
+    ''' the drop frame: four strips each (0 top, 1 right, 2 bottom, 3 left) on the page canvas, hidden
+    ''' until cAlbum2.SetLabelRect places them (PagePanel_Paint reads them as soon as a header or
+    ''' footer is selected).
+    ''' </summary>
+    Private Sub CreateSelectedRects()
+        ReDim HeaderSelectedRect(1)
+        ReDim FooterSelectedRect(1)
+        For i As Integer = 0 To 1
+            HeaderSelectedRect(i) = NewRectStrips()
+            FooterSelectedRect(i) = NewRectStrips()
+        Next
+        DragOverRect = NewRectStrips()
+    End Sub
+
+    Private Function NewRectStrips() As Label()
+        Dim strips(3) As Label
+        For j As Integer = 0 To 3
+            strips(j) = New Label
+            strips(j).Visible = False
+            PageBackPanel.Controls.Add(strips(j))
+        Next
+        Return strips
+    End Function
 
     ''' <summary>The caption names the album (or album template) shown; called again after an album is read.</summary>
     Public Sub SetTitle()

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -48,4 +47,3 @@ Partial Friend Module cAlbumAddPreview
 
 End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -277,4 +276,3 @@ Partial Module cAlbumPicCopyCut
 
 End Module
 End Namespace
-' owner: P3 (done)

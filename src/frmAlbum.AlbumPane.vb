@@ -1,6 +1,6 @@
-' owner: P6 (done)
 ' Album-pane members this window shares with the main window (Thumbnail), taken over from its
-' code with the names of this window.
+' code with the names of this window: the members that work on this window's own controls (the commands
+' that work on the album alone run the main window's handlers, see WireAlbumHandlers).
 Option Strict Off
 Option Explicit On
 
@@ -91,7 +91,7 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:386
+    ' from Thumbnail.Setup.vb:386
     ''' <summary>Footer text box of page i (the twin of CreateHeader).</summary>
     Public Sub CreateFooter(ByVal i As Integer)
         If TextFooter Is Nothing Then ReDim TextFooter(1)
@@ -154,7 +154,7 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:343
+    ' from Thumbnail.Setup.vb:343
     ''' <summary>Page panel i (0: left page, 1: right page) on the page canvas.</summary>
     Public Sub CreatePagePanel(ByVal i As Integer)
         If PagePanel Is Nothing Then ReDim PagePanel(1)
@@ -180,7 +180,7 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:412
+    ' from Thumbnail.Setup.vb:412
     ''' <summary>The stripe drawn beside page i (the binding side of the page).</summary>
     Public Sub CreatePageStripe(ByVal i As Integer)
         If PageStripe Is Nothing Then ReDim PageStripe(1)
@@ -198,7 +198,7 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:511
+    ' from Thumbnail.Setup.vb:511
     ''' <summary>The splitter bar shown while a title/comment/picture border of a page is dragged.</summary>
     Private Sub CreateSplitterBar()
         DisposeSplitterBar()
@@ -211,7 +211,7 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:529
+    ' from Thumbnail.Setup.vb:529
     ''' <summary>The page-number boxes of the page slide bar (left page and right page).</summary>
     Private Sub CreateTextPageNum()
         DisposeTextPageNum()
@@ -235,7 +235,7 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:212
+    ' from Thumbnail.Setup.vb:212
     ''' <summary>Releases the group tabs and their pages (at closing).</summary>
     Private Sub DeleteTabControl2()
         If TabControl2 Is Nothing Then Exit Sub
@@ -253,7 +253,7 @@ Partial Public Class frmAlbum
         Next
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:563
+    ' from Thumbnail.Setup.vb:563
     ''' <summary>Removes the page slide bar and its buttons (CreatePageSlideBar makes them).</summary>
     Public Sub DisposePageSlideBar()
         DisposePicPageView()
@@ -309,7 +309,7 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:656
+    ' from Thumbnail.Setup.vb:656
     Private Sub DisposePicSlideView()
         If PicSlideView Is Nothing Then Exit Sub
         RemoveHandler PicSlideView.Paint, AddressOf PicSlideView_Paint
@@ -318,7 +318,7 @@ Partial Public Class frmAlbum
         cAlbumPageSlideLayout.DeletehViewBitmap()
     End Sub
 
-    ' from Thumbnail.P4a.Events.vb:650
+    ' from Thumbnail.Events.vb:650
     ''' <summary>The focus is on a title/comment/header/footer box of the album pane.</summary>
     Private Function IsAlbumCtrlFocused() As Boolean
         For Each arr As Control() In New Control()() {ExTitle, ExComment, TextHeader, TextFooter, ExPic, ExMamezu}
@@ -330,7 +330,7 @@ Partial Public Class frmAlbum
         Return False
     End Function
 
-    ' from Thumbnail.P4a.Events.vb:661
+    ' from Thumbnail.Events.vb:661
     ''' <summary>The focus is on the format tool bars, their combos or the colour palette.</summary>
     Private Function IsToolStripFocused() As Boolean
         If LabelColor IsNot Nothing Then
@@ -343,7 +343,7 @@ Partial Public Class frmAlbum
         Return False
     End Function
 
-    ' from Thumbnail.P4a.Events.vb:702
+    ' from Thumbnail.Events.vb:702
     ''' <summary>The layout can be changed only when the album holds pictures.</summary>
     Public Sub LayoutChangeButtonEnabled()
         Dim en As Boolean = (cPublicVar.LastPicNum > 0)
@@ -430,7 +430,7 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:618
+    ' from Thumbnail.Setup.vb:618
     ''' <summary>A click on the slide button itself moves to the page under it.</summary>
     Private Sub PanelSlideButton_Click(ByVal sender As Object, ByVal e As EventArgs)
         PanelSlideBar.Focus()
@@ -677,13 +677,13 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:623
+    ' from Thumbnail.Setup.vb:623
     ''' <summary>While the slide button is not held, the pointer's page is shown as a tool tip.</summary>
     Private Sub PicSlideBar_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
         ToolTip1.SetToolTip(PicSlideBar, String.Empty)
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:628
+    ' from Thumbnail.Setup.vb:628
     ''' <summary>A click on the bar (outside the slide button) goes to that page.</summary>
     Private Sub PicSlideBar_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
         If e.Button <> MouseButtons.Left Then Exit Sub
@@ -820,7 +820,7 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:258
+    ' from Thumbnail.Setup.vb:258
     ''' <summary>
     ''' Shows group TabIndex: the tab is selected without running the tab-change handler, the canvas
     ''' moves into it and the pages are laid out again. The group's data must already be restored
@@ -848,7 +848,7 @@ Partial Public Class frmAlbum
         TabControl2.Refresh()
     End Sub
 
-    ' from Thumbnail.P4a.Events.vb:710
+    ' from Thumbnail.Events.vb:710
     ''' <summary>The colour of the split button's colour bar for the colour chosen (border or font).</summary>
     Private Sub ShowPicColor(ByVal btn As ToolStripSplitButton, ByVal ColorSelect As cPublicVar.EnumColorSelect)
         cPublicVar.m_ColorSelect = ColorSelect
@@ -860,7 +860,7 @@ Partial Public Class frmAlbum
         FlagPanelColorShow = True
     End Sub
 
-    ' from Thumbnail.P4a.Events.vb:673
+    ' from Thumbnail.Events.vb:673
     ''' <summary>A header box got the focus: it becomes the selected header and the tool bars follow it.</summary>
     Private Sub TextHeaderGotFocus(ByVal Index As Integer)
         FlagHGetFocus = True
@@ -876,7 +876,7 @@ Partial Public Class frmAlbum
         SetTextHeaderSel(Index)
     End Sub
 
-    ' from Thumbnail.P4a.Events.vb:721
+    ' from Thumbnail.Events.vb:721
     ''' <summary>Drags over a picture: the drop frame (FlagDragOverDrawRectangle) is drawn on the page panels.</summary>
     Private Sub ThumbnailDropOverDrawRectangle(ByVal Index As Integer, ByRef Effect As DragDropEffects, ByVal State As cPublicVar.DragOverState, ByVal PHFTC As cPublicVar.EnumPHFTC)
         Select Case State
@@ -1609,22 +1609,6 @@ Partial Public Class frmAlbum
         frmPageIndicate.ShowDialog()
 	End Sub
 
-    ' from Thumbnail.60.vb:637
-	Private Sub btnPageMove_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPageMove.Click
-		Dim ValidSrcPg As Integer
-
-		' Unlike the menu versions, this button is also blocked while an album is being saved or
-		' opened.
-		If m_FlagAlbumSaveOrOpenBusy Then Exit Sub	'Add 080613
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080825
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080825
-
-		ValidSrcPg = cAlbum1.GetValidSrcFromPageNum()	'Add 081006
-		m_PageMoveInfo.PageSrcFrom = ValidSrcPg			'Change 081006
-		m_PageMoveInfo.PageSrcTo = ValidSrcPg			'Change 081006
-		cAlbumPageEdit.PageMove()
-	End Sub
-
     ' from Thumbnail.63.vb:453
     '------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
     '   画面モードメニュークリック
@@ -1714,10 +1698,10 @@ Private Sub mnuAlbumFolder_Click(ByVal sender As Object, ByVal e As System.Event
     Dim Folder() As String
 
     'ワン次元配列化
-    MakeOneDimensionArrayFromTwoDimensionArray(Folder, strRecentAlbumFolderPath)
+    Thumbnail.MakeOneDimensionArrayFromTwoDimensionArray(Folder, strRecentAlbumFolderPath)
     ' Only column 0 of the album history reaches the menu. Labels are rebuilt both on click and
     ' when the drop-down opens, and nothing is relabelled while drawing or in print preview.
-    SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
+    Thumbnail.SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
 End Sub
 
     ' from Thumbnail.59.vb:34
@@ -1731,34 +1715,9 @@ Private Sub mnuAlbumFolder_DropDownOpened(ByVal sender As System.Object, ByVal e
     Dim Folder() As String
 
     'ワン次元配列化
-    MakeOneDimensionArrayFromTwoDimensionArray(Folder, strRecentAlbumFolderPath)
-    SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
+    Thumbnail.MakeOneDimensionArrayFromTwoDimensionArray(Folder, strRecentAlbumFolderPath)
+    Thumbnail.SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
 End Sub
-
-    ' from Thumbnail.65.vb:725
-    '----------------------------------------------
-    '右クリック ポップアップ タグの切り取り（ダメ）
-    '----------------------------------------------
-    Private Sub mnuAlbumPicTagCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAlbumPicTagCut.Click
-        'Albumモード又はAlbum分割モードでない？
-        If (m_FlagMode <> AlbumModeSelection.OnlyAlbumMode) And (m_FlagMode <> AlbumModeSelection.AlbumSplitMode) Then Exit Sub
-        '動作中？
-        If m_FlagDraw = True Then Exit Sub
-        '印刷前？
-        If m_FlagPrePrint = True Then Exit Sub
-        ' This cut checks only the bound. It does not check that exactly one picture is selected
-        ' or that a tag is shown.
-        If GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        Application.DoEvents() '未完？
-        '切り取るタグの情報をコピーする
-        m_CopyTagIndexInfo = m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo
-        'コピーしたタグの情報をクリアーする
-        DeleteTag(m_SelectedPicNum)
-        m_FlagCopyTagIndexInfo = True
-        PictureRenewal()
-        SetAlbumDirty()
-        ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
 
     ' from Thumbnail.60.vb:123
 	Private Sub mnuAllCTSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllCTSelect.Click
@@ -1769,80 +1728,6 @@ End Sub
 	Private Sub mnuAllHFSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllHFSelect.Click
 		AllControlSelect()
 	End Sub
-
-    ' from Thumbnail.66.vb:45
-    Private Sub mnuAllPicTagDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAllPicTagDelete.Click
-
-        If m_FlagMode <> AlbumModeSelection.OnlyAlbumMode And m_FlagMode <> AlbumModeSelection.AlbumSplitMode Then Exit Sub
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub
-        ' No picture index is checked here, because no single picture is addressed.
-        cAlbumTag.DeleteAllTag()
-        cAlbum1.SetAlbumDirty()
-        Call ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.65.vb:691
-    '****************************
-    '右クリック ポップアップ・全てのタグを削除
-    '****************************
-    Private Sub mnuAllTagDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllTagDelete.Click
-        'Albumモード又はAlbum分割モードでない？
-        If (m_FlagMode <> AlbumModeSelection.OnlyAlbumMode) And (m_FlagMode <> AlbumModeSelection.AlbumSplitMode) Then Exit Sub
-        '動作中？
-        If m_FlagDraw = True Then Exit Sub
-        '印刷前？
-        If m_FlagPrePrint = True Then Exit Sub
-
-        DeleteAllTag()
-        SetAlbumDirty()
-        ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.66.vb:127
-    Private Sub mnuAllTagSmall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAllTagSmall.Click
-
-        Dim s As String
-        Dim i As Integer
-        Dim retDialog As System.Windows.Forms.DialogResult
-
-        s = "すべての付箋のサイズを「小」にします。よろしいですか?"
-        retDialog = MessageBox.Show(s, "フリー版フォトマスターII Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-        If retDialog = Windows.Forms.DialogResult.No Then Exit Sub
-        Application.DoEvents()
-        For i = 1 To cDrawPicture.GetUbound(m_AlbumPicInfo, 0)
-            If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) >= i Then
-                m_AlbumPicInfo(i).tmpTagIndexInfo.tmpTagSize = EnumTagSize.MM_Small
-            End If
-        Next i
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-        Call ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.66.vb:105
-    Private Sub mnuAllTagStandard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAllTagStandard.Click
-
-        Dim s As String
-        Dim i As Integer
-        Dim retDialog As System.Windows.Forms.DialogResult
-
-        s = "すべての付箋のサイズを「標準」にします。よろしいですか?"
-        retDialog = MessageBox.Show(s, "フリー版フォトマスターII Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-        ' Only No stops the change. A YesNo box has no other result.
-        If retDialog = Windows.Forms.DialogResult.No Then Exit Sub
-        Application.DoEvents()
-        ' Pictures are indexed from 1, so element 0 is never changed. With an upper bound below 1
-        ' the loop does nothing, but redraw, dirty flag and undo still run.
-        For i = 1 To cDrawPicture.GetUbound(m_AlbumPicInfo, 0)
-            If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) >= i Then
-                m_AlbumPicInfo(i).tmpTagIndexInfo.tmpTagSize = EnumTagSize.MM_Standard
-            End If
-        Next i
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-        Call ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
 
     ' from Thumbnail.52.vb:323
     Private Sub mnuAllTextDelete_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuAllTextDelete.Click
@@ -1975,107 +1860,6 @@ End Sub
         btnAutoLevel.PerformClick()
     End Sub
 
-    ' from Thumbnail.68.vb:411
-    Private Sub mnuBottomVAllPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBottomVAllPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(True, cPicSizeRate.EnumAlign.MM_AlignV, nAlignH.mm_Center, nAlignV.mm_vDown, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.68.vb:396
-    Private Sub mnuBottomVSelectedPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBottomVSelectedPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(False, cPicSizeRate.EnumAlign.MM_AlignV, nAlignH.mm_Center, nAlignV.mm_vDown, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.68.vb:291
-    Private Sub mnuCenterHAllPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCenterHAllPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(True, cPicSizeRate.EnumAlign.MM_AlignH, nAlignH.mm_Center, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.68.vb:276
-    Private Sub mnuCenterHSelectedPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCenterHSelectedPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(False, cPicSizeRate.EnumAlign.MM_AlignH, nAlignH.mm_Center, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.66.vb:33
-    Private Sub mnuDeleteThisPicTag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteThisPicTag.Click
-
-        If m_FlagMode <> AlbumModeSelection.OnlyAlbumMode And m_FlagMode <> AlbumModeSelection.AlbumSplitMode Then Exit Sub
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub
-        If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        Application.DoEvents()
-        cAlbumTag.DeleteTag(m_SelectedPicNum)
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-        Call ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.65.vb:669
-    '****************************
-    '右クリック ポップアップ・選択のタグを削除
-    '****************************
-    Private Sub mnuDeleteThisTag_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuDeleteThisTag.Click
-        'Albumモード又はAlbum分割モードでない？
-        If (m_FlagMode <> AlbumModeSelection.OnlyAlbumMode) And (m_FlagMode <> AlbumModeSelection.AlbumSplitMode) Then Exit Sub
-        '動作中？
-        If m_FlagDraw = True Then Exit Sub
-        '印刷前？
-        If m_FlagPrePrint = True Then Exit Sub
-        '１枚のみ選択？
-        If IsOnlyOnePicSelected(False) = False Then Exit Sub
-        Application.DoEvents() '未完？
-        Dim tmpPicNum As Integer = GetTagPicNum(m_PicAddIndex)
-        If GetUbound(m_AlbumPicInfo, 0) >= tmpPicNum Then
-            DeleteTag(m_SelectedPicNum)
-            PictureRenewal()
-        End If
-        SetAlbumDirty()
-        ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
     ' from Thumbnail.52.vb:312
     Private Sub mnuExcludePicNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExcludePicNum.Click
 
@@ -2115,60 +1899,6 @@ End Sub
         mnuExcludePicNum.Checked = False
         Call IncludePicNum()
 
-    End Sub
-
-    ' from Thumbnail.68.vb:261
-    Private Sub mnuLeftHAllPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLeftHAllPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(True, cPicSizeRate.EnumAlign.MM_AlignH, nAlignH.mm_hLeft, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.68.vb:235
-    ''' <summary>
-    ''' The align handlers differ only in their arguments. The first argument True applies the
-    ''' alignment to all pictures, False only to the selected one. EnumAlign picks the axis, and the
-    ''' value for the other axis is passed as center.
-    ''' </summary>
-    Private Sub mnuLeftHSelectedPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLeftHSelectedPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        ' DoEvents lets pending window messages, such as the menu closing, run before the layout
-        ' is changed.
-        System.Windows.Forms.Application.DoEvents()
-
-        ' m_SelectedPicNum is used as an index into both align arrays, so both must be long enough
-        ' before they are read. Both sides of And are always evaluated, but neither has side
-        ' effects.
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(False, cPicSizeRate.EnumAlign.MM_AlignH, nAlignH.mm_hLeft, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            ' The new alignment is visible only after PictureRenewal redraws the album.
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.67.vb:356
-    '----- メニュー→ヘッダーフッター→ヘッダーフッタ書式設定
-    Private Sub mnuLogoFormat_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLogoFormat.Click
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
-
-        Application.DoEvents()
-
-        frmFormat.ShowDialog()
     End Sub
 
     ' from Thumbnail.67.vb:346
@@ -2299,133 +2029,6 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.68.vb:381
-    Private Sub mnuMiddleVAllPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMiddleVAllPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(True, cPicSizeRate.EnumAlign.MM_AlignV, nAlignH.mm_Center, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.68.vb:366
-    Private Sub mnuMiddleVSelectedPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMiddleVSelectedPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(False, cPicSizeRate.EnumAlign.MM_AlignV, nAlignH.mm_Center, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.60.vb:431
-	Private Sub mnuPageCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageCopy.Click
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080825
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080825
-		Application.DoEvents()
-		cAlbumPageEdit.PageCopy()
-	End Sub
-
-    ' from Thumbnail.60.vb:438
-	Private Sub mnuPageCopy2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageCopy2.Click
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080825
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080825
-		Application.DoEvents()
-		cAlbumPageEdit.PageCopy()
-	End Sub
-
-    ' from Thumbnail.60.vb:424
-	Private Sub mnuPageCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageCut.Click
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080533
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080627
-		Application.DoEvents()
-		cAlbumPageEdit.PageCut()
-	End Sub
-
-    ' from Thumbnail.60.vb:471
-    Private Sub mnuPageCut2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageCut2.Click
-        If cAlbumLayout.m_FlagDraw Then Exit Sub        'Add 080825
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub    'Add 080825
-        Application.DoEvents()
-        cAlbumPageEdit.PageCut()
-    End Sub
-
-    ' from Thumbnail.60.vb:408
-	Private Sub mnuPageMove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageMove.Click
-		Dim ValidSrcPg As Integer
-
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080533
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080627
-		' DoEvents lets queued messages run, so other handlers can execute before the page edit
-		' starts.
-		Application.DoEvents()
-
-		ValidSrcPg = cAlbum1.GetValidSrcFromPageNum()	'Add 081006
-		' From and to are the same page, so the move range is a single page.
-		m_PageMoveInfo.PageSrcFrom = ValidSrcPg			'Change 081006
-		m_PageMoveInfo.PageSrcTo = ValidSrcPg			'Change 081006
-		cAlbumPageEdit.PageMove()
-	End Sub
-
-    ' from Thumbnail.60.vb:459
-	Private Sub mnuPageMove2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPageMove2.Click
-		Dim ValidSrcPg As Integer
-
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080825
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080825
-		Application.DoEvents()
-
-		ValidSrcPg = cAlbum1.GetValidSrcFromPageNum()	'Add 081006
-		m_PageMoveInfo.PageSrcFrom = ValidSrcPg			'Change 081006
-		m_PageMoveInfo.PageSrcTo = ValidSrcPg			'Change 081006
-		cAlbumPageEdit.PageMove()
-    End Sub
-
-    ' from Thumbnail.60.vb:452
-	Private Sub mnuPasteBackward_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPasteBackward.Click
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080825
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080825
-		Application.DoEvents()
-		cAlbumPageEdit.PagePaste(EnumPageMoveWhere.MM_MoveBackward)
-	End Sub
-
-    ' from Thumbnail.60.vb:483
-    Private Sub mnuPasteBackward2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPasteBackward2.Click
-        If cAlbumLayout.m_FlagDraw Then Exit Sub        'Add 080825
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub    'Add 080825
-        Application.DoEvents()
-        cAlbumPageEdit.PagePaste(EnumPageMoveWhere.MM_MoveBackward)
-    End Sub
-
-    ' from Thumbnail.60.vb:445
-	Private Sub mnuPasteForward_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPasteForward.Click
-		If cAlbumLayout.m_FlagDraw Then Exit Sub		'Add 080825
-		If cAlbumLayout.m_FlagPrePrint Then Exit Sub	'Add 080825
-		Application.DoEvents()
-		cAlbumPageEdit.PagePaste(EnumPageMoveWhere.MM_MoveForward)
-	End Sub
-
-    ' from Thumbnail.60.vb:477
-    Private Sub mnuPasteForward2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPasteForward2.Click
-        If cAlbumLayout.m_FlagDraw Then Exit Sub        'Add 080825
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub    'Add 080825
-        Application.DoEvents()
-        cAlbumPageEdit.PagePaste(EnumPageMoveWhere.MM_MoveForward)
-    End Sub
-
     ' from Thumbnail.67.vb:202
     '----- メニュー→ヘッダーフッター→ページノンブル
     Private Sub mnuPicInfoFormat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPicInfoFormat.Click
@@ -2466,132 +2069,6 @@ End Sub
         mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_PicInfo, 0, 0)
     End Sub
 
-    ' from Thumbnail.35.vb:29
-	Private Sub mnuPicReSetSelect_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicReSetSelect.Click
-		cAlbum1.ReSetAlbumSelectedFlag()
-		cAlbum1.PagePanelRefresh()
-	End Sub
-
-    ' from Thumbnail.65.vb:749
-    '----------------------------------------------
-    '右クリック ポップアップ タグのコピー（ダメ？）
-    '----------------------------------------------
-    Private Sub mnuPicTagCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPicTagCopy.Click
-        'Albumモード又はAlbum分割モードでない？
-        If (m_FlagMode <> AlbumModeSelection.OnlyAlbumMode) And (m_FlagMode <> AlbumModeSelection.AlbumSplitMode) Then Exit Sub
-        '動作中？
-        If m_FlagDraw = True Then Exit Sub
-        '印刷前？
-        If m_FlagPrePrint = True Then Exit Sub
-        ' This copy checks only the bound before taking the tag information.
-        If GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        Application.DoEvents() '未完？
-        '貼り付けるタグ情報をコピーする
-        m_CopyTagIndexInfo = m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo
-        m_FlagCopyTagIndexInfo = True
-        SetAlbumDirty()
-    End Sub
-
-    ' from Thumbnail.65.vb:709
-    '----------------------------------------------
-    '右クリック ポップアップ タグを標示
-    '----------------------------------------------
-    Private Sub mnuPicTagEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPicTagEdit.Click
-        'Albumモード又はAlbum分割モードでない？
-        If (m_FlagMode <> AlbumModeSelection.OnlyAlbumMode) And (m_FlagMode <> AlbumModeSelection.AlbumSplitMode) Then Exit Sub
-        '動作中？
-        If m_FlagDraw = True Then Exit Sub
-        '印刷前？
-        If m_FlagPrePrint = True Then Exit Sub
-        Application.DoEvents() '未完？
-        ' Edits the tag of m_SelectedPicNum through RenewalTagIndex.
-        RenewalTagIndex(m_SelectedPicNum)
-        SetAlbumDirty()
-    End Sub
-
-    ' from Thumbnail.66.vb:10
-    Private Sub mnuPicTagPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicTagPaste.Click
-
-        ' Tag edits apply only in album-only or album-split mode, and never while a layout is
-        ' drawing or pre-printing.
-        If m_FlagMode <> AlbumModeSelection.OnlyAlbumMode And m_FlagMode <> AlbumModeSelection.AlbumSplitMode Then Exit Sub
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub
-        ' The selected number must not exceed the array's upper bound, or the index into
-        ' m_AlbumPicInfo below would fail.
-        If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        ' Exit when no tag has been copied yet.
-        If cAlbumTag.m_FlagCopyTagIndexInfo = False Then Exit Sub
-        ' Pending window messages are processed here, so other handlers may run before the edit
-        ' below.
-        Application.DoEvents()
-        ' Replaces the whole tag of the selected picture with the copied one.
-        m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo = cAlbumTag.m_CopyTagIndexInfo
-        ' The order is redraw, mark the album changed, then record the tag change for undo on the
-        ' current tab.
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-        Call ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.66.vb:66
-    Private Sub mnuPicTagRed_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicTagRed.Click
-
-        If m_FlagMode <> AlbumModeSelection.OnlyAlbumMode And m_FlagMode <> AlbumModeSelection.AlbumSplitMode Then Exit Sub
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub
-        If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        Application.DoEvents()
-        m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo.tmpTagColor = EnumTagColor.MM_Red
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-    End Sub
-
-    ' from Thumbnail.66.vb:92
-    Private Sub mnuPicTagSmallSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicTagSmallSize.Click
-
-        If m_FlagMode <> AlbumModeSelection.OnlyAlbumMode And m_FlagMode <> AlbumModeSelection.AlbumSplitMode Then Exit Sub
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub
-        If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        Application.DoEvents()
-        m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo.tmpTagSize = EnumTagSize.MM_Small
-        cAlbumTag.m_ReservedTagIndexInfo.tmpTagSize = EnumTagSize.MM_Small
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-        Call ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.66.vb:77
-    Private Sub mnuPicTagStandardSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicTagStandardSize.Click
-
-        If m_FlagMode <> AlbumModeSelection.OnlyAlbumMode And m_FlagMode <> AlbumModeSelection.AlbumSplitMode Then Exit Sub
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub
-        If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        Application.DoEvents()
-        m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo.tmpTagSize = EnumTagSize.MM_Standard
-        ' Both the picture's tag and cAlbumTag.m_ReservedTagIndexInfo get the size. Keep them in
-        ' step when adding sizes.
-        cAlbumTag.m_ReservedTagIndexInfo.tmpTagSize = EnumTagSize.MM_Standard
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-        Call ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.66.vb:55
-    Private Sub mnuPicTagYellow_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicTagYellow.Click
-
-        If m_FlagMode <> AlbumModeSelection.OnlyAlbumMode And m_FlagMode <> AlbumModeSelection.AlbumSplitMode Then Exit Sub
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub
-        If cDrawPicture.GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        Application.DoEvents()
-        m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo.tmpTagColor = EnumTagColor.MM_Yellow
-        cAlbum1.PictureRenewal()
-        cAlbum1.SetAlbumDirty()
-    End Sub
-
     ' from Thumbnail.68.vb:655
     Private Sub mnuPicturePLusObjectSave2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicturePLusObjectSave2.Click
         Thumbnail.mnuPicturePLusObjectSave.PerformClick()
@@ -2606,137 +2083,6 @@ End Sub
         mnuGroupe(3).Text = m_RegWordGroupName(3) + "(&D)"
         mnuGroupe(4).Text = m_RegWordGroupName(4) + "(&E)"
         mnuGroupe(5).Text = m_RegWordGroupName(5) + "(&F)"
-    End Sub
-
-    ' from Thumbnail.68.vb:321
-    Private Sub mnuRightHAllPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRightHAllPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(True, cPicSizeRate.EnumAlign.MM_AlignH, nAlignH.mm_hRight, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.68.vb:306
-    Private Sub mnuRightHSelectedPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRightHSelectedPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(False, cPicSizeRate.EnumAlign.MM_AlignH, nAlignH.mm_hRight, nAlignV.mm_vCenter, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.55.vb:503
-	Private Sub mnuSelectedLayout_Click(sender As Object, e As EventArgs) Handles mnuSelectedLayout.Click
-		cAlbum1.LayoutChangeForSelectedMultiPage()
-		mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_LayoutSetting, 0, 0)
-	End Sub
-
-    ' from Thumbnail.65.vb:597
-    '****************************
-    '右クリック　ポップアップ　タグのコピー
-    '****************************
-    Private Sub mnuTagCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTagCopy.Click
-        'Albumモード又はAlbum分割モードでない？
-        If (m_FlagMode <> AlbumModeSelection.OnlyAlbumMode) And (m_FlagMode <> AlbumModeSelection.AlbumSplitMode) Then Exit Sub
-        '動作中？
-        If m_FlagDraw = True Then Exit Sub
-        '印刷前？
-        If m_FlagPrePrint = True Then Exit Sub
-        '１枚のみ選択？
-        If IsOnlyOnePicSelected(False) = False Then Exit Sub
-        If GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
-        'すでにタグ登録されている？
-        If m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo.tmpFlagIndexShow = False Then Exit Sub
-        Application.DoEvents() '未完？
-        '貼り付けるタグ情報をコピーする
-        m_CopyTagIndexInfo = m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo
-        m_FlagCopyTagIndexInfo = True
-        SetAlbumDirty()
-    End Sub
-
-    ' from Thumbnail.65.vb:619
-    '****************************
-    '右クリック　ポップアップ　選択のタグを貼り付け
-    '****************************
-    Private Sub mnuTagPaste_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTagPaste.Click
-
-        'Albumモード又はAlbum分割モードでない？
-        If (m_FlagMode <> AlbumModeSelection.OnlyAlbumMode) And (m_FlagMode <> AlbumModeSelection.AlbumSplitMode) Then Exit Sub
-        '動作中？
-        If m_FlagDraw = True Then Exit Sub
-        '印刷前？
-        If m_FlagPrePrint = True Then Exit Sub
-        '１枚のみ選択？
-        If IsOnlyOnePicSelected(False) = False Then Exit Sub
-        ' Nothing can be pasted until a cut or copy has set the flag.
-        If m_FlagCopyTagIndexInfo = False Then Exit Sub
-        Application.DoEvents() '未完？
-        '貼り付ける
-        m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo = m_CopyTagIndexInfo
-        PictureRenewal() '画像検索
-        SetAlbumDirty()
-        ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
-    End Sub
-
-    ' from Thumbnail.68.vb:351
-    Private Sub mnuTopVAllPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTopVAllPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(True, cPicSizeRate.EnumAlign.MM_AlignV, nAlignH.mm_Center, nAlignV.mm_vUp, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.68.vb:336
-    Private Sub mnuTopVSelectedPic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTopVSelectedPic.Click
-
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        System.Windows.Forms.Application.DoEvents()
-
-        If cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= cPublicVar.m_SelectedPicNum And cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= cPublicVar.m_SelectedPicNum Then
-
-            cPicSizeRate.SetPicAlign(False, cPicSizeRate.EnumAlign.MM_AlignV, nAlignH.mm_Center, nAlignV.mm_vUp, cPicSizeRate.m_PicAlignH(cPublicVar.m_SelectedPicNum), cPicSizeRate.m_PicAlignV(cPublicVar.m_SelectedPicNum), True)
-
-            cAlbum1.PictureRenewal()
-
-        End If
-    End Sub
-
-    ' from Thumbnail.67.vb:524
-    Private Sub アンドゥToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles アンドゥToolStripButton.Click
-        ' Undo and redo are also refused while an album is saving or opening, or while a backup is
-        ' running.
-        If m_FlagAlbumSaveOrOpenBusy = True Then Exit Sub '期間:'20130603-
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
-
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumBackUp.m_FlagBackupBusy = True Then Exit Sub
-
-        AlbumUnDo(cAlbumMultiShow.m_AlbumTabIndex)
-
     End Sub
 
     ' from Thumbnail.67.vb:513
@@ -2754,18 +2100,6 @@ End Sub
     ''' </summary>
     Private Sub アンドゥToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles アンドゥToolStripMenuItem.Click
         アンドゥToolStripButton.PerformClick()
-    End Sub
-
-    ' from Thumbnail.67.vb:537
-    Private Sub リドゥToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles リドゥToolStripButton.Click
-        If m_FlagAlbumSaveOrOpenBusy = True Then Exit Sub '期間:'20130603-
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
-
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumBackUp.m_FlagBackupBusy = True Then Exit Sub
-
-        AlbumReDo(cAlbumMultiShow.m_AlbumTabIndex)
-
     End Sub
 
     ' from Thumbnail.67.vb:520
@@ -2854,37 +2188,6 @@ End Sub
             Me.有効にする撮影時の向きに合わせて自動回転ToolStripMenuItem.Checked = False
             Me.無効にする自動回転しないToolStripMenuItem.Checked = True
         End If
-    End Sub
-
-    ' from Thumbnail.67.vb:465
-    Private Sub 有効にする撮影時の向きに合わせて自動回転ToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles 有効にする撮影時の向きに合わせて自動回転ToolStripMenuItem.Click
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
-
-        Application.DoEvents()
-        m_FlagPicAutoRotation = True
-        cAlbum1.PictureRenewal()
-    End Sub
-
-    ' from Thumbnail.67.vb:474
-    Private Sub 無効にする自動回転しないToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles 無効にする自動回転しないToolStripMenuItem.Click
-        If cAlbumLayout.m_FlagDraw = True Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
-
-        Application.DoEvents()
-
-        Dim Msg1, Msg As String
-        Dim nRetval As DialogResult
-        Msg1 = "写真の自動回転を無効にします。" & vbCrLf & _
-                "この設定は、本グループの全写真に対して実行されます。よろしいですか？"
-        Msg = Msg1
-        nRetval = MessageBox.Show(Msg, "写真の自動回転", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-        ' Only disabling asks for confirmation. Enabling takes effect at once.
-        If nRetval = Windows.Forms.DialogResult.No Then Exit Sub
-
-        Application.DoEvents()
-        m_FlagPicAutoRotation = False
-        cAlbum1.PictureRenewal()
     End Sub
 
     ' from Thumbnail.17.vb:417
@@ -3226,7 +2529,7 @@ End Sub
         Call ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_PageAdd, 0, 0)
 	End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:488
+    ' from Thumbnail.Setup.vb:488
     ''' <summary>Writes the page numbers over the page panels (left page PageNum; spreads also PageNum + 1).</summary>
     Public Sub LabelPageNumShow(ByVal PageNum As Integer, ByVal TotalPageNum As Integer)
         If LabelPageNum Is Nothing Then Exit Sub
@@ -3250,19 +2553,19 @@ End Sub
         Next
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:468
+    ' from Thumbnail.Setup.vb:468
     Public Sub ExPicNumAddHandler(ByVal i As Integer)
         If ExPicNum(i) Is Nothing Then Exit Sub
         ExPicNum(i).ContextMenuStrip = mnuPicture
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:473
+    ' from Thumbnail.Setup.vb:473
     Public Sub ExPicNumRemoveHandler(ByVal i As Integer)
         If ExPicNum(i) Is Nothing Then Exit Sub
         ExPicNum(i).ContextMenuStrip = Nothing
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:459
+    ' from Thumbnail.Setup.vb:459
     ''' <summary>Room for Num picture-number marks (cAlbum1.ShowExPicNum fills them).</summary>
     Public Sub CreateExPicNum(ByVal Num As Integer)
         If Num <= 0 Then
@@ -3272,7 +2575,7 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:182
+    ' from Thumbnail.Setup.vb:182
     ''' <summary>
     ''' Makes the group tabs: one tab per album group (m_AlbumTabNum), holding the page canvas
     ''' (PageBackPanel) in the selected tab. Right-clicking a tab opens the group menu.
@@ -3303,7 +2606,7 @@ End Sub
         AddHandler TabControl2.DoubleClick, AddressOf TabControl2_DoubleClick
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:229
+    ' from Thumbnail.Setup.vb:229
     ''' <summary>
     ''' First setting of the album pane: the tabs get their colour, the first group is selected and
     ''' the page canvas goes into its tab.
@@ -3320,13 +2623,6 @@ End Sub
         SetAlbumCanvasPage(cAlbumMultiShow.m_AlbumTabIndex, -1)
         emOldAlbumTabIndex = cAlbumMultiShow.m_AlbumTabIndex
         FlagTabControl2Changed = True
-    End Sub
-
-    ' from Thumbnail.P4a.Events.vb:785
-    ''' <summary>The undo and redo buttons of the album tool bar.</summary>
-    Private Sub GetReDoUnDoToolButton(ByRef tsb As ToolStripButton, ByRef tsbR As ToolStripButton)
-        tsb = アンドゥToolStripButton
-        tsbR = リドゥToolStripButton
     End Sub
 
     ' from Thumbnail.18.vb:519
@@ -3922,29 +3218,7 @@ PictureAdd:
         btnPageInsert.PerformClick()
     End Sub
 
-    ' from Thumbnail.58.vb:438
-    Private Sub mnuPageInsertBackward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPageInsertBackward.Click
-        If cAlbumLayout.m_FlagDraw Then Exit Sub
-        If cAlbumLayout.m_FlagPrePrint Then Exit Sub
-        ' Pending window messages are processed here, after the busy guards have been checked.
-        Application.DoEvents()
-        If LayoutType = LayoutPage.SinglePage Then
-            cAlbum1.PageInsertBackward(m_PageNumL)
-        Else
-            ' In two-page layout the target page must first be selected. Without one, the insert
-            ' is refused.
-            cAlbum1.PresentPageSelect()
-            If m_FlagPageSelected = False Then
-                Dim strAlertMessage As String
-                strAlertMessage = "挿入するページを指定してください。"
-                MessageBox.Show(strAlertMessage, "ページ挿入", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                Exit Sub
-            End If
-            cAlbum1.PageInsertBackward(m_SelectedPageNum)
-        End If
-    End Sub
-
-    ' from Thumbnail.P4a.Events.vb:642
+    ' from Thumbnail.Events.vb:642
     ''' <summary>The header boxes are made as high as their text (frmFormat's 最適化).</summary>
     Private Sub mnuOptimizeHF_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOptimizeHF.Click
         If cAlbumLayout.m_FlagDraw Or cAlbumLayout.m_FlagPrePrint Then Exit Sub
@@ -4011,11 +3285,6 @@ PictureAdd:
     Private Sub Frame2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         cAlbum1.GroupBoxDraw3DStyle(Frame2, e.Graphics)
     End Sub
-
-    ' from thumbnail.51.vb:715
-	Private Sub Frame3_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Frame3.Enter
-
-	End Sub
 
     ' from thumbnail.51.vb:720
 	Private Sub Frame3_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Frame3.Paint
@@ -4179,10 +3448,6 @@ PictureAdd:
         End Try
     End Sub
 
-    ' from Thumbnail.39.vb:484
-    Private Sub PanelColor_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PanelColor.LostFocus
-    End Sub
-
     ' from Thumbnail.45.vb:538
     Private Sub ToolStrip2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         PanelColorVisibleFalse()
@@ -4276,7 +3541,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:405
+    ' from Thumbnail.Setup.vb:405
     Public Sub DisposeFooter(ByVal i As Integer)
         If TextFooter Is Nothing OrElse i > TextFooter.Length - 1 Then Exit Sub
         If TextFooter(i) Is Nothing Then Exit Sub
@@ -4314,7 +3579,7 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:368
+    ' from Thumbnail.Setup.vb:368
     Public Sub DisposePagePanel(ByVal i As Integer)
         If PagePanel Is Nothing OrElse i > PagePanel.Length - 1 Then Exit Sub
         If PagePanel(i) Is Nothing Then Exit Sub
@@ -4929,14 +4194,14 @@ PictureAdd:
 		End If
 	End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:523
+    ' from Thumbnail.Setup.vb:523
     Public Sub DisposeSplitterBar()
         If PanelSplitterBar Is Nothing Then Exit Sub
         PanelSplitterBar.Dispose()
         PanelSplitterBar = Nothing
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:552
+    ' from Thumbnail.Setup.vb:552
     Public Sub DisposeTextPageNum()
         If txtLeftPageNum IsNot Nothing Then
             txtLeftPageNum.Dispose()
@@ -4948,7 +4213,7 @@ PictureAdd:
         End If
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:285
+    ' from Thumbnail.Setup.vb:285
     ''' <summary>The user chose another group tab: the shown group's data is kept and the chosen one's shown.</summary>
     Private Sub TabControl2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
         If FlagTab = True Then Exit Sub
@@ -4968,7 +4233,7 @@ PictureAdd:
         FlagTabControl2Changed = True
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:302
+    ' from Thumbnail.Setup.vb:302
     Private Sub TabControl2_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         PanelColorVisibleFalse()
         Dim Index As Integer = GetTabIndexAt(e.X, e.Y)
@@ -5107,10 +4372,10 @@ PictureAdd:
         If PageStripe(1) IsNot Nothing Then PageStripe(1).Visible = blnWk
     End Sub
 
-    ' from Thumbnail.P4a.vb:139
+    ' from Thumbnail.Types.vb:139
     Public m_FlagHatchBrush As Boolean
 
-    ' from Thumbnail.P4a.Setup.vb:637
+    ' from Thumbnail.Setup.vb:637
     ''' <summary>The page preview shown beside the slide bar while the slide button is dragged.</summary>
     Private Sub CreatePicSlideView()
         DisposePicSlideView()
@@ -5130,10 +4395,10 @@ PictureAdd:
         AddHandler PicSlideView.Paint, AddressOf PicSlideView_Paint
     End Sub
 
-    ' from Thumbnail.P4a.vb:138
+    ' from Thumbnail.Types.vb:138
     Public m_PageSlideViewPageNumL As Integer
 
-    ' from Thumbnail.P4a.Setup.vb:664
+    ' from Thumbnail.Setup.vb:664
     ''' <summary>
     ''' Renders page PageNum (and the right page of a spread) into the slide view's bitmaps with the
     ''' page's layout template; FlagQuality False is the quick render used while dragging.
@@ -5162,7 +4427,7 @@ PictureAdd:
         PicSlideView.Refresh()
     End Sub
 
-    ' from Thumbnail.P4a.vb:137
+    ' from Thumbnail.Types.vb:137
     Public m_emPicSlideViewInfo As Thumbnail.PicSlideViewInfo
 
     ' from Thumbnail.34.vb:268
@@ -5231,7 +4496,7 @@ PictureAdd:
     ' from Thumbnail.vb:399
     Dim FlagSplitter As Boolean
 
-    ' from Thumbnail.P4a.Setup.vb:247
+    ' from Thumbnail.Setup.vb:247
     ''' <summary>Moves the page canvas from the old group's tab into the new one's.</summary>
     Private Sub SetAlbumCanvasPage(ByVal tmpTabIndex As Integer, ByVal tmpOldTabIndex As Integer)
         If tmpOldTabIndex >= 0 And tmpOldTabIndex <= TabControl2.TabPages.Count - 1 Then
@@ -5243,34 +4508,34 @@ PictureAdd:
         End If
     End Sub
 
-    ' from Thumbnail.P4a.vb:129
+    ' from Thumbnail.Types.vb:129
     Dim currtxtLeftPageNumTop1 As Integer
 
-    ' from Thumbnail.P4a.vb:122
+    ' from Thumbnail.Types.vb:122
     Dim currPagePanelTop1 As Integer
 
-    ' from Thumbnail.P4a.vb:126
+    ' from Thumbnail.Types.vb:126
     Dim currPageStripeTop1 As Integer
 
-    ' from Thumbnail.P4a.vb:118
+    ' from Thumbnail.Types.vb:118
     Dim currLabelPageNumTop1 As Integer
 
-    ' from Thumbnail.P4a.vb:131
+    ' from Thumbnail.Types.vb:131
     Dim currtxtRightPageNumTop1 As Integer
 
-    ' from Thumbnail.P4a.vb:123
+    ' from Thumbnail.Types.vb:123
     Dim currPagePanelTop2 As Integer
 
-    ' from Thumbnail.P4a.vb:127
+    ' from Thumbnail.Types.vb:127
     Dim currPageStripeTop2 As Integer
 
-    ' from Thumbnail.P4a.vb:119
+    ' from Thumbnail.Types.vb:119
     Dim currLabelPageNumTop2 As Integer
 
-    ' from Thumbnail.P4a.vb:113
+    ' from Thumbnail.Types.vb:113
     Dim currLabelAlbumDataTop As Integer
 
-    ' from Thumbnail.P4a.vb:115
+    ' from Thumbnail.Types.vb:115
     Dim currLabelGroupNameTop As Integer
 
     ' from Thumbnail.vb:773
@@ -5278,226 +4543,6 @@ PictureAdd:
 
     ' from Thumbnail.6.vb:7
     Private Const MaxStep As Integer = 10
-
-    ' from Thumbnail.59.vb:69
-    ''' <summary>
-    ''' Copies column 0 of each row of the two-dimensional history into a one-dimensional array. For
-    ''' the album history, column 0 holds the album file path; column 1 is not copied.
-    ''' </summary>
-    Public Sub MakeOneDimensionArrayFromTwoDimensionArray(ByRef OneDimensionArray() As String, ByVal TwoDimensionArray(,) As String) '最近使用再現処理2
-        '************************************************************
-        '２次元配列を１次元配列に変換
-        '************************************************************
-        ReDim OneDimensionArray(GetUbound(TwoDimensionArray, 0))
-        For i As Integer = 0 To GetUbound(OneDimensionArray, 0)
-            OneDimensionArray(i) = TwoDimensionArray(i, 0)
-        Next
-    End Sub
-
-    ' from Thumbnail.59.vb:83
-    ''' <summary>
-    ''' Writes a numbered label into each menu item, matching items to tmpRecentFolderPath by index.
-    ''' Items that are Nothing are skipped, and empty entries show as a dash line. Any exception
-    ''' stops the labelling at that entry and is discarded, so later items keep their previous text.
-    ''' Nothing happens until the main form has been shown.
-    ''' </summary>
-    Public Sub SetRecentFolder(ByVal mnuFolder() As ToolStripMenuItem, ByVal tmpRecentFolderPath() As String, ByVal FlagAlbumFolder As Boolean) '最近使用再現
-        '************************************************************
-        '最近使用したﾌｫﾙﾀﾞ再現
-        '************************************************************
-        Dim rpt As Integer
-
-        If Thumbnail.m_MainFormShow = False Then Exit Sub
-        Try
-
-            For i As Integer = 0 To GetUbound(tmpRecentFolderPath, 0)
-                If mnuFolder(i) IsNot Nothing Then
-                    ' Labels are numbered from 1, while the arrays are 0-based.
-                    Dim Index1 As Integer = i + 1
-
-                    Dim str1_3 As String
-                    Dim str1_5 As String
-                    Dim FindFlag As Integer
-                    '-----------------------------------------
-                    ' アドレス文字列作成
-                    '-----------------------------------------
-                    If FlagAlbumFolder = False Then
-                        '通常
-
-                        str1_3 = tmpRecentFolderPath(i)
-                        ' A plain folder entry has no name part, so only the path is shown.
-                        str1_5 = String.Empty
-
-                        FindFlag = 4
-
-                    Else
-                        'アルバムの場合
-                        If tmpRecentFolderPath(i) <> String.Empty Then
-
-                            ' An album entry holds the album file path. Its label shows the file
-                            ' name without extension between spaces, followed by the folder in
-                            ' parentheses.
-                            str1_3 = IO.Path.GetDirectoryName(tmpRecentFolderPath(i))
-                            str1_3 = GetParentFolderPath(str1_3)
-                            str1_5 = Space(1) & IO.Path.GetFileNameWithoutExtension(tmpRecentFolderPath(i)) & Space(1)
-
-                        Else
-                            str1_3 = String.Empty
-                            str1_5 = String.Empty
-
-                        End If
-
-                        FindFlag = 3
-
-                    End If
-
-                    ' Empty entries skip all shortening and show as a numbered dash line.
-                    If str1_3 <> String.Empty Then
-                        '-----------------------------------------
-                        ' 共有フォルダの場合、スラッシュが三つある
-                        ' 共有フォルダの三つ目の"\"の前の部分が短縮名称となる
-                        '-----------------------------------------
-                        'ネットドライブの場合、
-                        ' 短縮名称の前にドライブ名がつく
-                        '-----------------------------------------
-
-                        '文字列"\"の数を算出
-                        Dim start1 As Integer = 1
-                        Dim slashnum As Integer = 0
-                        Do
-                            ' InStr is 1-based and returns 0 when no further separator is found,
-                            ' which ends the loop. slashnum ends up as the number of separators in
-                            ' str1_3.
-                            rpt = InStr(start1, str1_3, m_strPathSeparatorChar)
-
-                            If rpt > 0 Then
-                                start1 = rpt + 1
-                                slashnum += 1
-                            End If
-                        Loop While rpt > 0
-
-                        '----------------------------------
-                        'ルートの場合、最後の"\"はつける
-                        '----------------------------------
-                        If slashnum >= 2 Then
-                            If str1_3.Substring(str1_3.Length - 1, 1) = m_strPathSeparatorChar Then
-                                str1_3 = str1_3.Substring(0, str1_3.Length - 1)
-                            End If
-                        End If
-
-                        ' Short paths are shown whole: up to 4 separators for a folder and up to 3
-                        ' for an album's folder. The count was taken before any trailing separator
-                        ' was removed, so a trailing separator counts toward the limit.
-                        If slashnum <= FindFlag Then
-                            If FlagAlbumFolder = False Then
-                                mnuFolder(i).Text = Index1 & "." & str1_3
-                            Else
-                                mnuFolder(i).Text = Index1 & "." & str1_5 & "(" & str1_3 & ")"
-                            End If
-                        Else
-                            'フォルダ深い
-                            Dim str1_7 As String = String.Empty
-                            Dim str1_8 As String = String.Empty
-                            Dim rpt_first As Integer = 0
-                            Dim rpt_second As Integer = 0
-                            Dim rpt_third As Integer = 0
-
-                            '--- 最初の"\"を探す
-                            rpt_first = InStr(1, str1_3, m_strPathSeparatorChar)
-
-                            If rpt_first > 0 Then
-                                '---- 最初の"\"があったら次を探す
-                                rpt_second = InStr(rpt_first + 1, str1_3, m_strPathSeparatorChar)
-
-                                If rpt_second > 0 Then
-                                    '--- 次の"\"があったら次を探す
-                                    rpt_third = InStr(rpt_second + 1, str1_3, m_strPathSeparatorChar)
-
-                                    If rpt_third > 0 Then
-                                        ' The head of a deep path is everything before the third
-                                        ' separator, followed by an ellipsis. For "C:\a\b\c\d\e"
-                                        ' this gives "C:\a\b･･･".
-                                        str1_7 = str1_3.Substring(0, rpt_third - 1) & "･･･"
-                                    End If
-
-                                End If
-
-                            End If
-
-                            rpt_first = 0
-                            rpt_second = 0
-                            rpt_first = InStrRev(str1_3, m_strPathSeparatorChar)
-                            If rpt_first <> 0 Then
-                                rpt_second = InStrRev(str1_3, m_strPathSeparatorChar, rpt_first - 1)
-                                If rpt_second <> 0 Then
-                                    ' The tail of a deep path runs from the second-to-last
-                                    ' separator to the end. For "C:\a\b\c\d\e" this gives "\d\e",
-                                    ' so the label becomes "C:\a\b･･･\d\e".
-                                    str1_8 = str1_3.Substring(rpt_second - 1)
-                                End If
-                            End If
-
-                            If str1_7 = String.Empty Or str1_8 = String.Empty Then
-                                'ネットドライブ？
-                                If GetDriveType(tmpRecentFolderPath(i)) <> DriveType.Network Then
-
-                                    Dim strShortName As String
-                                    Dim strShortFolder As String
-                                    Dim strShortDrive As String
-
-                                    Dim d1 As DirectoryInfo = New DirectoryInfo(tmpRecentFolderPath(i))
-                                    strShortFolder = d1.Name
-
-                                    Dim d2 As DriveInfo = New DriveInfo(tmpRecentFolderPath(i))
-                                    strShortDrive = d2.Name
-
-                                    If strShortDrive.Substring(strShortDrive.Length - 1, 1) <> m_strPathSeparatorChar Then
-                                        strShortDrive = strShortDrive & m_strPathSeparatorChar
-                                    End If
-
-                                    If strShortFolder <> String.Empty Then
-                                        strShortName = strShortDrive + "･･･" + strShortFolder
-                                        If FlagAlbumFolder = False Then
-                                            mnuFolder(i).Text = Index1 & "." & strShortName
-                                        Else
-                                            mnuFolder(i).Text = Index1 & "." & str1_5 & "(" & strShortName & ")"
-                                        End If
-                                    Else
-                                        '外付けドライブE の表示を E:\ にする
-                                        If FlagAlbumFolder = False Then
-                                            mnuFolder(i).Text = Index1 & "." & strShortDrive
-                                        Else
-                                            mnuFolder(i).Text = Index1 & "." & str1_5 & "(" & strShortDrive & ")"
-                                        End If
-                                    End If
-
-                                Else
-                                    If FlagAlbumFolder = False Then
-                                        mnuFolder(i).Text = Index1 & "." & str1_3
-                                    Else
-                                        mnuFolder(i).Text = Index1 & "." & str1_5 & "(" & str1_3 & ")"
-                                    End If
-                                End If
-                            Else
-
-                                If FlagAlbumFolder = False Then
-                                    mnuFolder(i).Text = Index1 & "." & str1_7 & str1_8
-                                Else
-                                    mnuFolder(i).Text = Index1 & "." & str1_5 & "(" & str1_7 & str1_8 & ")"
-                                End If
-
-                            End If
-                        End If
-                    Else
-                        '-----
-                        mnuFolder(i).Text = Index1 & "." & Space(5) & "-----"
-                    End If
-                End If
-            Next
-
-        Catch ex As Exception
-        End Try
-    End Sub
 
     ' from Thumbnail.60.vb:14
     Private Sub AllControlSelect()
@@ -5609,44 +4654,16 @@ PictureAdd:
 		End If
 	End Sub
 
-    ' from Thumbnail.65.vb:642
-    Private Function GetTagPicNum(ByVal TagIndex As Integer) As Integer
-        Dim tmpHidariTop As Integer
-        Dim tmpSaiGoPageKosu As Integer
-        Dim tmpPageKosu As Integer
-        Dim tmpRet As Integer
-
-
-        ' Total for the pages before m_PageNumL. For m_PageNumL = 0 the argument is -1.
-        tmpHidariTop = GetTotalKosu(m_PageNumL - 1)
-
-        tmpSaiGoPageKosu = 0
-        tmpPageKosu = GetKosu(m_PageNumL)
-
-        ' The offset applies only to double-page layout when m_PageNumL is 0. In every other case
-        ' TagIndex is used unchanged.
-        If (LayoutType = LayoutPage.DoublePage) AndAlso (m_PageNumL = 0) Then
-            tmpSaiGoPageKosu = tmpPageKosu
-        End If
-
-        ' The result is GetTotalKosu(m_PageNumL - 1) plus TagIndex plus one. In double-page layout
-        ' with m_PageNumL = 0, the count GetKosu(0) is subtracted from TagIndex first. For
-        ' example, a total of 10 and TagIndex 2 gives 13. The same total and TagIndex 5 with
-        ' GetKosu(0) = 4 gives 10 + 1 + 1 = 12.
-        tmpRet = tmpHidariTop + (TagIndex - tmpSaiGoPageKosu) + 1
-        Return tmpRet
-    End Function
-
-    ' from Thumbnail.P4a.vb:149
+    ' from Thumbnail.Types.vb:149
     Friend m_OldPHFTCSelect As cPublicVar.EnumPHFTC
 
-    ' from Thumbnail.P4a.vb:150
+    ' from Thumbnail.Types.vb:150
     Friend m_OldFlagHeaderSelectedIndex As Integer
 
-    ' from Thumbnail.P4a.vb:151
+    ' from Thumbnail.Types.vb:151
     Friend m_OldFlagFooterSelectedIndex As Integer
 
-    ' from Thumbnail.P4a.Events.vb:355
+    ' from Thumbnail.Events.vb:355
     ''' <summary>True when a selected picture is a HEIC/HEIF file.</summary>
     Private Function CheckIfHEICFileInclude() As Boolean
         For i As Integer = 1 To cPublicVar.m_SelectedTotalNum
@@ -5907,7 +4924,7 @@ TateScroll:
 
     End Sub
 
-    ' from Thumbnail.P4a.Events.vb:748
+    ' from Thumbnail.Events.vb:748
     ''' <summary>The frame lines of the page's boxes, in the colours set for the page side (m_AlbumAngleInfo).</summary>
     Private Sub DrawAlbumAngle(ByVal g As Graphics, ByVal Index As Integer)
         If PagePanel Is Nothing OrElse Index > PagePanel.Length - 1 OrElse PagePanel(Index) Is Nothing Then Exit Sub
@@ -5945,7 +4962,7 @@ TateScroll:
         Next
     End Sub
 
-    ' from Thumbnail.P4a.Events.vb:737
+    ' from Thumbnail.Events.vb:737
     ''' <summary>The drop frame round picture DragOverIndex on page panel Index.</summary>
     Private Sub DrawRectangleDropOverFromThumbnail(ByVal g As Graphics, ByVal Index As Integer, ByVal DragOverIndex As Integer, ByVal PageNum As Integer)
         If ExPic Is Nothing OrElse DragOverIndex < 0 OrElse DragOverIndex > ExPic.Length - 1 Then Exit Sub
@@ -5957,7 +4974,7 @@ TateScroll:
         End Using
     End Sub
 
-    ' from Thumbnail.P4a.Setup.vb:335
+    ' from Thumbnail.Setup.vb:335
     ''' <summary>The group tab under the point (client coordinates of TabControl2), or -1.</summary>
     Private Function GetTabIndexAt(ByVal X As Integer, ByVal Y As Integer) As Integer
         For i As Integer = 0 To TabControl2.TabCount - 1
@@ -5966,7 +4983,7 @@ TateScroll:
         Return -1
     End Function
 
-    ' from Thumbnail.P4a.Setup.vb:692
+    ' from Thumbnail.Setup.vb:692
     ''' <summary>Draws the slide view's page bitmaps below its title band.</summary>
     Private Sub DrawPicSlideView(ByVal g As Graphics)
         If PicSlideView Is Nothing Then Exit Sub
@@ -5985,34 +5002,34 @@ TateScroll:
     ' from Thumbnail.22.vb:10
     Private Const CatalogHeaderRowHeight As Integer = 25
 
-    ' from Thumbnail.P4a.vb:128
+    ' from Thumbnail.Types.vb:128
     Dim currtxtLeftPageNumLeft1 As Integer
 
-    ' from Thumbnail.P4a.vb:120
+    ' from Thumbnail.Types.vb:120
     Dim currPagePanelLeft1 As Integer
 
-    ' from Thumbnail.P4a.vb:124
+    ' from Thumbnail.Types.vb:124
     Dim currPageStripeLeft1 As Integer
 
-    ' from Thumbnail.P4a.vb:116
+    ' from Thumbnail.Types.vb:116
     Dim currLabelPageNumLeft1 As Integer
 
-    ' from Thumbnail.P4a.vb:130
+    ' from Thumbnail.Types.vb:130
     Dim currtxtRightPageNumLeft1 As Integer
 
-    ' from Thumbnail.P4a.vb:121
+    ' from Thumbnail.Types.vb:121
     Dim currPagePanelLeft2 As Integer
 
-    ' from Thumbnail.P4a.vb:125
+    ' from Thumbnail.Types.vb:125
     Dim currPageStripeLeft2 As Integer
 
-    ' from Thumbnail.P4a.vb:117
+    ' from Thumbnail.Types.vb:117
     Dim currLabelPageNumLeft2 As Integer
 
-    ' from Thumbnail.P4a.vb:112
+    ' from Thumbnail.Types.vb:112
     Dim currLabelAlbumDataLeft As Integer
 
-    ' from Thumbnail.P4a.vb:114
+    ' from Thumbnail.Types.vb:114
     Dim currLabelGroupNameLeft As Integer
 
 End Class

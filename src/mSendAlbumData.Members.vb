@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -32,4 +31,3 @@ Partial Module mSendAlbumData
 
 End Module
 End Namespace
-' owner: P3 (done)

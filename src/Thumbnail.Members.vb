@@ -1,4 +1,3 @@
-' owner: P4a (done)
 Option Strict Off
 Option Explicit On
 
@@ -276,14 +275,26 @@ Partial Public Class Thumbnail
         If node IsNot Nothing Then node.EnsureVisible()
     End Sub
 
-    ''' <summary>Reads the shown folder of the tree again (FlagExpand: the node stays open).</summary>
-    Private Sub DoRefresh1(ByVal FlagTree2 As Boolean, ByVal FlagExpand As Boolean)
-        Dim objTV As TV = If(FlagTree2, Tv2, Tv1)
-        Dim node As TreeNode = objTV.SelectedNode
+    ''' <summary>
+    ''' Reads the shown folder of the folder tree again, as DoRefresh2 does for the album-data tree:
+    ''' its subfolders (FlagExpand: the node stays open) and, with FlagShow, its thumbnails.
+    ''' </summary>
+    Private Sub DoRefresh1(ByVal FlagShow As Boolean, ByVal FlagExpand As Boolean)
+        Dim node As TreeNode = Tv1.SelectedNode
         If node Is Nothing Then Exit Sub
-        objTV.RefreshParentNode(node)
+        Tv1.RefreshParentNode(node)
         If FlagExpand Then node.Expand()
-        objTV.Refresh()
+        If FlagShow Then TV1DoSelect(node.Name, True, FlagExpand)
+        Tv1.Refresh()
+    End Sub
+
+    ''' <summary>「更新」 of the folder tree (フォルダの表示更新): the shown folder is read again.</summary>
+    Private Sub btnRefresh1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRefresh1.Click
+        If cPublicVar.m_FlagAlbumSaveOrOpenBusy Then Exit Sub
+        If mFileOpenNew.m_FlagReadAlbumDataBusy Then Exit Sub
+        If cAlbumLayout.m_FlagDraw Then Exit Sub
+        PanelColorVisibleFalse()
+        DoRefresh1(True, Tv1.SelectedNode IsNot Nothing AndAlso Tv1.SelectedNode.IsExpanded)
     End Sub
 
     ''' <summary>The virtual path of the folder above strVirtualPath.</summary>

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -181,4 +180,3 @@ Partial Module cAlbumMultiPicCopyCut
 
 End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -222,4 +221,3 @@ Partial Module cAlbum1
 
 End Module
 End Namespace
-' owner: P3 (done)

@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -204,4 +203,3 @@ Partial Module cAlbumPageEdit
 
 End Module
 End Namespace
-' owner: P3 (done)

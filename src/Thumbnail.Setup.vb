@@ -1,4 +1,3 @@
-' owner: P4a (done)
 Option Strict Off
 Option Explicit On
 
@@ -92,7 +91,36 @@ Partial Public Class Thumbnail
         'ステータスバー初回処理
         StatusStrip1.Tag = 1
         SetStatusBarThumbNailItem(StatusStrip1)
+
+        ' ヘッダ・フッタの選択枠
+        CreateSelectedRects()
     End Sub
+
+    ''' <summary>
+    ''' The blue selection frames of the headers and footers (slot 0: left page, 1: right page) and
+    ''' the drop frame: four strips each (0 top, 1 right, 2 bottom, 3 left) on the page canvas, hidden
+    ''' until cAlbum2.SetLabelRect places them (PagePanel_Paint reads them as soon as a header or
+    ''' footer is selected).
+    ''' </summary>
+    Private Sub CreateSelectedRects()
+        ReDim HeaderSelectedRect(1)
+        ReDim FooterSelectedRect(1)
+        For i As Integer = 0 To 1
+            HeaderSelectedRect(i) = NewRectStrips()
+            FooterSelectedRect(i) = NewRectStrips()
+        Next
+        DragOverRect = NewRectStrips()
+    End Sub
+
+    Private Function NewRectStrips() As Label()
+        Dim strips(3) As Label
+        For j As Integer = 0 To 3
+            strips(j) = New Label
+            strips(j).Visible = False
+            PageBackPanel.Controls.Add(strips(j))
+        Next
+        Return strips
+    End Function
 
     ''' <summary>
     ''' Joins the menu items that share one handler into the arrays ControlHandlerDispose releases.
@@ -433,6 +461,21 @@ Partial Public Class Thumbnail
             .ContextMenuStrip = mnuHeaderFooter
             PagePanel(i).Controls.Add(TextFooter(i))
             .BringToFront()
+            ' the footer's own handlers (Thumbnail.InPlaceEdit.vb), as CreateHeader's
+            AddHandler .Click, AddressOf TextFooter_Click
+            AddHandler .MouseDown, AddressOf TextFooter_MouseDown
+            AddHandler .MouseMove, AddressOf TextFooter_MouseMove
+            AddHandler .MouseUp, AddressOf TextFooter_MouseUp
+            AddHandler .TextChanged, AddressOf TextFooter_TextChanged
+            AddHandler .GotFocus, AddressOf TextFooter_GotFocus
+            AddHandler .LostFocus, AddressOf TextFooter_LostFocus
+            AddHandler .DragDrop, AddressOf TextFooter_DragDrop
+            AddHandler .DragEnter, AddressOf TextFooter_DragEnter
+            AddHandler .Enter, AddressOf TextFooter_Enter
+            AddHandler .Leave, AddressOf TextFooter_Leave
+            AddHandler .KeyDown, AddressOf TextFooter_KeyDown
+            AddHandler .KeyUp, AddressOf TextFooter_KeyUp
+            AddHandler .DrawTextBoxLine, AddressOf TextFooter_DrawTextBoxLine
         End With
     End Sub
 

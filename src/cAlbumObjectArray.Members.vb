@@ -1,4 +1,3 @@
-' owner: P3 (done)
 Option Strict Off
 Option Explicit On
 
@@ -13,4 +12,3 @@ Partial Module cAlbumObjectArray
 
 End Module
 End Namespace
-' owner: P3 (done)

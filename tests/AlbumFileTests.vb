@@ -1,0 +1,542 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.IO
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>The settings files that the program writes and reads back with its own writers and readers.</summary>
+    Public Class SettingsFileTests
+
+        <Fact>
+        Public Sub ShortCutKeysFileComesBackAsWritten()
+            Dim path = IO.Path.Combine(TestSupport.NewFolder("arr"), "ShortCutKeys.ini")
+            Dim arr(,) As Keys = Nothing
+            mShortCutKey.SetMenuArray(arr)
+            arr(4, 3) = Keys.Control Or Keys.Shift Or Keys.F9
+            arr(1, 0) = Keys.None
+            mShortCutKeysReadWrite.WriteShortCutKeysFile(path, arr)
+            Dim back(,) As Keys = Nothing
+            mShortCutKey.SetMenuArray(back)
+            Assert.Equal(mShortCutKeysReadWrite.EnumShortCutKeysFileRead.MM_ReadSuccess, mShortCutKeysReadWrite.ReadShortCutKeysFile(path, back))
+            Assert.Equal(arr, back)
+        End Sub
+
+        <Fact>
+        Public Sub ShortCutKeysFileOfAnOlderVersionGetsUndoRedoAndTooOldOrMissingIsRefused()
+            Dim folder = TestSupport.NewFolder("arr")
+            Dim arr(,) As Keys = Nothing
+            mShortCutKey.SetMenuArray(arr)
+            Dim blank(,) As Keys = CType(arr.Clone(), Keys(,))
+            For i = 0 To blank.GetUpperBound(0)
+                For j = 0 To blank.GetUpperBound(1)
+                    blank(i, j) = Keys.None
+                Next
+            Next
+            Dim lines As New List(Of String) From {"ProVer3.01.00"}
+            For Each k As Keys In blank : lines.Add("0") : Next
+            File.WriteAllLines(Path.Combine(folder, "old.ini"), lines)
+            Dim back(,) As Keys = Nothing
+            mShortCutKey.SetMenuArray(back)
+            Assert.Equal(mShortCutKeysReadWrite.EnumShortCutKeysFileRead.MM_ReadSuccess, mShortCutKeysReadWrite.ReadShortCutKeysFile(Path.Combine(folder, "old.ini"), back))
+            Dim flat = back.Cast(Of Keys)().ToList()
+            Assert.Contains(Keys.Control Or Keys.Z, flat)
+            Assert.Contains(Keys.Control Or Keys.Y, flat)
+
+            lines(0) = "ProVer2.05.00"
+            File.WriteAllLines(Path.Combine(folder, "older.ini"), lines)
+            Assert.Equal(mShortCutKeysReadWrite.EnumShortCutKeysFileRead.MM_FileOlder, mShortCutKeysReadWrite.ReadShortCutKeysFile(Path.Combine(folder, "older.ini"), back))
+            Assert.Equal(mShortCutKeysReadWrite.EnumShortCutKeysFileRead.MM_FileNoExists, mShortCutKeysReadWrite.ReadShortCutKeysFile(Path.Combine(folder, "none.ini"), back))
+        End Sub
+
+        <Fact>
+        Public Sub RegisteredWordCsvComesBackWithQuotedFields()
+            Dim path = IO.Path.Combine(TestSupport.NewFolder("regword"), "words.csv")
+            Dim words(20, 5) As String
+            Dim names() As String = {"現場", "工種, 種別", "A""B", " 前後 ", "E", "F"}
+            Dim show() As Boolean = {True, False, True, False, True, True}
+            words(1, 0) = "基礎工事"
+            words(2, 1) = "配筋" & vbCrLf & "検査"
+            words(20, 5) = "最後"
+            mSettingFileReadAndWrite.WriteRegWordByCSV(path, words, names, show)
+            Dim backWords(20, 5) As String
+            Dim backNames(5) As String
+            Dim backShow(5) As Boolean
+            Assert.True(mSettingFileReadAndWrite.ReadRegWordByCSV(path, backWords, backNames, backShow))
+            Assert.Equal(names, backNames)
+            Assert.Equal(show, backShow)
+            Assert.Equal("基礎工事", backWords(1, 0))
+            Assert.Equal("配筋" & vbCrLf & "検査", backWords(2, 1))
+            Assert.Equal("最後", backWords(20, 5))
+            Assert.Equal(String.Empty, backWords(3, 3))
+        End Sub
+
+        <Fact>
+        Public Sub LayoutFileWrittenAndReadGivesTheSameLayout()
+            Dim folder = TestSupport.NewFolder("layout")
+            Dim src = Path.Combine(folder, "RayoutSettings.ini")
+            File.WriteAllText(src, My.Resources.RayoutSettings, cAlbum1.GetPhotomasEncoding(src, cAlbum1.EnumFileReadOrSave.MM_FileSave))
+            Assert.True(mSettingFileReadAndWrite.StreamReadLayoutSettingFile(src, True, False))
+            cPublicVar.tmStyle(0, 2, 0).tmTatenum = 4
+            cPublicVar.tmStyle(1, 3, 2).tmMamezuFont.tmAlignH = 1
+            cPublicVar.tmStyle(2, 1, 5).tmTitleFont.tmAlignV = 2
+            cPublicVar.Lmargin(3) = 12.5!
+            Dim first = Path.Combine(folder, "first.ini")
+            Assert.True(mSettingFileReadAndWrite.StreamWriteLayoutSettingFile(first, "テスト", True, 0, 1, 3, 2, 1))
+            cPublicVar.tmStyle(0, 2, 0).tmTatenum = 1
+            cPublicVar.tmStyle(1, 3, 2).tmMamezuFont.tmAlignH = 0
+            cPublicVar.tmStyle(2, 1, 5).tmTitleFont.tmAlignV = 0
+            cPublicVar.Lmargin(3) = 0
+            Assert.True(mSettingFileReadAndWrite.StreamReadLayoutSettingFile(first, True, False))
+            Assert.Equal(4, cPublicVar.tmStyle(0, 2, 0).tmTatenum)
+            Assert.Equal(1, CInt(cPublicVar.tmStyle(1, 3, 2).tmMamezuFont.tmAlignH))
+            Assert.Equal(2, CInt(cPublicVar.tmStyle(2, 1, 5).tmTitleFont.tmAlignV))
+            Assert.Equal(12.5!, cPublicVar.Lmargin(3))
+            Assert.Equal(3, cPublicVar.m_FlagSelectedPaper)
+            Assert.Equal(2, cPublicVar.m_SelectedPicSheetNum)
+            ' everything the reader took in is written again line for line
+            Dim second = Path.Combine(folder, "second.ini")
+            Assert.True(mSettingFileReadAndWrite.StreamWriteLayoutSettingFile(second, "テスト", True, 0, 1, 3, 2, 1))
+            Assert.Equal(File.ReadAllLines(first), File.ReadAllLines(second))
+        End Sub
+
+    End Class
+    ''' <summary>
+    ''' What the album tests share: the main window with an empty album, answers to the album's own
+    ''' dialogs, pictures added the way the program's import does, group tabs chosen as by a click.
+    ''' </summary>
+    Friend Module AlbumTest
+
+        ''' <summary>Answers by form type name; a modal dialog without an answer is closed and noted.</summary>
+        Public ReadOnly Responders As New Dictionary(Of String, Action(Of Form))
+        Public ReadOnly Dialogs As New List(Of String)
+
+        Public Function Start() As Thumbnail
+            Dim main = TestSupport.StartMainWindow()
+            Responders.Clear()
+            Dialogs.Clear()
+            TestSupport.Answered.Clear()
+            TestSupport.Answer = AddressOf AnswerAlbumDialog
+            NewAlbum(main)
+            SelectGroup(main, 0)
+            Return main
+        End Function
+
+        ' The answer runs after the timer's tick (BeginInvoke), because Mono fires no tick while one
+        ' runs, so a message box that the answer opens would stay open. A form whose answer is running
+        ' (or was posted less than a second ago; a post to a form closed meanwhile is lost) is left alone.
+        Private ReadOnly answering As New HashSet(Of Form)
+        Private ReadOnly posted As New Dictionary(Of Form, Date)
+
+        Private Function AnswerAlbumDialog(ByVal f As Form) As Boolean
+            Dim name = f.GetType().Name
+            If name = "MessageBoxForm" Then Return False
+            If answering.Contains(f) OrElse (posted.ContainsKey(f) AndAlso posted(f) > Date.Now.AddSeconds(-1)) Then Return True
+            Dim answer As Action(Of Form) = Nothing
+            If Responders.ContainsKey(name) Then
+                answer = Responders(name)
+            Else
+                Select Case name
+                    Case "frmPicReg" : answer = Sub(x) CType(x, frmPicReg).btnOK.PerformClick()
+                    Case "frmMakeNewSingleFile" : answer = Sub(x) CType(x, frmMakeNewSingleFile).btnOK.PerformClick()
+                    Case "frmMakeNewMultiFile"
+                        answer = Sub(x)
+                                     CType(x, frmMakeNewMultiFile).OptAllGroup.Checked = True
+                                     CType(x, frmMakeNewMultiFile).btnOK.PerformClick()
+                                 End Sub
+                End Select
+            End If
+            If answer IsNot Nothing Then
+                posted(f) = Date.Now
+                f.BeginInvoke(New MethodInvoker(Sub()
+                                                    posted.Remove(f)
+                                                    answering.Add(f)
+                                                    Try
+                                                        answer(f)
+                                                    Finally
+                                                        answering.Remove(f)
+                                                    End Try
+                                                End Sub))
+                Return True
+            End If
+            If Not f.Modal Then Return False
+            Dialogs.Add(name & ": " & f.Text)
+            f.Close()
+            Return True
+        End Function
+
+        ''' <summary>Calls a handler of the main window as its button or menu would.</summary>
+        Public Sub Click(ByVal main As Form, ByVal handler As String)
+            WaitIdle()
+            TestSupport.Ui(Sub() main.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {main, EventArgs.Empty}))
+            WaitIdle()
+        End Sub
+
+        ''' <summary>Waits until the album has finished drawing.</summary>
+        Public Sub WaitIdle()
+            Dim until = Date.Now.AddSeconds(20)
+            Do
+                TestSupport.Pump(50)
+            Loop While TestSupport.Ui(Function() cAlbumLayout.m_FlagDraw OrElse cPublicVar.m_FlagAlbumSaveOrOpenBusy) AndAlso Date.Now < until
+        End Sub
+
+        ''' <summary>新規作成: every group emptied.</summary>
+        Public Sub NewAlbum(ByVal main As Thumbnail)
+            Click(main, "新規作成_Click")
+        End Sub
+
+        ''' <summary>Pictures drawn in a new folder, added at the album's end as the import menu does.</summary>
+        Public Function AddPictures(ByVal main As Thumbnail, ByVal ParamArray names() As String) As String()
+            Dim folder = TestSupport.NewFolder("pics")
+            Dim files = names.Select(Function(n, i) TestSupport.MakePicture(IO.Path.Combine(folder, n), 160 + 16 * i, 120, Color.FromArgb(30 * i Mod 255, 120, 200))).ToArray()
+            AddFiles(main, files)
+            Return files
+        End Function
+
+        Public Sub AddFiles(ByVal main As Thumbnail, ByVal files() As String)
+            WaitIdle()
+            TestSupport.Ui(Sub()
+                               cAlbum1.ReplaceWithOtherAppPicFile(files)
+                               cAlbum1.AddAtEnd(main)
+                               cAlbum1.RestoreThumbNailPicFile()
+                           End Sub)
+            WaitIdle()
+        End Sub
+
+        ''' <summary>Chooses a group tab as a click on it does.</summary>
+        Public Sub SelectGroup(ByVal main As Thumbnail, ByVal index As Integer)
+            WaitIdle()
+            TestSupport.Ui(Sub()
+                               GetType(Thumbnail).GetField("FlagTabControl2Changed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(main, True)
+                               main.TabControl2.SelectedIndex = index
+                           End Sub)
+            WaitIdle()
+        End Sub
+
+        ''' <summary>The shown group's picture names (1-based album array, empty slots left out).</summary>
+        Public Function Pictures() As String()
+            Return TestSupport.Ui(Function() cPublicVar.PicArray.Skip(1).Take(cPublicVar.LastPicNum).ToArray())
+        End Function
+
+        ''' <summary>A folder for an album named name, and its album file, as frmAlbumSave makes them.</summary>
+        Public Function AlbumPaths(ByVal name As String, ByRef folder As String) As String
+            folder = IO.Path.Combine(TestSupport.NewFolder("album"), name) & cPublicVar.m_strPathSeparatorChar
+            IO.Directory.CreateDirectory(folder)
+            Return folder & name & mFileOpenNew.GetAlbumExt()
+        End Function
+
+        Public Function Save(ByVal path As String, ByVal folder As String) As Integer
+            WaitIdle()
+            Dim r = TestSupport.Ui(Function() mFileSave.FileSave(path, folder, False, False))
+            WaitIdle()
+            Return r
+        End Function
+
+        Public Function Open(ByVal path As String, ByVal folder As String) As Integer
+            WaitIdle()
+            Dim r = TestSupport.Ui(Function() mFileOpenNew.AlbumFileOpen(path, folder))
+            WaitIdle()
+            Return r
+        End Function
+
+    End Module
+
+    ''' <summary>
+    ''' The album test classes: after each test the album's answers are taken away again, so that
+    ''' they close no dialog of the tests that follow.
+    ''' </summary>
+    Public MustInherit Class AlbumTestClass
+        Implements IDisposable
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            TestSupport.Answer = Nothing
+            AlbumTest.Responders.Clear()
+        End Sub
+
+    End Class
+
+    ''' <summary>An album of two groups written by FileSave and read by AlbumFileOpen (J28, J30).</summary>
+    Public Class AlbumSaveOpenTests
+        Inherits AlbumTestClass
+
+        Private Shared Function GroupState() As String()
+            Return TestSupport.Ui(Function()
+                                      Dim n = cPublicVar.LastPicNum
+                                      Dim r As New List(Of String) From {cAlbumMultiShow.GetAlbumGroupName(cAlbumMultiShow.m_AlbumTabIndex), "last=" & n, "pages=" & cPublicVar.m_TotalpageNum}
+                                      For k = 1 To n
+                                          r.Add(cPublicVar.PicArray(k) & "|" & cPublicVar.TitleArray(k) & "|" & cPublicVar.CommentArray(k) & "|" & cAlbumObjectArray.RectArray(0, k))
+                                      Next
+                                      For k = 1 To cPublicVar.m_TotalpageNum
+                                          r.Add("page " & k & "|" & cPublicVar.HeaderArray(k) & "|" & cPublicVar.FooterArray(k))
+                                      Next
+                                      For Each key As String In cAlbumObjectDraw.m_colRect(0).Keys
+                                          Dim o As cRect = cAlbumObjectDraw.m_colRect(0)(key)
+                                          r.Add("rect " & key & "|" & o.PX1 & "," & o.PY1 & "," & o.PX2 & "," & o.PY2 & "|" & o.LineColorIndex & "|" & o.strText)
+                                      Next
+                                      Return r.ToArray()
+                                  End Function)
+        End Function
+
+        <Fact>
+        Public Sub TwoGroupsWithPicturesTextsAndObjectsComeBackEqual()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg", "a3.jpg")
+            TestSupport.Ui(Sub()
+                               cPublicVar.TitleArray(1) = "基礎配筋"
+                               cPublicVar.CommentArray(2) = "かぶり厚さ確認" & vbCrLf & "二行目"
+                               cPublicVar.HeaderArray(1) = "工事写真帳"
+                               cAlbumObjectDraw.m_colRect(0).Add("1", New cRect With {.PX1 = 10, .PY1 = 20, .PX2 = 110, .PY2 = 80, .LineColorIndex = 3, .strText = "枠"})
+                               cAlbumObjectArray.RectArray(0, 1) = 1
+                           End Sub)
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.Responders("frmMessage") = Sub(f)
+                                                      CType(f, frmMessage).FolderNameText.Text = "二階"
+                                                      CType(f, frmMessage).btnOK.PerformClick()
+                                                  End Sub
+            AlbumTest.Click(main, "mnuGroupReName_Click")
+            AlbumTest.AddPictures(main, "b1.jpg", "b2.jpg")
+            TestSupport.Ui(Sub() cPublicVar.TitleArray(2) = "二階の柱")
+            Dim group1 = GroupState()
+            AlbumTest.SelectGroup(main, 0)
+            Dim group0 = GroupState()
+            Assert.Equal("二階", group1(0))
+            Assert.Equal(3 + 3 + 2 + 1, group0.Length) ' name, last, pages, 3 pictures, 2 pages, 1 rect
+
+            Dim folder As String = Nothing
+            Dim path = AlbumTest.AlbumPaths("現場A", folder)
+            Assert.Equal(1, AlbumTest.Save(path, folder))
+            AlbumTest.NewAlbum(main)
+            Assert.Empty(AlbumTest.Pictures())
+            Assert.Equal(1, AlbumTest.Open(path, folder))
+            Assert.Equal(group0, GroupState())
+            AlbumTest.SelectGroup(main, 1)
+            Assert.Equal(group1, GroupState())
+            Assert.True(IO.File.Exists(folder & "02二階" & cPublicVar.m_strPathSeparatorChar & AlbumTest.Pictures()(1)))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+    End Class
+
+    ''' <summary>Option.ini and RecentFolder.ini: written when the main window closes, read as the start reads them.</summary>
+    Public Class OptionFileTests
+        Inherits AlbumTestClass
+
+        Private Shared Sub CallPrivate(ByVal t As Type, ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object)
+            t.GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance).Invoke(target, args)
+        End Sub
+
+        Private Shared Sub CloseWritesSettings(ByVal main As Thumbnail)
+            TestSupport.Ui(Sub()
+                               CallPrivate(GetType(Thumbnail), main, "Form1_FormClosing", main, New FormClosingEventArgs(CloseReason.UserClosing, False))
+                               main.Visible = True
+                           End Sub)
+        End Sub
+
+        <Fact>
+        Public Sub OptionAndRecentFolderFilesComeBackAsWritten()
+            Dim main = AlbumTest.Start()
+            Dim settings = cDrawPicture.GetSettingFileFolderPath() & cPublicVar.m_strPathSeparatorChar
+            Dim recentAlbum = TestSupport.NewFolder("recent") & "/現場.alm"
+            TestSupport.Ui(Sub()
+                               cPublicVar.m_FlagGIF = False
+                               cPublicVar.m_FlagFileNameWithExtention = True
+                               ' a placement the reader keeps (it takes "none yet", -1, as maximized)
+                               cPublicVar.m_frmAlbumThumbNailWindowState = FormWindowState.Normal
+                               cPictureShow.strRecentFolderPath(0) = "/写真/一月/"
+                               cPictureShow.strRecentAlbumFolderPath(0, 0) = recentAlbum
+                               cPictureShow.strRecentAlbumFolderPath(0, 1) = "現場"
+                           End Sub)
+            CloseWritesSettings(main)
+            Dim optionLines = IO.File.ReadAllLines(settings & "Option.ini")
+            Dim recentLines = IO.File.ReadAllLines(settings & "RecentFolder.ini")
+            Assert.Equal(mFileSave.NewVersion, optionLines(0))
+
+            TestSupport.Ui(Sub()
+                               cPublicVar.m_FlagGIF = True
+                               cPublicVar.m_FlagFileNameWithExtention = False
+                               cPictureShow.strRecentFolderPath(0) = String.Empty
+                               cPictureShow.strRecentAlbumFolderPath(0, 0) = String.Empty
+                               cPictureShow.strRecentAlbumFolderPath(0, 1) = String.Empty
+                               ' as the start reads them
+                               Dim lines = IO.File.ReadAllLines(settings & "Option.ini", cAlbum1.GetPhotomasEncoding(settings & "Option.ini", cAlbum1.EnumFileReadOrSave.MM_FileRead))
+                               CallPrivate(GetType(cDrawPicture), Nothing, "OptionFileReadVersionSeventh", New Object() {lines})
+                               lines = IO.File.ReadAllLines(settings & "RecentFolder.ini", cAlbum1.GetPhotomasEncoding(settings & "RecentFolder.ini", cAlbum1.EnumFileReadOrSave.MM_FileRead))
+                               cDrawPicture.m_strData = lines
+                               CallPrivate(GetType(cDrawPicture), Nothing, "SetRecentFolderPath", New Object() {lines})
+                           End Sub)
+            Assert.False(cPublicVar.m_FlagGIF)
+            Assert.True(cPublicVar.m_FlagFileNameWithExtention)
+            Assert.Equal("/写真/一月/", cPictureShow.strRecentFolderPath(0))
+            Assert.Equal(recentAlbum, cPictureShow.strRecentAlbumFolderPath(0, 0))
+            Assert.Equal("現場", cPictureShow.strRecentAlbumFolderPath(0, 1))
+            ' everything read is written again line for line
+            CloseWritesSettings(main)
+            Assert.Equal(optionLines, IO.File.ReadAllLines(settings & "Option.ini"))
+            Assert.Equal(recentLines, IO.File.ReadAllLines(settings & "RecentFolder.ini"))
+        End Sub
+
+    End Class
+
+    ''' <summary>新規作成, save as / overwrite save, templates, and the open's refusals (J27, J30, J31, J28).</summary>
+    Public Class AlbumFileCommandTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub NewAlbumEmptiesTheShownGroupOrEveryGroup()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "b1.jpg")
+            ' another group holds pictures: the choice is asked; only the shown group
+            AlbumTest.Responders("frmMakeNewMultiFile") = Sub(f)
+                                                               CType(f, frmMakeNewMultiFile).OptSelectGroup.Checked = True
+                                                               CType(f, frmMakeNewMultiFile).btnOK.PerformClick()
+                                                           End Sub
+            AlbumTest.NewAlbum(main)
+            Assert.Empty(AlbumTest.Pictures())
+            Assert.True(cAlbumMultiShow.IsAlbumGroupBlank(1))
+            Assert.False(cAlbumMultiShow.IsAlbumGroupBlank(0))
+            ' every group
+            AlbumTest.Responders.Remove("frmMakeNewMultiFile")
+            AlbumTest.NewAlbum(main)
+            Assert.True(Enumerable.Range(0, cAlbumMultiShow.m_AlbumTabNum).All(Function(i) cAlbumMultiShow.IsAlbumGroupBlank(i)))
+        End Sub
+
+        <Fact>
+        Public Sub SaveAsDialogThenOverwriteSaveKeepsTheEdits()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            Dim parent = TestSupport.NewFolder("saveas")
+            AlbumTest.Responders("frmAlbumSave") = Sub(f)
+                                                       CType(f, frmAlbumSave).txtFolderPath.Text = parent
+                                                       CType(f, frmAlbumSave).txtAlbumName.Text = "橋梁"
+                                                       CType(f, frmAlbumSave).btnOK.PerformClick()
+                                                   End Sub
+            TestSupport.Ui(Sub() main.DoSave())
+            AlbumTest.WaitIdle()
+            Dim folder = IO.Path.Combine(parent, "橋梁") & cPublicVar.m_strPathSeparatorChar
+            Dim path = folder & "橋梁.alm"
+            Assert.True(IO.File.Exists(path))
+            Assert.Equal(path, mFileSave.m_AlbumPath)
+            Assert.Equal(path, cPictureShow.strRecentAlbumFolderPath(0, 0))
+
+            ' overwrite: the open album is written in place of the old folder
+            TestSupport.Ui(Sub() cPublicVar.TitleArray(2) = "上書き後")
+            TestSupport.Ui(Sub() main.SaveAs(False))
+            AlbumTest.WaitIdle()
+            Assert.Equal({"橋梁"}, IO.Directory.GetDirectories(parent).Select(Function(d) IO.Path.GetFileName(d)).ToArray())
+            Assert.Equal(2, IO.Directory.GetFiles(folder, "*.jpg").Length)
+            AlbumTest.NewAlbum(main)
+            Assert.Equal(1, AlbumTest.Open(path, folder))
+            Assert.Equal("上書き後", cPublicVar.TitleArray(2))
+            Assert.Equal(2, AlbumTest.Pictures().Length)
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub TemplateKeepsTheTextsWithoutPictures()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            TestSupport.Ui(Sub() cPublicVar.TitleArray(1) = "着工前")
+            Dim parent = TestSupport.NewFolder("template")
+            Try
+                TestSupport.Ui(Sub() main.OptAlbumTemplate.Checked = True)
+                Assert.Equal(cPublicVar.EnumAlbumDataKind.MM_AlbumTemplate, cPublicVar.m_AlbumDataKind)
+                AlbumTest.Responders("frmAlbumSave") = Sub(f)
+                                                           CType(f, frmAlbumSave).txtFolderPath.Text = parent
+                                                           CType(f, frmAlbumSave).txtAlbumName.Text = "定型"
+                                                           CType(f, frmAlbumSave).btnOK.PerformClick()
+                                                       End Sub
+                TestSupport.Ui(Sub() main.DoSave())
+                AlbumTest.WaitIdle()
+                Dim folder = IO.Path.Combine(parent, "定型") & cPublicVar.m_strPathSeparatorChar
+                Assert.True(IO.File.Exists(folder & "定型.almt"))
+                Assert.Empty(IO.Directory.GetFiles(folder, "*.jpg", IO.SearchOption.AllDirectories))
+                Assert.Contains(TestSupport.Answered, Function(a) a.Contains("アルバムテンプレートとして保存します"))
+                ' the album itself keeps its pictures
+                Assert.Equal(2, AlbumTest.Pictures().Length)
+                AlbumTest.NewAlbum(main)
+                Assert.Equal(1, AlbumTest.Open(folder & "定型.almt", folder))
+                Assert.Empty(AlbumTest.Pictures())
+                Assert.Equal("着工前", cPublicVar.TitleArray(1))
+            Finally
+                TestSupport.Ui(Sub() main.OptAlbumData.Checked = True)
+            End Try
+            Assert.Equal(cPublicVar.EnumAlbumDataKind.MM_AlbumData, cPublicVar.m_AlbumDataKind)
+        End Sub
+
+        <Fact>
+        Public Sub OpenRefusesAWrongSignatureAndAWrongExtension()
+            Dim main = AlbumTest.Start()
+            Dim folder = TestSupport.NewFolder("bad") & cPublicVar.m_strPathSeparatorChar
+            IO.File.WriteAllLines(folder & "bad.alm", {"別のファイル", "ProVer3.06.35"})
+            Assert.Equal(2, AlbumTest.Open(folder & "bad.alm", folder))
+            Assert.Contains(AlbumTest.Dialogs, Function(d) d.StartsWith("frmErrorDialog"))
+            IO.File.WriteAllLines(folder & "bad.txt", {"デジカメアルバム台帳"})
+            Assert.Equal(2, AlbumTest.Open(folder & "bad.txt", folder))
+            Assert.Contains(TestSupport.Answered, Function(a) a.Contains("ファイルタイプが違います"))
+            Assert.False(mFileOpenNew.m_FlagReadAlbumDataBusy)
+        End Sub
+
+    End Class
+
+    ''' <summary>Pages, undo/redo and the picture sort on the album arrays (J47, J60, J51).</summary>
+    Public Class AlbumEditTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub PageInsertMovesPicturesBackAndDeleteBringsThemForward()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            Dim pages = TestSupport.Ui(Function() cPublicVar.m_TotalpageNum)
+            Dim names = AlbumTest.Pictures()
+            AlbumTest.Click(main, "btnPageAdd_Click")
+            Assert.Equal(pages + 1, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+            TestSupport.Ui(Sub() cAlbum1.PageInsertForward(1))
+            AlbumTest.WaitIdle()
+            Assert.Equal(pages + 2, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+            ' the first page is empty now, its pictures begin the second page
+            Dim moved = AlbumTest.Pictures()
+            Assert.True(String.IsNullOrEmpty(moved(0)))
+            Assert.Equal(names, moved.Where(Function(x) Not String.IsNullOrEmpty(x)).ToArray())
+            TestSupport.Ui(Sub() cAlbum1.PageDelete(1, True, True, True))
+            AlbumTest.WaitIdle()
+            Assert.Equal(pages + 1, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+            Assert.Equal(names, AlbumTest.Pictures())
+        End Sub
+
+        <Fact>
+        Public Sub UndoTakesBackAnAddedPageAndRedoDoesItAgain()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            Dim pages = TestSupport.Ui(Function() cPublicVar.m_TotalpageNum)
+            AlbumTest.Click(main, "btnPageAdd_Click")
+            Assert.Equal(pages + 1, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.Equal(pages, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+            AlbumTest.Click(main, "リドゥToolStripButton_Click")
+            Assert.Equal(pages + 1, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+        End Sub
+
+        <Fact>
+        Public Sub SortByNameDescendingOrdersByTheNameAfterTheNumber()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "b.jpg", "c.jpg", "a.jpg")
+            Dim before = AlbumTest.Pictures()
+            AlbumTest.Responders("frmAlbumPictureSort") = Sub(f)
+                                                              Dim d = CType(f, frmAlbumPictureSort)
+                                                              d.OptPicName.Checked = True
+                                                              d.OptDescending.Checked = True
+                                                              d.OptDictionary.Checked = True
+                                                              d.btnOK.PerformClick()
+                                                          End Sub
+            AlbumTest.Click(main, "btnPictureSort_Click")
+            Dim after = AlbumTest.Pictures()
+            ' the album names are numbered (00001b.jpg …): the sort goes by the name after the number
+            Assert.Equal(before.OrderByDescending(Function(x) x.Substring(5)).ToArray(), after)
+            Assert.Empty(AlbumTest.Dialogs)
+            Assert.Empty(TestSupport.Answered)
+        End Sub
+    End Class
+
+End Namespace

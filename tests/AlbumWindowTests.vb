@@ -1,0 +1,462 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.IO
+Imports System.Threading
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>
+    ''' What the album-window tests share. The program opens its dialogs with ShowDialog, so a test
+    ''' posts the opening click (Post) and then works the dialogs from the test thread while they run
+    ''' (WaitForm, Ui), as a user would.
+    ''' </summary>
+    Public MustInherit Class AlbumWindowTest
+        Implements IDisposable
+
+        ''' <summary>These tests work the dialogs themselves: no answerer left by another test closes them.</summary>
+        Protected Sub New()
+            TestSupport.Answer = Nothing
+        End Sub
+
+        ''' <summary>A failed test leaves no window of its own open: every shown form but the main window is closed, dialogs first.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+            For i = 1 To 5
+                Dim left = Ui(Function() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.GetType() IsNot GetType(Form) AndAlso TypeOf f IsNot Thumbnail).ToList())
+                If left.Count = 0 Then Exit For
+                Ui(Sub() left.Last().Close())
+                TestSupport.Pump(100)
+            Next
+        End Sub
+
+        ''' <summary>Runs the action on the UI thread later, without waiting; the returned check tells when it has ended (and rethrows its error).</summary>
+        Protected Shared Function Post(ByVal owner As Control, ByVal action As Action) As Func(Of Boolean)
+            Dim done As Boolean = False
+            Dim err As Exception = Nothing
+            Ui(Sub() owner.BeginInvoke(New MethodInvoker(Sub()
+                                                             Try
+                                                                 action()
+                                                             Catch ex As Exception
+                                                                 err = ex
+                                                                 PostErrors.Add(ex)
+                                                             End Try
+                                                             done = True
+                                                         End Sub)))
+            Return Function()
+                       If err IsNot Nothing Then Throw New Exception(err.Message, err)
+                       Return done
+                   End Function
+        End Function
+
+        ''' <summary>Errors of posted actions, which a wait reports at once.</summary>
+        Protected Shared ReadOnly PostErrors As New List(Of Exception)
+
+        Protected Shared Sub WaitUntil(ByVal condition As Func(Of Boolean), Optional ByVal what As String = "", Optional ByVal seconds As Integer = 30)
+            Dim until = Date.Now.AddSeconds(seconds)
+            Do Until condition()
+                If PostErrors.Count > 0 Then
+                    Dim ex = PostErrors(0)
+                    PostErrors.Clear()
+                    Throw New Exception("while waiting for " & what & ": " & ex.ToString, ex)
+                End If
+                If Date.Now > until Then Throw New TimeoutException("waiting for " & what & " | draw=" & cAlbumLayout.m_FlagDraw & " busy=" & cPublicVar.m_FlagAlbumSaveOrOpenBusy & " forms=" & Ui(Function() String.Join(",", Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible).Select(Function(f) f.GetType().Name))) & " | " & String.Join(" | ", TestSupport.Answered))
+                Thread.Sleep(100)
+            Loop
+        End Sub
+
+        ''' <summary>Waits until a form of that class is shown and returns it.</summary>
+        Protected Shared Function WaitForm(ByVal typeName As String) As Form
+            Dim f As Form = Nothing
+            WaitUntil(Function()
+                          f = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().Name = typeName AndAlso x.Visible))
+                          Return f IsNot Nothing
+                      End Function, typeName)
+            ' A form is visible while its Load and Shown still run (their Application.DoEvents let
+            ' the test's calls in): wait until the UI thread is out of them.
+            WaitUntil(Function() Ui(Function() Not New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "OnLoad" OrElse fr.GetMethod().Name = "OnShown")), typeName & " shown")
+            Return f
+        End Function
+
+        Protected Shared Function IsShown(ByVal typeName As String) As Boolean
+            Return Ui(Function() Application.OpenForms.Cast(Of Form)().Any(Function(x) x.GetType().Name = typeName AndAlso x.Visible))
+        End Function
+
+        ''' <summary>Waits for the program's open/save file dialog and answers it with the path.</summary>
+        Protected Shared Sub AnswerFileDialog(ByVal path As String)
+            Dim dlg As Form = Nothing
+            WaitUntil(Function()
+                          dlg = Ui(Function() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(x) x.GetType().FullName.EndsWith("DialogForm") AndAlso x.Visible))
+                          Return dlg IsNot Nothing
+                      End Function, "file dialog")
+            Ui(Sub()
+                   dlg.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                   CType(dlg.AcceptButton, Button).PerformClick()
+               End Sub)
+        End Sub
+
+        ''' <summary>Raises a left mouse press on the control through its own event path.</summary>
+        Protected Shared Sub MouseDownOn(ByVal c As Control)
+            GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+        End Sub
+
+        ''' <summary>The word boxes that frmRegWord builds at run time on a group's tab page, in row order.</summary>
+        Protected Shared Function WordBoxes(ByVal page As TabPage) As List(Of TextBox)
+            Return page.Controls.OfType(Of TextBox)().Where(Function(t) TypeOf t.Tag Is Integer).OrderBy(Function(t) CInt(t.Tag)).ToList()
+        End Function
+
+        ''' <summary>
+        ''' The main window, once it has laid out its album pane for its mode (the buttons can be
+        ''' pressed) and finished drawing (its commands do nothing while it draws).
+        ''' </summary>
+        Protected Shared Function MainWindow() As Thumbnail
+            Dim m = TestSupport.StartMainWindow()
+            WaitIdle(m)
+            Return m
+        End Function
+
+        Protected Shared Sub WaitIdle(ByVal m As Thumbnail)
+            WaitUntil(Function() Ui(Function() m.表紙設定.CanSelect AndAlso Not cAlbumLayout.m_FlagDraw AndAlso Not cAlbumLayout.m_FlagPrePrint AndAlso Not cPublicVar.m_FlagAlbumSaveOrOpenBusy), "main window idle")
+        End Sub
+
+        ''' <summary>The main window with an album of at least n pages (pages are added as the album pane's 追加 button does).</summary>
+        Protected Shared Function MainWithPages(ByVal n As Integer) As Thumbnail
+            Dim main = MainWindow()
+            WaitUntil(Function()
+                          If cPublicVar.m_TotalpageNum >= n Then Return True
+                          Ui(Sub() main.btnPageAdd.PerformClick())
+                          Return False
+                      End Function, n & " pages")
+            WaitIdle(main)
+            Return main
+        End Function
+
+    End Class
+
+    ''' <summary>J36: the registered-word dialog saves its words to a CSV file and reads them back.</summary>
+    Public Class RegisteredWordTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub WordsSavedToCsvComeBackAndReachTheAlbumOnOK()
+            Dim main = MainWindow()
+            Dim csv = Path.Combine(TestSupport.NewFolder("regword"), "words.csv")
+            Dim list As Form = Nothing, dlg As frmRegWord = Nothing
+            Ui(Sub()
+                   list = My.MyProject.Forms.frmRegWordList
+                   list.Show(main)
+                   dlg = My.MyProject.Forms.frmRegWord
+               End Sub)
+            ' 登録単語/編集 opens the word dialog over the list.
+            Dim closed = Post(main, Sub() My.MyProject.Forms.frmRegWordList.btnRegWordEdit.PerformClick())
+            WaitForm("frmRegWord")
+            Ui(Sub()
+                   WordBoxes(dlg.TabPage1)(0).Text = "基礎工事"
+                   WordBoxes(dlg.TabPage1)(2).Text = "配筋, 検査"
+                   dlg.txtGroupName0.Text = "現場A"
+               End Sub)
+            Dim saved = Post(main, Sub() dlg.btnSave.PerformClick())
+            AnswerFileDialog(csv)
+            WaitUntil(saved, "save")
+            Assert.True(File.Exists(csv))
+
+            Ui(Sub()
+                   WordBoxes(dlg.TabPage1)(0).Text = ""
+                   WordBoxes(dlg.TabPage1)(2).Text = ""
+                   dlg.txtGroupName0.Text = "x"
+               End Sub)
+            Dim read = Post(main, Sub() dlg.btnRead.PerformClick())
+            AnswerFileDialog(csv)
+            WaitUntil(read, "read")
+            Assert.Equal("基礎工事", Ui(Function() WordBoxes(dlg.TabPage1)(0).Text))
+            Assert.Equal("配筋, 検査", Ui(Function() WordBoxes(dlg.TabPage1)(2).Text))
+            Assert.Equal("現場A", Ui(Function() dlg.txtGroupName0.Text))
+
+            Ui(Sub() dlg.btnOK.PerformClick())
+            WaitUntil(closed, "word dialog closed")
+            Assert.Equal("基礎工事", cPublicVar.RegWordArray(1, 0))
+            Assert.Equal("現場A", cPublicVar.m_RegWordGroupName(0))
+            ' The list shows the words the dialog handed over.
+            Assert.Equal("基礎工事", Ui(Function() CStr(My.MyProject.Forms.frmRegWordList.FGrid.Item(0, 0).Value)))
+            Ui(Sub() list.Close())
+        End Sub
+
+    End Class
+
+    ''' <summary>J57: the cover dialog's item list is edited, registered as default in CoverFormatSetting.ini and read back.</summary>
+    Public Class CoverTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub EditedItemListIsRegisteredInTheSettingsFileAndRestored()
+            Dim main = MainWindow()
+            Dim settings = TestSupport.FreshSettings()
+            Dim cover As frmCover = Nothing
+            Dim closed = Post(main, Sub() main.表紙設定.PerformClick())
+            cover = CType(WaitForm("frmCover"), frmCover)
+
+            ' 項目リスト編集 → 追加/挿入 → 追加 a new item, then OK.
+            Dim edited = Post(main, Sub() cover.項目リスト編集.PerformClick())
+            Dim edit = CType(WaitForm("frmCoverItemEdit"), frmCoverItemEdit)
+            Post(main, Sub() edit.btnItemAddOrInsert.PerformClick())
+            Dim add = CType(WaitForm("frmCoverItemAddOrInsert"), frmCoverItemAddOrInsert)
+            Ui(Sub()
+                   add.txtItem.Text = "測量日"
+                   add.btnAdd.PerformClick()
+               End Sub)
+            Ui(Sub() edit.btnOK.PerformClick())
+            WaitUntil(edited, "item list edit")
+            Assert.Contains("測量日", Ui(Function() cover.emCoverItemCandidates))
+            ' The item combos offer the new item.
+            Assert.Contains("測量日", Ui(Function() cover.ComboItem0.Items.Cast(Of Object).Select(Function(o) o.ToString).ToList()))
+
+            Ui(Sub() cover.既定に登録.PerformClick())
+            Dim file = Path.Combine(settings, "CoverFormatSetting.ini")
+            Assert.True(IO.File.Exists(file))
+
+            ' Cancel leaves the album's cover items as they were; a new dialog does not have the item
+            ' until 既定に戻す reads the file back.
+            Ui(Sub() cover.btnCancel.PerformClick())
+            WaitUntil(closed, "cover closed")
+            closed = Post(main, Sub() main.表紙設定.PerformClick())
+            cover = CType(WaitForm("frmCover"), frmCover)
+            Assert.DoesNotContain("測量日", Ui(Function() cover.emCoverItemCandidates))
+            Ui(Sub() cover.既定に戻す.PerformClick())
+            Assert.Contains("測量日", Ui(Function() cover.emCoverItemCandidates))
+            Ui(Sub() cover.btnCancel.PerformClick())
+            WaitUntil(closed, "cover closed")
+        End Sub
+
+    End Class
+
+    ''' <summary>J52: a layout chosen in レイアウト設定 becomes the album's page layout.</summary>
+    Public Class LayoutSettingTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub ChosenStyleReachesThePageSettings()
+            Dim main = MainWithPages(2)
+            Dim before As Integer = cPublicVar.tmPageInfo(1).tmSelectedPicSheetNum
+            Dim target As Integer = If(before = 1, 2, 1)
+            Dim closed = Post(main, Sub() main.レイアウト設定.PerformClick())
+            Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            Ui(Sub()
+                   dlg.SSTab1.SelectedIndex = 0
+                   MouseDownOn(CType(CallByName(dlg, "PicSheet1" & target, CallType.Get), Control))
+                   dlg.btnAdapt.PerformClick()
+               End Sub)
+            WaitUntil(closed, "layout dialog closed")
+            Assert.Equal(target, cPublicVar.m_SelectedPicSheetNum)
+            For p = 0 To cPublicVar.m_TotalpageNum
+                Assert.Equal(target, cPublicVar.tmPageInfo(p).tmSelectedPicSheetNum)
+            Next
+        End Sub
+
+        ''' <summary>レイアウト編集 stores the edited style; キャンセル of the layout dialog puts the styles back.</summary>
+        <Fact>
+        Public Sub EditedStyleIsStoredAndCancelPutsItBack()
+            Dim main = MainWindow()
+            Dim closed = Post(main, Sub() main.レイアウト設定.PerformClick())
+            Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            Dim sheet = dlg.emSelectedPicSheetNum, paper = dlg.emFlagSelectedPaper
+            Dim before = cPublicVar.tmLayoutName(0, sheet, paper)
+            Dim edited = Post(main, Sub() dlg.レイアウト編集1.PerformClick())
+            Dim edit = CType(WaitForm("LayoutEdit"), LayoutEdit)
+            Ui(Sub()
+                   edit.TextLayoutName.Text = "試験用配置"
+                   edit.btnOK.PerformClick()
+               End Sub)
+            WaitUntil(edited, "layout edit closed")
+            Assert.Equal("試験用配置", cPublicVar.tmLayoutName(0, sheet, paper))
+            Ui(Sub() dlg.btnCancel.PerformClick())
+            WaitUntil(closed, "layout dialog closed")
+            Assert.Equal(before, cPublicVar.tmLayoutName(0, sheet, paper))
+        End Sub
+
+    End Class
+
+    ''' <summary>J54: the header text of the current page is copied to every page.</summary>
+    Public Class HeaderFooterTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub HeaderTextIsCopiedToAllPages()
+            Dim main = MainWithPages(3)
+            cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_TextHeader
+            cPublicVar.m_FlagHeaderSelectedIndex = 0
+            Dim closed = Post(main, Sub() main.mnuHeaderFooterEdit.PerformClick())
+            Dim dlg = CType(WaitForm("frmHeaderFooterEdit"), frmHeaderFooterEdit)
+            ' 「現頁のヘッダ情報を全頁に入力」 asks first; the message box is answered Yes.
+            Dim copied = Post(main, Sub()
+                                        dlg.ComboText.Text = "○○橋梁工事"
+                                        dlg.btnAllPictureForPresentText.PerformClick()
+                                    End Sub)
+            WaitUntil(copied, "copy to all pages")
+            Ui(Sub() dlg.btnOK.PerformClick())
+            WaitUntil(closed, "header dialog closed")
+            For p = 1 To cPublicVar.m_TotalpageNum
+                Assert.Equal("○○橋梁工事", cPublicVar.HeaderArray(p))
+            Next
+        End Sub
+
+    End Class
+
+    ''' <summary>J56: the picture-number format chosen in the dialog becomes the album's format.</summary>
+    Public Class PicNumFormatTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub ChosenFormatBecomesTheAlbumsFormatAndAUserFormatSplitsAtTheFirstHash()
+            Dim main = MainWindow()
+            Dim closed = Post(main, Sub() main.mnuPicInfoFormat.PerformClick())
+            Dim dlg = CType(WaitForm("frmPicInfoFormat"), frmPicInfoFormat)
+            Ui(Sub()
+                   dlg.OptPicNumFormat1.Checked = True
+                   dlg.btnOK.PerformClick()
+               End Sub)
+            WaitUntil(closed, "format dialog closed")
+            Assert.Equal("NO.", mPicNum.m_strPicNumFormatLeft)
+            Assert.Equal("", mPicNum.m_strPicNumFormatRight)
+            Assert.Equal("NO.", cPublicVar.tmStyle(cPublicVar.m_SelectedTabNum, cPublicVar.m_SelectedPicSheetNum, cPublicVar.m_FlagSelectedPaper).tmstrPicNumFormatLeft)
+
+            ' A user format needs text before its first '#': "#番" is refused and the dialog stays open.
+            closed = Post(main, Sub() main.mnuPicInfoFormat.PerformClick())
+            dlg = CType(WaitForm("frmPicInfoFormat"), frmPicInfoFormat)
+            Ui(Sub()
+                   dlg.OptPicNumFormat3.Checked = True
+                   dlg.ComboPicNumUserFormat.Text = "#番"
+                   dlg.btnOK.PerformClick()
+               End Sub)
+            Assert.True(IsShown("frmPicInfoFormat"))
+            Assert.Equal("NO.", mPicNum.m_strPicNumFormatLeft)
+            Ui(Sub()
+                   dlg.ComboPicNumUserFormat.Text = "No.#-A#"
+                   dlg.btnOK.PerformClick()
+               End Sub)
+            WaitUntil(closed, "format dialog closed")
+            Assert.Equal("No.", mPicNum.m_strPicNumFormatLeft)
+            Assert.Equal("-A#", mPicNum.m_strPicNumFormatRight)
+        End Sub
+
+    End Class
+
+    ''' <summary>J55: a logo image is registered for the header through ロゴマーク → 書式設定.</summary>
+    Public Class LogoTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub LogoIsRegisteredAndAppliedToTheHeader()
+            Dim main = MainWindow()
+            TestSupport.FreshSettings()
+            Dim logo = TestSupport.MakePicture(Path.Combine(TestSupport.NewFolder("logo"), "logo.png"), 120, 40, Drawing.Color.Navy)
+            Assert.False(cAlbum1.IsHeaderFooterLogoRegged(cPublicVar.EnumPHFTC.mm_TextHeader))
+
+            ' No logo registered yet: the notice offers 「ロゴを登録する」, which opens 書式設定 on the header.
+            Dim closed = Post(main, Sub() main.ロゴマークToolStripButton2.PerformClick())
+            Dim notice = WaitForm("frmLogoNotice")
+            Ui(Sub() CType(notice, frmLogoNotice).btnRegist.PerformClick())
+            Dim fmt = CType(WaitForm("frmFormat"), frmFormat)
+            Dim regged = Post(main, Sub() fmt.btnHeaderLogoReg.PerformClick())
+            AnswerFileDialog(logo)
+            Dim verify = CType(WaitForm("frmLogoVerify"), frmLogoVerify)
+            Ui(Sub()
+                   verify.CheckLogoApply.Checked = True
+                   verify.btnOK.PerformClick()
+               End Sub)
+            WaitUntil(regged, "logo registered")
+            Assert.Equal("登録状況： 登録済", Ui(Function() fmt.lblHeaderLogoRegged.Text))
+            Ui(Sub() fmt.btnOK.PerformClick())
+            WaitUntil(closed, "format dialog closed")
+
+            Assert.True(cAlbum1.IsHeaderFooterLogoRegged(cPublicVar.EnumPHFTC.mm_TextHeader))
+            Assert.NotEqual("", cPublicVar.m_HeaderFooterLogoInfo.HeaderLogoInfo.strFileName)
+            Dim info = cPublicVar.tmPageInfo(cPublicVar.m_PageNumL)
+            Assert.True(cPublicVar.tmStyle(info.tmLayoutStyle, info.tmSelectedPicSheetNum, info.tmFlagSelectedPaper).tmHeaderLogoinfo.FlagShow)
+        End Sub
+
+    End Class
+
+    ''' <summary>J37: the search result window steps through the album's matches with 次を検索.</summary>
+    Public Class SearchAndReplaceTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub NextSearchStepsToTheNextPageAndStopsAfterTheLast()
+            Dim main = MainWithPages(3)
+            For p = 1 To cPublicVar.m_TotalpageNum
+                cPublicVar.HeaderArray(p) = ""
+            Next
+            cPublicVar.HeaderArray(1) = "基礎工事"
+            cPublicVar.HeaderArray(3) = "基礎"
+            Ui(Sub() main.btnSearchAndReplace.PerformClick())
+            Dim search = CType(WaitForm("frmSearchAndReplace"), frmSearchAndReplace)
+            Ui(Sub()
+                   search.txtSearch.Text = "基礎"
+                   search.OptAllPage1.Checked = True
+               End Sub)
+            Dim closed = Post(main, Sub() search.btnSearch.PerformClick())
+            Dim result = CType(WaitForm("frmSearchAndreplaceResult"), frmSearchAndreplaceResult)
+            Assert.Contains("1ページ目", Ui(Function() result.lblResult.Text))
+            Ui(Sub() result.btnNextSearch.PerformClick())
+            Assert.Contains("3ページ目", Ui(Function() result.lblResult.Text))
+            ' The album pane shows the page found.
+            Assert.True(cPublicVar.m_PageNumL = 3 OrElse cPublicVar.m_PageNumL + 1 = 3)
+            Ui(Sub() result.btnNextSearch.PerformClick())
+            Assert.Contains("確認できません", Ui(Function() result.lblResult.Text))
+            Assert.False(Ui(Function() result.btnNextSearch.Enabled))
+            Ui(Sub() result.btnClose.PerformClick())
+            WaitUntil(closed, "result closed")
+            Ui(Sub() search.Close())
+        End Sub
+
+    End Class
+
+    ''' <summary>J61: the album overview window lists the pages and edits them.</summary>
+    Public Class AlbumOverviewWindowTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub OverviewOpensFromTheMainWindowAndAddsAPage()
+            Dim main = MainWithPages(2)
+            Ui(Sub() main.アルバム欄詳細表示ToolStripButton2.PerformClick())
+            Dim overview = CType(WaitForm("frmAlbumThumbnail"), frmAlbumThumbnail)
+            Dim pages = cPublicVar.m_TotalpageNum
+            Ui(Sub() overview.ページ追加ToolStripButton1.PerformClick())
+            Assert.Equal(pages + 1, cPublicVar.m_TotalpageNum)
+            Ui(Sub() overview.Close())
+        End Sub
+
+    End Class
+
+    ''' <summary>J62: the album pane moves into its own window and comes back.</summary>
+    Public Class SplitAlbumWindowTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub AlbumSplitsIntoItsOwnWindowWorksThereAndComesBack()
+            Dim main = MainWithPages(2)
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            Assert.Same(album, cAlbum1.m_AlbumForm)
+            Assert.Equal(cPublicVar.AlbumModeSelection.AlbumSplitMode, cPublicVar.m_FlagMode)
+            Assert.True(Ui(Function() album.PagePanel(0) IsNot Nothing AndAlso album.PagePanel(0).Visible))
+
+            ' A page added in the split window is a page of the album.
+            Dim pages = cPublicVar.m_TotalpageNum
+            Ui(Sub() album.btnPageAdd.PerformClick())
+            Assert.Equal(pages + 1, cPublicVar.m_TotalpageNum)
+            ' The album's commands there run the main window's handlers: ロゴ → 書式設定 opens the format dialog.
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Dim formatted = Post(album, Sub() album.mnuLogoFormat.PerformClick())
+            Dim fmt = CType(WaitForm("frmFormat"), frmFormat)
+            Ui(Sub() fmt.btnCancel.PerformClick())
+            WaitUntil(formatted, "format dialog closed")
+
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            Assert.Same(main, cAlbum1.m_AlbumForm)
+            Assert.Equal(pages + 1, cPublicVar.m_TotalpageNum)
+        End Sub
+
+    End Class
+
+End Namespace

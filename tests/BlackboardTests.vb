@@ -1,0 +1,138 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Threading.Tasks
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>The electronic blackboard's styles (frmBKStyle, J39), opened as the program does:
+    ''' CommentInfo → 電子黒板 (frmBKBoardSetting) → スタイル変更 (frmBKStyle).</summary>
+    Public Class BlackboardTests
+
+        ''' <summary>Answers the next file dialog with the given path (its file name box and its
+        ''' Save/Open button), the other answers left as they are.</summary>
+        Friend Shared Sub AnswerFileDialog(ByVal path As String)
+            Dim earlier = TestSupport.Answer
+            Dim done = False
+            TestSupport.Answer = Function(d)
+                                     If Not done AndAlso d.GetType().FullName.Contains("CommonDialog") Then
+                                         done = True
+                                         d.Controls.OfType(Of ComboBox)().First(Function(c) Not c.Text.Contains("*")).Text = path
+                                         d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                                         Return True
+                                     End If
+                                     Return earlier IsNot Nothing AndAlso earlier(d)
+                                 End Function
+        End Sub
+
+        ''' <summary>Presses a button that opens a modal dialog; returns once the dialog is shown
+        ''' (its ShowDialog goes on in the task returned).</summary>
+        Friend Shared Function ShowModal(ByVal press As Action, ByVal dialog As Func(Of Form)) As Task
+            Dim t = Task.Run(Sub() TestSupport.Ui(press))
+            Dim until = Date.Now.AddSeconds(20)
+            Do Until t.IsCompleted OrElse Date.Now > until OrElse TestSupport.Ui(Function() dialog().Visible)
+                Threading.Thread.Sleep(200)
+            Loop
+            Assert.False(t.IsCompleted, "the dialog did not stay open")
+            TestSupport.Pump(500)
+            Return t
+        End Function
+
+        <Fact>
+        Public Sub StyleSavedToAFileIsReadBack()
+            Dim file = IO.Path.Combine(TestSupport.NewFolder("bk"), "mine.sty")
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim album = TestSupport.Answer
+            AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
+                                                        End Sub
+            AlbumTest.Responders("frmBKStyle") = Sub(d)
+                                                 End Sub
+            Dim board As frmBKBoardSetting = Nothing, f As frmBKStyle = Nothing
+            Dim boardShown As Task = Nothing, styleShown As Task = Nothing
+            Try
+                boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
+                board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
+                styleShown = ShowModal(Sub() board.btnBKStyleChange.PerformClick(), Function() My.MyProject.Forms.frmBKStyle)
+                f = Ui(Function() My.MyProject.Forms.frmBKStyle)
+                ' style 3 chosen and renamed in the style editor
+                Ui(Sub() f.emBKBoardStyleIndex = 3)
+                PictureEditorTests.Press(Of frmBKStyleEdit)("OK", Sub(d) DirectCast(d, frmBKStyleEdit).txtStyleName.Text = "検査用")
+                Ui(Sub() f.btnStyleEdit.PerformClick())
+                TestSupport.Answer = album
+                Assert.Equal("検査用", Ui(Function() f.emBKBoardStyleInfo(3).tmStyleName))
+                AnswerFileDialog(file)
+                Ui(Sub() f.btnSave.PerformClick())
+                TestSupport.Answer = album
+                Assert.True(IO.File.Exists(file))
+                ' back to the default styles, then the file read
+                Ui(Sub() f.btnRegularStyle.PerformClick())
+                Assert.NotEqual("検査用", Ui(Function() f.emBKBoardStyleInfo(3).tmStyleName))
+                AnswerFileDialog(file)
+                Ui(Sub() f.btnRead.PerformClick())
+                TestSupport.Answer = album
+                Assert.Equal("検査用", Ui(Function() f.emBKBoardStyleInfo(3).tmStyleName))
+                Assert.Equal(3, Ui(Function() f.emBKBoardStyleIndex))
+            Finally
+                TestSupport.Answer = album
+                If styleShown IsNot Nothing Then
+                    Ui(Sub() f.btnCancel.PerformClick())
+                    Assert.True(styleShown.Wait(20000), "frmBKStyle did not close")
+                End If
+                If boardShown IsNot Nothing Then
+                    Ui(Sub() board.Close())
+                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
+                End If
+                AlbumTest.Responders.Remove("frmBKBoardSetting")
+                AlbumTest.Responders.Remove("frmBKStyle")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+        ' J39: a sketch (略図挿入/編集) drawn on a board whose style has a sketch area (style 3,
+        ' 略図（下）) becomes a member of the board on OK.
+        <Fact>
+        Public Sub SketchDrawnOnTheBoardBecomesItsMember()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
+                                                        End Sub
+            AlbumTest.Responders("frmBKBoardAutoShapeDraw") = Sub(d)
+                                                              End Sub
+            Dim style = Ui(Function() mBKBoard.m_BKBoardStyleIndex)
+            Ui(Sub() mBKBoard.m_BKBoardStyleIndex = 3)
+            Dim board As frmBKBoardSetting = Nothing, draw As frmBKBoardAutoShapeDraw = Nothing
+            Dim boardShown As Task = Nothing, drawShown As Task = Nothing
+            Try
+                boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
+                board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
+                drawShown = ShowModal(Sub() board.btnDraftDraw.PerformClick(), Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
+                draw = Ui(Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
+                Ui(Sub() draw.長方形ToolStripButton2.PerformClick())
+                PictureEditorTests.Mouse(draw.PicView, "MouseDown", 40, 30)
+                PictureEditorTests.Mouse(draw.PicView, "MouseMove", 70, 50)
+                PictureEditorTests.Mouse(draw.PicView, "MouseUp", 100, 70)
+                Ui(Sub() draw.btnOK.PerformClick())
+                Assert.True(drawShown.Wait(20000), "frmBKBoardAutoShapeDraw did not close")
+                drawShown = Nothing
+                Assert.Equal(1, Ui(Function() board.emBKBoardClipPicObject.m_cBKBoard.MemberNum))
+                Assert.Equal(mObjectCommon.EnumObjectSelect.mm_Rect, Ui(Function() board.emBKBoardClipPicObject.m_cBKBoard.MemberClass(0)))
+            Finally
+                If drawShown IsNot Nothing Then
+                    Ui(Sub() draw.btnCancel.PerformClick())
+                    drawShown.Wait(20000)
+                End If
+                If boardShown IsNot Nothing Then
+                    Ui(Sub() board.Close())
+                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
+                End If
+                Ui(Sub() mBKBoard.m_BKBoardStyleIndex = style)
+                AlbumTest.Responders.Remove("frmBKBoardSetting")
+                AlbumTest.Responders.Remove("frmBKBoardAutoShapeDraw")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,546 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Threading.Tasks
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>
+    ''' The photo detail editor CommentInfo as the main window opens it (コメント入力, modal): an album
+    ''' of two photos made by AlbumTest, the editor driven while its ShowDialog runs.
+    ''' </summary>
+    Friend Module CommentInfoTest
+
+        ''' <summary>A new album of two photos (red 160x120, blue 176x120, each with a black
+        ''' square at its top left), CommentInfo opened on the first by the main window's button.</summary>
+        Public Function OpenOnNewAlbum(ByRef main As Thumbnail, ByRef shown As Task, Optional ByVal files() As String = Nothing) As CommentInfo
+            main = AlbumTest.Start()
+            AlbumTest.Responders("CommentInfo") = Sub(f)
+                                                  End Sub
+            Dim dir = TestSupport.NewFolder("ci")
+            If files Is Nothing Then
+                files = {TestSupport.MakePicture(IO.Path.Combine(dir, "a.jpg"), 160, 120, Color.Red),
+                         TestSupport.MakePicture(IO.Path.Combine(dir, "b.jpg"), 176, 120, Color.Blue)}
+            End If
+            AlbumTest.AddFiles(main, files)
+            Return Open(main, shown)
+        End Function
+
+        ''' <summary>コメント入力 pressed; returns once the editor is shown (its ShowDialog goes on
+        ''' in <paramref name="shown"/>).</summary>
+        Public Function Open(ByVal main As Thumbnail, ByRef shown As Task) As CommentInfo
+            Dim m = main
+            ' the button does nothing while the album is being drawn (m_FlagDraw): pressed again then
+            For attempt = 1 To 3
+                AlbumTest.WaitIdle()
+                shown = Task.Run(Sub() TestSupport.Ui(Sub() m.コメント入力.PerformClick()))
+                Dim until = Date.Now.AddSeconds(30)
+                Do Until shown.IsCompleted OrElse Date.Now > until OrElse
+                    TestSupport.Ui(Function() My.MyProject.Forms.CommentInfo.Visible AndAlso CBool(Field(My.MyProject.Forms.CommentInfo, "FlagFormShown")))
+                    Threading.Thread.Sleep(200)
+                Loop
+                If Not shown.IsCompleted OrElse shown.IsFaulted Then Exit For
+            Next
+            Assert.False(shown.IsCompleted, "CommentInfo did not stay open: " & shown.Exception?.ToString & " " &
+                         String.Join(" | ", TestSupport.Answered) & " " & String.Join(" | ", AlbumTest.Dialogs))
+            TestSupport.Pump(300)
+            Return TestSupport.Ui(Function() My.MyProject.Forms.CommentInfo)
+        End Function
+
+        ''' <summary>閉じる (btnOK): the editor stores into the album and closes.</summary>
+        Public Sub Close(ByVal ci As CommentInfo, ByVal shown As Task)
+            If TestSupport.Ui(Function() ci.Visible) Then TestSupport.Ui(Sub() ci.btnOK.PerformClick())
+            Assert.True(shown.Wait(30000), "CommentInfo did not close")
+            AlbumTest.WaitIdle()
+        End Sub
+
+        ''' <summary>A responder (AlbumTest.Responders) that does act once per dialog, posted so that
+        ''' the dialog's ShowDialog goes on; the dialog seen again (the answer timer ticks while act
+        ''' runs) is left alone.</summary>
+        Public Function Once(ByVal act As Action(Of Form)) As Action(Of Form)
+            Dim done As New HashSet(Of Form)
+            Return Sub(f)
+                       If done.Add(f) Then f.BeginInvoke(New MethodInvoker(Sub() act(f)))
+                   End Sub
+        End Function
+
+        Public Function Field(ByVal o As Object, ByVal name As String) As Object
+            Return o.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(o)
+        End Function
+
+        ''' <summary>The photo as the editor shows it (PicView's image).</summary>
+        Public Function Shown(ByVal ci As CommentInfo) As Bitmap
+            Return TestSupport.Ui(Function() New Bitmap(ci.PicView.Image))
+        End Function
+
+        ''' <summary>The size of the album's copy of photo n.</summary>
+        Public Function AlbumPictureSize(ByVal n As Integer) As Size
+            Dim path = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(n))
+            Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(path)))
+                Return b.Size
+            End Using
+        End Function
+
+        ''' <summary>Answers the next file dialog with a path (its name box and its Open/Save button),
+        ''' the other answers left as they are.</summary>
+        Public Sub AnswerFileDialog(ByVal path As String)
+            Dim earlier = TestSupport.Answer
+            Dim done = False
+            TestSupport.Answer = Function(d)
+                                     If Not done AndAlso d.GetType().FullName.Contains("CommonDialog") Then
+                                         done = True
+                                         d.Controls.OfType(Of ComboBox)().First(Function(c) Not c.Text.Contains("*")).Text = path
+                                         d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
+                                         Return True
+                                     End If
+                                     Return earlier IsNot Nothing AndAlso earlier(d)
+                                 End Function
+        End Sub
+
+        ''' <summary>A JPEG of 160x120 whose EXIF holds only its shooting time (DateTimeOriginal).</summary>
+        Public Function PictureWithShootingTime(ByVal path As String, ByVal time As String) As String
+            TestSupport.MakePicture(path, 160, 120, Color.Green)
+            Dim jpg = IO.File.ReadAllBytes(path)
+            Dim t As New List(Of Byte)
+            Dim u16 = Sub(v As Integer) t.AddRange({CByte(v And &HFF), CByte(v >> 8)})
+            Dim u32 = Sub(v As Integer) t.AddRange({CByte(v And &HFF), CByte((v >> 8) And &HFF), CByte((v >> 16) And &HFF), CByte(v >> 24)})
+            ' TIFF header, IFD0 with the Exif IFD pointer, the Exif IFD with DateTimeOriginal
+            t.AddRange(Text.Encoding.ASCII.GetBytes("II*" & Chr(0))) : u32(8)
+            u16(1) : u16(&H8769) : u16(4) : u32(1) : u32(26) : u32(0)
+            u16(1) : u16(&H9003) : u16(2) : u32(20) : u32(44) : u32(0)
+            t.AddRange(Text.Encoding.ASCII.GetBytes(time & Chr(0)))
+            Dim app1 As New List(Of Byte) From {&HFF, &HE1}
+            Dim len = 2 + 6 + t.Count
+            app1.AddRange({CByte(len >> 8), CByte(len And &HFF)})
+            app1.AddRange(Text.Encoding.ASCII.GetBytes("Exif" & Chr(0) & Chr(0)))
+            app1.AddRange(t)
+            IO.File.WriteAllBytes(path, jpg.Take(2).Concat(app1).Concat(jpg.Skip(2)).ToArray())
+            Return path
+        End Function
+
+    End Module
+
+    ''' <summary>J35: the editor opens from the main window on an album photo; title and comment.</summary>
+    Public Class CommentInfoTitleCommentTests
+
+        <Fact>
+        Public Sub OpensOnTheFirstPhotoWithItsLayout()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                Assert.Equal(1, TestSupport.Ui(Function() ci.emPicNum))
+                Assert.True(TestSupport.Ui(Function() ci.PicView.Visible AndAlso ci.TextTitle.Visible AndAlso ci.TextComment.Visible AndAlso ci.ToolStrip2.Visible))
+                ' the whole photo fits the picture box: its black corner at the top left, red at the bottom right
+                Using b = CommentInfoTest.Shown(ci)
+                    Dim r = TestSupport.Ui(Function() cPublicVar.m_PicRect)
+                    Assert.True(r.intLeft >= 0 AndAlso r.intTop >= 0 AndAlso r.intRight <= b.Width AndAlso r.intBottom <= b.Height, "photo outside the box")
+                    Dim corner = b.GetPixel(r.intLeft + (r.intRight - r.intLeft) \ 10, r.intTop + (r.intBottom - r.intTop) \ 10)
+                    Dim field = b.GetPixel(r.intLeft + (r.intRight - r.intLeft) * 9 \ 10, r.intTop + (r.intBottom - r.intTop) * 9 \ 10)
+                    Assert.True(corner.R < 60 AndAlso corner.G < 60, "corner " & corner.ToString)
+                    Assert.True(field.R > 200 AndAlso field.B < 60, "field " & field.ToString)
+                End Using
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub TitleAndCommentReachTheAlbumOnNextPreviousAndClose()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                TestSupport.Ui(Sub()
+                                   ci.TextTitle.Text = "一枚目の題"
+                                   ci.TextComment.Text = "一枚目の説明"
+                                   ci.btnForward.PerformClick()
+                               End Sub)
+                Assert.Equal(2, TestSupport.Ui(Function() ci.emPicNum))
+                Assert.Equal("一枚目の題", TestSupport.Ui(Function() cPublicVar.TitleArray(1)))
+                Assert.Equal("一枚目の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(1)))
+                Assert.Equal("", TestSupport.Ui(Function() ci.TextTitle.Text))
+                TestSupport.Ui(Sub()
+                                   ci.TextTitle.Text = "二枚目の題"
+                                   ci.btnBack.PerformClick()
+                               End Sub)
+                Assert.Equal(1, TestSupport.Ui(Function() ci.emPicNum))
+                Assert.Equal("一枚目の題", TestSupport.Ui(Function() ci.TextTitle.Text))
+                Assert.Equal("二枚目の題", TestSupport.Ui(Function() cPublicVar.TitleArray(2)))
+                TestSupport.Ui(Sub() ci.TextComment.Text = "閉じる前の説明")
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal("閉じる前の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(1)))
+            Assert.Equal("一枚目の題", TestSupport.Ui(Function() cPublicVar.TitleArray(1)))
+        End Sub
+
+        <Fact>
+        Public Sub PreviousCommentIsCopiedAndTitleGoesToEveryPhoto()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                TestSupport.Ui(Sub()
+                                   ci.TextComment.Text = "前の写真の説明"
+                                   ci.btnForward.PerformClick()
+                                   ci.btnForBeforeComment.PerformClick()
+                               End Sub)
+                Assert.Equal("前の写真の説明", TestSupport.Ui(Function() ci.TextComment.Text))
+                ' 全写真に入力 asks first (answered Yes)
+                TestSupport.Ui(Sub()
+                                   ci.TextTitle.Text = "共通の題"
+                                   ci.btnAllPictureForPresentTitle.PerformClick()
+                               End Sub)
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal({"共通の題", "共通の題"}, TestSupport.Ui(Function() {cPublicVar.TitleArray(1), cPublicVar.TitleArray(2)}))
+            Assert.Equal("前の写真の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(2)))
+        End Sub
+
+    End Class
+
+    ''' <summary>J40: autoshapes drawn and moved on the photo with the mouse.</summary>
+    Public Class CommentInfoAutoShapeTests
+
+        <Fact>
+        Public Sub RectangleDrawnThenDraggedReachesTheAlbum()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim scale As Single
+            Try
+                scale = TestSupport.Ui(Function() ci.PageScale)
+                TestSupport.Ui(Sub() ci.長方形ToolStripButton2.PerformClick())
+                PictureEditorTests.Mouse(ci.PicView, "MouseDown", 100, 80)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 300, 240)
+                PictureEditorTests.Mouse(ci.PicView, "MouseUp", 300, 240)
+                Assert.Equal(1, TestSupport.Ui(Function() mRectObject.colRect(0).Count))
+                Dim r As cRect = TestSupport.Ui(Function() mRectObject.colRect(0)("1"))
+                Dim x1 = TestSupport.Ui(Function() r.PX1), y1 = TestSupport.Ui(Function() r.PY1)
+                Assert.InRange(x1, 100 / scale - 1, 100 / scale + 1)
+                ' pressed inside, dragged 60 right and 40 down
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 200, 160, MouseButtons.None)
+                PictureEditorTests.Mouse(ci.PicView, "MouseDown", 200, 160)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 230, 180)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 260, 200)
+                PictureEditorTests.Mouse(ci.PicView, "MouseUp", 260, 200)
+                r = TestSupport.Ui(Function() mRectObject.colRect(0)("1"))
+                Assert.InRange(TestSupport.Ui(Function() r.PX1) - x1, 60 / scale - 1, 60 / scale + 1)
+                Assert.InRange(TestSupport.Ui(Function() r.PY1) - y1, 40 / scale - 1, 40 / scale + 1)
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            ' the album keeps it as photo 1's rectangle, where it was dropped
+            Assert.Equal(1, TestSupport.Ui(Function() cAlbumObjectArray.RectArray(0, 1)))
+            Dim a As cRect = TestSupport.Ui(Function() cAlbumObjectDraw.m_colRect(0)("1"))
+            Assert.InRange(TestSupport.Ui(Function() a.PX1), (100 + 60) / scale - 1, (100 + 60) / scale + 1)
+        End Sub
+
+    End Class
+
+
+    ''' <summary>J38: a mamezu (small sketch) for a photo taken from a file.</summary>
+    Public Class CommentInfoMamezuTests
+
+        <Fact>
+        Public Sub MamezuOpenedFromAFileIsKeptForThePhoto()
+            Dim sketch = TestSupport.MakePicture(IO.Path.Combine(TestSupport.NewFolder("mz"), "sketch.bmp"), 80, 60, Color.Yellow)
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                CommentInfoTest.AnswerFileDialog(sketch)
+                TestSupport.Ui(Sub() ci.btnMamezuOpenFile.PerformClick())
+                Assert.NotEqual("", TestSupport.Ui(Function() ci.emMamezuPicArray))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Dim name = TestSupport.Ui(Function() cAlbumMamezuArray.MamezuPicArray(1))
+            Assert.NotEqual("", name)
+            Assert.True(TestSupport.Ui(Function() cAlbumMamezuArray.MamezuShowArray(1)))
+            Dim kept = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cAlbumMamezuArray.MamezuFolder & name)
+            Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(kept)))
+                Assert.Equal(New Size(80, 60), b.Size)
+            End Using
+        End Sub
+
+    End Class
+
+    ''' <summary>J44: a stamp (撮影日 or a text) written onto photos by frmCommentInfoPicInfoFormat.</summary>
+    Public Class CommentInfoStampTests
+
+        Private Shared Function Stamps(ByVal index As Integer) As String()
+            Return TestSupport.Ui(Function() mYokoTextBoxObject.colYokoTextBox(index).Values.Cast(Of Object)().
+                                             Where(Function(o) CBool(o.PicInfo)).Select(Function(o) CStr(o.strText)).ToArray())
+        End Function
+
+        <Fact>
+        Public Sub TextStampFromTheEditorIsOnThePhoto()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                AlbumTest.Responders("frmCommentInfoPicInfoFormat") = CommentInfoTest.Once(Sub(f)
+                                                                                           Dim d = CType(f, frmCommentInfoPicInfoFormat)
+                                                                                           d.OptInfo1.Checked = True
+                                                                                           d.TextFormat.Text = "第1工区"
+                                                                                           d.btnPicInfoSet.PerformClick()
+                                                                                           d.btnClose.PerformClick()
+                                                                                       End Sub)
+                TestSupport.Ui(Sub() ci.mnuSATUEIBI.PerformClick())
+                Assert.Equal({"第1工区"}, Stamps(0))
+            Finally
+                AlbumTest.Responders.Remove("frmCommentInfoPicInfoFormat")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal(1, TestSupport.Ui(Function() cAlbumObjectArray.YokoTextBoxArray(0, 1)))
+        End Sub
+
+        <Fact>
+        Public Sub ShootingDateStampFromTheMainWindowNeedsTheExifDate()
+            Dim dir = TestSupport.NewFolder("st")
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown, {CommentInfoTest.PictureWithShootingTime(IO.Path.Combine(dir, "d.jpg"), "2024:05:06 07:08:09"),
+                                                                 TestSupport.MakePicture(IO.Path.Combine(dir, "n.jpg"), 160, 120, Color.Red)})
+            CommentInfoTest.Close(ci, shown)
+            ' every photo of the album, stamped with the date from its EXIF
+            AlbumTest.Responders("frmCommentInfoPicInfoFormat") = CommentInfoTest.Once(Sub(f)
+                                                                                       Dim d = CType(f, frmCommentInfoPicInfoFormat)
+                                                                                       d.OptInfo0.Checked = True
+                                                                                       d.OptTarget1.Checked = True
+                                                                                       d.btnPicInfoSet.PerformClick()
+                                                                                       d.btnClose.PerformClick()
+                                                                                   End Sub)
+            Try
+                TestSupport.Ui(Sub() main.撮影日等の挿入削除ToolStripButton2.PerformClick())
+                AlbumTest.WaitIdle()
+            Finally
+                AlbumTest.Responders.Remove("frmCommentInfoPicInfoFormat")
+            End Try
+            Dim texts = TestSupport.Ui(Function() cAlbumObjectDraw.m_colYokoTextBox(0).Values.Cast(Of Object)().Where(Function(o) CBool(o.PicInfo)).Select(Function(o) CStr(o.strText)).ToArray())
+            Assert.Equal(1, texts.Length)
+            ' the date in the era or the western calendar, as the date format is set (令和6年05月06日)
+            Assert.Matches("(2024|令和6)\D+0?5\D+0?6", texts(0))
+            Assert.Equal(1, TestSupport.Ui(Function() cAlbumObjectArray.YokoTextBoxArray(0, 1)))
+            Assert.Equal(0, TestSupport.Ui(Function() cAlbumObjectArray.YokoTextBoxArray(0, 2)))
+        End Sub
+
+    End Class
+
+    ''' <summary>J45: the slide show steps through the album's photos until stopped.</summary>
+    Public Class CommentInfoSlideShowTests
+
+        <Fact>
+        Public Sub SlideShowMovesOnAtTheSetIntervalUntilStopped()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                PictureEditorTests.Press(Of frmSlideShowSetting)("OK", Sub(d) CType(d, frmSlideShowSetting).numInterval.Value = 0.5D)
+                TestSupport.Ui(Sub() ci.スライドショー設定ToolStripButton1.PerformClick())
+                Assert.Equal(500.0!, TestSupport.Ui(Function() cPublicVar.m_SlideShowInterval))
+                TestSupport.Ui(Sub() ci.スライドショー前方ToolStripButton1.PerformClick())
+                Dim until = Date.Now.AddSeconds(10)
+                Do While TestSupport.Ui(Function() ci.emPicNum) = 1 AndAlso Date.Now < until
+                    TestSupport.Pump(100)
+                Loop
+                TestSupport.Ui(Sub() ci.スライドショー停止ToolStripButton1.PerformClick())
+                Dim stopped = TestSupport.Ui(Function() ci.emPicNum)
+                Assert.True(stopped > 1)
+                TestSupport.Pump(1500)
+                Assert.Equal(stopped, TestSupport.Ui(Function() ci.emPicNum))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+    End Class
+
+    ''' <summary>J46: the photo's EXIF rows copied and pasted into its comment.</summary>
+    Public Class CommentInfoExifTests
+
+        <Fact>
+        Public Sub ExifCopiedIntoTheCommentReachesTheAlbum()
+            Dim dir = TestSupport.NewFolder("ex")
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown, {CommentInfoTest.PictureWithShootingTime(IO.Path.Combine(dir, "d.jpg"), "2024:05:06 07:08:09")})
+            Try
+                ' the 情報 tab shows the rows
+                TestSupport.Ui(Sub()
+                                   ci.SSTab1.SelectedIndex = 1
+                                   ci.btnExifCopy.PerformClick()
+                                   ci.TextComment.Paste()
+                               End Sub)
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Dim comment = TestSupport.Ui(Function() cPublicVar.CommentArray(1))
+            Assert.Contains("ファイル名" & vbTab & "d.jpg", comment)
+            Assert.Contains("2024", comment)
+        End Sub
+
+    End Class
+
+    ''' <summary>J26: GPS data added to the photo's EXIF from the editor, then deleted.</summary>
+    Public Class CommentInfoGpsTests
+
+        <Fact>
+        Public Sub GpsAddedInTheEditorIsInThePhotoAndCanBeDeleted()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim path = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(1))
+            Try
+                PictureEditorTests.Press(Of frmGPSAdd)("OK", Sub(d)
+                                                                 Dim g = CType(d, frmGPSAdd)
+                                                                 g.numIDODeg.Value = 35 : g.numIDOMin.Value = 30 : g.numIDOSec.Value = 0
+                                                                 g.numKEIDODeg.Value = 139 : g.numKEIDOMin.Value = 45 : g.numKEIDOSec.Value = 0
+                                                             End Sub)
+                TestSupport.Ui(Sub()
+                                   ci.SSTab1.SelectedIndex = 1
+                                   ci.btnAddGPSData.PerformClick()
+                               End Sub)
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Dim ido, keido As Single
+            Assert.True(TestSupport.Ui(Function() cGPS.GetGPSIDOKEIDOInfo(path, ido, keido, "", "", "")))
+            Assert.InRange(ido, 35.49, 35.51)
+            Assert.InRange(keido, 139.74, 139.76)
+            PictureEditorTests.Press(Of frmGPSDeleteVerify)("削除")
+            ' as the image viewer deletes it (ImageView.Members.vb; for one photo the function returns False)
+            TestSupport.Ui(Sub() cGPS.DeleteGPSData(path, IO.File.GetLastWriteTime(path)))
+            Assert.False(TestSupport.Ui(Function() cGPS.GetGPSIDOKEIDOInfo(path, ido, keido, "", "", "")))
+        End Sub
+
+    End Class
+
+    ''' <summary>J42: an image correction made in the editor, undone, made again and kept.</summary>
+    Public Class CommentInfoCorrectionTests
+
+        <Fact>
+        Public Sub BrightnessIsUndoneAndOtherwiseWrittenOnClose()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim before As Color
+            Try
+                before = PictureEditorTests.Pixels(TestSupport.Ui(Function() ci.hBitmap)).GetPixel(120, 90)
+                PictureEditorTests.Press(Of frmArrange)("OK", Sub(d) d.Controls.OfType(Of NumericUpDown)().First().Value = 20)
+                TestSupport.Ui(Sub() ci.明るさコントラストガンマ補正ToolStripButton4.PerformClick())
+                Dim brighter = PictureEditorTests.Pixels(TestSupport.Ui(Function() ci.hBitmap)).GetPixel(120, 90)
+                Assert.True(brighter.G > before.G + 20, before.ToString & " " & brighter.ToString)
+                TestSupport.Ui(Sub() ci.アンドゥToolStripButton4.PerformClick())
+                Assert.Equal(before.ToArgb(), PictureEditorTests.Pixels(TestSupport.Ui(Function() ci.hBitmap)).GetPixel(120, 90).ToArgb())
+                TestSupport.Ui(Sub() ci.リドゥToolStripButton4.PerformClick())
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Dim path = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(1))
+            Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(path)))
+                Assert.True(b.GetPixel(120, 90).G > before.G + 20)
+            End Using
+        End Sub
+
+    End Class
+
+    ''' <summary>J41: a dimension, a survey pole and a lead line placed on the photo by clicks.</summary>
+    Public Class CommentInfoMeasureTests
+
+        Private Shared Sub Click(ByVal ci As CommentInfo, ByVal x As Integer, ByVal y As Integer, Optional ByVal b As MouseButtons = MouseButtons.Left)
+            PictureEditorTests.Mouse(ci.PicView, "MouseDown", x, y, b)
+            PictureEditorTests.Mouse(ci.PicView, "MouseUp", x, y, b)
+        End Sub
+
+        <Fact>
+        Public Sub DimensionPoleAndLeadAreKeptForThePhoto()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                ' dimension: two points, right click, then the height of the line; its value asked for
+                PictureEditorTests.Press(Of frmMeasureDraw)("OK", Sub(d) CType(d, frmMeasureDraw).chkDrawMeasure.Checked = True)
+                PictureEditorTests.Press(Of frmMeasureValue)("OK", Sub(d) CType(d, frmMeasureValue).GridValue.Rows(0).Cells(1).Value = "2.5")
+                TestSupport.Ui(Sub() ci.寸法作図ToolStripButton5.PerformClick())
+                Click(ci, 200, 400)
+                Click(ci, 600, 400)
+                Click(ci, 600, 400, MouseButtons.Right)
+                Click(ci, 400, 340)
+                Assert.Equal(1, TestSupport.Ui(Function() mMeasureObject.MeasureNum(0)))
+                Assert.StartsWith("2.5", TestSupport.Ui(Function() CStr(mMeasureObject.colMeasure(0)("1").Point(0))))
+                ' survey pole: its two ends
+                PictureEditorTests.Press(Of frmPoleSelect)("OK")
+                TestSupport.Ui(Sub() ci.測量ポールToolStripButton5.PerformClick())
+                Click(ci, 300, 100)
+                Click(ci, 300, 500)
+                Assert.Equal(1, TestSupport.Ui(Function() mPoleObject.PoleNum(0)))
+                ' lead line: tip, start and direction of its text
+                PictureEditorTests.Press(Of frmLeadSetting)("OK")
+                TestSupport.Ui(Sub() ci.引き出し線ToolStripButton5.PerformClick())
+                Click(ci, 700, 200)
+                Click(ci, 800, 120)
+                Click(ci, 900, 120)
+                Assert.Equal(1, TestSupport.Ui(Function() mLeadObject.LeadNum(0)))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal({1, 1, 1}, TestSupport.Ui(Function() {cAlbumObjectArray.MeasureArray(0, 1), cAlbumObjectArray.PoleArray(0, 1), cAlbumObjectArray.LeadArray(0, 1)}))
+        End Sub
+
+    End Class
+
+    ''' <summary>J39: an electronic blackboard added to the photo from the editor (frmBKBoardSetting).</summary>
+    Public Class CommentInfoBlackboardTests
+
+        <Fact>
+        Public Sub BlackboardAddedInTheEditorIsThePhotosClipPicture()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim index As Integer
+            Try
+                AlbumTest.Responders("frmBKBoardSetting") = CommentInfoTest.Once(Sub(f)
+                                                                             Dim d = CType(f, frmBKBoardSetting)
+                                                                             d.btnBKAdd.PerformClick()
+                                                                             d.btnOK.PerformClick()
+                                                                         End Sub)
+                TestSupport.Ui(Sub() ci.電子黒板ToolStripButton1.PerformClick())
+                Assert.True(TestSupport.Ui(Function() mBKBoard.GetBKBoardClipPicNum(index)) > 0)
+            Finally
+                AlbumTest.Responders.Remove("frmBKBoardSetting")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal(1, TestSupport.Ui(Function() cAlbumObjectArray.ClipPicArray(0, 1)))
+            Assert.NotNull(TestSupport.Ui(Function() cAlbumObjectDraw.m_colClipPic(0)("1").m_cBKBoard))
+        End Sub
+
+    End Class
+
+    ''' <summary>J43: rotate and trim an album photo in the editor.</summary>
+    Public Class CommentInfoRotateTrimTests
+
+        <Fact>
+        Public Sub Right90IsWrittenToTheAlbumPhotoOnClose()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                TestSupport.Ui(Sub() ci.mnuR90Rotate.PerformClick())
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal(New Size(120, 160), CommentInfoTest.AlbumPictureSize(1))
+        End Sub
+
+        <Fact>
+        Public Sub RectangleTrimKeepsTheMarkedQuarter()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                Dim r = TestSupport.Ui(Function() cPublicVar.m_PicRect)
+                TestSupport.Ui(Sub() ci.範囲設定ToolStripButton1.PerformClick())
+                PictureEditorTests.Mouse(ci.PicView, "MouseDown", r.intLeft, r.intTop)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", (r.intLeft + r.intRight) \ 2, (r.intTop + r.intBottom) \ 2)
+                PictureEditorTests.Mouse(ci.PicView, "MouseUp", (r.intLeft + r.intRight) \ 2, (r.intTop + r.intBottom) \ 2)
+                TestSupport.Ui(Sub() ci.mnuTrim.PerformClick())
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Dim size = CommentInfoTest.AlbumPictureSize(1)
+            Assert.InRange(size.Width, 78, 82)
+            Assert.InRange(size.Height, 58, 62)
+        End Sub
+
+    End Class
+
+End Namespace

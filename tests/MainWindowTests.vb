@@ -1,0 +1,322 @@
+Option Strict Off
+Option Explicit On
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>What the main-window tests share: a folder of drawn pictures shown in the tree, a dialog answered once.</summary>
+    Friend Module MainWindowTestSupport
+
+        ''' <summary>A new folder holding p0.jpg (red), p1.jpg (green), p2.jpg (blue).</summary>
+        Friend Function PictureFolder() As String
+            Dim dir = TestSupport.NewFolder("pics")
+            TestSupport.MakePicture(IO.Path.Combine(dir, "p0.jpg"), 200, 150, Drawing.Color.Red)
+            TestSupport.MakePicture(IO.Path.Combine(dir, "p1.jpg"), 200, 150, Drawing.Color.Green)
+            TestSupport.MakePicture(IO.Path.Combine(dir, "p2.jpg"), 200, 150, Drawing.Color.Blue)
+            Return dir
+        End Function
+
+        ''' <summary>Chooses the folder in the folder tree, as a click on it does.</summary>
+        Friend Sub ChooseFolder(ByVal main As Thumbnail, ByVal dir As String)
+            TestSupport.Ui(Sub()
+                               main.TabControl1.SelectedIndex = 0
+                               ' the tree read the temp folder's subfolders before this one was made
+                               main.TV1DoSelect(cDrawPicture.GetVirtualFolderPathFromFileRealPath(dir), False, False)
+                               main.Tv1.RefreshParentNode(main.Tv1.SelectedNode)
+                               main.TV1DoSelect(cDrawPicture.GetVirtualFolderPathFromFileRealPath(IO.Path.Combine(dir, "x")), True, False)
+                           End Sub)
+            TestSupport.Pump(1500)
+        End Sub
+
+        ''' <summary>
+        ''' Runs click (which opens a modal dialog) on the UI thread and answers the dialog named
+        ''' formName with act; the dialog is closed afterwards if act left it open, and any other
+        ''' modal window that shows first is recorded and closed, so that no test hangs.
+        ''' </summary>
+        Friend Sub ClickAndAnswer(ByVal click As Action, ByVal formName As String, ByVal act As Action(Of Form))
+            Dim done As Boolean = False
+            Dim err As Exception = Nothing
+            TestSupport.Answer = Function(f As Form)
+                                     If done Then Return False
+                                     If f.Name = formName Then
+                                         done = True
+                                         ' posted, not run inside the answering timer's tick: a message box
+                                         ' that act brings up is then answered too
+                                         f.BeginInvoke(New MethodInvoker(Sub()
+                                                                             Try
+                                                                                 act(f)
+                                                                             Catch ex As Exception
+                                                                                 err = ex
+                                                                             End Try
+                                                                             If Not f.IsDisposed AndAlso f.Visible Then f.Close()
+                                                                         End Sub))
+                                         Return True
+                                     End If
+                                     If f.Modal AndAlso f.GetType().Name <> "MessageBoxForm" AndAlso f.Name <> "frmExceptionDialog" Then
+                                         TestSupport.Answered.Add("unexpected " & f.Name)
+                                         f.Close()
+                                         Return True
+                                     End If
+                                     Return False
+                                 End Function
+            Try
+                TestSupport.Ui(click)
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+            If err IsNot Nothing Then Throw New Exception(err.Message, err)
+            Assert.True(done, formName & " did not show: " & String.Join(" | ", TestSupport.Answered))
+        End Sub
+
+        ''' <summary>
+        ''' The main window as the tests of this file use it: started as the program does (StartMainWindow)
+        ''' and, when it has just been started, given the time to finish its start (ThumbnailShown,
+        ''' posted after Load, shows the start folder and sets FlagFormShown), so that a menu clicked
+        ''' next does not run inside the start.
+        ''' </summary>
+        Friend Function MainWindow() As Thumbnail
+            Dim main = TestSupport.StartMainWindow()
+            Dim until = Date.Now.AddSeconds(30)
+            Do Until TestSupport.Ui(Function() main.FlagFormShown) OrElse Date.Now > until
+                TestSupport.Pump(100)
+            Loop
+            TestSupport.Pump(300)
+            Return main
+        End Function
+
+        ''' <summary>The standard screen (folder tree, thumbnails, album side by side): 画面モード2.</summary>
+        Friend Sub StandardScreen(ByVal main As Thumbnail)
+            TestSupport.Ui(Sub() main.画面モード2ToolStripMenuItem.PerformClick())
+            TestSupport.Pump(300)
+        End Sub
+
+        ''' <summary>The thumbnail pane as drawn.</summary>
+        Friend Function ThumbnailPane(ByVal main As Thumbnail) As Drawing.Bitmap
+            Return TestSupport.Ui(Function()
+                                      Dim b As New Drawing.Bitmap(main.PicPanel.Width, main.PicPanel.Height)
+                                      Using g = Drawing.Graphics.FromImage(b)
+                                          main.ThumbNailRefreshFromOffScreen(g)
+                                      End Using
+                                      Return b
+                                  End Function)
+        End Function
+
+        ''' <summary>The file names in the order the thumbnail pane shows them.</summary>
+        Friend Function ShownFiles(ByVal main As Thumbnail) As String()
+            Return TestSupport.Ui(Function() Enumerable.Range(1, main.intFileKen).Select(Function(i) cDrawPicture.strMyFile(i)).ToArray())
+        End Function
+
+    End Module
+
+    ''' <summary>J05: a folder chosen in the tree shows its pictures in the thumbnail pane.</summary>
+    Public Class FolderTreeTests
+
+        <Fact>
+        Public Sub ChosenFolderShowsItsPictures()
+            Dim main = MainWindow()
+            Dim dir = PictureFolder()
+            ChooseFolder(main, dir)
+            Assert.Equal(dir & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+            ' drawn: the first picture in its cell, the pane white around it
+            Using b = ThumbnailPane(main)
+                Dim c = b.GetPixel(60, 60)
+                Assert.True(c.R > 200 AndAlso c.G < 60, c.ToString)
+                Assert.Equal(Drawing.Color.White.ToArgb, b.GetPixel(b.Width - 5, b.Height - 5).ToArgb)
+            End Using
+        End Sub
+
+    End Class
+
+    ''' <summary>J06: the sort order and the view of the thumbnail pane.</summary>
+    Public Class ThumbnailViewTests
+
+        <Fact>
+        Public Sub DescendingOrderReversesThePictures()
+            Dim main = MainWindow()
+            ChooseFolder(main, PictureFolder())
+            TestSupport.Ui(Sub() main.mnuByDec.PerformClick())
+            TestSupport.Pump(500)
+            Assert.Equal({"p2.jpg", "p1.jpg", "p0.jpg"}, ShownFiles(main))
+            TestSupport.Ui(Sub() main.mnuByInc.PerformClick())
+            TestSupport.Pump(500)
+            Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+        End Sub
+
+        ''' <summary>全選択 selects every picture of the folder; 全解除 clears them.</summary>
+        <Fact>
+        Public Sub AllSelectSelectsEveryPicture()
+            Dim main = MainWindow()
+            ChooseFolder(main, PictureFolder())
+            TestSupport.Ui(Sub() main.btnAllSelect_Click(main.btnAllSelect, EventArgs.Empty))
+            Assert.Equal(3, cPublicVar.m_SelectedTotalNum)
+            Assert.Equal({0, 1, 2}, Enumerable.Range(1, 3).Select(Function(i) cPublicVar.PicNumStorage(i)).ToArray())
+            TestSupport.Ui(Sub() main.ThumbNailPictFolderDeselect())
+            Assert.Equal(0, cPublicVar.m_SelectedTotalNum)
+        End Sub
+
+    End Class
+
+    ''' <summary>J08: a new folder made from the folder tree.</summary>
+    Public Class FolderEditTests
+
+        <Fact>
+        Public Sub NewFolderIsMadeInTheChosenFolder()
+            Dim main = MainWindow()
+            StandardScreen(main)
+            Dim dir = PictureFolder()
+            ChooseFolder(main, dir)
+            ClickAndAnswer(Sub() main.新規フォルダの作成ToolStripMenuItem.PerformClick(), "frmMessage",
+                           Sub(f)
+                               DirectCast(f, frmMessage).FolderNameText.Text = "工区A"
+                               DirectCast(f, frmMessage).btnOK.PerformClick()
+                           End Sub)
+            Assert.True(IO.Directory.Exists(IO.Path.Combine(dir, "工区A")))
+        End Sub
+
+    End Class
+
+    ''' <summary>J53, J63, J70: the page elements and the display of the album pane.</summary>
+    Public Class AlbumDisplayTests
+
+        <Fact>
+        Public Sub HeaderCheckHidesAndShowsTheHeader()
+            Dim main = MainWindow()
+            Dim was = TestSupport.Ui(Function() main.CheckHeader.Checked)
+            Try
+                TestSupport.Ui(Sub() main.CheckHeader.Checked = Not was)
+                TestSupport.Pump(300)
+                Assert.Equal(Not was, cPageAttribute.GetFlagHeader(cPublicVar.m_PageNumL))
+                Assert.Equal(Not was, TestSupport.Ui(Function() main.TextHeader(0).Visible))
+            Finally
+                TestSupport.Ui(Sub() main.CheckHeader.Checked = was)
+                TestSupport.Pump(300)
+            End Try
+            Assert.Equal(was, TestSupport.Ui(Function() main.TextHeader(0).Visible))
+        End Sub
+
+        <Fact>
+        Public Sub ZoomInAndBackToTheWholePage()
+            Dim main = MainWindow()
+            StandardScreen(main)
+            TestSupport.Ui(Sub() main.全体表示ToolStripButton2.PerformClick())
+            TestSupport.Pump(300)
+            Dim fit = TestSupport.Ui(Function() main.PagePanel(0).Width)
+            TestSupport.Ui(Sub() main.拡大ToolStripButton2.PerformClick())
+            TestSupport.Pump(300)
+            Assert.Equal(1, TestSupport.Ui(Function() main.ChangeIndex))
+            Assert.True(TestSupport.Ui(Function() main.PagePanel(0).Width) > fit)
+            TestSupport.Ui(Sub() main.全体表示ToolStripButton2.PerformClick())
+            TestSupport.Pump(300)
+            Assert.Equal(0, TestSupport.Ui(Function() main.ChangeIndex))
+            Assert.Equal(fit, TestSupport.Ui(Function() main.PagePanel(0).Width))
+        End Sub
+
+        <Fact>
+        Public Sub ScreenModeMenusSwitchTheMode()
+            Dim main = MainWindow()
+            Try
+                TestSupport.Ui(Sub() main.画面モード1ToolStripMenuItem.PerformClick())
+                TestSupport.Pump(300)
+                Assert.Equal(cPublicVar.AlbumModeSelection.ThumbnailMode, cPublicVar.m_FlagMode)
+            Finally
+                StandardScreen(main)
+            End Try
+            Assert.Equal(cPublicVar.AlbumModeSelection.StandardMode, cPublicVar.m_FlagMode)
+        End Sub
+
+        <Fact>
+        Public Sub AutoRotationOffAsksAndTurnsItOff()
+            Dim main = MainWindow()
+            Try
+                TestSupport.Ui(Sub() main.無効にする自動回転しないToolStripMenuItem.PerformClick())
+                TestSupport.Pump(500)
+                Assert.False(cPublicVar.m_FlagPicAutoRotation)
+                Assert.Contains(TestSupport.Answered, Function(a) a.StartsWith("写真の自動回転"))
+            Finally
+                cPublicVar.m_FlagPicAutoRotation = True
+            End Try
+        End Sub
+
+    End Class
+
+    ''' <summary>J73, J74, J76: the settings dialogs and the version window of the main menu.</summary>
+    Public Class SettingDialogTests
+
+        <Fact>
+        Public Sub OptionWithoutBmpHidesBmpFiles()
+            Dim main = MainWindow()
+            Dim dir = TestSupport.NewFolder("opt")
+            TestSupport.MakePicture(IO.Path.Combine(dir, "a.jpg"), 100, 80, Drawing.Color.Red)
+            TestSupport.MakePicture(IO.Path.Combine(dir, "b.bmp"), 100, 80, Drawing.Color.Green)
+            Try
+                ChooseFolder(main, dir)
+                Assert.Equal({"a.jpg", "b.bmp"}, ShownFiles(main))
+                ClickAndAnswer(Sub() main.mnuOptionSetting.PerformClick(), "frmOption",
+                               Sub(f)
+                                   DirectCast(f, frmOption).chkBMP.Checked = False
+                                   DirectCast(f, frmOption).btnOK.PerformClick()
+                               End Sub)
+                Assert.False(cPublicVar.m_FlagBMP)
+                TestSupport.Ui(Sub() main.btnThumbNailRefresh.PerformClick())
+                TestSupport.Pump(1000)
+                Assert.Equal({"a.jpg"}, ShownFiles(main))
+            Finally
+                cPublicVar.m_FlagBMP = True
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ShortCutKeyIsSetOnTheMenuAndWritten()
+            Dim main = MainWindow()
+            Dim key = Keys.Control Or Keys.Shift Or Keys.F12
+            ClickAndAnswer(Sub() main.ショートカットキーの設定ToolStripMenuItem.PerformClick(), "frmShortCutKeySetting",
+                           Sub(f)
+                               Dim d = DirectCast(f, frmShortCutKeySetting)
+                               d.ComboMainMenu.SelectedIndex = 0      ' ファイル
+                               d.ListViewCommand.Items(0).Selected = True  ' 新規アルバムを作成
+                               d.chkCtrl.Checked = True
+                               d.chkAlt.Checked = False
+                               d.chkShift.Checked = True
+                               d.ComboKey.SelectedIndex = d.ComboKey.Items.IndexOf("F12")
+                               d.btnSet.PerformClick()
+                               d.btnOK.PerformClick()
+                           End Sub)
+            Assert.Equal(key, TestSupport.Ui(Function() main.mnuNewAlbum0新規アルバムを作成.ShortcutKeys))
+            Dim readBack(,) As Keys = Nothing
+            mShortCutKey.SetMenuArray(readBack)
+            mShortCutKeysReadWrite.ReadShortCutKeysFile(IO.Path.Combine(cDrawPicture.GetSettingFileFolderPath(), "ShortCutKeys.ini"), readBack)
+            Assert.Equal(key, readBack(0, 0))
+        End Sub
+
+        <Fact>
+        Public Sub VersionWindowShowsTheVersionAndTrial()
+            Dim main = MainWindow()
+            Dim shown As String = ""
+            ClickAndAnswer(Sub() main.バージョン情報ToolStripMenuItem.PerformClick(), "frmVersion",
+                           Sub(f)
+                               shown = DirectCast(f, frmVersion).lblVersion.Text & " " & DirectCast(f, frmVersion).lblLicense.Text
+                               DirectCast(f, frmVersion).btnOK.PerformClick()
+                           End Sub)
+            Assert.Equal("バージョン：" & mFileSave.NewVersion.Substring(3) & " 体験版", shown)
+        End Sub
+
+    End Class
+
+    ''' <summary>Issue 6's open point: a title typed in place in the main window's album pane reaches the album.</summary>
+    Public Class AlbumPaneEditTests
+
+        <Fact>
+        Public Sub TitleTypedInPlaceIsStored()
+            Dim main = OutputTest.AlbumOf(OutputTest.Red)
+            TestSupport.Ui(Sub()
+                               Dim box = main.ExTitle.First(Function(t) t IsNot Nothing AndAlso t.Text = "写真1")
+                               box.Focus()
+                               box.Text = "基礎工 配筋"
+                           End Sub)
+            Assert.Equal(cPublicVar.EnumPHFTC.mm_ExTitle, cPublicVar.m_PHFTCSelect)
+            Assert.Equal("基礎工 配筋", cPublicVar.TitleArray(1))
+        End Sub
+
+    End Class
+
+End Namespace

@@ -1,0 +1,358 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Reflection
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>The picture editor (frmThumbNailPicEdit) on a picture drawn by the test: J16-J19.</summary>
+    Public Class PictureEditorTests
+
+        ' 120 x 80, colour (100, 150, 200) with a black 30 x 20 square at the top left.
+        Private Shared ReadOnly Field As Color = Color.FromArgb(100, 150, 200)
+
+        ''' <summary>The node of folder dir in the folder tree, its parents opened (and read again,
+        ''' for folders made since) on the way.</summary>
+        Private Shared Function FolderNode(ByVal tree As TV, ByVal nodes As TreeNodeCollection, ByVal dir As String) As TreeNode
+            For Each n As TreeNode In nodes
+                Dim p = If(TryCast(n.Tag, cShItem)?.Path, "")
+                If p.TrimEnd("/"c) = dir Then Return n
+                ' the desktop, virtual folders (PC) and the folders above dir
+                If n.Level = 0 OrElse Not p.StartsWith("/") OrElse p = "/" OrElse dir.StartsWith(p.TrimEnd("/"c) & "/") Then
+                    n.Expand()
+                    tree.RefreshParentNode(n)
+                    Dim r = FolderNode(tree, n.Nodes, dir)
+                    If r IsNot Nothing Then Return r
+                End If
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>Starts the main window and chooses folder dir in its folder tree.</summary>
+        Friend Shared Function ShowFolder(ByVal dir As String) As Thumbnail
+            Dim main = StartMainWindow()
+            dir = dir.TrimEnd(IO.Path.DirectorySeparatorChar)
+            Ui(Sub() main.Tv1.SelectedNode = FolderNode(main.Tv1, main.Tv1.Nodes, dir))
+            Dim until = Date.Now.AddSeconds(20)
+            Do
+                Pump(200)
+            Loop Until Ui(Function() cDrawPicture.mstrPath = dir & IO.Path.DirectorySeparatorChar AndAlso main.intFileKen > 0) OrElse Date.Now > until
+            Return main
+        End Function
+
+        ''' <summary>Clicks the thumbnail of file number index (0 = first) in the thumbnail pane,
+        ''' found by clicking over the pane until that picture alone is selected.</summary>
+        Friend Shared Sub ClickThumbnail(ByVal main As Thumbnail, ByVal index As Integer)
+            Dim until = Date.Now.AddSeconds(10)
+            Do
+                Dim hit = Ui(Function()
+                                 For y As Integer = 4 To main.PicPanel.Height - 1 Step 8
+                                     For x As Integer = 4 To main.PicPanel.Width - 1 Step 8
+                                         Mouse(main.PicPanel, "MouseDown", x, y)
+                                         Mouse(main.PicPanel, "MouseUp", x, y)
+                                         If cPublicVar.m_SelectedTotalNum = 1 AndAlso cPublicVar.PicNumStorage(1) = index Then Return True
+                                     Next
+                                 Next
+                                 Return False
+                             End Function)
+                If hit Then Exit Sub
+                Pump(300)
+            Loop Until Date.Now > until
+            Assert.Fail("thumbnail " & index & " not found in the pane")
+        End Sub
+
+        ''' <summary>Opens the editor on a picture file from the main window (its modal dialog keeps
+        ''' running while the test goes on).</summary>
+        Friend Shared Function OpenEditor(ByVal file As String) As frmThumbNailPicEdit
+            Dim main = ShowFolder(IO.Path.GetDirectoryName(file))
+            ClickThumbnail(main, 0)
+            Ui(Sub() main.BeginInvoke(New MethodInvoker(Sub() main.btnThumbNailPicEdit.PerformClick())))
+            Dim f As frmThumbNailPicEdit = Nothing
+            Dim until = Date.Now.AddSeconds(20)
+            Do
+                Pump(200)
+                f = Ui(Function() My.MyProject.Forms.frmThumbNailPicEdit)
+            Loop Until Ui(Function() f.Visible AndAlso f.GethBitmap() <> 0) OrElse Date.Now > until
+            Pump(300)
+            Return f
+        End Function
+
+        Friend Shared Sub CloseEditor(ByVal f As Form)
+            TestSupport.Answer = Nothing
+            Ui(Sub() f.Close())
+            Pump(300)
+        End Sub
+
+        ''' <summary>A copy of the picture behind a bitmap handle of the program.</summary>
+        Friend Shared Function Pixels(ByVal h As Integer) As Bitmap
+            Return TestSupport.Ui(Function() New Bitmap(cDrawPicture.GetBitmapImage(h)))
+        End Function
+
+        ''' <summary>Raises a mouse event on a control as Windows Forms does (OnMouseDown/Move/Up).</summary>
+        Friend Shared Sub Mouse(ByVal c As Control, ByVal what As String, ByVal x As Integer, ByVal y As Integer, Optional ByVal b As MouseButtons = MouseButtons.Left)
+            TestSupport.Ui(Sub() GetType(Control).GetMethod("On" & what, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {New MouseEventArgs(b, 1, x, y, 0)}))
+        End Sub
+
+        ''' <summary>A button of the form (at any depth) with the given text, spaces ignored.</summary>
+        Friend Shared Function FindButton(ByVal c As Control, ByVal text As String) As Button
+            For Each x As Control In c.Controls
+                If TypeOf x Is Button AndAlso x.Text.Trim() = text Then Return DirectCast(x, Button)
+                Dim b = FindButton(x, text)
+                If b IsNot Nothing Then Return b
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>Answers the next dialogs of type T by pressing the button with the given text
+        ''' (added to the answers already set). The press is posted, so that a dialog it opens is
+        ''' answered too; it waits for the dialog's second sighting, and for its FlagFormShown when it
+        ''' has one (its Shown handler pumps messages before it has filled its controls).</summary>
+        Friend Shared Sub Press(Of T As Form)(ByVal buttonText As String, Optional ByVal before As Action(Of Form) = Nothing)
+            Dim earlier = TestSupport.Answer
+            Dim pressed As New HashSet(Of Form)
+            Dim seen As New HashSet(Of Form)
+            TestSupport.Answer = Function(d)
+                                     If TypeOf d Is T Then
+                                         If pressed.Contains(d) Then Return True
+                                         If seen.Add(d) Then Return True
+                                         Dim flag = d.GetType().GetField("FlagFormShown", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+                                         If flag IsNot Nothing AndAlso Not CBool(flag.GetValue(d)) Then Return True
+                                         Dim b = FindButton(d, buttonText)
+                                         If b IsNot Nothing Then
+                                             pressed.Add(d)
+                                             d.BeginInvoke(New MethodInvoker(Sub()
+                                                                                 If before IsNot Nothing Then before(d)
+                                                                                 b.PerformClick()
+                                                                                 pressed.Remove(d)
+                                                                             End Sub))
+                                             Return True
+                                         End If
+                                     End If
+                                     Return earlier IsNot Nothing AndAlso earlier(d)
+                                 End Function
+        End Sub
+
+        Private Shared Function NewPicture(ByVal name As String) As String
+            Return TestSupport.MakePicture(IO.Path.Combine(TestSupport.NewFolder("pe"), name), 120, 80, Field)
+        End Function
+
+        <Fact>
+        Public Sub EditorOpensOnTheSelectedPicture()
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                Using b = Pixels(TestSupport.Ui(Function() f.GethBitmap()))
+                    Assert.Equal(New Size(120, 80), b.Size)
+                    Assert.Equal(Field.ToArgb(), b.GetPixel(100, 60).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub BrightnessDialogAddsItsPercentToEveryLevel()
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                Press(Of frmArrange)("OK", Sub(d) d.Controls.OfType(Of NumericUpDown)().First().Value = 20)
+                TestSupport.Ui(Sub() f.明るさコントラストガンマ補正ToolStripButton4.PerformClick())
+                ' 20 % of 255 = 51 is added to each channel, clipped at 255.
+                Using b = Pixels(TestSupport.Ui(Function() f.GethBitmap()))
+                    Assert.Equal(Color.FromArgb(151, 201, 251).ToArgb(), b.GetPixel(100, 60).ToArgb())
+                    Assert.Equal(Color.FromArgb(51, 51, 51).ToArgb(), b.GetPixel(5, 5).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub Right90TurnsThePictureClockwise()
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                TestSupport.Ui(Sub() f.mnuR90Rotate.PerformClick())
+                Using b = Pixels(TestSupport.Ui(Function() f.GethBitmap()))
+                    Assert.Equal(New Size(80, 120), b.Size)
+                    ' the black top-left corner is now at the top right
+                    Assert.Equal(Color.Black.ToArgb(), b.GetPixel(75, 5).ToArgb())
+                    Assert.Equal(Field.ToArgb(), b.GetPixel(5, 5).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub RectangleTrimKeepsTheDraggedPart()
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                Dim r = cPublicVar.m_PicRect
+                Dim k As Double = (r.intRight - r.intLeft) / 120.0
+                TestSupport.Ui(Sub() f.範囲設定ToolStripButton1.PerformClick())
+                ' drag over picture pixels (0, 0) - (30, 20): the black square
+                Mouse(f.PicView, "MouseDown", r.intLeft, r.intTop)
+                Mouse(f.PicView, "MouseMove", CInt(r.intLeft + 15 * k), CInt(r.intTop + 10 * k))
+                Mouse(f.PicView, "MouseMove", CInt(r.intLeft + 30 * k), CInt(r.intTop + 20 * k))
+                Mouse(f.PicView, "MouseUp", CInt(r.intLeft + 30 * k), CInt(r.intTop + 20 * k))
+                TestSupport.Ui(Sub() f.mnuTrim.PerformClick())
+                Using b = Pixels(TestSupport.Ui(Function() f.GethBitmap()))
+                    Assert.InRange(b.Width, 29, 31)
+                    Assert.InRange(b.Height, 19, 21)
+                    Assert.Equal(Color.Black.ToArgb(), b.GetPixel(b.Width \ 2, b.Height \ 2).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub RectangleAutoshapeIsSavedIntoThePicture()
+            Dim file = NewPicture("a.bmp")
+            Dim f = OpenEditor(file)
+            Try
+                TestSupport.Ui(Sub() f.長方形ToolStripButton2.PerformClick())
+                Mouse(f.PicView, "MouseDown", 40, 30)
+                Mouse(f.PicView, "MouseMove", 70, 50)
+                Mouse(f.PicView, "MouseMove", 100, 70)
+                Mouse(f.PicView, "MouseUp", 100, 70)
+                Press(Of frmThumbNailPicEditSaved)("OK")
+                TestSupport.Ui(Sub() f.上書き保存ToolStripButton1.PerformClick())
+                Using b As New Bitmap(file)
+                    Assert.Equal(New Size(120, 80), b.Size)
+                    Assert.Equal(Field.ToArgb(), b.GetPixel(20, 60).ToArgb())
+                    Assert.NotEqual(Field.ToArgb(), b.GetPixel(40, 50).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        ' J18: the format dialog of a selected rectangle moves it to the position typed (its left
+        ' edge to 0 cm: the 60 x 40 box at (40, 30) goes to (0, 30)).
+        <Fact>
+        Public Sub FormatDialogMovesTheSelectedRectangle()
+            Dim file = NewPicture("a.bmp")
+            Dim f = OpenEditor(file)
+            Try
+                Ui(Sub() f.長方形ToolStripButton2.PerformClick())
+                Mouse(f.PicView, "MouseDown", 40, 30)
+                Mouse(f.PicView, "MouseMove", 100, 70)
+                Mouse(f.PicView, "MouseUp", 100, 70)
+                Press(Of frmObjectFormat)("OK", Sub(d)
+                                                    DirectCast(d, frmObjectFormat).SSTab1.SelectedIndex = 0
+                                                    DirectCast(d, frmObjectFormat).txtPos0.Text = "0"
+                                                End Sub)
+                Ui(Sub() f.mnuObjectFormat.PerformClick())
+                TestSupport.Answer = Nothing
+                Press(Of frmThumbNailPicEditSaved)("OK")
+                Ui(Sub() f.上書き保存ToolStripButton1.PerformClick())
+                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(file)))
+                    Assert.NotEqual(Field.ToArgb(), b.GetPixel(30, 50).ToArgb())
+                    Assert.Equal(Field.ToArgb(), b.GetPixel(80, 50).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        ' J19: overwriting a JPEG asks for its save conditions first; Cancel there writes nothing,
+        ' OK writes the corrected picture over the file.
+        <Fact>
+        Public Sub JpegOverwriteAsksItsConditionsAndCancelWritesNothing()
+            Dim file = NewPicture("a.jpg")
+            Dim before = IO.File.ReadAllBytes(file)
+            Dim f = OpenEditor(file)
+            Try
+                Press(Of frmArrange)("OK", Sub(d) d.Controls.OfType(Of NumericUpDown)().First().Value = -30)
+                Ui(Sub() f.明るさコントラストガンマ補正ToolStripButton4.PerformClick())
+                TestSupport.Answer = Nothing
+                Press(Of frmThumbNailPicEditJPEGSaveCondition)("キャンセル")
+                Ui(Sub() f.上書き保存ToolStripButton1.PerformClick())
+                Assert.Equal(before, IO.File.ReadAllBytes(file))
+                TestSupport.Answer = Nothing
+                Press(Of frmThumbNailPicEditJPEGSaveCondition)("OK")
+                Press(Of frmThumbNailPicEditSaved)("OK")
+                Ui(Sub() f.上書き保存ToolStripButton1.PerformClick())
+                ' 30 % of 255 = 77 (rounded) darker: (100, 150, 200) becomes about (23, 73, 123)
+                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(file)))
+                    Dim c = b.GetPixel(100, 60)
+                    Assert.InRange(CInt(c.R), 15, 31)
+                    Assert.InRange(CInt(c.G), 65, 81)
+                    Assert.InRange(CInt(c.B), 115, 131)
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+    End Class
+
+    ''' <summary>The auto-level wizard (J23): on the picture of the editor, and on a thumbnail.</summary>
+    Public Class AutoLevelWizardTests
+
+        ' 120 x 80 in two greys, 60 and 180: a narrow range of levels.
+        Private Shared Function LowContrastPicture(ByVal ext As String) As String
+            Dim file = IO.Path.Combine(TestSupport.NewFolder("al"), "a" & ext)
+            Using b As New Bitmap(120, 80)
+                Using g = Graphics.FromImage(b)
+                    g.Clear(Color.FromArgb(180, 180, 180))
+                    g.FillRectangle(New SolidBrush(Color.FromArgb(60, 60, 60)), 0, 0, 60, 80)
+                End Using
+                b.Save(file, If(ext = ".bmp", Imaging.ImageFormat.Bmp, Imaging.ImageFormat.Jpeg))
+            End Using
+            Return file
+        End Function
+
+        ' The levels between the black point SP and the white point WP that the analysis found are
+        ' spread over 0-255.
+        Private Shared Function Stretched(ByVal v As Integer) As Integer
+            Dim info = mAutoLevel.m_LevelCorrectInfoArray(0)
+            Return CInt(Math.Max(0, Math.Min(255, (v - info.SP) * 255.0 / (info.WP - info.SP))))
+        End Function
+
+        <Fact>
+        Public Sub WizardStretchesTheEditorsPicture()
+            Dim f = PictureEditorTests.OpenEditor(LowContrastPicture(".bmp"))
+            Try
+                PictureEditorTests.Press(Of frmAutoLevelCorrectWizard)("解析開始")
+                PictureEditorTests.Press(Of frmAutoLevelCorrect)("補正を実行する")
+                Ui(Sub() f.AutoLevelToolStripButton4.PerformClick())
+                Assert.NotEqual(mAutoLevel.EnumLevelCorrectKind.MM_None, mAutoLevel.m_LevelCorrectInfoArray(0).LevelCorrectKind)
+                Using b = PictureEditorTests.Pixels(Ui(Function() f.GethBitmap()))
+                    Assert.Equal(Stretched(60), CInt(b.GetPixel(10, 10).R))
+                    Assert.Equal(Stretched(180), CInt(b.GetPixel(100, 10).R))
+                    Assert.True(b.GetPixel(10, 10).R < 20 AndAlso b.GetPixel(100, 10).R > 235)
+                End Using
+            Finally
+                PictureEditorTests.CloseEditor(f)
+            End Try
+        End Sub
+
+        ' From the thumbnail pane the corrected picture overwrites the file, and its original is
+        ' kept in the folder original_photo beside it when asked.
+        <Fact>
+        Public Sub WizardOnAThumbnailOverwritesItAndKeepsTheOriginal()
+            Dim file = LowContrastPicture(".jpg")
+            Dim before = IO.File.ReadAllBytes(file)
+            Dim main = PictureEditorTests.ShowFolder(IO.Path.GetDirectoryName(file))
+            PictureEditorTests.ClickThumbnail(main, 0)
+            PictureEditorTests.Press(Of frmAutoLevelCorrectThumbNailSaveFolderSetting)("OK", Sub(d) d.Controls.OfType(Of CheckBox)().First().Checked = True)
+            PictureEditorTests.Press(Of frmAutoLevelCorrectWizard)("解析開始")
+            PictureEditorTests.Press(Of frmAutoLevelCorrect)("補正を実行する")
+            Try
+                Ui(Sub() main.btnThumbNailAutoLevel.PerformClick())
+                Pump(500)
+                Dim kept = IO.Path.Combine(IO.Path.GetDirectoryName(file), "original_photo", "a.jpg")
+                Assert.True(IO.File.Exists(kept))
+                Assert.Equal(before, IO.File.ReadAllBytes(kept))
+                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(file)))
+                    Assert.True(b.GetPixel(10, 10).R < 30, b.GetPixel(10, 10).ToString())
+                    Assert.True(b.GetPixel(100, 10).R > 225, b.GetPixel(100, 10).ToString())
+                End Using
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+        End Sub
+
+    End Class
+
+End Namespace

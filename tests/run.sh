@@ -1,0 +1,25 @@
+#!/usr/bin/env bash
+# Builds the tests and runs each test class in a test host of its own, with a home of its own: the
+# program keeps its state in modules, default form instances and settings files, so one class's
+# windows and settings never meet another's. Needs an X display (DISPLAY). Prints "N passed, N failed".
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all DOTNET_CLI_HOME=${DOTNET_CLI_HOME:-$HOME} NUGET_PACKAGES=${NUGET_PACKAGES:-$HOME/.nuget/packages}
+dotnet build tests/Tests.vbproj -nologo -v:q || exit 1
+rc=0; passed=0; failed=0
+for f in tests/*Tests.vb; do
+  ns=$(grep -q '^Namespace FreePhotomasterPro.NET' "$f" && echo FreePhotomasterPro.NET.)
+  for c in $(grep -oP '^\s*Public (NotInheritable )?Class \K\w+' "$f"); do
+    log=$(mktemp); home=$(mktemp -d)
+    # the registry (~/.mono) keeps what stubs/Tools/install-tools.sh registered
+    [ -d "$HOME/.mono" ] && cp -r "$HOME/.mono" "$home/"
+    HOME=$home timeout 600 dotnet test tests/Tests.vbproj --no-build -nologo --filter "FullyQualifiedName~$ns$c." \
+      --logger "console;verbosity=normal" >"$log" 2>&1 || rc=1
+    p=$(grep -cE '^\s+Passed ' "$log"); x=$(grep -cE '^\s+Failed ' "$log")
+    grep -q 'Test Run Aborted' "$log" && { x=$((x+1)); rc=1; }
+    echo "$f $c: $p passed, $x failed"
+    [ "$x" -eq 0 ] || grep -vE 'ALSA|^\s*$' "$log" | grep -A25 -E '^\s+Failed |Aborted' | head -80
+    passed=$((passed+p)); failed=$((failed+x))
+  done
+done
+echo "$passed passed, $failed failed"
+exit $rc
