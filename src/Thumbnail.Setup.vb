@@ -106,8 +106,11 @@ Partial Public Class Thumbnail
         ReDim HeaderSelectedRect(1)
         ReDim FooterSelectedRect(1)
         For i As Integer = 0 To 1
-            HeaderSelectedRect(i) = NewRectStrips()
-            FooterSelectedRect(i) = NewRectStrips()
+            ' Their strips stay empty (PaintHeaderFooterSelectedLine and the hiding skip Nothing): every
+            ' page paint hides and shows them again, and on Mono each of those repaints the page below
+            ' it, so the selected header or footer would repaint without end.
+            HeaderSelectedRect(i) = New Label(3) {}
+            FooterSelectedRect(i) = New Label(3) {}
         Next
         DragOverRect = NewRectStrips()
     End Sub

@@ -60,11 +60,6 @@ Partial Module cAlbum2
             ByVal nColor As Color)
         ' A weight below 1 would give zero-height or zero-width strips that never show.
         If PenWeight < 1 Then PenWeight = 1
-        ' Each paint of the page places the frame again: a frame already in place is left alone, for
-        ' raising and refreshing its strips repaints the page below (under Mono, without end).
-        Dim placed = Function(l As Label, r As Rectangle) l IsNot Nothing AndAlso l.Visible AndAlso l.Bounds = r AndAlso l.BackColor = nColor
-        If placed(LabelRect(0), New Rectangle(X1, Y1, X2 - X1, PenWeight)) AndAlso placed(LabelRect(1), New Rectangle(X2 - BT1, Y1, PenWeight, Y2 - Y1)) _
-            AndAlso placed(LabelRect(2), New Rectangle(X1, Y2, X2 - X1, PenWeight)) AndAlso placed(LabelRect(3), New Rectangle(X1, Y1, PenWeight, Y2 - Y1)) Then Exit Sub
         ' Needs at least four labels: 0 top, 1 right, 2 bottom, 3 left. Single values become
         ' Integer with banker's rounding.
         Try

@@ -13,9 +13,19 @@ for f in tests/*Tests.vb; do
     # the registry (~/.mono) keeps what stubs/Tools/install-tools.sh registered
     [ -d "$HOME/.mono" ] && cp -r "$HOME/.mono" "$home/"
     HOME=$home timeout 600 dotnet test tests/Tests.vbproj --no-build -nologo --filter "FullyQualifiedName~$ns$c." \
-      --logger "console;verbosity=normal" >"$log" 2>&1 || rc=1
+      --logger "console;verbosity=normal" >"$log" 2>&1 &
+    pid=$!
+    # once xunit has finished, a host that does not end (its app domain not unloading) is stopped
+    while kill -0 $pid 2>/dev/null && ! grep -q 'Finished: *Tests' "$log"; do sleep 1; done
+    for i in $(seq 30); do kill -0 $pid 2>/dev/null || break; sleep 1; done
+    if kill -0 $pid 2>/dev/null; then
+      for h in $(pgrep -f testhost); do [[ $(readlink /proc/$h/cwd) == "$PWD"/* ]] && kill $h; done
+      kill $pid 2>/dev/null
+    fi
+    wait $pid || grep -q 'Finished: *Tests' "$log" || rc=1
     p=$(grep -cE '^\s+Passed ' "$log"); x=$(grep -cE '^\s+Failed ' "$log")
-    grep -q 'Test Run Aborted' "$log" && { x=$((x+1)); rc=1; }
+    [ "$x" -eq 0 ] || rc=1
+    grep -q 'Finished: *Tests' "$log" || { x=$((x+1)); rc=1; }
     echo "$f $c: $p passed, $x failed"
     [ "$x" -eq 0 ] || grep -vE 'ALSA|^\s*$' "$log" | grep -A25 -E '^\s+Failed |Aborted' | head -80
     passed=$((passed+p)); failed=$((failed+x))
