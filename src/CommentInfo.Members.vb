@@ -246,30 +246,7 @@ Partial Friend Class CommentInfo
     ''' the buttons name the step they act on.
     ''' </summary>
     Private Sub SetReDoUnDoButtons()
-        Dim canUnDo As Boolean = emMainReDoUnDoIndex > 0
-        Dim canReDo As Boolean = emMainReDoUnDoIndex < ReDoUnDoKind.Count - 1
-        アンドゥToolStripButton4.Enabled = canUnDo
-        mnuUnDo.Enabled = canUnDo
-        リドゥToolStripButton4.Enabled = canReDo
-        mnuReDo.Enabled = canReDo
-        If canUnDo Then
-            Dim strName As String = CStr(ReDoUnDoPicComment(emMainReDoUnDoIndex))
-            If strName = String.Empty Then
-                アンドゥToolStripButton4.Text = "アンドゥ(１つ前に戻る)"
-            Else
-                アンドゥToolStripButton4.Text = "アンドゥ(" & strName & ")の取り消し"
-            End If
-            アンドゥToolStripButton4.ToolTipText = アンドゥToolStripButton4.Text
-        End If
-        If canReDo Then
-            Dim strName As String = CStr(ReDoUnDoPicComment(emMainReDoUnDoIndex + 1))
-            If strName = String.Empty Then
-                リドゥToolStripButton4.Text = "リドゥ"
-            Else
-                リドゥToolStripButton4.Text = "リドゥ(" & strName & ")の再実行"
-            End If
-            リドゥToolStripButton4.ToolTipText = リドゥToolStripButton4.Text
-        End If
+        mPicEditCommon.SetReDoUnDoButtons(アンドゥToolStripButton4, mnuUnDo, リドゥToolStripButton4, mnuReDo, ReDoUnDoPicComment, emMainReDoUnDoIndex, ReDoUnDoKind.Count)
     End Sub
 
     ''' <summary>
@@ -296,30 +273,9 @@ Partial Friend Class CommentInfo
     ''' original and any handle still kept by an earlier snapshot.
     ''' </summary>
     Private Sub DeleteRedoUnDohBitmap(ByVal Index As Integer)
-        If ReDoUnDohBitmap Is Nothing Then Exit Sub
-        Dim kept As New List(Of Integer)
-        For i As Integer = 0 To Math.Min(Index, ReDoUnDohBitmap.Count) - 1
-            kept.Add(CInt(ReDoUnDohBitmap(i)))
-        Next
-        For i As Integer = Math.Max(Index, 0) To ReDoUnDohBitmap.Count - 1
-            Dim h As Integer = CInt(ReDoUnDohBitmap(i))
-            If h <> 0 AndAlso h <> hBitmap AndAlso h <> OrghBitmap AndAlso Not kept.Contains(h) Then
-                DeleteObject(h)
-                kept.Add(h)
-            End If
-        Next
+        mPicEditCommon.DeleteRedoUnDohBitmap(ReDoUnDohBitmap, Index, hBitmap, OrghBitmap)
     End Sub
 
-    ''' <summary>
-    ''' Drops the entries of tmpArrayList from Index to its end.
-    ''' </summary>
-    Private Sub RemoveRange(ByVal tmpArrayList As ArrayList, ByVal Index As Integer)
-        If tmpArrayList Is Nothing Then Exit Sub
-        If Index < 0 Then Index = 0
-        If Index < tmpArrayList.Count Then
-            tmpArrayList.RemoveRange(Index, tmpArrayList.Count - Index)
-        End If
-    End Sub
 #End Region
 
 #Region "座標"
@@ -650,76 +606,17 @@ Partial Friend Class CommentInfo
     ''' or Nothing when no frame is shown.
     ''' </summary>
     Private Function GetTrimAreaPoints() As Point()
-        Dim pts() As Point = Nothing
-        If FlagTrimShown Then
-            With cPublicVar.m_TrimRect
-                pts = New Point() {New Point(.intLeft, .intTop), New Point(.intRight, .intTop), _
-                                   New Point(.intRight, .intBottom), New Point(.intLeft, .intBottom)}
-            End With
-        Else
-            Dim poly As cPolygon = Nothing
-            If FlagTrimPolygonShown Then
-                poly = cPublicVar.m_TrimPolygon
-            ElseIf FlagTrimLassoShown Then
-                poly = cPublicVar.m_TrimLasso
-            End If
-            If poly Is Nothing OrElse poly.NumPoint < 3 Then Return Nothing
-            Dim bW, bH As Integer
-            GetPicSizeLong(bW, bH)
-            If bW = 0 Then Return Nothing
-            ' The polygon is kept in album units; the picture fills m_PicRect.
-            Dim ratio As Single = CSng(cPublicVar.m_PicRect.intRight - cPublicVar.m_PicRect.intLeft) / bW
-            ReDim pts(poly.NumPoint - 1)
-            For i As Integer = 0 To poly.NumPoint - 1
-                pts(i) = New Point(CInt((poly.PX(i) * PageScale - cPublicVar.m_PicRect.intLeft) / ratio), _
-                                   CInt((poly.PY(i) * PageScale - cPublicVar.m_PicRect.intTop) / ratio))
-            Next
-        End If
-        Return pts
+        Dim bW, bH As Integer
+        GetPicSizeLong(bW, bH)
+        Return mPicEditCommon.GetTrimAreaPoints(FlagTrimShown, FlagTrimPolygonShown, FlagTrimLassoShown, bW, PageScale)
     End Function
 
     ''' <summary>
-    ''' Copies the part of the photo inside the trimming frame to the clipboard (outside a
-    ''' polygon frame it is white) and keeps it, with its frame, for a later paste into an area.
+    ''' Copies the part of the photo inside the trimming frame to the clipboard and keeps it, with
+    ''' its frame, for a later paste into an area.
     ''' </summary>
     Private Sub CopyTrimPic()
-        If hBitmap = 0 Then Exit Sub
-        Dim pts() As Point = GetTrimAreaPoints()
-        If pts Is Nothing Then Exit Sub
-        Dim src As Bitmap = cDrawPicture.GetBitmapImage(hBitmap)
-        If src Is Nothing Then Exit Sub
-        Try
-            Dim minX As Integer = Integer.MaxValue, minY As Integer = Integer.MaxValue, maxX As Integer = Integer.MinValue, maxY As Integer = Integer.MinValue
-            For Each pt As Point In pts
-                minX = Math.Min(minX, pt.X) : minY = Math.Min(minY, pt.Y)
-                maxX = Math.Max(maxX, pt.X) : maxY = Math.Max(maxY, pt.Y)
-            Next
-            Dim r As Rectangle = Rectangle.FromLTRB(minX, minY, maxX, maxY)
-            r.Intersect(New Rectangle(0, 0, src.Width, src.Height))
-            If r.Width <= 0 Or r.Height <= 0 Then Exit Sub
-            Dim part As New Bitmap(r.Width, r.Height)
-            Using g As Graphics = Graphics.FromImage(part)
-                g.Clear(Color.White)
-                Using path As New Drawing2D.GraphicsPath()
-                    Dim local(pts.Length - 1) As Point
-                    For i As Integer = 0 To pts.Length - 1
-                        local(i) = New Point(pts(i).X - r.Left, pts(i).Y - r.Top)
-                    Next
-                    path.AddPolygon(local)
-                    g.SetClip(path)
-                    g.DrawImage(src, New Rectangle(0, 0, r.Width, r.Height), r, GraphicsUnit.Pixel)
-                End Using
-            End Using
-            My.Computer.Clipboard.Clear()
-            My.Computer.Clipboard.SetImage(part)
-            If ReservedClipBoardPic IsNot Nothing Then ReservedClipBoardPic.Dispose()
-            ReservedClipBoardPic = part
-            cAPIFunctions.SetRect(TrimPastedPicRect, r.Left, r.Top, r.Right, r.Bottom)
-            TrimPastedPicPoint = pts
-        Catch
-        Finally
-            src.Dispose()
-        End Try
+        mPicEditCommon.CopyTrimPic(hBitmap, GetTrimAreaPoints(), ReservedClipBoardPic, TrimPastedPicRect, TrimPastedPicPoint)
     End Sub
 
     ''' <summary>
@@ -727,37 +624,9 @@ Partial Friend Class CommentInfo
     ''' frame and kept inside it, as one image-editing step.
     ''' </summary>
     Private Sub DrawTrimPastedPicInSelectedArea()
-        If hBitmap = 0 Then Exit Sub
-        Dim pts() As Point = GetTrimAreaPoints()
-        If pts Is Nothing Then Exit Sub
-        Dim pic As Image = Nothing
+        Dim hNew As Integer = mPicEditCommon.PasteInTrimArea(hBitmap, GetTrimAreaPoints())
+        If hNew = 0 Then Exit Sub
         Try
-            pic = My.Computer.Clipboard.GetImage()
-        Catch
-        End Try
-        If pic Is Nothing Then Exit Sub
-        Dim src As Bitmap = cDrawPicture.GetBitmapImage(hBitmap)
-        If src Is Nothing Then Exit Sub
-        Try
-            Dim minX As Integer = Integer.MaxValue, minY As Integer = Integer.MaxValue, maxX As Integer = Integer.MinValue, maxY As Integer = Integer.MinValue
-            For Each pt As Point In pts
-                minX = Math.Min(minX, pt.X) : minY = Math.Min(minY, pt.Y)
-                maxX = Math.Max(maxX, pt.X) : maxY = Math.Max(maxY, pt.Y)
-            Next
-            Dim r As Rectangle = Rectangle.FromLTRB(minX, minY, maxX, maxY)
-            If r.Width <= 0 Or r.Height <= 0 Then Exit Sub
-            Dim dst As New Bitmap(src.Width, src.Height)
-            Using g As Graphics = Graphics.FromImage(dst)
-                g.DrawImage(src, 0, 0, src.Width, src.Height)
-                Using path As New Drawing2D.GraphicsPath()
-                    path.AddPolygon(pts)
-                    g.SetClip(path)
-                    g.DrawImage(pic, r)
-                End Using
-            End Using
-            Dim hNew As Integer = dst.GetHbitmap.ToInt32
-            dst.Dispose()
-            If hNew = 0 Then Exit Sub
             Dim bW, bH As Integer
             GetPicSizeLong(bW, bH)
             cPublicVar.m_FlagGasituChange = True
@@ -765,9 +634,6 @@ Partial Friend Class CommentInfo
             SetPrePoshBitmap(hBitmap, hNew, "範囲内に貼り付け")
             hBitmap = hNew
         Catch
-        Finally
-            src.Dispose()
-            pic.Dispose()
         End Try
     End Sub
 #End Region

@@ -880,37 +880,30 @@ Partial Friend Class ImageView
         If X1 > X2 Then tmp = X2 : X2 = X1 : X1 = tmp
         If Y1 > Y2 Then tmp = Y2 : Y2 = Y1 : Y1 = tmp
 
-        If X1 <= 0 Then
-            X1 = 0
-            If X2 <= 15 Then
-                X2 = 15
-            ElseIf X2 > bW Then
-                X2 = bW
-            End If
-        ElseIf X1 <= bW - 15 Then
-            If X2 - X1 <= 15 Then X2 = X1 + 15
-            If X2 > bW Then X2 = bW
-        Else
-            X1 = bW - 15
-            X2 = bW
-        End If
-
-        If Y1 <= 0 Then
-            Y1 = 0
-            If Y2 <= 15 Then
-                Y2 = 15
-            ElseIf Y2 > bH Then
-                Y2 = bH
-            End If
-        ElseIf Y1 <= bH - 15 Then
-            If Y2 - Y1 <= 15 Then Y2 = Y1 + 15
-            If Y2 > bH Then Y2 = bH
-        Else
-            Y1 = bH - 15
-            Y2 = bH
-        End If
+        FitTrimRange(X1, X2, bW)
+        FitTrimRange(Y1, Y2, bH)
 
         Call cAPIFunctions.SetRect(cPublicVar.m_TrimRect, CInt(X1), CInt(Y1), CInt(X2), CInt(Y2))
+    End Sub
+
+    ''' <summary>
+    ''' 枠の一辺（A1 ≦ A2、画像のピクセル）を 0～Size の中に収め、15ピクセル未満にはしない。
+    ''' </summary>
+    Private Sub FitTrimRange(ByRef A1 As Single, ByRef A2 As Single, ByVal Size As Integer)
+        If A1 <= 0 Then
+            A1 = 0
+            If A2 <= 15 Then
+                A2 = 15
+            ElseIf A2 > Size Then
+                A2 = Size
+            End If
+        ElseIf A1 <= Size - 15 Then
+            If A2 - A1 <= 15 Then A2 = A1 + 15
+            If A2 > Size Then A2 = Size
+        Else
+            A1 = Size - 15
+            A2 = Size
+        End If
     End Sub
 
     ''' <summary>m_TrimRect をスクロールを含む表示座標に直す。枠がないときは False。</summary>
@@ -950,16 +943,7 @@ Partial Friend Class ImageView
         hBrush = cAPIFunctions.CreateSolidBrush(RGB(255, 255, 255))
         prevBrush = cAPIFunctions.SelectObject(hDC, hBrush)
         For i As Integer = 1 To 8
-            Select Case i
-                Case 1 : stRect = No1HandleRect(dx1, dy1, dx2, dy2)
-                Case 2 : stRect = No2HandleRect(dx1, dy1, dx2, dy2)
-                Case 3 : stRect = No3HandleRect(dx1, dy1, dx2, dy2)
-                Case 4 : stRect = No4HandleRect(dx1, dy1, dx2, dy2)
-                Case 5 : stRect = No5HandleRect(dx1, dy1, dx2, dy2)
-                Case 6 : stRect = No6HandleRect(dx1, dy1, dx2, dy2)
-                Case 7 : stRect = No7HandleRect(dx1, dy1, dx2, dy2)
-                Case 8 : stRect = No8HandleRect(dx1, dy1, dx2, dy2)
-            End Select
+            stRect = TrimHandleRect(i, dx1, dy1, dx2, dy2)
             cAPIFunctions.RectangleEx(hDC, stRect.intLeft, stRect.intTop, stRect.intRight, stRect.intBottom)
         Next
         cAPIFunctions.SelectObject(hDC, prevBrush)
@@ -989,31 +973,18 @@ Partial Friend Class ImageView
         dy2 = dy2 - VScrollvalue
 
         If (KeyValues = Keys.Shift) AndAlso (dx2 <> dx1) Then
-            If TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No1Handle Then
-                If YY < dy2 Then
-                    YY = dy2 - Math.Abs(XX - dx2) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                Else
-                    YY = dy2 + Math.Abs(XX - dx2) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                End If
-            ElseIf TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No3Handle Then
-                If YY < dy2 Then
-                    YY = dy2 - Math.Abs(XX - dx1) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                Else
-                    YY = dy2 + Math.Abs(XX - dx1) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                End If
-            ElseIf TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No5Handle Then
-                If YY < dy1 Then
-                    YY = dy1 - Math.Abs(XX - dx1) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                Else
-                    YY = dy1 + Math.Abs(XX - dx1) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                End If
-            ElseIf TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No7Handle Then
-                If YY < dy1 Then
-                    YY = dy1 - Math.Abs(XX - dx2) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                Else
-                    YY = dy1 + Math.Abs(XX - dx2) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
-                End If
-            End If
+            Select Case TrimRectHandlePos
+                Case mRectObject.EnumRectHandlePos.mm_No1Handle, mRectObject.EnumRectHandlePos.mm_No3Handle, _
+                     mRectObject.EnumRectHandlePos.mm_No5Handle, mRectObject.EnumRectHandlePos.mm_No7Handle
+                    ' 向かいの角 (AX, AY) から縦横比を保つ
+                    Dim AX As Single = If(TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No1Handle Or TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No7Handle, dx2, dx1)
+                    Dim AY As Single = If(TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No1Handle Or TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No3Handle, dy2, dy1)
+                    If YY < AY Then
+                        YY = AY - Math.Abs(XX - AX) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
+                    Else
+                        YY = AY + Math.Abs(XX - AX) * (dy2 - dy1) / Math.Abs(dx2 - dx1)
+                    End If
+            End Select
         End If
 
         'マウス座標補正
@@ -1135,54 +1106,14 @@ Partial Friend Class ImageView
         RTop -= VScrollvalue
         RBottom -= VScrollvalue
 
-        r = No1HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeNWSE
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No1Handle
-            Exit Sub
-        End If
-        r = No2HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeNS
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No2Handle
-            Exit Sub
-        End If
-        r = No3HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeNESW
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No3Handle
-            Exit Sub
-        End If
-        r = No4HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeWE
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No4Handle
-            Exit Sub
-        End If
-        r = No5HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeNWSE
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No5Handle
-            Exit Sub
-        End If
-        r = No6HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeNS
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No6Handle
-            Exit Sub
-        End If
-        r = No7HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeNESW
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No7Handle
-            Exit Sub
-        End If
-        r = No8HandleRect(Rleft, RTop, Rright, RBottom)
-        If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
-            Pict.Cursor = Cursors.SizeWE
-            TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_No8Handle
-            Exit Sub
-        End If
+        For i As Integer = 1 To 8
+            r = TrimHandleRect(i, Rleft, RTop, Rright, RBottom)
+            If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
+                Pict.Cursor = TrimHandleCursors(i - 1)
+                TrimRectHandlePos = CType(mRectObject.EnumRectHandlePos.mm_No1Handle + i - 1, mRectObject.EnumRectHandlePos)
+                Exit Sub
+            End If
+        Next
 
         cAPIFunctions.SetRect(r, CInt(Rleft), CInt(RTop), CInt(Rright), CInt(RBottom))
         If cAPIFunctions.PtInRect(r, CInt(X), CInt(Y)) Then
@@ -1193,6 +1124,23 @@ Partial Friend Class ImageView
         Pict.Cursor = Cursors.Default
         TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_None
     End Sub
+
+    ''' <summary>枠のハンドル i（1 左上から時計回りに 8 左中央まで）の矩形。</summary>
+    Private Function TrimHandleRect(ByVal i As Integer, ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single) As cAPIFunctions.RECTEx
+        Select Case i
+            Case 1 : Return No1HandleRect(X1, Y1, X2, Y2)
+            Case 2 : Return No2HandleRect(X1, Y1, X2, Y2)
+            Case 3 : Return No3HandleRect(X1, Y1, X2, Y2)
+            Case 4 : Return No4HandleRect(X1, Y1, X2, Y2)
+            Case 5 : Return No5HandleRect(X1, Y1, X2, Y2)
+            Case 6 : Return No6HandleRect(X1, Y1, X2, Y2)
+            Case 7 : Return No7HandleRect(X1, Y1, X2, Y2)
+            Case Else : Return No8HandleRect(X1, Y1, X2, Y2)
+        End Select
+    End Function
+
+    ''' <summary>ハンドル 1～8 の上でのカーソル。</summary>
+    Private Shared ReadOnly TrimHandleCursors() As Cursor = {Cursors.SizeNWSE, Cursors.SizeNS, Cursors.SizeNESW, Cursors.SizeWE, Cursors.SizeNWSE, Cursors.SizeNS, Cursors.SizeNESW, Cursors.SizeWE}
 
     Private Sub Timer2_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         '選択枠の破線を流す

@@ -401,495 +401,139 @@ Partial Public Class LayoutSetting
     End Sub
 
     ''' <summary>
-    ''' タブ2（スタイル2）のスタイル見本と名前を並べる（PicAlignment1 と同じ配置：縦長用紙は3列、
-    ''' 横長用紙は2列）。並べた後に見本を描き、シートの高さとスクロールバーを合わせる。
+    ''' タブ2（スタイル2）のスタイル見本と名前を並べる（PicAlignment1 と同じ配置）。
     ''' </summary>
     Public Sub PicAlignment2()
-
-        'タブ1を置く
-        Dim payh2 As Integer 'ピクチャーシートの縦方向開始位置
-        Dim x2 As Integer    '第nピクチャーシートの横方向開始位置
-        Dim y2 As Integer    '第nピクチャーシートの縦方向開始位置
-        Dim wx2 As Integer   '各ピクチャーシートの幅（ピクセル）
-        Dim wy2 As Integer   '各ピクチャーシートの高さ（ピクセル）
-        Dim dy2 As Integer   '間隔
-
-        Dim tx2 As Integer 'x座標（1列目の始まり位置）
-        Dim xadd2 As Integer '各列ごとの間隔
-
-        Dim h2 As Integer  '各行のピクチャーシート高さ（クリック時）
-
-        'ピクチャーシート全体の幅
-        Dim wxall As Integer
-        Dim num2 As Integer
-        Dim i As Integer
-        Dim j As Integer
-
-        ' num2 must be at least 1, because StyleName2(num2 - 1) is read below. It must also stay
-        ' within the arrays filled in Load, which hold indexes 0 to 5.
-        num2 = PicSheetNum(2)
-
         If Option3(0).Checked = True Then
             LabelStyle2.Text = "■" & "スタイル2 〈コメント右〉"
         ElseIf Option3(1).Checked = True Then
             LabelStyle2.Text = "■" & "スタイル2 〈コメント左〉"
         End If
-
-        BackSheet2.Width = BackPanel2.ClientRectangle.Width
-        ' Scrolling is reset to the top so all positions are computed from 0.
-        curTop2 = 0
-        BackSheet2.Top = 0
-        VScroll2.Value = 0
-
-        If emTYFlag = 0 Then
-            j = 3
-
-            'ピクチャーボックス１の幅
-            wx2 = VSheet.Width             '縦長タイプ
-            wy2 = VSheet.Height            '縦長タイプ
-
-            'ピクチャーシート全体の幅
-            wxall = BackSheet2.ClientRectangle.Width
-            ' The gap is a sixth of the spare width. For example, 600 wide with 120 sheets gives
-            ' (600 - 360) / 6 = 40. The Double result is rounded when it is stored in an Integer.
-            xadd2 = (wxall - wx2 * 3) / (3 * 2)
-            dy2 = CMillToPixelY * 2
-            ' Row pitch is gap + sheet + gap + label height. The label sits one gap below its
-            ' sheet.
-            h2 = dy2 + wy2 + dy2 + StyleName2(0).Height
-            ' Sheet 0 is placed outside the loop, at the same spot the loop formula would give for
-            ' i = 0.
-            PicSheet2(0).SetBounds(xadd2, dy2 * 2, wx2, wy2) '横位置、縦位置、幅、高さを指定してコントロールのサイズと位置を変更します。
-            ' Height is left out of BoundsSpecified, so the 0 passed for height is ignored and the
-            ' label keeps its own height.
-            StyleName2(0).SetBounds(xadd2, dy2 + wy2 + dy2 * 2, wx2, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-            For i = 1 To num2 - 1
-                StyleName2(i).BringToFront()
-
-                ' Column is i Mod j and row is i \ j. For example, i = 4 with three columns gives
-                ' column 1, row 1.
-                x2 = i Mod j
-                payh2 = i \ j
-
-                With PicSheet2(i)
-                    ' Each sheet is hidden while it moves, then shown and repainted.
-                    .Visible = False
-                    ' The column pitch is the sheet width plus 1.7 gaps. With the numbers above,
-                    ' column 2 starts at 2 * (120 + 68) + 40 = 416 and ends at 536, inside 600.
-                    tx2 = x2 * (wx2 + xadd2 * 1.7) + xadd2
-                    y2 = payh2 * h2 + dy2 * 2
-                    .SetBounds(tx2, y2, wx2, wy2) '横位置、縦位置、幅、高さを指定してコントロールのサイズと位置を変更します。
-                    .Visible = True
-                    .Refresh()
-                End With
-
-                With StyleName2(i)
-                    .Visible = False
-                    tx2 = x2 * (wx2 + xadd2 * 1.7) + xadd2
-                    y2 = payh2 * h2 + dy2 + wy2 + dy2 * 2
-                    .SetBounds(tx2, y2, wx2, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-
-                    .BringToFront()
-                    .Visible = True
-                    .Refresh()
-                End With
-            Next i
-        Else
-            j = 2
-            'ピクチャーボックス１の幅
-            wx2 = HSheet.Width     '横長タイプ
-            wy2 = HSheet.Height    '横長タイプ
-            'ピクチャーシート全体の幅
-            wxall = BackSheet2.ClientRectangle.Width
-            ' Landscape uses two columns and quarters the spare width. For example, 600 wide with
-            ' 200 sheets gives 50, and column 1 starts at 1 * (200 + 85) + 50 = 335.
-            xadd2 = (wxall - wx2 * 2) / (2 * 2)
-            dy2 = CMillToPixelY * 2
-            h2 = dy2 + wy2 + dy2 + StyleName2(0).Height
-            PicSheet2(0).SetBounds(xadd2, dy2 * 2, wx2, wy2)
-            StyleName2(0).SetBounds(xadd2, dy2 + wy2 + dy2 * 2, wx2, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-            For i = 1 To num2 - 1
-                x2 = i Mod j
-                payh2 = i \ j
-                With PicSheet2(i)
-                    .Visible = False
-                    tx2 = x2 * (wx2 + xadd2 * 1.7) + xadd2
-                    y2 = payh2 * h2 + dy2 * 2
-                    .SetBounds(tx2, y2, wx2, wy2)
-                    .Visible = True
-                    .Refresh()
-                End With
-                With StyleName2(i)
-                    .Visible = False
-                    tx2 = x2 * (wx2 + xadd2 * 1.7) + xadd2
-                    y2 = payh2 * h2 + dy2 + wy2 + dy2 * 2
-                    .SetBounds(tx2, y2, wx2, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-                    .BringToFront()
-                    .Visible = True
-                    .Refresh()
-                End With
-
-            Next i
-        End If
-
-        ' Pending window messages are processed before each thumbnail is drawn, so other event
-        ' handlers may run in between.
-        For i = 0 To num2 - 1
-            Application.DoEvents()
-            TemplateDraw2(i)
-        Next
-
-        'ボックスの高さを求める。
-        With StyleName2(num2 - 1)
-            ' The sheet extends 50 mm past the last label and is never shorter than the panel's
-            ' client area.
-            BackSheet2.Height = .Top + .Height + 50 * CMillToPixelY
-            If BackSheet2.Height < BackPanel2.ClientRectangle.Height Then
-                BackSheet2.Height = BackPanel2.ClientRectangle.Height
-            End If
-            HScroll2.Visible = False
-            ' The scrollbar is shown only when the last label's bottom passes the panel's client
-            ' height.
-            VScroll2.Visible = (.Top + .Height) > BackPanel2.ClientRectangle.Height
-            VScroll2.BringToFront()
-            If (.Top + .Height) > BackPanel2.ClientRectangle.Height Then
-                With VScroll2
-                    .SetBounds(BackSheet2.Left + BackSheet2.Width - .Width, BackSheet2.Top, .Width, BackPanel2.ClientRectangle.Height)
-                    ' Adding LargeChange - 1 lets the thumb reach Maximum - LargeChange + 1, the
-                    ' largest value a user can scroll to. Inside this With, .Top and .Height refer
-                    ' to VScroll2, not the label.
-                    .Maximum = (.Top + .Height) - BackPanel2.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
-                End With
-            End If
-        End With
-
-        BackSheet2.Refresh()
-
+        PicAlignmentTab(PicSheetNum(2), BackPanel2, BackSheet2, HScroll2, VScroll2, PicSheet2, StyleName2, curTop2, AddressOf TemplateDraw2)
     End Sub
 
     ''' <summary>
-    ''' タブ3（スタイル3）のスタイル見本と名前を並べる（PicAlignment1 と同じ配置：縦長用紙は3列、
-    ''' 横長用紙は2列）。並べた後に見本を描き、シートの高さとスクロールバーを合わせる。
+    ''' タブ3（スタイル3）のスタイル見本と名前を並べる（PicAlignment1 と同じ配置）。
     ''' </summary>
     Public Sub PicAlignment3()
-
-        'タブ1を置く
-        Dim payh3 As Integer 'ピクチャーシートの縦方向開始位置
-        Dim x3 As Integer    '第nピクチャーシートの横方向開始位置
-        Dim y3 As Integer    '第nピクチャーシートの縦方向開始位置
-        Dim wx3 As Integer   '各ピクチャーシートの幅（ピクセル）
-        Dim wy3 As Integer   '各ピクチャーシートの高さ（ピクセル）
-        Dim dy3 As Integer   '間隔
-
-        Dim tx3 As Integer 'x座標（1列目の始まり位置）
-        Dim xadd3 As Integer '各列ごとの間隔
-
-        Dim h3 As Integer  '各行のピクチャーシート高さ（クリック時）
-
-        'ピクチャーシート全体の幅
-        Dim wxall As Integer
-        Dim num3 As Integer
-        Dim i As Integer
-        Dim j As Integer
-
-        ' num3 must be at least 1, because StyleName3(num3 - 1) is read below. It must also stay
-        ' within the arrays filled in Load, which hold indexes 0 to 5.
-        num3 = PicSheetNum(3)
-
         LabelStyle3.Text = "■" & "スタイル3"
-
-        BackSheet3.Width = BackPanel3.ClientRectangle.Width
-        ' Scrolling is reset to the top so all positions are computed from 0.
-        curTop3 = 0
-        BackSheet3.Top = 0
-        VScroll3.Value = 0
-
-        If emTYFlag = 0 Then
-            j = 3
-
-            'ピクチャーボックス１の幅
-            wx3 = VSheet.Width             '縦長タイプ
-            wy3 = VSheet.Height            '縦長タイプ
-
-            'ピクチャーシート全体の幅
-            wxall = BackSheet3.ClientRectangle.Width
-            ' The gap is a sixth of the spare width. For example, 600 wide with 120 sheets gives
-            ' (600 - 360) / 6 = 40. The Double result is rounded when it is stored in an Integer.
-            xadd3 = (wxall - wx3 * 3) / (3 * 2)
-            dy3 = CMillToPixelY * 2
-            ' Row pitch is gap + sheet + gap + label height. The label sits one gap below its
-            ' sheet.
-            h3 = dy3 + wy3 + dy3 + StyleName3(0).Height
-            ' Sheet 0 is placed outside the loop, at the same spot the loop formula would give for
-            ' i = 0.
-            PicSheet3(0).SetBounds(xadd3, dy3 * 2, wx3, wy3) '横位置、縦位置、幅、高さを指定してコントロールのサイズと位置を変更します。
-            ' Height is left out of BoundsSpecified, so the 0 passed for height is ignored and the
-            ' label keeps its own height.
-            StyleName3(0).SetBounds(xadd3, dy3 + wy3 + dy3 * 2, wx3, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-            For i = 1 To num3 - 1
-                StyleName3(i).BringToFront()
-
-                ' Column is i Mod j and row is i \ j. For example, i = 4 with three columns gives
-                ' column 1, row 1.
-                x3 = i Mod j
-                payh3 = i \ j
-
-                With PicSheet3(i)
-                    ' Each sheet is hidden while it moves, then shown and repainted.
-                    .Visible = False
-                    ' The column pitch is the sheet width plus 1.7 gaps. With the numbers above,
-                    ' column 2 starts at 2 * (120 + 68) + 40 = 416 and ends at 536, inside 600.
-                    tx3 = x3 * (wx3 + xadd3 * 1.7) + xadd3
-                    y3 = payh3 * h3 + dy3 * 2
-                    .SetBounds(tx3, y3, wx3, wy3) '横位置、縦位置、幅、高さを指定してコントロールのサイズと位置を変更します。
-                    .Visible = True
-                    .Refresh()
-                End With
-
-                With StyleName3(i)
-                    .Visible = False
-                    tx3 = x3 * (wx3 + xadd3 * 1.7) + xadd3
-                    y3 = payh3 * h3 + dy3 + wy3 + dy3 * 2
-                    .SetBounds(tx3, y3, wx3, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-
-                    .BringToFront()
-                    .Visible = True
-                    .Refresh()
-                End With
-            Next i
-        Else
-            j = 2
-            'ピクチャーボックス１の幅
-            wx3 = HSheet.Width     '横長タイプ
-            wy3 = HSheet.Height    '横長タイプ
-            'ピクチャーシート全体の幅
-            wxall = BackSheet3.ClientRectangle.Width
-            ' Landscape uses two columns and quarters the spare width. For example, 600 wide with
-            ' 200 sheets gives 50, and column 1 starts at 1 * (200 + 85) + 50 = 335.
-            xadd3 = (wxall - wx3 * 2) / (2 * 2)
-            dy3 = CMillToPixelY * 2
-            h3 = dy3 + wy3 + dy3 + StyleName3(0).Height
-            PicSheet3(0).SetBounds(xadd3, dy3 * 2, wx3, wy3)
-            StyleName3(0).SetBounds(xadd3, dy3 + wy3 + dy3 * 2, wx3, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-            For i = 1 To num3 - 1
-                x3 = i Mod j
-                payh3 = i \ j
-                With PicSheet3(i)
-                    .Visible = False
-                    tx3 = x3 * (wx3 + xadd3 * 1.7) + xadd3
-                    y3 = payh3 * h3 + dy3 * 2
-                    .SetBounds(tx3, y3, wx3, wy3)
-                    .Visible = True
-                    .Refresh()
-                End With
-                With StyleName3(i)
-                    .Visible = False
-                    tx3 = x3 * (wx3 + xadd3 * 1.7) + xadd3
-                    y3 = payh3 * h3 + dy3 + wy3 + dy3 * 2
-                    .SetBounds(tx3, y3, wx3, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-                    .BringToFront()
-                    .Visible = True
-                    .Refresh()
-                End With
-
-            Next i
-        End If
-
-        ' Pending window messages are processed before each thumbnail is drawn, so other event
-        ' handlers may run in between.
-        For i = 0 To num3 - 1
-            Application.DoEvents()
-            TemplateDraw3(i)
-        Next
-
-        'ボックスの高さを求める。
-        With StyleName3(num3 - 1)
-            ' The sheet extends 50 mm past the last label and is never shorter than the panel's
-            ' client area.
-            BackSheet3.Height = .Top + .Height + 50 * CMillToPixelY
-            If BackSheet3.Height < BackPanel3.ClientRectangle.Height Then
-                BackSheet3.Height = BackPanel3.ClientRectangle.Height
-            End If
-            HScroll3.Visible = False
-            ' The scrollbar is shown only when the last label's bottom passes the panel's client
-            ' height.
-            VScroll3.Visible = (.Top + .Height) > BackPanel3.ClientRectangle.Height
-            VScroll3.BringToFront()
-            If (.Top + .Height) > BackPanel3.ClientRectangle.Height Then
-                With VScroll3
-                    .SetBounds(BackSheet3.Left + BackSheet3.Width - .Width, BackSheet3.Top, .Width, BackPanel3.ClientRectangle.Height)
-                    ' Adding LargeChange - 1 lets the thumb reach Maximum - LargeChange + 1, the
-                    ' largest value a user can scroll to. Inside this With, .Top and .Height refer
-                    ' to VScroll3, not the label.
-                    .Maximum = (.Top + .Height) - BackPanel3.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
-                End With
-            End If
-        End With
-
-        BackSheet3.Refresh()
-
+        PicAlignmentTab(PicSheetNum(3), BackPanel3, BackSheet3, HScroll3, VScroll3, PicSheet3, StyleName3, curTop3, AddressOf TemplateDraw3)
     End Sub
 
     ''' <summary>
-    ''' タブ4（スタイル4）のスタイル見本と名前を並べる（PicAlignment1 と同じ配置：縦長用紙は3列、
-    ''' 横長用紙は2列）。並べた後に見本を描き、シートの高さとスクロールバーを合わせる。
+    ''' タブ4（スタイル4）のスタイル見本と名前を並べる（PicAlignment1 と同じ配置）。
     ''' </summary>
     Public Sub PicAlignment4()
+        LabelStyle4.Text = "■" & "スタイル4"
+        PicAlignmentTab(PicSheetNum(4), BackPanel4, BackSheet4, HScroll4, VScroll4, PicSheet4, StyleName4, curTop4, AddressOf TemplateDraw4)
+    End Sub
 
-        'タブ1を置く
-        Dim payh4 As Integer 'ピクチャーシートの縦方向開始位置
-        Dim x4 As Integer    '第nピクチャーシートの横方向開始位置
-        Dim y4 As Integer    '第nピクチャーシートの縦方向開始位置
-        Dim wx4 As Integer   '各ピクチャーシートの幅（ピクセル）
-        Dim wy4 As Integer   '各ピクチャーシートの高さ（ピクセル）
-        Dim dy4 As Integer   '間隔
+    ''' <summary>
+    ''' タブ2～4のスタイル見本（PicSheet）と名前（StyleName）を並べる（PicAlignment1 と同じ配置：
+    ''' 縦長用紙は3列、横長用紙は2列）。並べた後に見本を描き（TemplateDraw）、シートの高さと
+    ''' スクロールバーを合わせる。num は見本の数（1～6）、curTop はそのタブのスクロール位置。
+    ''' </summary>
+    Private Sub PicAlignmentTab(ByVal num As Integer, ByVal BackPanel As Panel, ByVal BackSheet As Panel,
+                                ByVal HScroll As HScrollBar, ByVal VScroll As VScrollBar,
+                                ByVal PicSheet() As PictureBox, ByVal StyleName() As Label,
+                                ByRef curTop As Integer, ByVal TemplateDraw As Action(Of Integer))
 
-        Dim tx4 As Integer 'x座標（1列目の始まり位置）
-        Dim xadd4 As Integer '各列ごとの間隔
-
-        Dim h4 As Integer  '各行のピクチャーシート高さ（クリック時）
-
-        'ピクチャーシート全体の幅
-        Dim wxall As Integer
-        Dim num4 As Integer
+        Dim payh As Integer 'ピクチャーシートの縦方向開始位置
+        Dim x As Integer    '第nピクチャーシートの横方向開始位置
+        Dim y As Integer    '第nピクチャーシートの縦方向開始位置
+        Dim wx As Integer   '各ピクチャーシートの幅（ピクセル）
+        Dim wy As Integer   '各ピクチャーシートの高さ（ピクセル）
+        Dim dy As Integer   '間隔
+        Dim tx As Integer 'x座標（1列目の始まり位置）
+        Dim xadd As Integer '各列ごとの間隔
+        Dim h As Integer  '各行のピクチャーシート高さ（クリック時）
+        Dim wxall As Integer 'ピクチャーシート全体の幅
         Dim i As Integer
         Dim j As Integer
 
-        ' num4 must be at least 1, because StyleName4(num4 - 1) is read below. It must also stay
-        ' within the arrays filled in Load, which hold indexes 0 to 5.
-        num4 = PicSheetNum(4)
-
-        LabelStyle4.Text = "■" & "スタイル4"
-
-        BackSheet4.Width = BackPanel4.ClientRectangle.Width
+        BackSheet.Width = BackPanel.ClientRectangle.Width
         ' Scrolling is reset to the top so all positions are computed from 0.
-        curTop4 = 0
-        BackSheet4.Top = 0
-        VScroll4.Value = 0
+        curTop = 0
+        BackSheet.Top = 0
+        VScroll.Value = 0
 
         If emTYFlag = 0 Then
             j = 3
-
-            'ピクチャーボックス１の幅
-            wx4 = VSheet.Width             '縦長タイプ
-            wy4 = VSheet.Height            '縦長タイプ
-
-            'ピクチャーシート全体の幅
-            wxall = BackSheet4.ClientRectangle.Width
-            ' The gap is a sixth of the spare width. For example, 600 wide with 120 sheets gives
-            ' (600 - 360) / 6 = 40. The Double result is rounded when it is stored in an Integer.
-            xadd4 = (wxall - wx4 * 3) / (3 * 2)
-            dy4 = CMillToPixelY * 2
-            ' Row pitch is gap + sheet + gap + label height. The label sits one gap below its
-            ' sheet.
-            h4 = dy4 + wy4 + dy4 + StyleName4(0).Height
-            ' Sheet 0 is placed outside the loop, at the same spot the loop formula would give for
-            ' i = 0.
-            PicSheet4(0).SetBounds(xadd4, dy4 * 2, wx4, wy4) '横位置、縦位置、幅、高さを指定してコントロールのサイズと位置を変更します。
-            ' Height is left out of BoundsSpecified, so the 0 passed for height is ignored and the
-            ' label keeps its own height.
-            StyleName4(0).SetBounds(xadd4, dy4 + wy4 + dy4 * 2, wx4, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-            For i = 1 To num4 - 1
-                StyleName4(i).BringToFront()
-
-                ' Column is i Mod j and row is i \ j. For example, i = 4 with three columns gives
-                ' column 1, row 1.
-                x4 = i Mod j
-                payh4 = i \ j
-
-                With PicSheet4(i)
-                    ' Each sheet is hidden while it moves, then shown and repainted.
-                    .Visible = False
-                    ' The column pitch is the sheet width plus 1.7 gaps. With the numbers above,
-                    ' column 2 starts at 2 * (120 + 68) + 40 = 416 and ends at 536, inside 600.
-                    tx4 = x4 * (wx4 + xadd4 * 1.7) + xadd4
-                    y4 = payh4 * h4 + dy4 * 2
-                    .SetBounds(tx4, y4, wx4, wy4) '横位置、縦位置、幅、高さを指定してコントロールのサイズと位置を変更します。
-                    .Visible = True
-                    .Refresh()
-                End With
-
-                With StyleName4(i)
-                    .Visible = False
-                    tx4 = x4 * (wx4 + xadd4 * 1.7) + xadd4
-                    y4 = payh4 * h4 + dy4 + wy4 + dy4 * 2
-                    .SetBounds(tx4, y4, wx4, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-
-                    .BringToFront()
-                    .Visible = True
-                    .Refresh()
-                End With
-            Next i
+            wx = VSheet.Width             '縦長タイプ
+            wy = VSheet.Height            '縦長タイプ
         Else
             j = 2
-            'ピクチャーボックス１の幅
-            wx4 = HSheet.Width     '横長タイプ
-            wy4 = HSheet.Height    '横長タイプ
-            'ピクチャーシート全体の幅
-            wxall = BackSheet4.ClientRectangle.Width
-            ' Landscape uses two columns and quarters the spare width. For example, 600 wide with
-            ' 200 sheets gives 50, and column 1 starts at 1 * (200 + 85) + 50 = 335.
-            xadd4 = (wxall - wx4 * 2) / (2 * 2)
-            dy4 = CMillToPixelY * 2
-            h4 = dy4 + wy4 + dy4 + StyleName4(0).Height
-            PicSheet4(0).SetBounds(xadd4, dy4 * 2, wx4, wy4)
-            StyleName4(0).SetBounds(xadd4, dy4 + wy4 + dy4 * 2, wx4, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-            For i = 1 To num4 - 1
-                x4 = i Mod j
-                payh4 = i \ j
-                With PicSheet4(i)
-                    .Visible = False
-                    tx4 = x4 * (wx4 + xadd4 * 1.7) + xadd4
-                    y4 = payh4 * h4 + dy4 * 2
-                    .SetBounds(tx4, y4, wx4, wy4)
-                    .Visible = True
-                    .Refresh()
-                End With
-                With StyleName4(i)
-                    .Visible = False
-                    tx4 = x4 * (wx4 + xadd4 * 1.7) + xadd4
-                    y4 = payh4 * h4 + dy4 + wy4 + dy4 * 2
-                    .SetBounds(tx4, y4, wx4, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
-                    .BringToFront()
-                    .Visible = True
-                    .Refresh()
-                End With
-
-            Next i
+            wx = HSheet.Width     '横長タイプ
+            wy = HSheet.Height    '横長タイプ
         End If
+        wxall = BackSheet.ClientRectangle.Width
+        ' The gap is the spare width over twice the columns (a sixth for portrait, a quarter for
+        ' landscape). The Double result is rounded when it is stored in an Integer.
+        xadd = (wxall - wx * j) / (j * 2)
+        dy = CMillToPixelY * 2
+        ' Row pitch is gap + sheet + gap + label height. The label sits one gap below its sheet.
+        h = dy + wy + dy + StyleName(0).Height
+        ' Sheet 0 is placed outside the loop, at the same spot the loop formula would give for i = 0.
+        PicSheet(0).SetBounds(xadd, dy * 2, wx, wy) '横位置、縦位置、幅、高さを指定してコントロールのサイズと位置を変更します。
+        ' Height is left out of BoundsSpecified, so the label keeps its own height.
+        StyleName(0).SetBounds(xadd, dy + wy + dy * 2, wx, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
+        For i = 1 To num - 1
+            If emTYFlag = 0 Then StyleName(i).BringToFront()
+
+            ' Column is i Mod j and row is i \ j; the column pitch is the sheet width plus 1.7 gaps.
+            x = i Mod j
+            payh = i \ j
+            tx = x * (wx + xadd * 1.7) + xadd
+
+            With PicSheet(i)
+                ' Each sheet is hidden while it moves, then shown and repainted.
+                .Visible = False
+                y = payh * h + dy * 2
+                .SetBounds(tx, y, wx, wy)
+                .Visible = True
+                .Refresh()
+            End With
+
+            With StyleName(i)
+                .Visible = False
+                y = payh * h + dy + wy + dy * 2
+                .SetBounds(tx, y, wx, 0, BoundsSpecified.X Or BoundsSpecified.Y Or BoundsSpecified.Width)
+                .BringToFront()
+                .Visible = True
+                .Refresh()
+            End With
+        Next i
 
         ' Pending window messages are processed before each thumbnail is drawn, so other event
         ' handlers may run in between.
-        For i = 0 To num4 - 1
+        For i = 0 To num - 1
             Application.DoEvents()
-            TemplateDraw4(i)
+            TemplateDraw(i)
         Next
 
         'ボックスの高さを求める。
-        With StyleName4(num4 - 1)
+        With StyleName(num - 1)
             ' The sheet extends 50 mm past the last label and is never shorter than the panel's
             ' client area.
-            BackSheet4.Height = .Top + .Height + 50 * CMillToPixelY
-            If BackSheet4.Height < BackPanel4.ClientRectangle.Height Then
-                BackSheet4.Height = BackPanel4.ClientRectangle.Height
+            BackSheet.Height = .Top + .Height + 50 * CMillToPixelY
+            If BackSheet.Height < BackPanel.ClientRectangle.Height Then
+                BackSheet.Height = BackPanel.ClientRectangle.Height
             End If
-            HScroll4.Visible = False
-            ' The scrollbar is shown only when the last label's bottom passes the panel's client
-            ' height.
-            VScroll4.Visible = (.Top + .Height) > BackPanel4.ClientRectangle.Height
-            VScroll4.BringToFront()
-            If (.Top + .Height) > BackPanel4.ClientRectangle.Height Then
-                With VScroll4
-                    .SetBounds(BackSheet4.Left + BackSheet4.Width - .Width, BackSheet4.Top, .Width, BackPanel4.ClientRectangle.Height)
-                    ' Adding LargeChange - 1 lets the thumb reach Maximum - LargeChange + 1, the
-                    ' largest value a user can scroll to. Inside this With, .Top and .Height refer
-                    ' to VScroll4, not the label.
-                    .Maximum = (.Top + .Height) - BackPanel4.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
+            HScroll.Visible = False
+            ' The scrollbar is shown only when the last label's bottom passes the panel's client height.
+            VScroll.Visible = (.Top + .Height) > BackPanel.ClientRectangle.Height
+            VScroll.BringToFront()
+            If (.Top + .Height) > BackPanel.ClientRectangle.Height Then
+                With VScroll
+                    .SetBounds(BackSheet.Left + BackSheet.Width - .Width, BackSheet.Top, .Width, BackPanel.ClientRectangle.Height)
+                    ' Adding LargeChange - 1 lets the thumb reach Maximum - LargeChange + 1. Inside
+                    ' this With, .Top and .Height refer to the scrollbar, not the label.
+                    .Maximum = (.Top + .Height) - BackPanel.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
                 End With
             End If
         End With
 
-        BackSheet4.Refresh()
+        BackSheet.Refresh()
 
     End Sub
 
