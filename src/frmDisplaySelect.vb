@@ -4,8 +4,8 @@ Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' 撮影位置の表示：写真の位置（Exif の GPS 情報）を地図に表示するツールと、対象（選択中の写真かすべての写真か）を
-''' 選び、画像ビューアに渡す（cDrawPicture.BootSky_Eye）。どの欄の写真かは cPublicVar.emDisplayPic
-''' （アルバム欄・サムネイル欄）で、呼び出し側が決める。
+''' 選び、画像ビューアに渡す（cDrawPicture.BootSky_Eye）。どの欄の写真か（cPublicVar.emDisplayPic：アルバム欄・
+''' サムネイル欄）は呼び出し側が選んでおき、ここで変えられる（ツールバーの「撮影位置」は選ばずに開く）。
 ''' </summary>
 Public Class frmDisplaySelect
     Inherits System.Windows.Forms.Form
@@ -14,6 +14,9 @@ Public Class frmDisplaySelect
     Friend WithEvents GroupTool As System.Windows.Forms.GroupBox
     Friend WithEvents OptGoogleEarth As System.Windows.Forms.RadioButton
     Friend WithEvents OptGoogleMap As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupPic As System.Windows.Forms.GroupBox
+    Friend WithEvents OptThumbnailPic As System.Windows.Forms.RadioButton
+    Friend WithEvents OptAlbumPic As System.Windows.Forms.RadioButton
     Friend WithEvents GroupTarget As System.Windows.Forms.GroupBox
     Friend WithEvents OptSelectedPic As System.Windows.Forms.RadioButton
     Friend WithEvents OptAllPic As System.Windows.Forms.RadioButton
@@ -29,12 +32,16 @@ Public Class frmDisplaySelect
         Me.GroupTool = New System.Windows.Forms.GroupBox()
         Me.OptGoogleEarth = New System.Windows.Forms.RadioButton()
         Me.OptGoogleMap = New System.Windows.Forms.RadioButton()
+        Me.GroupPic = New System.Windows.Forms.GroupBox()
+        Me.OptThumbnailPic = New System.Windows.Forms.RadioButton()
+        Me.OptAlbumPic = New System.Windows.Forms.RadioButton()
         Me.GroupTarget = New System.Windows.Forms.GroupBox()
         Me.OptSelectedPic = New System.Windows.Forms.RadioButton()
         Me.OptAllPic = New System.Windows.Forms.RadioButton()
         Me.btnOK = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.GroupTool.SuspendLayout()
+        Me.GroupPic.SuspendLayout()
         Me.GroupTarget.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -68,11 +75,34 @@ Public Class frmDisplaySelect
         Me.OptGoogleMap.Size = New System.Drawing.Size(320, 20)
         Me.OptGoogleMap.Text = "Google Map"
         '
+        'GroupPic
+        '
+        Me.GroupPic.Controls.Add(Me.OptThumbnailPic)
+        Me.GroupPic.Controls.Add(Me.OptAlbumPic)
+        Me.GroupPic.Location = New System.Drawing.Point(16, 122)
+        Me.GroupPic.Name = "GroupPic"
+        Me.GroupPic.Size = New System.Drawing.Size(348, 72)
+        Me.GroupPic.Text = "写真の場所"
+        '
+        'OptThumbnailPic
+        '
+        Me.OptThumbnailPic.Location = New System.Drawing.Point(14, 20)
+        Me.OptThumbnailPic.Name = "OptThumbnailPic"
+        Me.OptThumbnailPic.Size = New System.Drawing.Size(320, 20)
+        Me.OptThumbnailPic.Text = "サムネイル欄"
+        '
+        'OptAlbumPic
+        '
+        Me.OptAlbumPic.Location = New System.Drawing.Point(14, 44)
+        Me.OptAlbumPic.Name = "OptAlbumPic"
+        Me.OptAlbumPic.Size = New System.Drawing.Size(320, 20)
+        Me.OptAlbumPic.Text = "アルバム欄"
+        '
         'GroupTarget
         '
         Me.GroupTarget.Controls.Add(Me.OptSelectedPic)
         Me.GroupTarget.Controls.Add(Me.OptAllPic)
-        Me.GroupTarget.Location = New System.Drawing.Point(16, 122)
+        Me.GroupTarget.Location = New System.Drawing.Point(16, 200)
         Me.GroupTarget.Name = "GroupTarget"
         Me.GroupTarget.Size = New System.Drawing.Size(348, 72)
         Me.GroupTarget.Text = "表示する写真"
@@ -93,7 +123,7 @@ Public Class frmDisplaySelect
         '
         'btnOK
         '
-        Me.btnOK.Location = New System.Drawing.Point(194, 206)
+        Me.btnOK.Location = New System.Drawing.Point(194, 284)
         Me.btnOK.Name = "btnOK"
         Me.btnOK.Size = New System.Drawing.Size(82, 26)
         Me.btnOK.Text = "表示"
@@ -101,7 +131,7 @@ Public Class frmDisplaySelect
         'btnCancel
         '
         Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btnCancel.Location = New System.Drawing.Point(282, 206)
+        Me.btnCancel.Location = New System.Drawing.Point(282, 284)
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.Size = New System.Drawing.Size(82, 26)
         Me.btnCancel.Text = "キャンセル"
@@ -110,9 +140,10 @@ Public Class frmDisplaySelect
         '
         Me.AcceptButton = Me.btnOK
         Me.CancelButton = Me.btnCancel
-        Me.ClientSize = New System.Drawing.Size(380, 244)
+        Me.ClientSize = New System.Drawing.Size(380, 322)
         Me.Controls.Add(Me.lblMessage)
         Me.Controls.Add(Me.GroupTool)
+        Me.Controls.Add(Me.GroupPic)
         Me.Controls.Add(Me.GroupTarget)
         Me.Controls.Add(Me.btnOK)
         Me.Controls.Add(Me.btnCancel)
@@ -124,13 +155,12 @@ Public Class frmDisplaySelect
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "撮影位置の表示"
         Me.GroupTool.ResumeLayout(False)
+        Me.GroupPic.ResumeLayout(False)
         Me.GroupTarget.ResumeLayout(False)
         Me.ResumeLayout(False)
     End Sub
 
     Private Sub frmDisplaySelect_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim FlagSelected As Boolean
-
         cDrawPicture.m_ReturnDialog = System.Windows.Forms.DialogResult.Cancel
         If cDrawPicture.emDisplayTool = cPublicVar.DisplayTool.MM_Google_Map Then
             OptGoogleMap.Checked = True
@@ -138,8 +168,22 @@ Public Class frmDisplaySelect
             OptGoogleEarth.Checked = True
         End If
 
-        ' 選択している写真があるか（アルバム欄は選択中の写真、サムネイル欄は選択中のファイル）
         If cPublicVar.emDisplayPic = cPublicVar.DisplayPic.MM_Album Then
+            OptAlbumPic.Checked = True
+        Else
+            OptThumbnailPic.Checked = True
+        End If
+        SetTarget(cPublicVar.m_FlagDisplayAllPic)
+    End Sub
+
+    Private Sub OptAlbumPic_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles OptAlbumPic.CheckedChanged
+        SetTarget(OptAllPic.Checked)
+    End Sub
+
+    ' 選択している写真があるか（アルバム欄は選択中の写真、サムネイル欄は選択中のファイル）
+    Private Sub SetTarget(ByVal FlagAllPic As Boolean)
+        Dim FlagSelected As Boolean
+        If OptAlbumPic.Checked Then
             FlagSelected = cPublicVar.m_FlagPicSelected
             GroupTarget.Text = "表示する写真（アルバム欄）"
         Else
@@ -147,7 +191,7 @@ Public Class frmDisplaySelect
             GroupTarget.Text = "表示する写真（サムネイル欄）"
         End If
         OptSelectedPic.Enabled = FlagSelected
-        If FlagSelected AndAlso cPublicVar.m_FlagDisplayAllPic = False Then
+        If FlagSelected AndAlso FlagAllPic = False Then
             OptSelectedPic.Checked = True
         Else
             OptAllPic.Checked = True
@@ -159,6 +203,11 @@ Public Class frmDisplaySelect
             cDrawPicture.emDisplayTool = cPublicVar.DisplayTool.MM_Google_Map
         Else
             cDrawPicture.emDisplayTool = cPublicVar.DisplayTool.MM_Google_Earth
+        End If
+        If OptAlbumPic.Checked Then
+            cPublicVar.emDisplayPic = cPublicVar.DisplayPic.MM_Album
+        Else
+            cPublicVar.emDisplayPic = cPublicVar.DisplayPic.MM_Thumbnail
         End If
         cPublicVar.m_FlagDisplayAllPic = OptAllPic.Checked
         cDrawPicture.m_ReturnDialog = System.Windows.Forms.DialogResult.OK

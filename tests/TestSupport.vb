@@ -181,7 +181,7 @@ Namespace FreePhotomasterPro.NET
         Public Function ShowFolderThumbnails(ByVal dir As String) As Thumbnail
             Dim main = StartMainWindow()
             dir = dir.TrimEnd(IO.Path.DirectorySeparatorChar)
-            Ui(Sub() main.Tv1.SelectedNode = FindFolderNode(main.Tv1.Nodes, dir))
+            Ui(Sub() main.Tv1.SelectedNode = FindFolderNode(main.Tv1, main.Tv1.Nodes, dir))
             Dim until = Date.Now.AddSeconds(20)
             Do Until Ui(Function() cDrawPicture.mstrPath = dir & IO.Path.DirectorySeparatorChar AndAlso main.intFileKen > 0) OrElse Date.Now > until
                 Pump(200)
@@ -190,14 +190,16 @@ Namespace FreePhotomasterPro.NET
             Return main
         End Function
 
-        Private Function FindFolderNode(ByVal nodes As TreeNodeCollection, ByVal dir As String) As TreeNode
+        ''' <summary>The node of folder dir in the folder tree, opening the folders on the way down (on the UI thread).</summary>
+        Public Function FindFolderNode(ByVal tree As TV, ByVal nodes As TreeNodeCollection, ByVal dir As String) As TreeNode
             For Each n As TreeNode In nodes
                 Dim p = If(TryCast(n.Tag, cShItem)?.Path, "")
                 If p.TrimEnd("/"c) = dir Then Return n
                 ' the virtual folders (desktop, computer) and the real folders on the way down
                 If n.Level = 0 OrElse Not p.StartsWith("/") OrElse p = "/" OrElse dir.StartsWith(p.TrimEnd("/"c) & "/") Then
                     n.Expand()
-                    Dim r = FindFolderNode(n.Nodes, dir)
+                    tree.RefreshParentNode(n)   ' folders made since it was opened
+                    Dim r = FindFolderNode(tree, n.Nodes, dir)
                     If r IsNot Nothing Then Return r
                 End If
             Next

@@ -12,7 +12,8 @@ for f in tests/*Tests.vb; do
     log=$(mktemp); home=$(mktemp -d)
     # the registry (~/.mono) keeps what stubs/Tools/install-tools.sh registered
     [ -d "$HOME/.mono" ] && cp -r "$HOME/.mono" "$home/"
-    HOME=$home timeout 600 dotnet test tests/Tests.vbproj --no-build -nologo --filter "FullyQualifiedName~$ns$c." \
+    # the program's update and notice downloads go to a closed port of this machine, not out
+    HOME=$home http_proxy=http://127.0.0.1:9 timeout 600 dotnet test tests/Tests.vbproj --no-build -nologo --filter "FullyQualifiedName~$ns$c." \
       --logger "console;verbosity=normal" >"$log" 2>&1 &
     pid=$!
     # once xunit has finished, a host that does not end (its app domain not unloading) is stopped
