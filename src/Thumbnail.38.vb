@@ -365,6 +365,7 @@ Partial Public Class Thumbnail
 
         ' ReDim without Preserve drops the previous album's texts and picture paths.
         ReDim cPublicVar.PicArray(intTotalKosu)
+        ReDim cPublicVar.m_AlbumPicInfo(intTotalKosu)
         ReDim cPublicVar.TitleArray(intTotalKosu)
         ReDim cPublicVar.RTFTitleArray(intTotalKosu)
         ReDim cPublicVar.CommentArray(intTotalKosu)

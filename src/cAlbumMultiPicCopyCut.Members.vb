@@ -5,7 +5,7 @@ Namespace FreePhotomasterPro.NET
 Partial Module cAlbumMultiPicCopyCut
 
     ''' <summary>
-    ''' 複数枚の写真の切り取りと貼付。EditKind が MM_Move なら選択中の写真（m_SelectedPicNumArray）を切り取り、
+    ''' 複数枚の写真の切り取りと貼付。EditKind が MM_Move なら呼び出し側が PreMultiPicCut で切り取った選択中の写真を、
     ''' 先頭の写真が写真番号 PicNum になる位置へ移す（ページビューへのドロップ、前後への移動）。MM_Cut なら
     ''' 先に切り取ってある写真（MultitmCutPicInfo）を写真欄 m_PicAddIndex の位置に貼る。
     ''' </summary>
@@ -14,7 +14,6 @@ Partial Module cAlbumMultiPicCopyCut
         If EditKind = cAlbumPageEdit.EnumPageEdit.MM_Move Then
             If cDrawPicture.GetUbound(m_SelectedPicNumArray, 0) < 0 Then Exit Sub
             CopyPageNumPicInfoFormat()
-            PreMultiPicCut()
             If m_FlagHasMultiCutPicInfo = False Then Exit Sub
             nPicNum = PicNum
             If nPicNum < 1 Then nPicNum = 1

@@ -272,6 +272,7 @@ Partial Module cAlbumObjectArray
         ReDim Preserve LeadArray(1, lngOrgArrayCount)
         ReDim Preserve AddLineArray(1, lngOrgArrayCount)
         ReDim Preserve m_AlbumThumbBitmap(lngOrgArrayCount)
+        ReDim Preserve m_AlbumPicInfo(lngOrgArrayCount)
 
         SetPreservePicSizeRateArray(lngOrgArrayCount)
 

@@ -1,0 +1,299 @@
+Option Strict Off
+Option Explicit On
+
+Namespace FreePhotomasterPro.NET
+
+    ''' <summary>What the album edit tests share: choosing pictures and pages as a click does, reading the album's files.</summary>
+    Friend Module AlbumEditTest
+
+        ''' <summary>Chooses album pictures as a click (and ctrl-clicks) on them do.</summary>
+        Public Sub SelectPictures(ByVal ParamArray nums() As Integer)
+            TestSupport.Ui(Sub()
+                               cAlbumMultiPicCopyCut.m_SelectedPicNumArray = CType(nums.Clone(), Integer())
+                               cPublicVar.m_SelectedPicNum = nums(0)
+                               cPublicVar.m_FlagPicSelected = True
+                               ' the frame clicked, counted from the first frame shown
+                               cPublicVar.m_PicAddIndex = nums(0) - 1 - cPageAttribute.GetTotalKosu(Math.Max(cPublicVar.m_PageNumL - 1, 0))
+                           End Sub)
+        End Sub
+
+        ''' <summary>Chooses album page n as a click on it does.</summary>
+        Public Sub SelectPage(ByVal n As Integer)
+            TestSupport.Ui(Sub()
+                               cPublicVar.m_FlagPageSelected = True
+                               cPublicVar.m_SelectedPageNum = n
+                           End Sub)
+        End Sub
+
+        ''' <summary>The size of album picture k's file in the album's work folder.</summary>
+        Public Function PictureSize(ByVal k As Integer) As Size
+            Dim path = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(k))
+            Using s As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read), b As New Bitmap(s)
+                Return b.Size
+            End Using
+        End Function
+
+        ''' <summary>Whether album picture k's file is dark at (x, y) given as fractions of its size.</summary>
+        Public Function DarkAt(ByVal k As Integer, ByVal x As Double, ByVal y As Double) As Boolean
+            Dim path = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(k))
+            Using s As New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read), b As New Bitmap(s)
+                Return b.GetPixel(CInt((b.Width - 1) * x), CInt((b.Height - 1) * y)).GetBrightness() < 0.2
+            End Using
+        End Function
+
+        ''' <summary>Adds picture files to the album without the resize on adding (the option switched off meanwhile).</summary>
+        Public Sub AddAsTheyAre(ByVal main As Thumbnail, ByVal files() As String)
+            Dim old = TestSupport.Ui(Function() cPublicVar.m_FlagPicResize)
+            TestSupport.Ui(Sub() cPublicVar.m_FlagPicResize = False)
+            Try
+                AlbumTest.AddFiles(main, files)
+            Finally
+                TestSupport.Ui(Sub() cPublicVar.m_FlagPicResize = old)
+            End Try
+        End Sub
+
+        ''' <summary>Answers the message boxes that follow with "Yes" (the album's dialogs as before).</summary>
+        Public Sub AnswerYes()
+            Dim albumAnswer = TestSupport.Answer
+            TestSupport.Answer = Function(f As Form)
+                                     If f.GetType().Name <> "MessageBoxForm" Then Return albumAnswer IsNot Nothing AndAlso albumAnswer(f)
+                                     Dim yes = f.Controls.OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = "Yes")
+                                     If yes Is Nothing Then Return False
+                                     f.BeginInvoke(New MethodInvoker(Sub() yes.PerformClick()))
+                                     Return True
+                                 End Function
+        End Sub
+
+        ''' <summary>The album's picture names without their numbers (a pasted file gets a new number).</summary>
+        Public Function Bare(ByVal names As IEnumerable(Of String)) As String()
+            Return names.Select(Function(x) If(x.Length > 5, x.Substring(5), x)).ToArray()
+        End Function
+
+        ''' <summary>Calls a handler of the main window with the menu item it is wired to as sender.</summary>
+        Public Sub ClickItem(ByVal main As Thumbnail, ByVal handler As String, ByVal item As Object)
+            AlbumTest.WaitIdle()
+            TestSupport.Ui(Sub() main.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {item, EventArgs.Empty}))
+            AlbumTest.WaitIdle()
+        End Sub
+
+    End Module
+
+    ''' <summary>Album pages: copy, cut, paste before/after and move (J48).</summary>
+    Public Class PageEditTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub CopiedPagePastedBehindRepeatsItsPicturesAndTexts()
+            Dim main = AlbumTest.Start()
+            Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
+            AlbumTest.AddPictures(main, Enumerable.Range(1, per + 1).Select(Function(i) "p" & i & ".jpg").ToArray())
+            TestSupport.Ui(Sub() cPublicVar.TitleArray(1) = "基礎")
+            Dim pages = TestSupport.Ui(Function() cPublicVar.m_TotalpageNum)
+            Dim names = AlbumTest.Pictures()
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPageCopy_Click")
+            AlbumTest.Click(main, "mnuPasteBackward_Click")
+            Assert.Equal(pages + 1, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+            Dim after = TestSupport.Ui(Function() cPublicVar.PicArray.Skip(1).Take(3 * per).ToArray())
+            ' page 2 holds copies of page 1's pictures (files of their own), page 3 the old page 2
+            Assert.Equal(names.Take(per), after.Take(per))
+            Assert.Equal(names(per), after(2 * per))
+            Assert.All(after.Skip(per).Take(per), Sub(x) Assert.DoesNotContain(x, names))
+            Assert.Equal("基礎", TestSupport.Ui(Function() cPublicVar.TitleArray(per + 1)))
+            Dim folder = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath)
+            Assert.All(after.Where(Function(x) x <> ""), Sub(x) Assert.True(IO.File.Exists(folder & x), x))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub CutPagePastedBehindAndPageMovedBackChangeThePageOrder()
+            Dim main = AlbumTest.Start()
+            Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
+            AlbumTest.AddPictures(main, Enumerable.Range(1, per + 1).Select(Function(i) "p" & i & ".jpg").ToArray())
+            Dim names = AlbumTest.Pictures()
+            ' cut page 1, paste it behind the page that is first now
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPageCut_Click")
+            Assert.Equal({names(per)}, AlbumTest.Pictures())
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPasteBackward_Click")
+            ' the cut pictures come back under new numbers
+            Dim bare = AlbumEditTest.Bare(names)
+            Assert.Equal(names(per), TestSupport.Ui(Function() cPublicVar.PicArray(1)))
+            Assert.Equal(bare.Take(per), AlbumEditTest.Bare(TestSupport.Ui(Function() cPublicVar.PicArray.Skip(per + 1).Take(per).ToArray())))
+            ' move page 1 behind page 2 with frmPageMoveSetting
+            AlbumTest.Responders("frmPageMoveSetting") = Sub(f)
+                                                             Dim d = CType(f, frmPageMoveSetting)
+                                                             d.numDest.Value = 2
+                                                             d.OptBackward.Checked = True
+                                                             d.btnOK.PerformClick()
+                                                         End Sub
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPageMove_Click")
+            Assert.Equal(bare, AlbumEditTest.Bare(AlbumTest.Pictures()))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+    End Class
+
+    ''' <summary>Several album pictures at once: copy, cut, move, delete, rotate, flip, fit (J49).</summary>
+    Public Class MultiPictureEditTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub SelectedPicturesAreCopiedPastedMovedAndDeleted()
+            Dim main = AlbumTest.Start()
+            ' the originals are gone afterwards (a card taken out): no thumbnail of them is shown
+            For Each f In AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg")
+                IO.File.Delete(f)
+            Next
+            Dim names = AlbumTest.Pictures()
+            ' copy a and b, paste them at the first empty place
+            AlbumEditTest.SelectPictures(1, 2)
+            AlbumTest.Click(main, "mnuMultiPicCopy_Click")
+            AlbumEditTest.SelectPictures(4)
+            AlbumEditTest.ClickItem(main, "mnuPictureEdit_Click", main.mnuPictureEdit5)
+            Dim pasted = AlbumTest.Pictures()
+            Assert.Equal(5, pasted.Length)
+            Assert.Equal(names, pasted.Take(3))
+            Assert.DoesNotContain(pasted(3), names)
+            ' move c forward: it changes places with b
+            AlbumEditTest.SelectPictures(3)
+            AlbumTest.Click(main, "mnuMultiPicMoveForward_Click")
+            Assert.Equal({names(0), names(2), names(1)}, AlbumTest.Pictures().Take(3))
+            ' delete the two pasted copies
+            AlbumEditTest.AnswerYes()
+            AlbumEditTest.SelectPictures(4, 5)
+            AlbumTest.Click(main, "mnuMultiPicDelete_Click")
+            Assert.Equal({names(0), names(2), names(1)}, AlbumTest.Pictures())
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub SelectedPicturesAreTurnedAndFlippedInTheirFiles()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg")
+            Dim before = AlbumEditTest.PictureSize(1)
+            AlbumEditTest.SelectPictures(1, 2)
+            AlbumTest.Click(main, "mnuMultiPicRotateRight_Click")
+            Assert.Equal(New Size(before.Height, before.Width), AlbumEditTest.PictureSize(1))
+            Assert.Equal(New Size(120, 176), AlbumEditTest.PictureSize(2))
+            Assert.Equal(New Size(192, 120), AlbumEditTest.PictureSize(3))
+            ' the dark corner drawn at the top left is at the top right after the turn
+            Assert.True(AlbumEditTest.DarkAt(1, 0.95, 0.05))
+            AlbumTest.Click(main, "mnuMultiPicInvertHorz_Click")
+            Assert.True(AlbumEditTest.DarkAt(1, 0.05, 0.05))
+            Assert.False(AlbumEditTest.DarkAt(3, 0.95, 0.05))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub SelectedWidePicturesAreCutToTheShapeOfTheirFrames()
+            Dim main = AlbumTest.Start()
+            Dim folder = TestSupport.NewFolder("wide")
+            Dim files = {"w1.jpg", "w2.jpg", "w3.jpg"}.Select(Function(n) TestSupport.MakePicture(IO.Path.Combine(folder, n), 3000, 600, Color.Teal)).ToArray()
+            AlbumEditTest.AddAsTheyAre(main, files)
+            ' cut at the sides to the frame's shape, the selected pictures only
+            AlbumTest.Responders("frmPictureFit") = Sub(f)
+                                                        Dim groups = f.Controls.OfType(Of GroupBox)().ToArray()
+                                                        groups(0).Controls.OfType(Of RadioButton)().First().Checked = True
+                                                        groups(1).Controls.OfType(Of RadioButton)().First().Checked = True
+                                                        f.AcceptButton.PerformClick()
+                                                    End Sub
+            AlbumEditTest.SelectPictures(1, 2)
+            AlbumTest.Click(main, "MultiPic画像を写真欄一杯に拡大するToolStripMenuItem_Click")
+            Dim frame = TestSupport.Ui(Function()
+                                           Dim z As SizeF
+                                           cAlbumObjectDraw.GetAlbumPictureSize(1, z, cPublicVar.m_FlagPaperSize, True)
+                                           Return z.Width / z.Height
+                                       End Function)
+            For k = 1 To 2
+                Dim cut = AlbumEditTest.PictureSize(k)
+                Assert.Equal(600, cut.Height)
+                Assert.InRange(cut.Width / 600.0, frame - 0.01, frame + 0.01)
+            Next
+            Assert.Equal(New Size(3000, 600), AlbumEditTest.PictureSize(3))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+    End Class
+
+    ''' <summary>A picture in its frame: position, fit, the frame's aspect ratio (J50).</summary>
+    Public Class PictureFrameTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub PictureIsPlacedInItsFrameAndTheFrameTakesTheChosenRatio()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
+            AlbumEditTest.SelectPictures(2)
+            AlbumTest.Click(main, "mnuLeftHSelectedPic_Click")
+            AlbumTest.Click(main, "mnuBottomVAllPic_Click")
+            Assert.Equal(mObjectCommon.nAlignH.mm_hLeft, TestSupport.Ui(Function() cPicSizeRate.m_PicAlignH(2)))
+            Assert.NotEqual(mObjectCommon.nAlignH.mm_hLeft, TestSupport.Ui(Function() cPicSizeRate.m_PicAlignH(1)))
+            Assert.Equal(mObjectCommon.nAlignV.mm_vDown, TestSupport.Ui(Function() cPicSizeRate.m_PicAlignV(1)))
+            Assert.Equal(mObjectCommon.nAlignV.mm_vDown, TestSupport.Ui(Function() cPicSizeRate.m_PicAlignV(2)))
+
+            ' fit: stretched to the frame
+            AlbumTest.Responders("frmPictureFit") = Sub(f)
+                                                        f.Controls.OfType(Of GroupBox)().First().Controls.OfType(Of RadioButton)().Last().Checked = True
+                                                        f.AcceptButton.PerformClick()
+                                                    End Sub
+            AlbumEditTest.SelectPictures(1)
+            AlbumTest.Click(main, "アルバム画像を写真欄一杯に拡大するToolStripMenuItem_Click")
+            Assert.True(TestSupport.Ui(Function() cPublicVar.m_AlbumPicInfo(1).FlagPicStretch))
+            Assert.False(TestSupport.Ui(Function() cPublicVar.m_AlbumPicInfo(2).FlagPicStretch))
+
+            ' the frame's ratio: 4:3
+            AlbumTest.Responders("frmPicRatio") = Sub(f)
+                                                      CType(f, frmPicRatio).OptRatio1.Checked = True
+                                                      CType(f, frmPicRatio).btnOK.PerformClick()
+                                                  End Sub
+            AlbumTest.Click(main, "アルバム写真欄の形状縦横比変更ToolStripMenuItem_Click")
+            Assert.Equal(1.3333F, TestSupport.Ui(Function()
+                                                     Dim p = cPublicVar.tmPageInfo(1)
+                                                     Return cPublicVar.tmStyle(p.tmLayoutStyle, p.tmSelectedPicSheetNum, p.tmFlagSelectedPaper).tmnRatio
+                                                 End Function))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+    End Class
+
+    ''' <summary>Shrinking the album's pictures (J68).</summary>
+    Public Class AlbumResizeTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub AlbumPicturesAreShrunkInPlaceKeepingTheirNames()
+            Dim main = AlbumTest.Start()
+            Dim folder = TestSupport.NewFolder("big")
+            Dim files = {TestSupport.MakePicture(IO.Path.Combine(folder, "big.jpg"), 2400, 1800, Color.SteelBlue),
+                         TestSupport.MakePicture(IO.Path.Combine(folder, "small.jpg"), 200, 150, Color.Olive)}
+            AlbumEditTest.AddAsTheyAre(main, files)
+            Dim names = AlbumTest.Pictures()
+            Assert.Equal(New Size(2400, 1800), AlbumEditTest.PictureSize(1))
+            AlbumTest.Responders("frmResizeSetting") = Sub(f)
+                                                           Dim d = CType(f, frmResizeSetting)
+                                                           d.OptStandard.Checked = True
+                                                           d.ComboStandardSize.SelectedIndex = 0
+                                                           d.OptTarget1.Checked = True
+                                                           d.btnOK.PerformClick()
+                                                       End Sub
+            Dim result As String = Nothing
+            AlbumTest.Responders("frmResizeResult") = Sub(f)
+                                                          result = String.Join(" ", f.Controls.OfType(Of Label)().Select(Function(l) l.Text))
+                                                          CType(f, frmResizeResult).btnOK.PerformClick()
+                                                      End Sub
+            AlbumTest.Click(main, "mnuAlbumResize_Click")
+            Assert.Equal(names, AlbumTest.Pictures())
+            Dim big = AlbumEditTest.PictureSize(1)
+            Assert.True(big.Width < 2400 AndAlso big.Width * 3 = big.Height * 4, big.ToString())
+            Assert.Equal(New Size(200, 150), AlbumEditTest.PictureSize(2))
+            Assert.NotNull(result)
+            Assert.Equal(0, TestSupport.Ui(Function() cAlbumPicResize.m_AlbumResizeFailNum))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+    End Class
+
+End Namespace
