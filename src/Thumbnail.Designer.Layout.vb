@@ -3135,6 +3135,13 @@ Partial Public Class Thumbnail
         Me.ListView1.View = System.Windows.Forms.View.Details
         Me.ListView1.FullRowSelect = True
         Me.ListView1.Name = "ListView1"
+        ' アルバムデータ欄の一覧の列（SetListViewSubItem の並び。並べ替えは 5 列目まで、6 列目は対応しない版の印）
+        Me.ListView1.Columns.Add("アルバムデータ", 120, System.Windows.Forms.HorizontalAlignment.Left)
+        Me.ListView1.Columns.Add("更新日付", 120, System.Windows.Forms.HorizontalAlignment.Center)
+        Me.ListView1.Columns.Add("写真枚数", 60, System.Windows.Forms.HorizontalAlignment.Center)
+        Me.ListView1.Columns.Add("グループ数", 60, System.Windows.Forms.HorizontalAlignment.Center)
+        Me.ListView1.Columns.Add("用紙", 60, System.Windows.Forms.HorizontalAlignment.Center)
+        Me.ListView1.Columns.Add("備考", 120, System.Windows.Forms.HorizontalAlignment.Left)
         '
         'PicIcon
         '
@@ -3968,6 +3975,11 @@ Partial Public Class Thumbnail
         Me.Timer2.Interval = 100
         Me.ImageListOuterLine.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
         Me.ImageListOuterLine.ImageSize = New System.Drawing.Size(16, 16)
+        ' The art is not in the files: 14 blank placeholder images keep the indexes that the frame-line
+        ' combo's DrawItem reads (item, or item + 7 when disabled).
+        For i As Integer = 0 To 13
+            Me.ImageListOuterLine.Images.Add(New System.Drawing.Bitmap(16, 16))
+        Next
         Me.doubleClickTimer.Interval = 100
         Me.TimerSplit2.Interval = 100
         Me.TimerPageSlideView.Interval = 100

@@ -46,6 +46,9 @@ Partial Public Class Thumbnail
                 End If
             Case cPublicVar.BootFileType.MM_ALBUMTYPE
                 OpenBootAlbumFile(cDrawPicture.m_BootFilePath)
+            Case cPublicVar.BootFileType.MM_ALBUMBACKUP
+                ' J03: 「復元する」 in frmAlbumBackUpInfo (Load kept the temporary folders)
+                OpenAlbumBackUp()
         End Select
         ' A downloaded update notice waits until the window is shown.
         If FlagUpDateInfoFileDownLoaded And FlagDownLoadFileChecked = False Then
@@ -73,6 +76,27 @@ Partial Public Class Thumbnail
             strFolderPath = strFolderPath & cPublicVar.m_strPathSeparatorChar
         End If
         ReadAlbumFile(strFilePath, strFolderPath, System.IO.Path.GetFileNameWithoutExtension(strFilePath))
+    End Sub
+
+    ''' <summary>
+    ''' Reads back the album that the automatic backup left after an abnormal end: each group's data
+    ''' in its temporary folder (the files IsAlbumBackUpDataValid checked) is opened as a backup (its
+    ''' pictures are there already), into its own tab; then the first group is shown.
+    ''' </summary>
+    Private Sub OpenAlbumBackUp()
+        For i As Integer = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
+            Dim strFolder As String = cAlbumMultiShow.GetAlbumTempDataFolderPath(i)
+            Dim strFile As String = strFolder & cAlbumMultiShow.GetDefaultGroupFolderName(cAlbumMultiShow.GetAlbumIndex(i)) & ".alb"
+            If System.IO.File.Exists(strFile) Then
+                cAlbumMultiShow.m_AlbumTabIndex = i
+                cPublicVar.m_AlbumTempDataFolderPath = strFolder
+                mFileOpenNew.AlbumFileOpen(strFile, strFolder, False, True)
+            End If
+        Next
+        cAlbumMultiShow.m_AlbumTabIndex = 0
+        cPublicVar.m_AlbumTempDataFolderPath = cAlbumMultiShow.GetAlbumTempDataFolderPath(0)
+        cAlbumMultiShow.AlbumMultiShowSetData(0)
+        OpenSubProc()
     End Sub
 
     ''' <summary>The panes follow the window's size (not while it is minimized or being dragged).</summary>
@@ -117,15 +141,34 @@ Partial Public Class Thumbnail
     End Sub
 
     ''' <summary>
-    ''' Timer1 and Timer3 are declared with the window but no code of the program starts them or
-    ''' reads their state, so a tick does no work: it only stops its timer, should one be started.
+    ''' Timer1 is declared with the window but no code of the program starts it or reads its state,
+    ''' so a tick does no work: it only stops the timer, should it be started.
     ''' </summary>
     Private Sub Timer1_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer1.Tick
         Timer1.Stop()
     End Sub
 
+    ''' <summary>
+    ''' A thumbnail dropped on a picture frame, or on a box without its own drop (a title, or a
+    ''' comment beside a hidden small figure), is taken as a drop on picture m_DragOverIndex once the
+    ''' drag has ended (as in frmAlbum).
+    ''' </summary>
     Private Sub Timer3_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer3.Tick
-        Timer3.Stop()
+        Timer3.Enabled = False
+        Dim Index As Integer = m_DragOverIndex
+        If Index < 0 Then Exit Sub
+        DropThumbnailPictureToAlbum(Index)
+        emFlagReserveThumbNailPicDragDrop = False
+        m_DragOverIndex = -1
+        cAlbum1.PagePanelRefresh()
+    End Sub
+
+    ''' <summary>A thumbnail dropped on picture frame Index (cAlbumLayout joins ExPic_DragDrop by its name): added there by Timer3.</summary>
+    Private Sub ExPic_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+        If cPublicVar.m_FlagThumbNailPicDragDrop = False Then Exit Sub
+        m_DragOverIndex = CType(sender, PictureBoxEx).Tag
+        emFlagReserveThumbNailPicDragDrop = cPublicVar.m_FlagThumbNailPicDragDrop
+        Timer3.Enabled = True
     End Sub
 
     ''' <summary>Leaving the window closes the colour palette.</summary>
@@ -565,10 +608,10 @@ Partial Public Class Thumbnail
 
     Private Function GetClipBoardFiles() As String()
         If Not Clipboard.ContainsFileDropList() Then Return Nothing
-        Dim list As System.Collections.Specialized.StringCollection = Clipboard.GetFileDropList()
-        If list.Count = 0 Then Return Nothing
-        Dim files(list.Count - 1) As String
-        list.CopyTo(files, 0)
+        ' The names as a String array, as SetClipBoard (and Windows) put them: Mono's GetFileDropList
+        ' takes the data for a StringCollection and throws InvalidCastException.
+        Dim files() As String = TryCast(Clipboard.GetData(DataFormats.FileDrop), String())
+        If files Is Nothing OrElse files.Length = 0 Then Return Nothing
         Return files
     End Function
 

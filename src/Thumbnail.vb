@@ -789,7 +789,7 @@ Partial Public Class Thumbnail
     '2017.06.04↓
     Public PanelPageView As Panel
     Public btnPageView As Button
-    Public PicPageView() As PictureBox
+    Public PicPageView(4) As PictureBox        'ページビュー（三段・五段表示の5枠まで）
     Public ComboPicPageViewRow As ComboBox
     Public LabelPicPageViewRow As Label
     '2017.06.04↑

@@ -2526,6 +2526,11 @@ Partial Public Class frmAlbum
         '
         Me.ImageListOuterLine.ColorDepth = System.Windows.Forms.ColorDepth.Depth32Bit
         Me.ImageListOuterLine.ImageSize = New System.Drawing.Size(16, 16)
+        ' The art is not in the files: 14 blank placeholder images keep the indexes that the frame-line
+        ' combo's DrawItem reads (item, or item + 7 when disabled).
+        For i As Integer = 0 To 13
+            Me.ImageListOuterLine.Images.Add(New System.Drawing.Bitmap(16, 16))
+        Next
         Me.doubleClickTimer.Interval = 100
         Me.TimerPageSlideView.Interval = 100
         Me.Timer3.Interval = 100
