@@ -171,6 +171,45 @@ Partial Public Class Thumbnail
         Timer3.Enabled = True
     End Sub
 
+    ''' <summary>
+    ''' A press on picture frame Index (joined by its name like ExPic_DragDrop) selects its picture
+    ''' as a press on its title or comment does; the multi-selection follows the modifiers
+    ''' (SetSelectedPicNumArrayForMouseDown, Ctrl on release in ExPic_MouseUp).
+    ''' </summary>
+    Private Sub ExPic_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        PanelColorVisibleFalse()
+        If cAlbumLayout.m_FlagDraw Or cAlbumLayout.m_FlagPrePrint Or cPublicVar.m_FlagAlbumSaveOrOpenBusy Then Exit Sub
+        Dim Index As Integer = CType(sender, PictureBoxEx).Tag
+        Dim PicNum As Integer = cPageAttribute.GetPicNum(Index)
+        Dim ctrl_key As Keys = Control.ModifierKeys
+        If cPublicVar.LayoutType <> cPublicVar.LayoutPage.SinglePage Then
+            cPublicVar.m_FlagPageSelected = True
+            cPublicVar.m_SelectedPageNum = cPublicVar.m_PageNumL + If(Index < cPageAttribute.GetKosu(cPublicVar.m_PageNumL), 0, 1)
+            cAlbum1.SetPageAttribute(Me)
+            MenuEnablePageHandle()
+        End If
+        FlagExPicMouseDown = True
+        ExPicGotFocus(Index)
+        cPublicVar.m_PicAddIndex = Index
+        cPublicVar.m_PicAddPageNum = cPublicVar.m_PageNumL
+        cPublicVar.m_SelectedPicNum = PicNum
+        If ctrl_key <> Keys.Control Then cAlbum1.PagePanelRefresh()
+        cAlbum1.SetSelectedPicNumArrayForMouseDown(e.Button, ctrl_key, PicNum)
+        StatusStripPicInfoShow(StatusStrip1, PicNum)
+    End Sub
+
+    Private Sub ExPic_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim PicNum As Integer = cPageAttribute.GetPicNum(CType(sender, PictureBoxEx).Tag)
+        cAlbum1.SetSelectedPicNumArrayForMouseUp(e.Button, Control.ModifierKeys, PicNum)
+        cAlbum1.PagePanelRefresh()
+        MenuEnablePicHandle(PicNum)
+    End Sub
+
+    ''' <summary>A double click on a picture opens the photo detail editor on it, as the picture menu's first item does.</summary>
+    Private Sub ExPic_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
+        mnuPictureEdit_Click(mnuPictureEdit(0), e)
+    End Sub
+
     ''' <summary>Leaving the window closes the colour palette.</summary>
     Private Sub Thumbnail_Leave(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Leave
         PanelColorVisibleFalse()

@@ -296,4 +296,67 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
+    ''' <summary>The album pane's picture frames (ExPic, joined by name): a press selects the picture, a double click opens the photo detail editor on it.</summary>
+    Public Class AlbumPictureClickTests
+        Inherits AlbumTestClass
+
+        ''' <summary>Calls handler of the main window as frame ExPic(frame)'s event does.</summary>
+        Private Shared Sub OnFrame(ByVal main As Thumbnail, ByVal handler As String, ByVal e As EventArgs, Optional ByVal frame As Integer = 1)
+            TestSupport.Ui(Sub() main.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {main.ExPic(frame), e}))
+        End Sub
+
+        ''' <summary>A press and release on frame ExPic(frame) with Ctrl held: Mono's X11 keyboard state, which Control.ModifierKeys reads, says Ctrl meanwhile.</summary>
+        Private Shared Sub CtrlClick(ByVal main As Thumbnail, ByVal frame As Integer)
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
+            Dim kb = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", flags).GetValue(Nothing)
+            Dim state() As Byte = kb.GetType().GetField("key_state_table", flags).GetValue(kb)
+            Dim e As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+            TestSupport.Ui(Sub() state(&H11) = &H80)
+            Try
+                OnFrame(main, "ExPic_MouseDown", e, frame)
+                OnFrame(main, "ExPic_MouseUp", e, frame)
+            Finally
+                TestSupport.Ui(Sub() state(&H11) = 0)
+            End Try
+        End Sub
+
+        <Fact>
+        Public Sub ClickSelectsThePictureOfTheFrameAndCtrlClickAddsAnother()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg")
+            AlbumEditTest.SelectPictures(1, 3)
+            Dim e As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+            OnFrame(main, "ExPic_MouseDown", e)
+            OnFrame(main, "ExPic_MouseUp", e)
+            Assert.Equal(2, TestSupport.Ui(Function() cPublicVar.m_SelectedPicNum))
+            Assert.True(TestSupport.Ui(Function() cPublicVar.m_FlagPicSelected AndAlso cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_ExPic AndAlso cPublicVar.m_GetFocusPTCIndex = 1))
+            Assert.Equal({2}, TestSupport.Ui(Function() cAlbumMultiPicCopyCut.m_SelectedPicNumArray))
+            CtrlClick(main, 0)
+            Assert.Equal({2, 1}, TestSupport.Ui(Function() cAlbumMultiPicCopyCut.m_SelectedPicNumArray))
+        End Sub
+
+        <Fact>
+        Public Sub DoubleClickOpensThePhotoDetailEditorOnThePicture()
+            Dim main = AlbumTest.Start()
+            AlbumTest.Responders("CommentInfo") = Sub(f)
+                                                  End Sub
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
+            OnFrame(main, "ExPic_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+            Dim shown = Threading.Tasks.Task.Run(Sub() OnFrame(main, "ExPic_DoubleClick", EventArgs.Empty))
+            Dim until = Date.Now.AddSeconds(30)
+            Do Until shown.IsCompleted OrElse Date.Now > until OrElse
+                TestSupport.Ui(Function() My.MyProject.Forms.CommentInfo.Visible AndAlso CBool(CommentInfoTest.Field(My.MyProject.Forms.CommentInfo, "FlagFormShown")))
+                Threading.Thread.Sleep(200)
+            Loop
+            Dim ci = TestSupport.Ui(Function() My.MyProject.Forms.CommentInfo)
+            Try
+                Assert.False(shown.IsCompleted, "CommentInfo did not open: " & shown.Exception?.ToString)
+                Assert.Equal(2, TestSupport.Ui(Function() ci.emPicNum))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+    End Class
+
 End Namespace
