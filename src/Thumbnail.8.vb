@@ -140,13 +140,14 @@ Partial Public Class Thumbnail
     Private Sub ListViewCustomDraw(ByVal lvw As ListView, ByVal e As System.Windows.Forms.DrawListViewItemEventArgs)
 
         ' The colours are written onto the item before DrawBackground and DrawText, because both
-        ' paint with the item's own colours.
+        ' paint with the item's own colours; only when they change, as under Mono each write
+        ' invalidates the item (a write in every paint painted it again without end).
         If e.Item.Selected Then
-            e.Item.ForeColor = Color.White
-            e.Item.BackColor = ToColor(RGBGrayColor)
+            If e.Item.ForeColor <> Color.White Then e.Item.ForeColor = Color.White
+            If e.Item.BackColor <> ToColor(RGBGrayColor) Then e.Item.BackColor = ToColor(RGBGrayColor)
         Else
-            e.Item.ForeColor = SystemColors.WindowText
-            e.Item.BackColor = SystemColors.Window
+            If e.Item.ForeColor <> SystemColors.WindowText Then e.Item.ForeColor = SystemColors.WindowText
+            If e.Item.BackColor <> SystemColors.Window Then e.Item.BackColor = SystemColors.Window
         End If
         e.DrawBackground()
         e.DrawText()

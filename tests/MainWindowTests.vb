@@ -175,6 +175,104 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
+    ''' <summary>J07: a favourite folder registered from the folder tree, kept over a restart, moved to and deleted.</summary>
+    Public Class FavoriteFolderTests
+
+        <Fact>
+        Public Sub RegisteredFolderIsListedKeptMovedToAndDeleted()
+            Dim settings = TestSupport.FreshSettings()
+            Dim main = MainWindow()
+            Dim dir = PictureFolder()
+            ChooseFolder(main, dir)
+            ClickAndAnswer(Sub() main.お気に入りフォルダに登録ToolStripMenuItem.PerformClick(), "frmRegFavorite",
+                           Sub(f)
+                               DirectCast(f, frmRegFavorite).txtRegName.Text = "現場A"
+                               DirectCast(f, frmRegFavorite).btnOK.PerformClick()
+                           End Sub)
+            Assert.Equal({"現場A"}, TestSupport.Ui(Function() main.ListFavorite.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()))
+            ' another folder (this hung under Mono once a favourite was listed), then the favourite
+            ChooseFolder(main, PictureFolder())
+            TestSupport.Ui(Sub() main.ListFavorite.Items(0).Selected = True)
+            TestSupport.Pump(1000)
+            Assert.Equal(dir & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+
+            ' closing writes FavoriteFolderFile.ini; the next start lists the favourite again
+            ExitAndRestartTests.CloseMainWindow(main)
+            Dim ini = IO.Path.Combine(settings, "FavoriteFolderFile.ini")
+            Dim lines = IO.File.ReadAllLines(ini, cAlbum1.GetPhotomasEncoding(ini, cAlbum1.EnumFileReadOrSave.MM_FileRead))
+            Assert.Equal({"1", dir, "現場A"}, {lines(1), lines(4), lines(8)})
+            main = MainWindow()
+            Assert.Equal("現場A", TestSupport.Ui(Function() main.ListFavorite.Items(0).Text))
+
+            ClickAndAnswer(Sub() main.登録フォルダの表示移動削除ToolStripMenuItem.PerformClick(), "frmFavoriteFolderEdit",
+                           Sub(f)
+                               Dim d = DirectCast(f, frmFavoriteFolderEdit)
+                               d.ListView1.Items(0).Selected = True
+                               d.cmdDelete.PerformClick()
+                               d.btnClose.PerformClick()
+                           End Sub)
+            Assert.Equal(0, cPublicVar.m_FavoriteintKen)
+            Assert.Equal(0, TestSupport.Ui(Function() main.ListFavorite.Items.Count))
+        End Sub
+
+    End Class
+
+    ''' <summary>J79: pictures of the thumbnail pane moved to another folder by the clipboard and by drag and drop.</summary>
+    Public Class FileMoveTests
+
+        <Fact>
+        Public Sub CutPicturePastedInAnotherFolderIsMovedThere()
+            Dim main = MainWindow()
+            Dim src = PictureFolder()
+            Dim dest = TestSupport.NewFolder("dest")
+            ChooseFolder(main, src)
+            TestSupport.Ui(Sub()
+                               ' p1.jpg chosen, as a click on it does
+                               cPublicVar.PicNumStorage(1) = 1
+                               cPublicVar.m_SelectedTotalNum = 1
+                               main.mnuFileFolderCut.PerformClick()
+                           End Sub)
+            ChooseFolder(main, dest)
+            TestSupport.Ui(Sub() main.mnuFileFolderPaste.PerformClick())
+            TestSupport.Pump(1000)
+            Assert.True(IO.File.Exists(IO.Path.Combine(dest, "p1.jpg")))
+            Assert.False(IO.File.Exists(IO.Path.Combine(src, "p1.jpg")))
+            Assert.Equal({"p1.jpg"}, ShownFiles(main))
+        End Sub
+
+        <Fact>
+        Public Sub PictureDraggedOntoAFolderOfTheTreeIsMovedThere()
+            Dim main = MainWindow()
+            Dim src = PictureFolder()
+            Dim dest = TestSupport.NewFolder("dest")
+            ChooseFolder(main, src)
+            Dim moved = TestSupport.Ui(Function()
+                                           Dim node = main.Tv1.SelectedNode.Parent.Nodes.Cast(Of TreeNode)().First(Function(n) CType(n.Tag, cShItem).Path.TrimEnd("/"c) = dest)
+                                           node.EnsureVisible()
+                                           Dim p = main.Tv1.PointToScreen(New Drawing.Point(node.Bounds.X + 5, node.Bounds.Y + node.Bounds.Height \ 2))
+                                           Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {IO.Path.Combine(src, "p1.jpg")}), 0, p.X, p.Y, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.None)
+                                           ' p1.jpg chosen and dragged out of the thumbnail pane (which sets the flag while it drags)
+                                           cPublicVar.PicNumStorage(1) = 1
+                                           cPublicVar.m_SelectedTotalNum = 1
+                                           cPublicVar.m_FlagThumbNailPicDragDrop = True
+                                           Try
+                                               For Each h In {"Tv1_DragOver", "Tv1_DragDrop"}
+                                                   GetType(Thumbnail).GetMethod(h, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {main.Tv1, e})
+                                               Next
+                                           Finally
+                                               cPublicVar.m_FlagThumbNailPicDragDrop = False
+                                           End Try
+                                           Return e.Effect
+                                       End Function)
+            TestSupport.Pump(500)
+            Assert.Equal(DragDropEffects.Move, moved)
+            Assert.True(IO.File.Exists(IO.Path.Combine(dest, "p1.jpg")))
+            Assert.False(IO.File.Exists(IO.Path.Combine(src, "p1.jpg")))
+        End Sub
+
+    End Class
+
     ''' <summary>J53, J63, J70: the page elements and the display of the album pane.</summary>
     Public Class AlbumDisplayTests
 

@@ -53,4 +53,42 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
+    ''' <summary>J03: after an abnormal end the next start offers the automatic backup and restores the album.</summary>
+    Public Class AlbumBackUpTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub BackUpLeftByAnAbnormalEndIsRestoredAtTheNextStart()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
+            TestSupport.Ui(Sub() cPublicVar.TitleArray(1) = "復元用")
+            ' what the program writes when it ends on an error (Thumbnail.ErrorHandle)
+            TestSupport.Ui(Sub() main.SaveMultiAlbumBackUpData())
+            AlbumTest.WaitIdle()
+            Dim parent = cPublicVar.m_AlbumTempDataParentFolderPath
+            Assert.True(IO.File.Exists(parent & "backupdata.alm"))
+            ' the process dies: its temporary folder stays as it is (a normal close would empty it)
+            Dim kept = TestSupport.NewFolder("kept")
+            My.Computer.FileSystem.CopyDirectory(parent, kept)
+            AlbumTest.Responders("frmLastDoSave") = Sub(f) CType(f, frmLastDoSave).btnNotSave.PerformClick()
+            ExitAndRestartTests.CloseMainWindow(main)
+            My.Computer.FileSystem.CopyDirectory(kept, parent, True)
+
+            AlbumTest.Responders("frmAlbumBackUpInfo") = Sub(f) CType(f, frmAlbumBackUpInfo).btnRestore.PerformClick()
+            main = TestSupport.StartMainWindow()
+            ' the groups are read after the start has shown the window (ThumbnailShown)
+            Dim until = Date.Now.AddSeconds(20)
+            Do Until TestSupport.Ui(Function() cPublicVar.TitleArray(1) = "復元用" AndAlso cAlbumMultiShow.m_AlbumTabIndex = 0) OrElse Date.Now > until
+                TestSupport.Pump(200)
+            Loop
+            AlbumTest.WaitIdle()
+            Assert.Equal("復元用", cPublicVar.TitleArray(1))
+            Assert.Equal({"00001a.jpg", "00002b.jpg"}, {cPublicVar.PicArray(1), cPublicVar.PicArray(2)})
+            ' the start kept the pictures of the temporary folder
+            Dim folder = TestSupport.Ui(Function() cAlbumMultiShow.GetAlbumTempDataFolderPath(0))
+            Assert.True(IO.File.Exists(folder & "00001a.jpg"), folder)
+        End Sub
+
+    End Class
+
 End Namespace
