@@ -198,9 +198,11 @@ Partial Public Class Thumbnail
         Return ThumbNailShow(PathName, IntPtr.Zero, IntPtr.Zero)
     End Function
 
-    ''' <summary>Lists the albums of the album-data tree's present folder.</summary>
+    ''' <summary>検索（btnAlbumFolderSearch）: アルバムデータの検索の条件を聞いて探し、検索結果から移るアルバムデータを
+    ''' 選ばせる（m_ReturnDialog が OK なら m_Tree2LastVirtualPath / m_Tree2NodePath / ListViewSelectedName が移り先）。</summary>
     Public Sub AlbumFolderSearch()
-        AlbumFolderSearch(cPublicVar.m_Tree2NodePath)
+        cDrawPicture.m_ReturnDialog = DialogResult.Cancel
+        frmAlbumFolderSearchInfo.ShowDialog(Me)
     End Sub
 
     ''' <summary>The node of objTV whose virtual path is strVirtualPath, opening its parents on the way.</summary>

@@ -1208,7 +1208,7 @@ Namespace FreePhotomasterPro.NET
             ReDim cAlbumMamezuArray.MamezuSizeArray(Kosu)
             For i As Integer = 0 To Kosu
                 cAlbumMamezuArray.MamezuPicArray(i) = String.Empty
-                cAlbumMamezuArray.MamezuSizeArray(i) = cAlbumMamezuArray.EnumMamezuSize.MM_Medium
+                cAlbumMamezuArray.MamezuSizeArray(i) = cAlbumMamezuArray.EnumMamezuSize.MM_Large
             Next
             cPicSizeRate.SetPicSizeRateArray(Kosu)
         End Sub

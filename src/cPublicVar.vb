@@ -1002,7 +1002,7 @@ Public Module cPublicVar
     Public m_FillBoderOption As FillBorderOption
     Public m_FlagAddLineShow As Boolean
     Public m_FlagAlbumFavoriteOnOff As Boolean
-    Public m_FlagAlbumFolderSearch As Boolean
+    Public m_FlagAlbumFolderSearch As Boolean = True    ' False only while the program expands the album-data tree (TV2Refresh)
     Public m_FlagAlbumSaveOrOpenBusy As Boolean
     Public m_FlagAllBKSame As Boolean
     Public m_FlagAllCtrlFormatChange As Boolean

@@ -280,6 +280,12 @@ Namespace FreePhotomasterPro.NET
         <Fact>
         Public Sub TwoGroupsWithPicturesTextsAndObjectsComeBackEqual()
             Dim main = AlbumTest.Start()
+            ' an album used before: 新規作成 empties every group again
+            AlbumTest.AddPictures(main, "x1.jpg")
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "y1.jpg")
+            AlbumTest.SelectGroup(main, 0)
+            AlbumTest.NewAlbum(main)
             AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg", "a3.jpg")
             TestSupport.Ui(Sub()
                                cPublicVar.TitleArray(1) = "基礎配筋"
@@ -312,6 +318,13 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.SelectGroup(main, 1)
             Assert.Equal(group1, GroupState())
             Assert.True(IO.File.Exists(folder & "02二階" & cPublicVar.m_strPathSeparatorChar & AlbumTest.Pictures()(1)))
+            ' what was read is written again line for line (album file and each group's file)
+            Dim folder2 As String = Nothing
+            Dim path2 = AlbumTest.AlbumPaths("現場A", folder2)
+            Assert.Equal(1, AlbumTest.Save(path2, folder2))
+            For Each f In {path}.Concat(IO.Directory.GetFiles(folder, "*.alb", IO.SearchOption.AllDirectories))
+                Assert.Equal(IO.File.ReadAllLines(f), IO.File.ReadAllLines(folder2 & f.Substring(folder.Length)))
+            Next
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
@@ -537,6 +550,158 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
             Assert.Empty(TestSupport.Answered)
         End Sub
+    End Class
+
+    ''' <summary>The album-data pane: the stored albums of a folder listed, read, renamed, deleted (J29), merged into the open album (J33), previewed (J34).</summary>
+    Public Class AlbumDataPaneTests
+        Inherits AlbumTestClass
+
+        Private Shared Function FolderNode(ByVal tree As TV, ByVal nodes As TreeNodeCollection, ByVal dir As String) As TreeNode
+            For Each n As TreeNode In nodes
+                Dim p = If(TryCast(n.Tag, cShItem)?.Path, "")
+                If p.TrimEnd("/"c) = dir Then Return n
+                If n.Level = 0 OrElse Not p.StartsWith("/") OrElse p = "/" OrElse dir.StartsWith(p.TrimEnd("/"c) & "/") Then
+                    n.Expand()
+                    tree.RefreshParentNode(n)   ' folders made since it was opened
+                    Dim r = FolderNode(tree, n.Nodes, dir)
+                    If r IsNot Nothing Then Return r
+                End If
+            Next
+            Return Nothing
+        End Function
+
+        ''' <summary>Saves an album 現場A (a1, a2; a title on a2), starts a new album and chooses the folder that holds
+        ''' 現場A in the album-data tree as a click there does; 現場A is listed and selected. Returns its album file.</summary>
+        Private Shared Function StoreAndList(ByVal main As Thumbnail, ByRef parent As String) As String
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            TestSupport.Ui(Sub() cPublicVar.TitleArray(2) = "配筋")
+            Dim folder As String = Nothing
+            Dim path = AlbumTest.AlbumPaths("現場A", folder)
+            Assert.Equal(1, AlbumTest.Save(path, folder))
+            AlbumTest.NewAlbum(main)
+            Dim dir = IO.Path.GetDirectoryName(folder.TrimEnd("/"c))
+            parent = dir
+            TestSupport.Ui(Sub()
+                               main.TabControl1.SelectedIndex = 1
+                               main.Tv2.SelectedNode = FolderNode(main.Tv2, main.Tv2.Nodes, dir)
+                           End Sub)
+            AlbumTest.WaitIdle()
+            Assert.Equal({"現場A"}, Listed(main))
+            TestSupport.Ui(Sub() main.ListView1.Items(0).Selected = True)
+            Return path
+        End Function
+
+        Private Shared Function Listed(ByVal main As Thumbnail) As String()
+            Return TestSupport.Ui(Function() main.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray())
+        End Function
+
+        <Fact>
+        Public Sub ListedAlbumIsReadRenamedAndDeleted()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            Dim path = StoreAndList(main, parent)
+            AlbumTest.Click(main, "btnRead_Click")
+            Assert.Equal({"00001a1.jpg", "00002a2.jpg"}, AlbumTest.Pictures())
+            Assert.Equal("配筋", cPublicVar.TitleArray(2))
+            Assert.Equal(path, mFileSave.m_AlbumPath)
+            Assert.Equal(path, cPictureShow.strRecentAlbumFolderPath(0, 0))
+
+            ' an album that is open is not renamed: a new one first
+            AlbumTest.NewAlbum(main)
+            AlbumTest.Responders("frmMessage") = Sub(f)
+                                                      CType(f, frmMessage).FolderNameText.Text = "現場B"
+                                                      CType(f, frmMessage).btnOK.PerformClick()
+                                                  End Sub
+            AlbumTest.Click(main, "mnuAlbumDataNameChange_Click")
+            Assert.True(IO.File.Exists(IO.Path.Combine(parent, "現場B", "現場B.alm")))
+            Assert.False(IO.Directory.Exists(IO.Path.Combine(parent, "現場A")))
+            Assert.Equal({"現場B"}, Listed(main))
+
+            TestSupport.Ui(Sub() main.ListView1.Items(0).Selected = True)
+            AlbumTest.Click(main, "btnDelete_Click")
+            Assert.Empty(IO.Directory.GetFileSystemEntries(parent))
+            Assert.Empty(Listed(main))
+            ' the recent albums: those no longer there are cleaned out
+            Assert.Equal(path, cPictureShow.strRecentAlbumFolderPath(0, 0))
+            AlbumTest.Responders("frmRecentAlbumFolderDeleteManager") = Sub(f)
+                                                                             CType(f, frmRecentAlbumFolderDeleteManager).OptNotExist.Checked = True
+                                                                             CType(f, frmRecentAlbumFolderDeleteManager).btnOK.PerformClick()
+                                                                         End Sub
+            AlbumTest.Click(main, "btnRecentAlbumFolderClean_Click")
+            Assert.DoesNotContain(path, Enumerable.Range(0, cPictureShow.strRecentAlbumFolderPath.GetLength(0)).Select(Function(n) cPictureShow.strRecentAlbumFolderPath(n, 0)))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub SearchFindsAnAlbumInASubfolderAndTheListMovesThere()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            Dim folder = IO.Path.Combine(parent, "奥", "現場C") & cPublicVar.m_strPathSeparatorChar
+            IO.Directory.CreateDirectory(folder)
+            Assert.Equal(1, AlbumTest.Save(folder & "現場C.alm", folder))
+            Dim found As String() = Nothing
+            AlbumTest.Responders("frmAlbumFolderSearchInfo") = Sub(f)
+                                                                    Dim d = CType(f, frmAlbumFolderSearchInfo)
+                                                                    d.txtSearchPattern.Text = "*c"
+                                                                    d.CheckSubFolder.Checked = True
+                                                                    d.btnSearch.PerformClick()
+                                                                End Sub
+            AlbumTest.Responders("frmSearchResult") = Sub(f)
+                                                           Dim d = CType(f, frmSearchResult)
+                                                           found = d.ListView1.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()
+                                                           d.btnMoveAlbumData.PerformClick()
+                                                       End Sub
+            AlbumTest.Click(main, "btnAlbumFolderSearch_Click")
+            Assert.Equal({"現場C"}, found)
+            Assert.Equal(IO.Path.Combine(parent, "奥") & cPublicVar.m_strPathSeparatorChar, cPublicVar.m_Tree2NodePath)
+            Assert.Equal({"現場C"}, TestSupport.Ui(Function() main.ListView1.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub MergedAlbumComesAfterTheOpenAlbumsPages()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            AlbumTest.AddPictures(main, "c1.jpg")
+            Dim pages = TestSupport.Ui(Function() cPublicVar.m_TotalpageNum)
+            AlbumTest.Responders("frmAlbumAdd") = Sub(f)
+                                                       CType(f, frmAlbumAdd).OptBackward.Checked = True
+                                                       CType(f, frmAlbumAdd).btnOK.PerformClick()
+                                                   End Sub
+            AlbumTest.Click(main, "btnAlbumAdd_Click")
+            Dim pics = AlbumTest.Pictures()
+            Assert.Equal({"00001c1.jpg", "00002a1.jpg", "00003a2.jpg"}, pics.Where(Function(x) x <> "").ToArray())
+            ' the added album begins on the page after the open album's pages
+            Dim first = Array.IndexOf(pics, "00002a1.jpg") + 1
+            Assert.Equal(cPageAttribute.GetTotalKosu(pages) + 1, first)
+            Assert.Equal("配筋", cPublicVar.TitleArray(first + 1))
+            Assert.True(IO.File.Exists(cPublicVar.m_AlbumTempDataFolderPath & "00003a2.jpg"))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub PreviewShowsTheStoredAlbumWithoutOpeningIt()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            AlbumTest.AddPictures(main, "c1.jpg")
+            Dim shown As String = Nothing
+            AlbumTest.Responders("frmAlbumPreview") = Sub(f)
+                                                           ' closed once its Shown has read the album
+                                                           If Not CBool(f.GetType().GetField("FlagShown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) Then Exit Sub
+                                                           Dim d = CType(f, frmAlbumPreview)
+                                                           shown = d.lblAlbumDataName.Text.Trim() & "|" & (cAlbumAddPreview.m_hAlbumPreviewBitmap <> 0)
+                                                           d.btnClose.PerformClick()
+                                                       End Sub
+            AlbumTest.Click(main, "btnPreview_Click")
+            Assert.Equal("現場A|True", shown)
+            Assert.Equal({"00001c1.jpg"}, AlbumTest.Pictures())
+            Assert.Equal(String.Empty, mFileSave.m_AlbumPath)
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
     End Class
 
 End Namespace
