@@ -56,29 +56,41 @@ Class cLead
         End Set
     End Property
 
-    ' The box round the leader line (left, top, width, height): CommentInfo.IsObjectInPicRect
-    ' tests it against the picture's rectangle as it does a text box's PL/pT/pW/pH.
+    ' The box round the label (left, top, width, height): its leader line and its text box, turned
+    ' at Angle about the text start (a label without its line is its text box alone).
+    ' CommentInfo.IsObjectInPicRect tests it against the picture's rectangle as it does a text box's
+    ' PL/pT/pW/pH.
+    Private Function Bounds() As RectangleF
+        Dim l As Single = Math.Min(m_PX1, m_PX2), t As Single = Math.Min(m_PY1, m_PY2)
+        Dim r As Single = Math.Max(m_PX1, m_PX2), b As Single = Math.Max(m_PY1, m_PY2)
+        For Each p As PointF In mLeadObject.GetLeadTextCorners(Me, 1, 0, 0)
+            l = Math.Min(l, p.X) : t = Math.Min(t, p.Y)
+            r = Math.Max(r, p.X) : b = Math.Max(b, p.Y)
+        Next
+        Return RectangleF.FromLTRB(l, t, r, b)
+    End Function
+
     Public ReadOnly Property PL() As Single
         Get
-            Return Math.Min(m_PX1, m_PX2)
+            Return Bounds().Left
         End Get
     End Property
 
     Public ReadOnly Property pT() As Single
         Get
-            Return Math.Min(m_PY1, m_PY2)
+            Return Bounds().Top
         End Get
     End Property
 
     Public ReadOnly Property pW() As Single
         Get
-            Return Math.Abs(m_PX2 - m_PX1)
+            Return Bounds().Width
         End Get
     End Property
 
     Public ReadOnly Property pH() As Single
         Get
-            Return Math.Abs(m_PY2 - m_PY1)
+            Return Bounds().Height
         End Get
     End Property
 

@@ -346,7 +346,16 @@ Module cPrintPreviewEx
                                      ByVal OutPut As cPrinterSetting.vbReportOutPut) As String
         Dim strName As String = SafeItem(cPublicVar.PicArray, PicNum)
         If strName = String.Empty Then Return String.Empty
-        If Not IO.File.Exists(cPublicVar.m_AlbumTempDataFolderPath & strName) Then Return String.Empty
+        ' アルバム以外の印刷（m_FlagPrintFolderSelect = False：サムネイル一覧、frmWhatisMeasure のサンプル）では
+        ' PicArray はフォルダ mstrPath のファイル名
+        Dim From As cAlbumObjectDraw.PictureFrom = cAlbumObjectDraw.PictureFrom.MM_FromAlbum
+        Dim strFile As String = cPublicVar.m_AlbumTempDataFolderPath & strName
+        If Not cPrinterSetting.m_FlagPrintFolderSelect AndAlso Not IO.File.Exists(strFile) Then
+            From = cAlbumObjectDraw.PictureFrom.MM_FromThumbnail
+            strFile = cDrawPicture.mstrPath & strName
+            strName = strFile
+        End If
+        If Not IO.File.Exists(strFile) Then Return String.Empty
         Dim W As Integer = PixelsOf(Wmm, OutPut)
         Dim H As Integer = PixelsOf(Hmm, OutPut)
         Dim strKey As String = AlbumIndex.ToString() & "|" & PicNum.ToString() & "|" & strName & "|" & W.ToString() & "x" & H.ToString() & "|" & cPublicVar.m_FlagExcelSaveAsJPEG.ToString()
@@ -362,7 +371,7 @@ Module cPrintPreviewEx
         Using pb As New PictureBox
             pb.Size = New Size(W, H)
             pb.Tag = 0
-            cPictureShow.PictureShow(pb, strName, cAlbumObjectDraw.PictureFrom.MM_FromAlbum, PicNum, False)
+            cPictureShow.PictureShow(pb, strName, From, PicNum, False)
             If pb.Image Is Nothing Then Return String.Empty
             strPath = SaveWorkImage(pb.Image, "P" & AlbumIndex.ToString() & "_" & PicNum.ToString() & "_", OutPut)
             pb.Image.Dispose()

@@ -8,6 +8,7 @@ Namespace FreePhotomasterPro.NET
     ''' <summary>The electronic blackboard's styles (frmBKStyle, J39), opened as the program does:
     ''' CommentInfo → 電子黒板 (frmBKBoardSetting) → スタイル変更 (frmBKStyle).</summary>
     Public Class BlackboardTests
+        Inherits AlbumTestClass
 
         ''' <summary>Answers the next file dialog with the given path (its file name box and its
         ''' Save/Open button), the other answers left as they are.</summary>
@@ -85,6 +86,51 @@ Namespace FreePhotomasterPro.NET
                 End If
                 AlbumTest.Responders.Remove("frmBKBoardSetting")
                 AlbumTest.Responders.Remove("frmBKStyle")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+        ' J39: the item list edited in 項目リスト (frmBKItemListEdit, from the style editor) reaches the
+        ' board's item combos on 適用 and the default style file BKBoardStyle.ini on 既定にする.
+        <Fact>
+        Public Sub EditedItemListReachesTheBoardAndTheDefaultStyleFile()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim album = TestSupport.Answer
+            AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
+                                                        End Sub
+            AlbumTest.Responders("frmBKStyle") = Sub(d)
+                                                 End Sub
+            Dim board As frmBKBoardSetting = Nothing, f As frmBKStyle = Nothing
+            Dim boardShown As Task = Nothing, styleShown As Task = Nothing
+            Try
+                boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
+                board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
+                styleShown = ShowModal(Sub() board.btnBKStyleChange.PerformClick(), Function() My.MyProject.Forms.frmBKStyle)
+                f = Ui(Function() My.MyProject.Forms.frmBKStyle)
+                PictureEditorTests.Press(Of frmBKItemListEdit)("閉じる", Sub(d) d.Controls.OfType(Of TextBox)().First().Text = "検査項目")
+                PictureEditorTests.Press(Of frmBKStyleEdit)("OK", Sub(d) DirectCast(d, frmBKStyleEdit).btnItemList.PerformClick())
+                Ui(Sub() f.btnStyleEdit.PerformClick())
+                TestSupport.Answer = album
+                Ui(Sub() f.btnRegged.PerformClick())
+                Ui(Sub() f.btnAdapt.PerformClick())
+                Assert.True(styleShown.Wait(20000), "frmBKStyle did not close")
+                styleShown = Nothing
+                Assert.Equal("検査項目", Ui(Function() CStr(board.ComboItem10.Items(0))))
+                Dim info() As mBKBoard.BKBoardStyleInfo = Nothing, index As Integer, list() As String = Nothing
+                Dim ini = IO.Path.Combine(Ui(Function() cDrawPicture.GetSettingFileFolderPath()), "BKBoardStyle.ini")
+                Assert.True(Ui(Function() mBKBoard.ReadBKBoardStyleInfo(ini, index, info, list)))
+                Assert.Equal({"検査項目", "工種"}, list.Take(2).ToArray())
+            Finally
+                TestSupport.Answer = album
+                If styleShown IsNot Nothing Then
+                    Ui(Sub() f.btnCancel.PerformClick())
+                    Assert.True(styleShown.Wait(20000), "frmBKStyle did not close")
+                End If
+                If boardShown IsNot Nothing Then
+                    Ui(Sub() board.Close())
+                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
+                End If
                 CommentInfoTest.Close(ci, shown)
             End Try
         End Sub

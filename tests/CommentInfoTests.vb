@@ -122,6 +122,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J35: the editor opens from the main window on an album photo; title and comment.</summary>
     Public Class CommentInfoTitleCommentTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub OpensOnTheFirstPhotoWithItsLayout()
@@ -200,6 +202,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J40: autoshapes drawn and moved on the photo with the mouse.</summary>
     Public Class CommentInfoAutoShapeTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub RectangleDrawnThenDraggedReachesTheAlbum()
@@ -239,6 +243,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J38: a mamezu (small sketch) for a photo taken from a file.</summary>
     Public Class CommentInfoMamezuTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub MamezuOpenedFromAFileIsKeptForThePhoto()
@@ -265,6 +271,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J44: a stamp (撮影日 or a text) written onto photos by frmCommentInfoPicInfoFormat.</summary>
     Public Class CommentInfoStampTests
+        Inherits AlbumTestClass
+
 
         Private Shared Function Stamps(ByVal index As Integer) As String()
             Return TestSupport.Ui(Function() mYokoTextBoxObject.colYokoTextBox(index).Values.Cast(Of Object)().
@@ -325,6 +333,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J45: the slide show steps through the album's photos until stopped.</summary>
     Public Class CommentInfoSlideShowTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub SlideShowMovesOnAtTheSetIntervalUntilStopped()
@@ -353,6 +363,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J46: the photo's EXIF rows copied and pasted into its comment.</summary>
     Public Class CommentInfoExifTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub ExifCopiedIntoTheCommentReachesTheAlbum()
@@ -378,6 +390,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J26: GPS data added to the photo's EXIF from the editor, then deleted.</summary>
     Public Class CommentInfoGpsTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub GpsAddedInTheEditorIsInThePhotoAndCanBeDeleted()
@@ -411,6 +425,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J42: an image correction made in the editor, undone, made again and kept.</summary>
     Public Class CommentInfoCorrectionTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub BrightnessIsUndoneAndOtherwiseWrittenOnClose()
@@ -439,6 +455,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J41: a dimension, a survey pole and a lead line placed on the photo by clicks.</summary>
     Public Class CommentInfoMeasureTests
+        Inherits AlbumTestClass
+
 
         Private Shared Sub Click(ByVal ci As CommentInfo, ByVal x As Integer, ByVal y As Integer, Optional ByVal b As MouseButtons = MouseButtons.Left)
             PictureEditorTests.Mouse(ci.PicView, "MouseDown", x, y, b)
@@ -479,10 +497,30 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({1, 1, 1}, TestSupport.Ui(Function() {cAlbumObjectArray.MeasureArray(0, 1), cAlbumObjectArray.PoleArray(0, 1), cAlbumObjectArray.LeadArray(0, 1)}))
         End Sub
 
+        ' A slanted text without its leader (文字入力(傾斜文字対応), the line hidden) is a label of one
+        ' point and its text: it stays with the photo when the editor closes.
+        <Fact>
+        Public Sub TextOnlyLabelIsKeptForThePhoto()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                PictureEditorTests.Press(Of frmLeadStringSetting)("OK", Sub(d) CType(d, frmLeadStringSetting).txtText.Text = "斜め文字")
+                TestSupport.Ui(Sub() ci.文字入力ToolStripButton5.PerformClick())
+                Click(ci, 300, 200)
+                Assert.Equal(1, TestSupport.Ui(Function() mLeadObject.LeadNum(0)))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal(1, TestSupport.Ui(Function() cAlbumObjectArray.LeadArray(0, 1)))
+            Assert.Equal("斜め文字", TestSupport.Ui(Function() CType(cAlbumObjectDraw.m_colLead(0)("1"), cLead).strText))
+        End Sub
+
     End Class
 
     ''' <summary>J39: an electronic blackboard added to the photo from the editor (frmBKBoardSetting).</summary>
     Public Class CommentInfoBlackboardTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub BlackboardAddedInTheEditorIsThePhotosClipPicture()
@@ -509,6 +547,8 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J43: rotate and trim an album photo in the editor.</summary>
     Public Class CommentInfoRotateTrimTests
+        Inherits AlbumTestClass
+
 
         <Fact>
         Public Sub Right90IsWrittenToTheAlbumPhotoOnClose()
@@ -539,6 +579,60 @@ Namespace FreePhotomasterPro.NET
             Dim size = CommentInfoTest.AlbumPictureSize(1)
             Assert.InRange(size.Width, 78, 82)
             Assert.InRange(size.Height, 58, 62)
+        End Sub
+
+    End Class
+
+    ''' <summary>J41: 印刷 of the help window on the measurement tools (frmWhatisMeasure, from
+    ''' CommentInfo's menu) previews its sample picture alone and gives the album back.</summary>
+    Public Class WhatisMeasurePrintTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub SamplePictureIsPreviewedAloneAndTheAlbumIsKept()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            AlbumTest.Responders("frmWhatisMeasure") = Sub(d)
+                                                       End Sub
+            Dim album = Function() TestSupport.Ui(Function() String.Join("|", cPublicVar.PicArray) & "/" & cPublicVar.m_TotalpageNum & "/" & cDrawPicture.mstrPath)
+            Dim before = album()
+            Dim w As frmWhatisMeasure = Nothing, wShown As Task = Nothing
+            Try
+                wShown = BlackboardTests.ShowModal(Sub() ci.mnuWhatsMeasure.PerformClick(), Function() My.MyProject.Forms.frmWhatisMeasure)
+                w = TestSupport.Ui(Function() My.MyProject.Forms.frmWhatisMeasure)
+                ' the sample picture drawn by the test (the program's own is a blank placeholder), in a
+                ' colour that no photo of the album has
+                TestSupport.Ui(Sub()
+                                   Dim b As New Bitmap(300, 200)
+                                   Using g = Graphics.FromImage(b)
+                                       g.Clear(OutputTest.Green)
+                                   End Using
+                                   w.Pic.Image = b
+                               End Sub)
+                OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK)
+                TestSupport.Ui(Sub() w.btnPrint.PerformClick())
+                AlbumTest.WaitIdle()
+                Dim preview = TestSupport.Ui(Function() cPrinterSetting.PrintPreviewForm)
+                Assert.True(TestSupport.Ui(Function() preview.Visible))
+                Assert.Equal("1/1", TestSupport.Ui(Function() preview.txtPageNum.Text))
+                Using b = TestSupport.Ui(Function()
+                                             Dim c = preview.XlsxReport1
+                                             Dim r As New Bitmap(c.Width, c.Height)
+                                             c.DrawToBitmap(r, New Rectangle(0, 0, c.Width, c.Height))
+                                             Return r
+                                         End Function)
+                    Assert.True(OutputTest.Share(b, OutputTest.Green) > 0.3)
+                End Using
+                Assert.Equal(before, album())
+                Assert.False(IO.Directory.Exists(TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath) & "/TempWork"))
+            Finally
+                TestSupport.Ui(Sub() If cPublicVar.FlagPrintPreviewFormShown Then cPrinterSetting.PrintPreviewForm.Close())
+                If wShown IsNot Nothing Then
+                    TestSupport.Ui(Sub() w.btnClose.PerformClick())
+                    Assert.True(wShown.Wait(20000), "frmWhatisMeasure did not close")
+                End If
+                CommentInfoTest.Close(ci, shown)
+            End Try
         End Sub
 
     End Class

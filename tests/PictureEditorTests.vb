@@ -11,33 +11,9 @@ Namespace FreePhotomasterPro.NET
         ' 120 x 80, colour (100, 150, 200) with a black 30 x 20 square at the top left.
         Private Shared ReadOnly Field As Color = Color.FromArgb(100, 150, 200)
 
-        ''' <summary>The node of folder dir in the folder tree, its parents opened (and read again,
-        ''' for folders made since) on the way.</summary>
-        Private Shared Function FolderNode(ByVal tree As TV, ByVal nodes As TreeNodeCollection, ByVal dir As String) As TreeNode
-            For Each n As TreeNode In nodes
-                Dim p = If(TryCast(n.Tag, cShItem)?.Path, "")
-                If p.TrimEnd("/"c) = dir Then Return n
-                ' the desktop, virtual folders (PC) and the folders above dir
-                If n.Level = 0 OrElse Not p.StartsWith("/") OrElse p = "/" OrElse dir.StartsWith(p.TrimEnd("/"c) & "/") Then
-                    n.Expand()
-                    tree.RefreshParentNode(n)
-                    Dim r = FolderNode(tree, n.Nodes, dir)
-                    If r IsNot Nothing Then Return r
-                End If
-            Next
-            Return Nothing
-        End Function
-
         ''' <summary>Starts the main window and chooses folder dir in its folder tree.</summary>
         Friend Shared Function ShowFolder(ByVal dir As String) As Thumbnail
-            Dim main = StartMainWindow()
-            dir = dir.TrimEnd(IO.Path.DirectorySeparatorChar)
-            Ui(Sub() main.Tv1.SelectedNode = FolderNode(main.Tv1, main.Tv1.Nodes, dir))
-            Dim until = Date.Now.AddSeconds(20)
-            Do
-                Pump(200)
-            Loop Until Ui(Function() cDrawPicture.mstrPath = dir & IO.Path.DirectorySeparatorChar AndAlso main.intFileKen > 0) OrElse Date.Now > until
-            Return main
+            Return TestSupport.ShowFolderThumbnails(dir)
         End Function
 
         ''' <summary>Clicks the thumbnail of file number index (0 = first) in the thumbnail pane,
@@ -249,6 +225,32 @@ Namespace FreePhotomasterPro.NET
                     Assert.NotEqual(Field.ToArgb(), b.GetPixel(30, 50).ToArgb())
                     Assert.Equal(Field.ToArgb(), b.GetPixel(80, 50).ToArgb())
                 End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        ' J19: 名前を付けて保存 writes the edited picture to the name chosen and leaves the file
+        ' it was opened from as it was.
+        <Fact>
+        Public Sub SaveAsWritesTheNewFileAndKeepsTheOriginal()
+            Dim file = NewPicture("a.bmp")
+            Dim before = IO.File.ReadAllBytes(file)
+            Dim saved = IO.Path.Combine(TestSupport.NewFolder("pe"), "b.bmp")
+            Dim f = OpenEditor(file)
+            Try
+                Ui(Sub() f.mnuR90Rotate.PerformClick())
+                ' the dialog opens in an empty folder (Mono's file dialog hangs closing on a folder
+                ' of pictures while it makes their thumbnails)
+                Ui(Sub() mFileSave.m_frmThumbNailPicEditSaveAsFolderPath = IO.Path.GetDirectoryName(saved))
+                BlackboardTests.AnswerFileDialog(saved)
+                Press(Of frmThumbNailPicEditSaved)("OK")
+                Ui(Sub() f.名前を付けて保存ToolStripButton1.PerformClick())
+                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(saved)))
+                    Assert.Equal(New Size(80, 120), b.Size)
+                    Assert.Equal(Color.Black.ToArgb(), b.GetPixel(75, 5).ToArgb())
+                End Using
+                Assert.Equal(before, IO.File.ReadAllBytes(file))
             Finally
                 CloseEditor(f)
             End Try
