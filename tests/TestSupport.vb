@@ -51,10 +51,18 @@ Namespace FreePhotomasterPro.NET
 
         Private Sub EnsureUiThread()
             If uiThread IsNot Nothing Then Return
+            Dim failed As Exception = Nothing
             uiThread = New Thread(Sub()
-                                      uiHost = New Form() With {.ShowInTaskbar = False, .Opacity = 0}
-                                      uiHost.CreateControl()
-                                      Dim h = uiHost.Handle
+                                      Try
+                                          uiHost = New Form() With {.ShowInTaskbar = False, .Opacity = 0}
+                                          uiHost.CreateControl()
+                                          Dim h = uiHost.Handle
+                                      Catch ex As Exception
+                                          ' no display: the tests fail at once instead of waiting for ever
+                                          failed = ex
+                                          ready.Set()
+                                          Return
+                                      End Try
                                       Dim t As New System.Windows.Forms.Timer() With {.Interval = 100}
                                       AddHandler t.Tick, AddressOf AnswerDialogs
                                       t.Start()
@@ -69,6 +77,7 @@ Namespace FreePhotomasterPro.NET
             uiThread.IsBackground = True
             uiThread.Start()
             ready.WaitOne()
+            If failed IsNot Nothing Then Throw New Exception(failed.Message, failed)
         End Sub
 
         ' Closes message boxes (OK / Yes by default) and, through Answer, the program's own dialogs.
