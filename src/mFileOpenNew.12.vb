@@ -230,6 +230,8 @@ Partial Module mFileOpenNew
                 End Try
             Next
             If CP = True Then
+                ' every group is read: the shown page is renewed now (PictureRenewal waits for this flag)
+                m_FlagAlbumSaveOrOpenBusy = False
                 cAlbum1.m_AlbumForm.OpenSubProc()
             End If
             Return 1

@@ -603,6 +603,7 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "btnRead_Click")
             Assert.Equal({"00001a1.jpg", "00002a2.jpg"}, AlbumTest.Pictures())
             Assert.Equal("配筋", cPublicVar.TitleArray(2))
+            Assert.Equal("配筋", TestSupport.Ui(Function() main.ExTitle(1).Text))   ' on the shown page
             Assert.Equal(path, mFileSave.m_AlbumPath)
             Assert.Equal(path, cPictureShow.strRecentAlbumFolderPath(0, 0))
 
