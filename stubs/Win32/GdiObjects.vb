@@ -397,12 +397,19 @@ Namespace FreePhotomasterPro.NET
 
         ''' <summary>
         ''' The device context behind a handle: one made by CreateCompatibleDC, or the low bits of a
-        ''' Graphics.GetHdc value (kept from then on under that value until ReleaseHdc).
+        ''' Graphics.GetHdc value (kept from then on under that value while its Graphics has the
+        ''' hdc out; Nothing when no live Graphics has).
         ''' </summary>
         Public Shared Function GetDC(ByVal h As Integer) As GdiDC
             Dim o As GdiObject = [Get](h)
+            Dim known As GdiDC = TryCast(o, GdiDC)
+            If known IsNot Nothing AndAlso (h And &HF) = 0 AndAlso Not NativeAddress.HdcOut(known.Surface) Then
+                ' its Graphics gave the hdc back or is gone: the value now comes from another GetHdc
+                known.Free()
+                Remove(h)
+                o = Nothing
+            End If
             If o IsNot Nothing Then
-                Dim known As GdiDC = TryCast(o, GdiDC)
                 If known IsNot Nothing Then known.Revalidate()
                 Return known
             End If
@@ -418,9 +425,10 @@ Namespace FreePhotomasterPro.NET
         ''' <summary>The device context of a Graphics whose hdc the program holds as an IntPtr.</summary>
         Public Shared Function GetDC(ByVal hdc As IntPtr) As GdiDC
             Dim h As Integer = LowBits(hdc)
-            Dim o As GdiObject = [Get](h)
-            If o IsNot Nothing Then Return TryCast(o, GdiDC)
             If hdc.ToInt64 = h Then Return GetDC(h)
+            Dim known As GdiDC = TryCast([Get](h), GdiDC)
+            ' one kept under these low bits for another Graphics is forgotten
+            If known IsNot Nothing AndAlso known.Surface = hdc Then Return known
             Dim dc As New GdiDC
             dc.Surface = hdc
             Keep(h, dc)

@@ -88,7 +88,7 @@ Namespace FreePhotomasterPro.NET
                             ' libgdiplus GpGraphics: backend (0 cairo, 1 metafile), then the cairo_t pointer
                             Dim backend As Integer = Marshal.ReadInt32(New IntPtr(addr))
                             Dim ct As Long = Marshal.ReadInt64(New IntPtr(addr + 8))
-                            If (backend <> 0 AndAlso backend <> 1) OrElse Not Inside(regions, ct, 8) Then score = -1
+                            If (backend <> 0 AndAlso backend <> 1) OrElse Not Inside(regions, ct, 8) OrElse Not HdcOut(New IntPtr(addr)) Then score = -1
                         Case Kind.ImageObject
                             ' libgdiplus GpImage: type (1 bitmap, 2 metafile)
                             Dim type As Integer = Marshal.ReadInt32(New IntPtr(addr))
@@ -177,6 +177,65 @@ Namespace FreePhotomasterPro.NET
             Dim off As Integer = GraphicsImageOffset()
             If off < 8 OrElse hdc = IntPtr.Zero Then Return 0
             Return Marshal.ReadInt64(hdc, off - 8)
+        End Function
+
+        Private Shared busyOffset As Integer = -2
+
+        ''' <summary>Bytes at an address, read through /proc/self/mem: an address no longer
+        ''' mapped gives Nothing instead of a fault.</summary>
+        Private Shared Function SafeRead(ByVal p As IntPtr, ByVal size As Integer) As Byte()
+            Try
+                Using mem As New FileStream("/proc/self/mem", FileMode.Open, FileAccess.Read, FileShare.ReadWrite, 1)
+                    mem.Position = p.ToInt64
+                    Dim data(size - 1) As Byte
+                    If mem.Read(data, 0, size) <> size Then Return Nothing
+                    Return data
+                End Using
+            Catch
+                Return Nothing
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' Where libgdiplus marks a Graphics busy while its hdc is out (from GetHdc to ReleaseHdc; a
+        ''' busy Graphics can't be deleted): found once by a GetHdc on a Graphics over a known
+        ''' Bitmap; -1 when it can't be found.
+        ''' </summary>
+        Private Shared Function GraphicsBusyOffset() As Integer
+            If busyOffset <> -2 Then Return busyOffset
+            busyOffset = -1
+            Try
+                Using b As New Bitmap(4, 4), g As Graphics = Graphics.FromImage(b)
+                    Dim gp As IntPtr = NativeOf(g)
+                    Dim idle() As Byte = SafeRead(gp, 512)
+                    g.GetHdc()
+                    Dim busy() As Byte = SafeRead(gp, 512)
+                    g.ReleaseHdc()
+                    Dim back() As Byte = SafeRead(gp, 512)
+                    If idle IsNot Nothing AndAlso busy IsNot Nothing AndAlso back IsNot Nothing Then
+                        For off As Integer = 0 To 508 Step 4
+                            If BitConverter.ToInt32(idle, off) = 0 AndAlso BitConverter.ToInt32(busy, off) = 1 AndAlso BitConverter.ToInt32(back, off) = 0 Then
+                                busyOffset = off
+                                Exit For
+                            End If
+                        Next
+                    End If
+                End Using
+            Catch
+            End Try
+            Return busyOffset
+        End Function
+
+        ''' <summary>
+        ''' Whether a live Graphics at this address has its hdc out (GetHdc without ReleaseHdc yet):
+        ''' only then may it be drawn on through that hdc. False for one released, deleted or not
+        ''' there; True when this can't be told.
+        ''' </summary>
+        Public Shared Function HdcOut(ByVal hdc As IntPtr) As Boolean
+            Dim off As Integer = GraphicsBusyOffset()
+            If off < 0 Then Return True
+            Dim b() As Byte = SafeRead(hdc + off, 4)
+            Return b IsNot Nothing AndAlso BitConverter.ToInt32(b, 0) = 1
         End Function
 
         Private Shared bitmapCtor As ConstructorInfo
