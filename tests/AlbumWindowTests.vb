@@ -445,8 +445,13 @@ Namespace FreePhotomasterPro.NET
             Ui(Sub() album.btnPageAdd.PerformClick())
             Assert.Equal(pages + 1, cPublicVar.m_TotalpageNum)
             ' The album's commands there run the main window's handlers: ロゴ → 書式設定 opens the format dialog.
-            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
-            Dim formatted = Post(album, Sub() album.mnuLogoFormat.PerformClick())
+            ' (the handler does nothing while the album is being drawn: pressed again then)
+            Dim formatted As Func(Of Boolean)
+            Do
+                WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+                formatted = Post(album, Sub() album.mnuLogoFormat.PerformClick())
+                WaitUntil(Function() formatted() OrElse IsShown("frmFormat"), "format dialog")
+            Loop Until IsShown("frmFormat")
             Dim fmt = CType(WaitForm("frmFormat"), frmFormat)
             Ui(Sub() fmt.btnCancel.PerformClick())
             WaitUntil(formatted, "format dialog closed")
