@@ -578,5 +578,45 @@ Partial Public Class frmAlbum
     End Sub
 #End Region
 
+#Region "写真欄のマウス"
+    ' cAlbumLayout joins these to each picture frame by their names, as in the main window.
+    Private Sub ExPic_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
+        PanelColorVisibleFalse()
+        If cAlbumLayout.m_FlagDraw Or cAlbumLayout.m_FlagPrePrint Or cPublicVar.m_FlagAlbumSaveOrOpenBusy Then Exit Sub
+        Dim Index As Integer = CType(sender, PictureBoxEx).Tag
+        Dim PicNum As Integer = cPageAttribute.GetPicNum(Index)
+        Dim ctrl_key As Keys = Control.ModifierKeys
+        If cPublicVar.LayoutType <> cPublicVar.LayoutPage.SinglePage Then
+            cPublicVar.m_FlagPageSelected = True
+            cPublicVar.m_SelectedPageNum = cPublicVar.m_PageNumL + If(Index < cPageAttribute.GetKosu(cPublicVar.m_PageNumL), 0, 1)
+            cAlbum1.SetPageAttribute(Me)
+            MenuEnablePageHandle()
+        End If
+        FlagExPicMouseDown = True
+        FlagPicGetFocus = True
+        FlagHGetFocus = False : FlagFGetFocus = False : FlagTGetFocus = False : FlagCGetFocus = False : FlagMamezuGetFocus = False
+        cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_ExPic
+        cPublicVar.m_GetFocusPTCIndex = Index
+        cPublicVar.m_FlagPicSelected = True
+        LayoutChangeButtonEnabled()
+        cPublicVar.m_PicAddIndex = Index
+        cPublicVar.m_PicAddPageNum = cPublicVar.m_PageNumL
+        cPublicVar.m_SelectedPicNum = PicNum
+        If ctrl_key <> Keys.Control Then cAlbum1.PagePanelRefresh()
+        cAlbum1.SetSelectedPicNumArrayForMouseDown(e.Button, ctrl_key, PicNum)
+    End Sub
+
+    Private Sub ExPic_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
+        Dim PicNum As Integer = cPageAttribute.GetPicNum(CType(sender, PictureBoxEx).Tag)
+        cAlbum1.SetSelectedPicNumArrayForMouseUp(e.Button, Control.ModifierKeys, PicNum)
+        cAlbum1.PagePanelRefresh()
+        MenuEnablePicHandle(PicNum)
+    End Sub
+
+    Private Sub ExPic_DoubleClick(ByVal sender As Object, ByVal e As EventArgs)
+        mnuPictureEdit_Click(mnuPictureEdit(0), e)
+    End Sub
+#End Region
+
 End Class
 End Namespace

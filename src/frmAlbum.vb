@@ -71,7 +71,7 @@ Partial Public Class frmAlbum
     Friend WithEvents 表紙設定 As System.Windows.Forms.Button
     Friend WithEvents レイアウト設定 As System.Windows.Forms.Button
     Friend WithEvents Frame1 As System.Windows.Forms.GroupBox
-    Friend WithEvents LabelPaper As System.Windows.Forms.Label
+    Public WithEvents LabelPaper As System.Windows.Forms.Label
     Friend WithEvents Frame2 As System.Windows.Forms.GroupBox
     Friend WithEvents Option2 As System.Windows.Forms.RadioButton
     Friend WithEvents Option1 As System.Windows.Forms.RadioButton
