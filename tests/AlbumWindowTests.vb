@@ -444,13 +444,20 @@ Namespace FreePhotomasterPro.NET
             Dim pages = cPublicVar.m_TotalpageNum
             Ui(Sub() album.btnPageAdd.PerformClick())
             Assert.Equal(pages + 1, cPublicVar.m_TotalpageNum)
-            ' A press on a picture frame there selects that frame (its handlers are joined by their names).
-            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
-            Ui(Sub()
-                   cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_None
-                   GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(album.ExPic(1), {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
-               End Sub)
-            Assert.True(Ui(Function() cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_ExPic AndAlso cPublicVar.m_GetFocusPTCIndex = 1 AndAlso cPublicVar.m_SelectedPicNum = cPageAttribute.GetPicNum(1)))
+            ' A press on a picture frame there selects that frame (its handlers are joined by their names;
+            ' a press while the album is being drawn does nothing: pressed again then).
+            Dim selected As Boolean = False
+            For i As Integer = 1 To 20
+                WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+                selected = Ui(Function()
+                                  cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_None
+                                  GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(album.ExPic(1), {New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)})
+                                  Return cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_ExPic AndAlso cPublicVar.m_GetFocusPTCIndex = 1 AndAlso cPublicVar.m_SelectedPicNum = cPageAttribute.GetPicNum(1)
+                              End Function)
+                If selected Then Exit For
+                Thread.Sleep(200)
+            Next
+            Assert.True(selected, Ui(Function() cPublicVar.m_PHFTCSelect & " " & cPublicVar.m_GetFocusPTCIndex & " " & cPublicVar.m_SelectedPicNum & " " & cPageAttribute.GetPicNum(1) & " busy=" & cPublicVar.m_FlagAlbumSaveOrOpenBusy & " preprint=" & cAlbumLayout.m_FlagPrePrint))
             ' The album's commands there run the main window's handlers: ロゴ → 書式設定 opens the format dialog.
             ' (the handler does nothing while the album is being drawn: pressed again then)
             Dim formatted As Func(Of Boolean)
