@@ -9,21 +9,26 @@ rc=0; passed=0; failed=0
 for f in tests/*Tests.vb; do
   ns=$(grep -q '^Namespace FreePhotomasterPro.NET' "$f" && echo FreePhotomasterPro.NET.)
   for c in $(grep -oP '^\s*Public (NotInheritable )?Class \K\w+' "$f"); do
-    log=$(mktemp); home=$(mktemp -d)
-    # the registry (~/.mono) keeps what stubs/Tools/install-tools.sh registered
-    [ -d "$HOME/.mono" ] && cp -r "$HOME/.mono" "$home/"
-    # the program's update and notice downloads go to a closed port of this machine, not out
-    HOME=$home http_proxy=http://127.0.0.1:9 timeout 600 dotnet test tests/Tests.vbproj --no-build -nologo --filter "FullyQualifiedName~$ns$c." \
-      --logger "console;verbosity=normal" >"$log" 2>&1 &
-    pid=$!
-    # once xunit has finished, a host that does not end (its app domain not unloading) is stopped
-    while kill -0 $pid 2>/dev/null && ! grep -q 'Finished: *Tests' "$log"; do sleep 1; done
-    for i in $(seq 30); do kill -0 $pid 2>/dev/null || break; sleep 1; done
-    if kill -0 $pid 2>/dev/null; then
-      for h in $(pgrep -f testhost); do [[ $(readlink /proc/$h/cwd) == "$PWD"/* ]] && kill $h; done
-      kill $pid 2>/dev/null
-    fi
-    wait $pid || grep -q 'Finished: *Tests' "$log" || rc=1
+    # a host that could not open the X display (it was still busy with the last host's end) runs once more
+    for attempt in 1 2; do
+      log=$(mktemp); home=$(mktemp -d)
+      # the registry (~/.mono) keeps what stubs/Tools/install-tools.sh registered
+      [ -d "$HOME/.mono" ] && cp -r "$HOME/.mono" "$home/"
+      # the program's update and notice downloads go to a closed port of this machine, not out
+      HOME=$home http_proxy=http://127.0.0.1:9 timeout 600 dotnet test tests/Tests.vbproj --no-build -nologo --filter "FullyQualifiedName~$ns$c." \
+        --logger "console;verbosity=normal" >"$log" 2>&1 &
+      pid=$!
+      # once xunit has finished, a host that does not end (its app domain not unloading) is stopped
+      while kill -0 $pid 2>/dev/null && ! grep -q 'Finished: *Tests' "$log"; do sleep 1; done
+      for i in $(seq 30); do kill -0 $pid 2>/dev/null || break; sleep 1; done
+      if kill -0 $pid 2>/dev/null; then
+        for h in $(pgrep -f testhost); do [[ $(readlink /proc/$h/cwd) == "$PWD"/* ]] && kill $h; done
+        kill $pid 2>/dev/null
+      fi
+      wait $pid
+      [ $attempt = 1 ] && grep -q 'Could not open display' "$log" && { sleep 5; continue; }
+      break
+    done
     p=$(grep -cE '^\s+Passed ' "$log"); x=$(grep -cE '^\s+Failed ' "$log")
     [ "$x" -eq 0 ] || rc=1
     grep -q 'Finished: *Tests' "$log" || { x=$((x+1)); rc=1; }
