@@ -64,6 +64,29 @@ Namespace FreePhotomasterPro.NET
         End Function
 
         ''' <summary>
+        ''' The program's downloads are answered by the stand-in for the maker's server (stubs/Tools/DownloadServer,
+        ''' built by install-tools.sh) with its own texts, started on a free port of the loopback address; Dispose ends it.
+        ''' </summary>
+        Friend Shared Function ServeStandIn() As IDisposable
+            Dim exe = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs", "Tools", "DownloadServer", "bin", "Debug", "net48", "DownloadServer.exe"))
+            Assert.True(IO.File.Exists(exe), "DownloadServer.exe is not built: run stubs/Tools/install-tools.sh")
+            NoNetwork()
+            Dim port = CType(WebRequest.DefaultWebProxy, WebProxy).Address.Port
+            Dim p = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", """" & exe & """ " & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim until = Date.Now.AddSeconds(30)
+            Do
+                Try
+                    Using c As New TcpClient("127.0.0.1", port)
+                    End Using
+                    Exit Do
+                Catch ex As SocketException When Date.Now < until
+                    Threading.Thread.Sleep(200)
+                End Try
+            Loop
+            Return New DisposableProcess(p)
+        End Function
+
+        ''' <summary>
         ''' Answers the program's dialogs of the given types by the action (run after the answering tick); any
         ''' other modal dialog of the program is closed and its type added to <paramref name="others"/> (message
         ''' boxes are left to TestSupport's answer, which records their texts).
@@ -327,6 +350,24 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub NoticeOfTheServerIsShown()
+            Dim main = TestSupport.StartMainWindow()
+            Dim shown As String = Nothing
+            OutsideProgramTest.Answer(New Dictionary(Of Type, Action(Of Form)) From {
+                {GetType(frmPhotomasterInfo), Sub(f)
+                                                  Dim d = CType(f, frmPhotomasterInfo)
+                                                  shown = d.lblTitle.Text & vbLf & d.lblStart.Text & vbLf & d.txtContents.Text
+                                                  d.btnClose.PerformClick()
+                                              End Sub}})
+            Using web = OutsideProgramTest.ServeStandIn()
+                TestSupport.Ui(Sub() main.フリー版PhotomasterProに関するお知らせToolStripMenuItem.PerformClick())
+            End Using
+            Assert.Equal("ダウンロードサーバーの代役からのお知らせ" & vbLf & "2024/01/01" & vbLf &
+                         "このお知らせは、メーカーのダウンロードサーバーの代役（stubs/Tools/DownloadServer）が返しています。" & vbCrLf &
+                         "既読にすると、次の起動からは表示されません。", shown)
+        End Sub
+
+        <Fact>
         Public Sub WithoutTheNoticeDownloadThereIsNoNotice()
             Dim main = TestSupport.StartMainWindow()
             ' a notice downloaded earlier, in its period
@@ -340,6 +381,19 @@ Namespace FreePhotomasterPro.NET
             Assert.Contains("お知らせはありません", OutsideProgramTest.MessagesSince(seen))
         End Sub
 
+    End Class
+
+    ''' <summary>Ends the stand-in server of OutsideProgramTest.ServeStandIn at the end of a Using block.</summary>
+    Friend NotInheritable Class DisposableProcess
+        Implements IDisposable
+        Private ReadOnly p As Diagnostics.Process
+        Friend Sub New(ByVal p As Diagnostics.Process)
+            Me.p = p
+        End Sub
+        Public Sub Dispose() Implements IDisposable.Dispose
+            p.Kill()
+            p.Dispose()
+        End Sub
     End Class
 
     ''' <summary>Stops the loopback proxy of OutsideProgramTest.Serve at the end of a Using block.</summary>
