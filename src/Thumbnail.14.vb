@@ -139,7 +139,8 @@ Partial Public Class Thumbnail
 				PanelComboSort.Top = PanelThumbNail.Top
 				With Split2.Panel2
 					PicPanel.Width = .ClientRectangle.Width
-					PicPanel.Height = .ClientRectangle.Height
+					PicPanel.Top = PanelThumbNailMode.Height
+					PicPanel.Height = .ClientRectangle.Height - PicPanel.Top
 					btnThumbNailMinimize.Top = PanelThumbNail.Top
 					btnThumbNailMinimize.Left = .Left + .ClientRectangle.Width - btnThumbNailMinimize.Width
 					btnThumbNailMinimize.Refresh()
@@ -281,6 +282,7 @@ Partial Public Class Thumbnail
 			End With
 			If FlagThumbNailMinimized = False Then
 				With Split2.Panel2
+					PicPanel.Top = 0
 					PicPanel.Width = .ClientRectangle.Width
 					PicPanel.Height = .ClientRectangle.Height
 					btnThumbNailMinimize.Top = btnBreak.Top
@@ -346,6 +348,8 @@ Partial Public Class Thumbnail
 								.BringToFront()
 								.Visible = True
 							End With
+							' The picture area starts below the mode toolbar docked at the top of the pane.
+							PicPanel.SetBounds(0, PanelThumbNailMode.Height, .ClientRectangle.Width, .ClientRectangle.Height - PanelThumbNailMode.Height)
 							PanelComboSort.Left = PanelThumbNail.Left + PanelThumbNail.Width + 9
 							If PanelComboSort.Left + PanelComboSort.Width + (TabPage1.ClientRectangle.Width - btnThumbNailMinimize.Left) < TabPage1.ClientRectangle.Width Then
 								PanelComboSort.Visible = True

@@ -598,6 +598,8 @@ Partial Public Class Thumbnail
         HBT = 5
         VBT = 7
         LBT = 7
+        ' One label line of the thumbnail font with a 2-pixel margin above and below: 16 at 96 dpi.
+        MyLH = CInt(GetThumbNailFontSize() * CPointToPixelY) + 4
 
         ' Cell height stacks the top gap, image, gap and label; with the date shown, the label
         ' takes two lines. With MyH 100 and MyLH 16 that is 7 + 100 + 7 + 16 = 130.

@@ -266,6 +266,7 @@ Partial Public Class Thumbnail
             WorkIndex = Pos
             cPublicVar.m_SelectedTotalNum = 0
             FlagThumbnailSelected = False
+            If e.Button = MouseButtons.Left Then FlagThumbnailMouseDown = True
             If e.Button = MouseButtons.Right Then
                 FlagFolderEditFrom = If(m_ThumbNailMode = cPublicVar.EnumThumbNailMode.MM_ListMode, FolderEditFrom.FromListThumbNail, FolderEditFrom.FromThumbNail)
                 PicPanel.ContextMenuStrip = mnuFolderEdit
@@ -693,7 +694,7 @@ Partial Public Class Thumbnail
             MessageBox.Show("'" & Space(1) & p & Space(1) & "'" & "が見つかりません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
-        Dim strVirtual As String = cDrawPicture.GetVirtualFolderPathFromFileRealPath(p)
+        Dim strVirtual As String = cDrawPicture.GetVirtualFolderPathFromFolderRealPath(p)
         If TabControl1.SelectedIndex = 0 Then
             TV1DoSelect(strVirtual, True, False)
         Else

@@ -100,6 +100,26 @@ Namespace FreePhotomasterPro.NET
                                   End Function)
         End Function
 
+        ''' <summary>PictureFolder with a subfolder "sub" holding s.jpg: its tile comes first in the pane.</summary>
+        Friend Function FolderWithSubfolder() As String
+            Dim dir = PictureFolder()
+            IO.Directory.CreateDirectory(IO.Path.Combine(dir, "sub"))
+            TestSupport.MakePicture(IO.Path.Combine(dir, "sub", "s.jpg"), 200, 150, Drawing.Color.Gray)
+            Return dir
+        End Function
+
+        ''' <summary>The mouse on the first tile of the thumbnail pane, as Windows Forms raises it (OnMouseDown, OnDoubleClick ...).</summary>
+        Friend Sub MouseOnFirstTile(ByVal main As Thumbnail, ParamArray events As String())
+            TestSupport.Ui(Sub()
+                               Cursor.Position = main.PicPanel.PointToScreen(New Drawing.Point(30, 30))
+                               For Each ev In events
+                                   Dim m = GetType(Control).GetMethod(ev, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                   m.Invoke(main.PicPanel, New Object() {If(ev = "OnDoubleClick", EventArgs.Empty, New MouseEventArgs(MouseButtons.Left, 1, 30, 30, 0))})
+                               Next
+                           End Sub)
+            TestSupport.Pump(1000)
+        End Sub
+
         ''' <summary>The file names in the order the thumbnail pane shows them.</summary>
         Friend Function ShownFiles(ByVal main As Thumbnail) As String()
             Return TestSupport.Ui(Function() Enumerable.Range(1, main.intFileKen).Select(Function(i) cDrawPicture.strMyFile(i)).ToArray())
@@ -107,7 +127,7 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 
-    ''' <summary>J05: a folder chosen in the tree shows its pictures in the thumbnail pane.</summary>
+    ''' <summary>J05: a folder chosen in the tree, typed in the address box or double-clicked in the pane shows its pictures.</summary>
     Public Class FolderTreeTests
 
         <Fact>
@@ -123,6 +143,31 @@ Namespace FreePhotomasterPro.NET
                 Assert.True(c.R > 200 AndAlso c.G < 60, c.ToString)
                 Assert.Equal(Drawing.Color.White.ToArgb, b.GetPixel(b.Width - 5, b.Height - 5).ToArgb)
             End Using
+        End Sub
+
+        ''' <summary>A folder typed in the address box and 移動 shows that folder, not its parent.</summary>
+        <Fact>
+        Public Sub AddressBoxShowsTheTypedFolder()
+            Dim dir = PictureFolder()
+            Dim main = MainWindow()
+            TestSupport.Ui(Sub()
+                               main.ComboAddress.Text = dir
+                               main.btnAddressMove.PerformClick()
+                           End Sub)
+            TestSupport.Pump(1500)
+            Assert.Equal(dir & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+        End Sub
+
+        ''' <summary>A double click on a folder's tile in the thumbnail pane opens that folder.</summary>
+        <Fact>
+        Public Sub DoubleClickedFolderTileIsOpened()
+            Dim main = MainWindow()
+            Dim dir = FolderWithSubfolder()
+            ChooseFolder(main, dir)
+            MouseOnFirstTile(main, "OnMouseDown", "OnMouseUp", "OnMouseDown", "OnDoubleClick", "OnMouseUp")
+            Assert.Equal(IO.Path.Combine(dir, "sub") & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            Assert.Equal({"s.jpg"}, ShownFiles(main))
         End Sub
 
     End Class
@@ -152,6 +197,26 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({0, 1, 2}, Enumerable.Range(1, 3).Select(Function(i) cPublicVar.PicNumStorage(i)).ToArray())
             TestSupport.Ui(Sub() main.ThumbNailPictFolderDeselect())
             Assert.Equal(0, cPublicVar.m_SelectedTotalNum)
+        End Sub
+
+        ''' <summary>A folder tile clicked shows its name label in the selection colour (the label has a height).</summary>
+        <Fact>
+        Public Sub ClickedFolderTileShowsItsLabelSelected()
+            Dim main = MainWindow()
+            ChooseFolder(main, FolderWithSubfolder())
+            MouseOnFirstTile(main, "OnMouseDown", "OnMouseUp")
+            Using b = ThumbnailPane(main)
+                Assert.Contains(Enumerable.Range(0, b.Height).Select(Function(y) b.GetPixel(30, y)), Function(c) c.R = 91 AndAlso c.G = 91 AndAlso c.B = 255)
+            End Using
+        End Sub
+
+        ''' <summary>With the mode toolbar docked at the top of the pane, the pictures start below it.</summary>
+        <Fact>
+        Public Sub PicturesStartBelowTheModeToolbar()
+            Dim main = MainWindow()
+            StandardScreen(main)
+            Assert.True(TestSupport.Ui(Function() main.PanelThumbNailMode.Parent Is main.Split2.Panel2))
+            Assert.Equal(TestSupport.Ui(Function() main.PanelThumbNailMode.Bottom), TestSupport.Ui(Function() main.PicPanel.Top))
         End Sub
 
     End Class
