@@ -316,7 +316,14 @@ Public Class frmMessage
         Try
             Select Case cPublicVar.m_FlagMessagefrm
                 Case cPublicVar.MessageFrom.mm_TV1FolderReName
+                    ' The shown folder (or one in it) leaves the tree with its old name: it is chosen again
+                    ' under the new one, and shown.
+                    Dim strOld As String = AddSeparator(emTargetPath)
+                    Dim FlagShown As Boolean = cPublicVar.m_Tree1NodePath.StartsWith(strOld)
+                    Thumbnail.Tv1.TVSelectedCancel = FlagShown
                     If Thumbnail.RightButtonClickedNode IsNot Nothing Then RefreshTreeNode(Thumbnail.Tv1, Thumbnail.RightButtonClickedNode.Parent, False)
+                    Thumbnail.Tv1.TVSelectedCancel = False
+                    If FlagShown Then Thumbnail.TV1DoSelect(cDrawPicture.GetVirtualFolderPathFromFolderRealPath(AddSeparator(strNewPath) & cPublicVar.m_Tree1NodePath.Substring(strOld.Length)), True, False)
                 Case cPublicVar.MessageFrom.mm_TV2FolderRename
                     If Thumbnail.RightButtonClickedNode IsNot Nothing Then RefreshTreeNode(Thumbnail.Tv2, Thumbnail.RightButtonClickedNode.Parent, False)
                 Case Else

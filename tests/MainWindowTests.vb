@@ -221,7 +221,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J08: a new folder made from the folder tree.</summary>
+    ''' <summary>J08: a folder made, renamed and deleted from the folder tree.</summary>
     Public Class FolderEditTests
 
         <Fact>
@@ -236,6 +236,41 @@ Namespace FreePhotomasterPro.NET
                                DirectCast(f, frmMessage).btnOK.PerformClick()
                            End Sub)
             Assert.True(IO.Directory.Exists(IO.Path.Combine(dir, "工区A")))
+        End Sub
+
+        ''' <summary>The shown folder renamed (フォルダの名前変更) stays chosen and shown under its new name.</summary>
+        <Fact>
+        Public Sub RenamedShownFolderIsShownUnderItsNewName()
+            Dim main = MainWindow()
+            Dim dir = PictureFolder()
+            ChooseFolder(main, dir)
+            ClickAndAnswer(Sub() main.フォルダの名前変更ToolStripMenuItem.PerformClick(), "frmMessage",
+                           Sub(f)
+                               DirectCast(f, frmMessage).FolderNameText.Text = IO.Path.GetFileName(dir) & "b"
+                               DirectCast(f, frmMessage).btnOK.PerformClick()
+                           End Sub)
+            TestSupport.Pump(1000)
+            Assert.Equal(dir & "b" & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+        End Sub
+
+        ''' <summary>Deleting the shown folder (フォルダの削除) asks first, as the shell does, then shows its parent.</summary>
+        <Fact>
+        Public Sub DeletedShownFolderIsAskedForThenItsParentShown()
+            Dim main = MainWindow()
+            Dim dir = FolderWithSubfolder()
+            ChooseFolder(main, IO.Path.Combine(dir, "sub"))
+            FolderToolTestHelpers.AnswerYes()
+            Try
+                TestSupport.Ui(Sub() main.フォルダの削除ToolStripMenuItem.PerformClick())
+                TestSupport.Pump(1000)
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+            Assert.Contains(FolderToolTestHelpers.Messages, Function(m) m.Contains("このフォルダーをごみ箱に移動しますか"))
+            Assert.False(IO.Directory.Exists(IO.Path.Combine(dir, "sub")))
+            Assert.Equal(dir & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
         End Sub
 
     End Class

@@ -152,7 +152,9 @@ Namespace FreePhotomasterPro.NET
                 name = IO.Path.GetFileName(path.TrimEnd(IO.Path.DirectorySeparatorChar))
             End If
             If items IsNot Nothing AndAlso items.Count > 0 AndAlso items(items.Count - 1).Kind = PidlKind.FileSystem Then
-                ' A path that no longer exists gives nothing.
+                ' A path that no longer exists gives nothing: empty names, as the fixed-size buffers come back.
+                If psfi.szDisplayName Is Nothing Then psfi.szDisplayName = String.Empty
+                If psfi.szTypeName Is Nothing Then psfi.szTypeName = String.Empty
                 If path = String.Empty OrElse Not (File.Exists(path) OrElse Directory.Exists(path)) Then Return IntPtr.Zero
             End If
 

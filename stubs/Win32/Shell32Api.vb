@@ -1,8 +1,8 @@
 ' Stands in for shell32.dll, shlwapi.dll and mpr.dll as the program calls them: the folder picker
 ' (SHBrowseForFolder, with its callback and BFFM_SETSELECTION), file operations (SHFileOperation:
-' copy, move, delete - to the desktop's trash when undo is allowed - and rename, over System.IO),
-' paths of item ID lists and special folders, ShellExecute, logical string order, file
-' associations and network connections (none here).
+' copy, move, delete - asked first unless the caller's flags say not, to the desktop's trash when
+' undo is allowed - and rename, over System.IO), paths of item ID lists and special folders,
+' ShellExecute, logical string order, file associations and network connections (none here).
 Option Strict Off
 Option Explicit On
 
@@ -177,7 +177,8 @@ Namespace FreePhotomasterPro.NET
         ''' SHFileOperationA: FO_MOVE 1, FO_COPY 2, FO_DELETE 3, FO_RENAME 4 on the zero-separated
         ''' names of pFrom (wildcards allowed) into pTo (a folder, or one name per source with
         ''' FOF_MULTIDESTFILES 1); FOF_RENAMEONCOLLISION 8 keeps existing files; FOF_ALLOWUNDO &amp;H40
-        ''' sends deleted items to the trash. 0 on success.
+        ''' sends deleted items to the trash. A delete asks first, as the shell does, unless
+        ''' FOF_NOCONFIRMATION &amp;H10 is set; No aborts it (1223). 0 on success.
         ''' </summary>
         Public Shared Function SHFileOperationA(ByRef op As Object) As Integer
             Dim func As Integer = CInt(op.wFunc)
@@ -187,6 +188,16 @@ Namespace FreePhotomasterPro.NET
                 sources.AddRange(Expand(s))
             Next
             Dim targets As List(Of String) = Names(CStr(op.pTo))
+            If func = 3 AndAlso (flags And &H10) = 0 AndAlso sources.Count > 0 Then
+                Dim isDir As Boolean = Directory.Exists(sources(0))
+                Dim what As String = If(sources.Count > 1, "これらの " & sources.Count & " 個の項目", If(isDir, "このフォルダー", "このファイル"))
+                Dim title As String = If(sources.Count > 1, "複数項目の削除", If(isDir, "フォルダーの削除", "ファイルの削除"))
+                Dim text As String = what & If((flags And &H40) <> 0, "をごみ箱に移動しますか?", "を完全に削除しますか?") & If(sources.Count > 1, "", vbCrLf & vbCrLf & Path.GetFileName(sources(0).TrimEnd(Path.DirectorySeparatorChar)))
+                If MessageBox.Show(System.Windows.Forms.Control.FromHandle(New IntPtr(CInt(op.hwnd))), text, title, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) <> DialogResult.Yes Then
+                    ListViews.SetField(op, "fAnyOperationsAborted", 1)
+                    Return 1223
+                End If
+            End If
             Try
                 For i As Integer = 0 To sources.Count - 1
                     Dim src As String = sources(i)
