@@ -457,7 +457,8 @@ Partial Public Class Thumbnail
             Dim strFile As String = mstrPath & strMyFile(idx)
             Try
                 If File.Exists(strFile) Then
-                    Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(strFile, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                    ' to the recycle bin through the shell, as folders go (asked above)
+                    If Del_Fold(strFile, False) <> 0 Then Continue For
                     DeleteThumbAddedFile(strMyFile(idx))
                     deleted = True
                 End If

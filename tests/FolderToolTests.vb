@@ -250,7 +250,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Rename one file (J09): 名前の変更 on the selected thumbnail opens frmRename.</summary>
+    ''' <summary>One file (J09): 名前の変更 on the selected thumbnail opens frmRename; 削除 sends it to the trash.</summary>
     Public Class RenameOneFileTests
         Implements IDisposable
 
@@ -277,6 +277,17 @@ Namespace FreePhotomasterPro.NET
                End Sub)
             WaitFor(Function() Not f.Visible)
             Assert.Equal({"a.jpg", "z.jpg"}, FileNames(dir))
+        End Sub
+
+        <Fact>
+        Public Sub DeletedPictureGoesToTheTrash()
+            Dim dir = FolderWith("a.jpg", "b.jpg")
+            Dim main = ShowFolder(dir, 1)
+            FolderToolTestHelpers.AnswerYes()
+            Ui(Sub() main.mnuThumbNailPopUp6.PerformClick())     ' 削除しますか？ → はい
+            Assert.Equal({"a.jpg"}, FileNames(dir))
+            Dim trash = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".local", "share", "Trash", "files")
+            Assert.True(File.Exists(Path.Combine(trash, "b.jpg")), trash)
         End Sub
 
     End Class
