@@ -2896,6 +2896,7 @@ Partial Public Class Thumbnail
         '
         'Tv1
         '
+        Me.Tv1.AllowDrop = True
         Me.Tv1.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Tv1.Name = "Tv1"
         '

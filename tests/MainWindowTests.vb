@@ -347,6 +347,8 @@ Namespace FreePhotomasterPro.NET
             Dim src = PictureFolder()
             Dim dest = TestSupport.NewFolder("dest")
             ChooseFolder(main, src)
+            ' the tree takes drops (without AllowDrop Windows Forms raises none of its drag events)
+            Assert.True(TestSupport.Ui(Function() main.Tv1.AllowDrop))
             Dim moved = TestSupport.Ui(Function()
                                            Dim node = main.Tv1.SelectedNode.Parent.Nodes.Cast(Of TreeNode)().First(Function(n) CType(n.Tag, cShItem).Path.TrimEnd("/"c) = dest)
                                            node.EnsureVisible()
