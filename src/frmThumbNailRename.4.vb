@@ -302,8 +302,9 @@ Partial Public Class frmThumbNailRename
                 emOrgFileName(ListCnt) = .Items(ListCnt).Text
                 ' Before any rename the renamed name equals the original one.
                 emRenamedFileName(ListCnt) = emOrgFileName(ListCnt)
-                ' mstrPath is joined without a separator, so it must already end with one.
-                emOrgTimeStamp(ListCnt) = File.GetLastWriteTime(mstrPath & emOrgFileName(ListCnt)).ToString
+                ' The modified time as listed (column 4): the file has already been renamed when this
+                ' runs, so the original name is no longer on disk.
+                emOrgTimeStamp(ListCnt) = .Items(ListCnt).SubItems(4).Text
             Next
         End With
     End Sub
@@ -472,6 +473,9 @@ Partial Public Class frmThumbNailRename
         With Me.ListView1
             Try
                 ListAttribute = Directory.GetFiles(mstrPath, emFilter, SearchOption.TopDirectoryOnly)
+                ' Listed (and numbered) in the names' order, as Windows gives them; other file systems
+                ' give them in an order of their own.
+                Array.Sort(ListAttribute, StringComparer.OrdinalIgnoreCase)
             Catch
                 Me.Cursor = Cursors.Default
                 .SelectedItems.Clear()

@@ -127,7 +127,8 @@ Partial Public Class frmThumbNailRename
         hanteiflg = False
         With ListView1
             ' Finds whether at least one selected row has a non-empty column 1. If none does, the
-            ' click does nothing and shows no message.
+            ' click does nothing and shows no message, except for the timestamp change, which fills
+            ' in no new names.
             For nIDU = 0 To GetUbound(emSelectedIndexArray, 0)
                 strFileName = .Items(emSelectedIndexArray(nIDU)).SubItems(1).Text
                 If strFileName <> String.Empty Then
@@ -137,7 +138,7 @@ Partial Public Class frmThumbNailRename
             Next nIDU
         End With
 
-        If hanteiflg = False Then Exit Sub
+        If hanteiflg = False AndAlso (Me.TabControl1.SelectedIndex = 0 OrElse OptTimeStamp.Checked = False) Then Exit Sub
 
         ' Tab 0 always renames. On other tabs, the timestamp option decides between changing times
         ' and renaming.

@@ -157,8 +157,8 @@ Partial Public Class frmThumbNailRename
 		If Not FlagFormShown Then Exit Sub
 		If FlagNoInput Then Exit Sub
 		
-		' Index 0 maps to 1950, so index 74 gives 2024.
-		nYear = CType(sender, System.Windows.Forms.ComboBox).SelectedIndex + 1950
+		' The items run from 2000, so index 24 gives 2024.
+		nYear = CType(sender, System.Windows.Forms.ComboBox).SelectedIndex + 2000
 		
 		btnAction.Select()
 	End Sub

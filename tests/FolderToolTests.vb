@@ -170,11 +170,32 @@ Namespace FreePhotomasterPro.NET
         <Fact>
         Public Sub SerialNumberRenameThenResetToOriginalNames()
             Dim dir = FolderWith("b.jpg", "a.jpg", "c.jpg")
+            ' told apart by their modified times: a.jpg 1 March, b.jpg 2 March, c.jpg 3 March
+            For Each n In {"a", "b", "c"}
+                File.SetLastWriteTime(Path.Combine(dir, n & ".jpg"), New Date(2020, 3, Asc(n) - 96, 10, 0, 0))
+            Next
             Dim f = OpenRename(dir)
             SerialNumbers(f, "p")
             Assert.True({"p_0001.jpg", "p_0002.jpg", "p_0003.jpg"}.SequenceEqual(FileNames(dir)), String.Join(" | ", Messages))
+            ' numbered in the names' order
+            Assert.Equal(New Date(2020, 3, 1, 10, 0, 0), File.GetLastWriteTime(Path.Combine(dir, "p_0001.jpg")))
             Ui(Sub() f.btnAllFileNameReset.PerformClick())
             Assert.Equal({"a.jpg", "b.jpg", "c.jpg"}, FileNames(dir))
+            Assert.Equal(New Date(2020, 3, 2, 10, 0, 0), File.GetLastWriteTime(Path.Combine(dir, "b.jpg")))
+        End Sub
+
+        ''' <summary>タイムスタンプの変更: the chosen files get the chosen modified time.</summary>
+        <Fact>
+        Public Sub TimeStampChangeSetsTheChosenTime()
+            Dim dir = FolderWith("a.jpg", "b.jpg")
+            Dim f = OpenRename(dir)
+            Ui(Sub()
+                   f.TabControl1.SelectedIndex = 1
+                   f.OptTimeStamp.Checked = True
+                   f.ComboYear.SelectedIndex = f.ComboYear.Items.IndexOf("2021")
+                   f.btnAction.PerformClick()
+               End Sub)
+            Assert.Equal(2021, File.GetLastWriteTime(Path.Combine(dir, "b.jpg")).Year)
         End Sub
 
         <Fact>
