@@ -170,11 +170,32 @@ Namespace FreePhotomasterPro.NET
         <Fact>
         Public Sub SerialNumberRenameThenResetToOriginalNames()
             Dim dir = FolderWith("b.jpg", "a.jpg", "c.jpg")
+            ' told apart by their modified times: a.jpg 1 March, b.jpg 2 March, c.jpg 3 March
+            For Each n In {"a", "b", "c"}
+                File.SetLastWriteTime(Path.Combine(dir, n & ".jpg"), New Date(2020, 3, Asc(n) - 96, 10, 0, 0))
+            Next
             Dim f = OpenRename(dir)
             SerialNumbers(f, "p")
             Assert.True({"p_0001.jpg", "p_0002.jpg", "p_0003.jpg"}.SequenceEqual(FileNames(dir)), String.Join(" | ", Messages))
+            ' numbered in the names' order
+            Assert.Equal(New Date(2020, 3, 1, 10, 0, 0), File.GetLastWriteTime(Path.Combine(dir, "p_0001.jpg")))
             Ui(Sub() f.btnAllFileNameReset.PerformClick())
             Assert.Equal({"a.jpg", "b.jpg", "c.jpg"}, FileNames(dir))
+            Assert.Equal(New Date(2020, 3, 2, 10, 0, 0), File.GetLastWriteTime(Path.Combine(dir, "b.jpg")))
+        End Sub
+
+        ''' <summary>タイムスタンプの変更: the chosen files get the chosen modified time.</summary>
+        <Fact>
+        Public Sub TimeStampChangeSetsTheChosenTime()
+            Dim dir = FolderWith("a.jpg", "b.jpg")
+            Dim f = OpenRename(dir)
+            Ui(Sub()
+                   f.TabControl1.SelectedIndex = 1
+                   f.OptTimeStamp.Checked = True
+                   f.ComboYear.SelectedIndex = f.ComboYear.Items.IndexOf("2021")
+                   f.btnAction.PerformClick()
+               End Sub)
+            Assert.Equal(2021, File.GetLastWriteTime(Path.Combine(dir, "b.jpg")).Year)
         End Sub
 
         <Fact>
@@ -250,7 +271,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Rename one file (J09): 名前の変更 on the selected thumbnail opens frmRename.</summary>
+    ''' <summary>One file (J09): 名前の変更 on the selected thumbnail opens frmRename; 削除 sends it to the trash.</summary>
     Public Class RenameOneFileTests
         Implements IDisposable
 
@@ -277,6 +298,17 @@ Namespace FreePhotomasterPro.NET
                End Sub)
             WaitFor(Function() Not f.Visible)
             Assert.Equal({"a.jpg", "z.jpg"}, FileNames(dir))
+        End Sub
+
+        <Fact>
+        Public Sub DeletedPictureGoesToTheTrash()
+            Dim dir = FolderWith("a.jpg", "b.jpg")
+            Dim main = ShowFolder(dir, 1)
+            FolderToolTestHelpers.AnswerYes()
+            Ui(Sub() main.mnuThumbNailPopUp6.PerformClick())     ' 削除しますか？ → はい
+            Assert.Equal({"a.jpg"}, FileNames(dir))
+            Dim trash = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".local", "share", "Trash", "files")
+            Assert.True(File.Exists(Path.Combine(trash, "b.jpg")), trash)
         End Sub
 
     End Class
