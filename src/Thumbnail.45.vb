@@ -695,6 +695,8 @@ Partial Public Class Thumbnail
         If cPublicVar.m_FlagAlbumSaveOrOpenBusy Then Exit Sub
         PanelColorVisibleFalse()
 
+        MenuCommandEnableChange(True)
+
         mnuSplitAlbum1.CheckState = CheckState.Checked
         mnuSplitAlbum0.CheckState = CheckState.Unchecked
         If cAlbum1.IsFormShown("frmAlbum") Then

@@ -255,6 +255,10 @@ Partial Class frmAlbum
             ' The open tab's data is restored before the album controls are disposed below, while
             ' they still exist.
             cAlbumMultiShow.AlbumMultiShowRestoreData(cAlbumMultiShow.m_AlbumTabIndex, True)
+            ' Thumbnail's tabs take the names and picture counts of the groups changed here.
+            For Index As Integer = 0 To m_AlbumTabNum - 1
+                cAlbumMultiShow.SetTabPageText(Thumbnail.TabControl2, Index, m_FlagMode, True, False)
+            Next
 
             If cAlbum1.IsFormShown("frmAlbumThumbNail") = True Then
                 frmAlbumThumbnail.Close()
@@ -566,8 +570,6 @@ Partial Class frmAlbum
 
     Private Sub mnuAlbumGroup_Closed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolStripDropDownClosedEventArgs) Handles mnuAlbumGroup.Closed
 
-        ' The context menu is detached on close, so it appears only when it is assigned again.
-        Me.TabControl2.ContextMenuStrip = Nothing
         Me.TabControl2.Refresh()
 
     End Sub

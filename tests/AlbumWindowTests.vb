@@ -476,6 +476,34 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(pages + 1, cPublicVar.m_TotalpageNum)
         End Sub
 
+        ''' <summary>There the group tabs' menu opens again after it has closed; back in the main window
+        ''' its tabs show the group order chosen there, and the album file commands work again.</summary>
+        <Fact>
+        Public Sub GroupMenuOpensAgainAndTheMainWindowFollowsTheGroupsOnReturn()
+            Dim main = MainWindow()
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            Ui(Sub()
+                   album.TabControl2.ContextMenuStrip.Show(album.TabControl2, New Point(5, 5))
+                   album.mnuAlbumGroup.Close()
+               End Sub)
+            Assert.Same(album.mnuAlbumGroup, Ui(Function() album.TabControl2.ContextMenuStrip))
+
+            Dim ordered = Post(album, Sub() album.mnuGroupShowOrder.PerformClick())
+            Dim order = CType(WaitForm("frmGroupShowOrderSetting"), frmGroupShowOrderSetting)
+            Ui(Sub()
+                   order.ListGroup.SelectedIndex = 2
+                   order.cmdTop.PerformClick()
+                   order.btnOK.PerformClick()
+               End Sub)
+            WaitUntil(ordered, "show order")
+            Dim names = Ui(Function() album.TabControl2.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text).ToArray())
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            Assert.Equal(names, Ui(Function() main.TabControl2.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text).ToArray()))
+            Assert.True(Ui(Function() main.新規作成ToolStripButton1.Enabled AndAlso main.mnuNewAlbum7アルバムをExcel保存.Enabled))
+        End Sub
+
     End Class
 
 End Namespace
