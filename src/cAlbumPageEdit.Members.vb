@@ -7,7 +7,8 @@ Partial Module cAlbumPageEdit
 #Region "ページ・写真のファイルのコピー"
     ''' <summary>
     ''' ファイル SrcPath を DestFolder に DestName でコピーする（フォルダが無ければ作る）。CopyOrCut が
-    ''' MM_Cut で別のファイルなら元を消す。コピー先にファイルがあれば上書きせず成功とする。
+    ''' MM_Cut でも元は消さない（元に戻す操作が元の名前の写真を表示する）。コピー先にファイルがあれば
+    ''' 上書きせず成功とする。
     ''' </summary>
     Private Function CopyOneFile(ByVal SrcPath As String, ByVal DestFolder As String, ByVal DestName As String, _
                                  ByVal CopyOrCut As EnumCopyOrCut) As Boolean
@@ -18,14 +19,7 @@ Partial Module cAlbumPageEdit
             Dim destPath As String = IO.Path.Combine(DestFolder, DestName)
             If String.Compare(IO.Path.GetFullPath(SrcPath), IO.Path.GetFullPath(destPath), True) = 0 Then Return True
             If Not IO.File.Exists(destPath) Then
-                If CopyOrCut = EnumCopyOrCut.MM_Cut Then
-                    IO.File.Move(SrcPath, destPath)
-                Else
-                    IO.File.Copy(SrcPath, destPath, False)
-                End If
-            ElseIf CopyOrCut = EnumCopyOrCut.MM_Cut Then
-                IO.File.SetAttributes(SrcPath, IO.FileAttributes.Normal)
-                IO.File.Delete(SrcPath)
+                IO.File.Copy(SrcPath, destPath, False)
             End If
             Return IO.File.Exists(destPath)
         Catch

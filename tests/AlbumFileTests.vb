@@ -532,6 +532,22 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub UndoOfAGroupMoveBringsBackThePicturesWithTheirFiles()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            Dim names = AlbumTest.Pictures()
+            AlbumTest.Responders("frmGroupMove") = Sub(f)
+                                                       CType(f, frmGroupMove).ComboDestGroup.SelectedIndex = 0   ' group 2
+                                                       CType(f, frmGroupMove).btnOK.PerformClick()
+                                                   End Sub
+            AlbumTest.Click(main, "mnuGroupMove_Click")
+            Assert.Empty(AlbumTest.Pictures())
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.Equal(names, AlbumTest.Pictures())
+            Assert.All(names, Sub(n) Assert.True(IO.File.Exists(cAlbumMultiShow.GetAlbumTempDataFolderPath(0) & n), n))
+        End Sub
+
+        <Fact>
         Public Sub SortByNameDescendingOrdersByTheNameAfterTheNumber()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "b.jpg", "c.jpg", "a.jpg")
