@@ -47,6 +47,12 @@ Partial Public Class Thumbnail
         End If
     End Sub
 
+    ''' <summary>A right click on a tag opens the tag menu on that tag's picture, chosen as a click chooses it.</summary>
+    Private Sub mnuPicTag_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles mnuPicTag.Opening
+        LabelIndex_Click(mnuPicTag.SourceControl, e)
+        PicTagMenuEnableHandle()
+    End Sub
+
 
     Private Sub SelectPicFromLabelIndex(ByVal LabelIndex As Integer)
         Dim tmpIndex, tmpPageNumL, tmpPicIndex, PicNum, NextPicStartIndex As Integer

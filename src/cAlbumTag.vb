@@ -249,6 +249,7 @@ Namespace FreePhotomasterPro.NET
                 labels(i).Tag = i
                 labels(i).BorderStyle = BorderStyle.FixedSingle
                 labels(i).Cursor = Cursors.Hand
+                If TypeOf frm Is Thumbnail Then labels(i).ContextMenuStrip = DirectCast(frm, Thumbnail).mnuPicTag
                 Parent.Controls.Add(labels(i))
                 WireHandler(frm, labels(i), "Click", "LabelIndex_Click")
                 WireHandler(frm, labels(i), "Paint", "LabelIndex_Paint")

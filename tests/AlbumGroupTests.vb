@@ -240,6 +240,30 @@ Namespace FreePhotomasterPro.NET
             Assert.False(TestSupport.Ui(Function() cPublicVar.m_AlbumPicInfo(1).tmpTagIndexInfo.tmpFlagIndexShow))
         End Sub
 
+        <Fact>
+        Public Sub RightClickOnATagOpensTheTagMenuOnItsPicture()
+            Dim main = StartAlbumOnly()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            AlbumGroupTest.SelectAlbumPicture(2)
+            AlbumTest.Responders("frmTagSetting") = Sub(f)
+                                                        CType(f, frmTagSetting).txtIndexString.Text = "赤"
+                                                        CType(f, frmTagSetting).btnOK.PerformClick()
+                                                    End Sub
+            AlbumTest.Click(main, "btnTagRed_Click")
+            AlbumGroupTest.SelectAlbumPicture(1)
+            ' the right click's context-menu message to the tag's label
+            TestSupport.Ui(Sub()
+                               Dim tag = main.LabelIndex(0), p = tag.PointToScreen(New Point(2, 2))
+                               GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(tag, New Object() {Message.Create(tag.Handle, &H7B, tag.Handle, New IntPtr(p.X Or (p.Y << 16)))})
+                           End Sub)
+            Try
+                Assert.Equal(2, TestSupport.Ui(Function() cPublicVar.m_SelectedPicNum))
+                Assert.True(TestSupport.Ui(Function() main.mnuPicTag.Visible AndAlso main.mnuPicTagRed.Checked))
+            Finally
+                TestSupport.Ui(Sub() main.mnuPicTag.Close())
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>Thumbnails added to the album: the add button with its dialog, and a drop on a picture frame (J32).</summary>
