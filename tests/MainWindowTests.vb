@@ -310,6 +310,28 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub EveryAlbumToolbarButtonIsOnTheToolbarInEachScreenMode()
+            Dim main = MainWindow()
+            Try
+                For Each mode In {main.画面モード1ToolStripMenuItem, main.画面モード2ToolStripMenuItem, main.画面モード3ToolStripMenuItem}
+                    TestSupport.Ui(Sub() mode.PerformClick())
+                    TestSupport.Pump(300)
+                    TestSupport.Ui(Sub()
+                                       Dim shown = main.ToolStrip2.Items.Cast(Of ToolStripItem)().Where(Function(i) i.Available AndAlso Not TypeOf i Is ToolStripSeparator).ToList()
+                                       Assert.Contains(main.全体表示ToolStripButton2, shown)
+                                       Dim minimize = main.ToolStrip2.RectangleToClient(main.btnAlbumWindowMinimize.RectangleToScreen(main.btnAlbumWindowMinimize.ClientRectangle))
+                                       For Each i In shown
+                                           Assert.True(i.Placement = ToolStripItemPlacement.Main AndAlso main.ToolStrip2.ClientRectangle.Contains(i.Bounds) AndAlso Not i.Bounds.IntersectsWith(minimize), i.Text & " " & i.Bounds.ToString)
+                                           Assert.False(shown.Any(Function(o) o IsNot i AndAlso o.Bounds.IntersectsWith(i.Bounds)), i.Text)
+                                       Next
+                                   End Sub)
+                Next
+            Finally
+                StandardScreen(main)
+            End Try
+        End Sub
+
+        <Fact>
         Public Sub ScreenModeMenusSwitchTheMode()
             Dim main = MainWindow()
             Try
