@@ -32,7 +32,14 @@ Public Class TabPageManager
             Next
             emTabControl.TabPages.Insert(pos, page)
         Else
+            Dim wasSelected As Boolean = emTabControl.SelectedTab Is page
             emTabControl.TabPages.Remove(page)
+            ' Mono leaves the page that takes the removed one's place hidden: it is selected anew.
+            If wasSelected AndAlso emTabControl.TabCount > 0 Then
+                Dim sel As Integer = emTabControl.SelectedIndex
+                emTabControl.SelectedIndex = -1
+                emTabControl.SelectedIndex = sel
+            End If
         End If
     End Sub
 

@@ -494,6 +494,7 @@ Partial Public Class Thumbnail
             RTFFooterArray(V) = String.Empty
         Next V
 
+        cAlbum1.SetExPichBitmapArray()
     End Sub
 
     ''' <summary>

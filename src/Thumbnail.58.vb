@@ -563,8 +563,9 @@ Partial Public Class Thumbnail
             If m_SelectedPicNum < 1 Or m_SelectedPicNum > GetUbound(PicArray, 0) Then Exit Sub
             cAlbum1.PictureForward()
         Else
-            ' With several pictures selected, the multi-picture move command is used.
-            mnuMultiPicMoveForward.PerformClick()
+            ' With several pictures selected, the multi-picture move command is used (not for a selection with gaps).
+            PopUpMultiMenuEnableHandle()
+            If mnuMultiPicMoveForward.Enabled Then mnuMultiPicMoveForward.PerformClick()
         End If
     End Sub
 
@@ -578,7 +579,8 @@ Partial Public Class Thumbnail
             If m_SelectedPicNum < 1 Or m_SelectedPicNum > GetUbound(PicArray, 0) Then Exit Sub
             cAlbum1.PictureBackward()
         Else
-            mnuMultiPicMoveBackward.PerformClick()
+            PopUpMultiMenuEnableHandle()
+            If mnuMultiPicMoveBackward.Enabled Then mnuMultiPicMoveBackward.PerformClick()
         End If
     End Sub
 

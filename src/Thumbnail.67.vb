@@ -119,6 +119,13 @@ Partial Public Class Thumbnail
 
         Application.DoEvents()
 
+        ' With no header or footer box chosen, the menu edits the header of the chosen page, as it says.
+        If m_PHFTCSelect <> EnumPHFTC.mm_TextHeader And m_PHFTCSelect <> EnumPHFTC.mm_TextFooter Then
+            Dim nHFSelectedIndex As Integer
+            cAlbum1.GetSelectedPage(nHFSelectedIndex)
+            m_PHFTCSelect = EnumPHFTC.mm_TextHeader
+            m_FlagHeaderSelectedIndex = nHFSelectedIndex
+        End If
         frmHeaderFooterEdit.ShowDialog(Me)
     End Sub
 

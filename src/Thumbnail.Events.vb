@@ -195,6 +195,11 @@ Partial Public Class Thumbnail
         cPublicVar.m_SelectedPicNum = PicNum
         If ctrl_key <> Keys.Control Then cAlbum1.PagePanelRefresh()
         cAlbum1.SetSelectedPicNumArrayForMouseDown(e.Button, ctrl_key, PicNum)
+        ' A right press on several selected pictures opens their menu, as in the album list window.
+        If e.Button = MouseButtons.Right Then
+            If cDrawPicture.GetUbound(cAlbumMultiPicCopyCut.m_SelectedPicNumArray, 0) > 0 Then PopUpMultiMenuEnableHandle()
+            CType(sender, Control).ContextMenuStrip = If(cDrawPicture.GetUbound(cAlbumMultiPicCopyCut.m_SelectedPicNumArray, 0) > 0, mnuMultiPicSelect, mnuPicture)
+        End If
         StatusStripPicInfoShow(StatusStrip1, PicNum)
     End Sub
 

@@ -887,16 +887,18 @@ Namespace FreePhotomasterPro.NET
                 Dim tx As Integer = CInt(g.TextLeft(k) * kx)
                 Dim tw As Integer = Math.Max(1, CInt(g.ComW * kx))
                 Dim th As Integer = Math.Max(1, CInt(g.TitleH * ky))
+                ' With no text column (title and comment both hidden) the boxes keep their size: Mono's
+                ' caret scrolling never ends in a box a pixel wide that holds text.
                 With titles(i)
                     .Tag = i
-                    .SetBounds(tx, py, tw, th)
+                    If g.ComW > 0 Then .SetBounds(tx, py, tw, th)
                     .Visible = g.FlagTitle AndAlso g.ComW > 0
                 End With
                 Dim cy As Integer = py + CInt((g.TitleH + g.TitleGap) * ky)
                 Dim ch As Integer = Math.Max(1, CInt(g.CommentH * ky))
                 With comments(i)
                     .Tag = i
-                    .SetBounds(tx, cy, tw, ch)
+                    If g.ComW > 0 Then .SetBounds(tx, cy, tw, ch)
                     .Visible = g.FlagComment AndAlso g.ComW > 0
                 End With
                 With mamezus(i)

@@ -12,6 +12,8 @@ Partial Module cAlbumMultiPicCopyCut
     Public Sub MultiPicCutPaste(ByVal EditKind As cAlbumPageEdit.EnumPageEdit, ByVal PicNum As Integer)
         Dim nPicNum As Integer
         If EditKind = cAlbumPageEdit.EnumPageEdit.MM_Move Then
+            ' PreMultiPicCut's progress window closes once the pictures are cut, as in MultiPicCut.
+            If cAlbum1.IsFormShown("frmProgressBar") = True Then frmProgressBar.Close()
             If cDrawPicture.GetUbound(m_SelectedPicNumArray, 0) < 0 Then Exit Sub
             CopyPageNumPicInfoFormat()
             If m_FlagHasMultiCutPicInfo = False Then Exit Sub

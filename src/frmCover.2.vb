@@ -123,18 +123,19 @@ Partial Public Class frmCover
 		'プログラムによる移動の場合抜ける
 		If FlagfrmShown = False Then Exit Sub
 		
-		' Checked enables the row's item and content boxes, unchecked disables them. The two
-		' colour codes paint the enabled and disabled states.
+		' Checked enables the row's item and content boxes, unchecked disables them. The system
+		' colours of the window and of a button face paint the enabled and disabled states (the colour
+		' codes &H80000005 and &H8000000F, which Mono's ColorTranslator reads as near-black).
 		If DirectCast(sender, CheckBox).Checked Then
 			ComboItem(Index).Enabled = True
 			txtContent(Index).Enabled = True
-			ComboItem(Index).BackColor = cAlbum2.ToColor(&H80000005)
-			txtContent(Index).BackColor = cAlbum2.ToColor(&H80000005)
+			ComboItem(Index).BackColor = System.Drawing.SystemColors.Window
+			txtContent(Index).BackColor = System.Drawing.SystemColors.Window
 		Else
 			ComboItem(Index).Enabled = False
 			txtContent(Index).Enabled = False
-            ComboItem(Index).BackColor = cAlbum2.ToColor(&H8000000F)
-            txtContent(Index).BackColor = cAlbum2.ToColor(&H8000000F)
+            ComboItem(Index).BackColor = System.Drawing.SystemColors.Control
+            txtContent(Index).BackColor = System.Drawing.SystemColors.Control
         End If
 
     End Sub

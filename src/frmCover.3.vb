@@ -420,14 +420,14 @@ Partial Public Class frmCover
 				Check(ii).Checked = True
 				ComboItem(ii).Enabled = True
 				txtContent(ii).Enabled = True
-				ComboItem(ii).BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
-				txtContent(ii).BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
+				ComboItem(ii).BackColor = System.Drawing.SystemColors.Window
+				txtContent(ii).BackColor = System.Drawing.SystemColors.Window
 			Else
 				Check(ii).Checked = False
 				ComboItem(ii).Enabled = False
 				txtContent(ii).Enabled = False
-				ComboItem(ii).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
-				txtContent(ii).BackColor = System.Drawing.ColorTranslator.FromOle(&H8000000F)
+				ComboItem(ii).BackColor = System.Drawing.SystemColors.Control
+				txtContent(ii).BackColor = System.Drawing.SystemColors.Control
 			End If
 		Next ii
 		

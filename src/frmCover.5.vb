@@ -204,7 +204,8 @@ Partial Public Class frmCover
         cPrinterSetting.m_FlagCoverPreview = True
         cPrintPreviewEx.ColPoint = 1.97
         ' The group output flags are cleared here and are not put back with the other values
-        ' below.
+        ' below. They are made by the print settings dialog, which may not have been opened yet.
+        If cPublicVar.m_GroupTabOutPut Is Nothing Then ReDim cPublicVar.m_GroupTabOutPut(cAlbumMultiShow.m_AlbumTabNum - 1)
         For i = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
             cPublicVar.m_GroupTabOutPut(i) = False
         Next

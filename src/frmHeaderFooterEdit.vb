@@ -25,8 +25,7 @@ Public Class frmHeaderFooterEdit
     Private emPHFTCSelect As cPublicVar.EnumPHFTC
 
     Private Sub frmHeaderFooterEdit_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        strHFTextArray = Nothing
-        strRTFHFTextArray = Nothing
+        ' The texts' copy stays: btnCancel (a Cancel button) may close the dialog before it restores them.
         ComboItemArray = Nothing
         ComboItemRTFArray = Nothing
     End Sub

@@ -161,12 +161,32 @@ Namespace FreePhotomasterPro.NET
             AlbumEditTest.SelectPictures(3)
             AlbumTest.Click(main, "mnuMultiPicMoveForward_Click")
             Assert.Equal({names(0), names(2), names(1)}, AlbumTest.Pictures().Take(3))
+            Assert.False(TestSupport.Ui(Function() cAlbum1.IsFormShown("frmProgressBar")))
             ' delete the two pasted copies
             AlbumEditTest.AnswerYes()
             AlbumEditTest.SelectPictures(4, 5)
             AlbumTest.Click(main, "mnuMultiPicDelete_Click")
             Assert.Equal({names(0), names(2), names(1)}, AlbumTest.Pictures())
             Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub RightPressOnSeveralPicturesOpensTheirMenuWhichMovesNoSelectionWithGaps()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg", "d.jpg")
+            Dim names = AlbumTest.Pictures()
+            Dim rightPress = Sub() TestSupport.Ui(Sub() main.GetType().GetMethod("ExPic_MouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {main.ExPic(1), New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)}))
+            AlbumEditTest.SelectPictures(1, 2)
+            rightPress()
+            Assert.Same(main.mnuMultiPicSelect, TestSupport.Ui(Function() main.ExPic(1).ContextMenuStrip))
+            Assert.True(TestSupport.Ui(Function() main.mnuMultiPicCut.Enabled AndAlso main.mnuMultiPicCopy.Enabled))
+            AlbumEditTest.SelectPictures(2, 4)
+            rightPress()
+            Assert.False(TestSupport.Ui(Function() main.mnuMultiPicMoveForward.Enabled OrElse main.mnuMultiPicMoveBackward.Enabled))
+            ' 前に移動 of the picture menu leaves them too
+            AlbumTest.Click(main, "mnuPicMoveForward_Click")
+            Assert.Equal(names, AlbumTest.Pictures())
+            Assert.Empty(TestSupport.Answered)
         End Sub
 
         <Fact>
@@ -214,6 +234,28 @@ Namespace FreePhotomasterPro.NET
             Next
             Assert.Equal(New Size(3000, 600), AlbumEditTest.PictureSize(3))
             Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+    End Class
+
+    ''' <summary>The album the program starts with, never made anew, saved or opened: a photo is turned (J43, J49, J50).</summary>
+    Public Class AlbumAtStartTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub PhotoOfTheAlbumAtTheStartIsTurned()
+            Dim main = TestSupport.StartMainWindow()
+            ' the dialog of the first adding is answered OK, as AlbumTest.Start does
+            TestSupport.Answer = Function(f As Form)
+                                     If TypeOf f IsNot frmPicReg Then Return False
+                                     If f.DialogResult = DialogResult.None Then f.BeginInvoke(New MethodInvoker(Sub() CType(f, frmPicReg).btnOK.PerformClick()))
+                                     Return True
+                                 End Function
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
+            Dim before = AlbumEditTest.PictureSize(1)
+            AlbumEditTest.SelectPictures(1)
+            AlbumEditTest.ClickItem(main, "mnuPictureChange_Click", main.mnuPictureChange0)
+            Assert.Equal(New Size(before.Height, before.Width), AlbumEditTest.PictureSize(1))
         End Sub
 
     End Class

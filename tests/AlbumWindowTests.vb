@@ -228,6 +228,30 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
+    ''' <summary>J57: a cover row switched on is drawn in the window colour; the cover preview opens.</summary>
+    Public Class CoverPreviewTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub RowSwitchedOnIsWhiteAndThePreviewOpens()
+            Dim main = MainWindow()
+            Dim closed = Post(main, Sub() main.表紙設定.PerformClick())
+            Dim cover = CType(WaitForm("frmCover"), frmCover)
+            Ui(Sub()
+                   cover.Check0.Checked = False
+                   cover.Check0.Checked = True
+               End Sub)
+            Assert.Equal(SystemColors.Window.ToArgb(), Ui(Function() cover.ComboItem0.BackColor.ToArgb()))
+            ' the print settings dialog has not been opened
+            Ui(Sub() cover.表紙プレビュー.PerformClick())
+            Assert.True(Ui(Function() cPrinterSetting.PrintPreviewForm.Visible))
+            Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
+            Ui(Sub() cover.btnCancel.PerformClick())
+            WaitUntil(closed, "cover closed")
+        End Sub
+
+    End Class
+
     ''' <summary>J52: a layout chosen in レイアウト設定 becomes the album's page layout.</summary>
     Public Class LayoutSettingTests
         Inherits AlbumWindowTest
@@ -298,6 +322,25 @@ Namespace FreePhotomasterPro.NET
             Next
         End Sub
 
+        <Fact>
+        Public Sub MenuWithAPhotoChosenEditsTheHeaderAndCancelPutsTheTextBack()
+            Dim main = MainWithPages(2)
+            cPublicVar.HeaderArray(1) = "元の表題"
+            cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_ExPic
+            Dim closed = Post(main, Sub() main.mnuHeaderFooterEdit.PerformClick())
+            Dim dlg = CType(WaitForm("frmHeaderFooterEdit"), frmHeaderFooterEdit)
+            Assert.Equal("ヘッダ情報の入力/編集", Ui(Function() dlg.Text))
+            Dim copied = Post(main, Sub()
+                                        dlg.ComboText.Text = "書き換え"
+                                        dlg.btnAllPictureForPresentText.PerformClick()
+                                    End Sub)
+            WaitUntil(copied, "copy to all pages")
+            Ui(Sub() dlg.btnCancel.PerformClick())
+            WaitUntil(closed, "header dialog closed")
+            Assert.Equal("元の表題", cPublicVar.HeaderArray(1))
+            Assert.DoesNotContain("書き換え", cPublicVar.HeaderArray)
+        End Sub
+
     End Class
 
     ''' <summary>J56: the picture-number format chosen in the dialog becomes the album's format.</summary>
@@ -309,6 +352,8 @@ Namespace FreePhotomasterPro.NET
             Dim main = MainWindow()
             Dim closed = Post(main, Sub() main.mnuPicInfoFormat.PerformClick())
             Dim dlg = CType(WaitForm("frmPicInfoFormat"), frmPicInfoFormat)
+            ' the 写真番号 tab, the only one left, shows its settings
+            Assert.True(Ui(Function() dlg.OptPicNumFormat1.Visible))
             Ui(Sub()
                    dlg.OptPicNumFormat1.Checked = True
                    dlg.btnOK.PerformClick()

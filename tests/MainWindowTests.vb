@@ -293,6 +293,26 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub TitleAndCommentHoldingTextAreHiddenTogether()
+            Dim main = MainWindow()
+            TestSupport.Ui(Sub()
+                               main.ExTitle(0).Text = "基礎配筋の確認、かぶり厚さ"
+                               main.ExTitle(0).SelectionStart = main.ExTitle(0).TextLength
+                           End Sub)
+            ' run aside: the hang this guards against never gives the UI thread back
+            Dim hidden = Threading.Tasks.Task.Run(Sub() TestSupport.Ui(Sub()
+                                                                           main.CheckTitle.Checked = False
+                                                                           main.CheckComment.Checked = False
+                                                                       End Sub))
+            Assert.True(hidden.Wait(60000), "hiding the title and the comment did not end")
+            Assert.False(TestSupport.Ui(Function() main.ExTitle(0).Visible OrElse main.ExComment(0).Visible))
+            TestSupport.Ui(Sub()
+                               main.CheckTitle.Checked = True
+                               main.CheckComment.Checked = True
+                           End Sub)
+        End Sub
+
+        <Fact>
         Public Sub ZoomInAndBackToTheWholePage()
             Dim main = MainWindow()
             StandardScreen(main)
