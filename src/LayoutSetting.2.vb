@@ -335,6 +335,8 @@ Partial Public Class LayoutSetting
             End If
         End If
 
+        ' The pane's paper and layout labels name the new layout.
+        cAlbum1.SetPageAttribute(cAlbum1.m_AlbumForm)
         cAlbumLayout.m_FlagDraw = False
         ' Marked dirty on every path that reaches here.
         cAlbum1.SetAlbumDirty()

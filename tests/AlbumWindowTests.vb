@@ -273,6 +273,8 @@ Namespace FreePhotomasterPro.NET
             For p = 0 To cPublicVar.m_TotalpageNum
                 Assert.Equal(target, cPublicVar.tmPageInfo(p).tmSelectedPicSheetNum)
             Next
+            ' the pane's side label names the new layout
+            Assert.Equal(cPageAttribute.GetLayoutName(1), Ui(Function() main.LabelLayoutName.Text))
         End Sub
 
         ''' <summary>レイアウト編集 stores the edited style; キャンセル of the layout dialog puts the styles back.</summary>
