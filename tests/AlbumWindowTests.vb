@@ -386,6 +386,21 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
+    ''' <summary>J56: 写真番号を付ける/付けない are offered where they act, in the menu of a title or comment box.</summary>
+    Public Class PicNumIncludeMenuTests
+        Inherits AlbumWindowTest
+
+        <Fact>
+        Public Sub IncludeAndExcludeAreInTheTitleAndCommentMenu()
+            Dim main = MainWindow()
+            Dim items = Function(c As Control) Ui(Function() c.ContextMenuStrip.Items.Cast(Of ToolStripItem)().ToList())
+            Assert.Contains(main.mnuExcludePicNumSetting, items(Ui(Function() main.ExTitle(0))))
+            Assert.Contains(main.mnuExcludePicNumSetting, items(Ui(Function() main.ExComment(0))))
+            Assert.DoesNotContain(main.mnuExcludePicNumSetting, items(Ui(Function() main.ExPic(0))))
+        End Sub
+
+    End Class
+
     ''' <summary>J55: a logo image is registered for the header through ロゴマーク → 書式設定.</summary>
     Public Class LogoTests
         Inherits AlbumWindowTest
