@@ -515,6 +515,8 @@ Partial Module cAlbum1
             ExPichBitmap(PicNumber).pL = lx
             ExPichBitmap(PicNumber).pT = ly
 
+            ' The frame shows its picture as an image: it is drawn again from the file just written.
+            PictureShow(Pict, PicArray(PicNum), cAlbumObjectDraw.PictureFrom.MM_FromAlbum, PicNum, False)
             .Refresh()
             ' This sub owns hBitmap and frees it here, after it has been written and resized.
             ' Callers must not use or delete the handle afterwards.

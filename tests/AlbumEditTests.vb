@@ -253,9 +253,12 @@ Namespace FreePhotomasterPro.NET
                                  End Function
             AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
             Dim before = AlbumEditTest.PictureSize(1)
+            Dim shown = TestSupport.Ui(Function() main.ExPic(0).Image)
             AlbumEditTest.SelectPictures(1)
             AlbumEditTest.ClickItem(main, "mnuPictureChange_Click", main.mnuPictureChange0)
             Assert.Equal(New Size(before.Height, before.Width), AlbumEditTest.PictureSize(1))
+            ' the frame shows the turned picture at once
+            Assert.NotSame(shown, TestSupport.Ui(Function() main.ExPic(0).Image))
         End Sub
 
     End Class
