@@ -251,6 +251,22 @@ Namespace XlsxReport
                 SetError(32, "印刷範囲が正しくありません: " & pageRange)
                 Exit Sub
             End If
+            ' Mono prints every page of a document on the paper and in the orientation of the document's
+            ' default page: each run of pages set up alike is printed as a document of its own.
+            Dim run As New List(Of Integer)
+            For Each p As Integer In pages
+                Dim this As ReportPageSetup = Book.Pages(p - 1).PageSetup
+                Dim runs As ReportPageSetup = If(run.Count = 0, this, Book.Pages(run(0) - 1).PageSetup)
+                If this.PaperSize <> runs.PaperSize OrElse this.Orientation <> runs.Orientation Then
+                    PrintRun(docName, run, copies)
+                    run = New List(Of Integer)
+                End If
+                run.Add(p)
+            Next
+            PrintRun(docName, run, copies)
+        End Sub
+
+        Private Sub PrintRun(docName As String, pages As List(Of Integer), copies As Integer)
             ' The document stays with the control after printing (Out.Document): its PrintPage handler
             ' draws the chosen pages in order, from the first again on each BeginPrint.
             If PrintDoc IsNot Nothing Then PrintDoc.Dispose()
@@ -268,17 +284,16 @@ Namespace XlsxReport
             End If
             Dim cursor As Integer = 0
             AddHandler doc.BeginPrint, Sub(s As Object, be As PrintEventArgs) cursor = 0
-            AddHandler doc.QueryPageSettings,
-                Sub(s As Object, qe As QueryPageSettingsEventArgs)
-                    Dim pg As ReportPageData = Book.Pages(pages(cursor) - 1)
-                    qe.PageSettings.Landscape = (pg.PageSetup.Orientation = XLSX_ORIENTATION.XLSX_ORI_LANDSCAPE)
-                    Dim want As PaperSize = FindPaper(qe.PageSettings.PrinterSettings, pg.PageSetup.PaperSize)
-                    If want IsNot Nothing Then qe.PageSettings.PaperSize = want
-                End Sub
+            Dim setup As ReportPageSetup = Book.Pages(pages(0) - 1).PageSetup
+            doc.DefaultPageSettings.Landscape = (setup.Orientation = XLSX_ORIENTATION.XLSX_ORI_LANDSCAPE)
+            Dim want As PaperSize = FindPaper(doc.PrinterSettings, setup.PaperSize)
+            If want IsNot Nothing Then doc.DefaultPageSettings.PaperSize = want
             AddHandler doc.PrintPage,
                 Sub(s As Object, pe As PrintPageEventArgs)
                     Dim pg As ReportPageData = Book.Pages(pages(cursor) - 1)
-                    ' The printer draws from its hard margin; the page is placed from the paper's edge.
+                    ' The printer draws from its hard margin; the page is placed from the paper's edge, in
+                    ' points, the unit in which Mono places printed text.
+                    pe.Graphics.PageUnit = GraphicsUnit.Point
                     Dim hx As Single = pe.PageSettings.HardMarginX * 0.72F
                     Dim hy As Single = pe.PageSettings.HardMarginY * 0.72F
                     ReportRenderer.RenderPage(pe.Graphics, pg, New PointF(-hx, -hy), 1.0F, False, False)
@@ -288,10 +303,12 @@ Namespace XlsxReport
             doc.Print()
         End Sub
 
+        ''' <summary>The printer's paper of this code's size (the printers here give ISO and JIS papers Kind 0).</summary>
         Private Shared Function FindPaper(ps As PrinterSettings, paperCode As Integer) As PaperSize
+            Dim mm As SizeF = ReportPageSetup.PaperSizeMM(paperCode)
             Try
                 For Each p As PaperSize In ps.PaperSizes
-                    If CInt(p.Kind) = paperCode Then Return p
+                    If Math.Abs(p.Width - mm.Width / 0.254F) <= 5 AndAlso Math.Abs(p.Height - mm.Height / 0.254F) <= 5 Then Return p
                 Next
             Catch
             End Try

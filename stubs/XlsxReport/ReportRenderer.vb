@@ -17,7 +17,9 @@ Namespace XlsxReport
         ''' <summary>
         ''' Draws page on g with the paper's top-left corner at origin (in points from g's origin) and
         ''' everything scaled by scale. g is switched to pixel units and drawn on in points through a
-        ''' transform (texts too), which keeps text placement right under GDI+ and libgdiplus alike. drawPaper paints the white paper and its shadow (preview);
+        ''' transform (texts too), which keeps text placement right under GDI+ and libgdiplus alike; a g
+        ''' already in points (a printer's: Mono places printed text in points whatever the unit) is drawn
+        ''' on as it is. drawPaper paints the white paper and its shadow (preview);
         ''' drawMargins marks the printable area with dotted lines.
         ''' </summary>
         Public Shared Sub RenderPage(g As Graphics, page As ReportPageData, origin As PointF, scale As Single,
@@ -26,8 +28,10 @@ Namespace XlsxReport
             Dim paper As SizeF = setup.PaperPoints()
             Dim state As GraphicsState = g.Save()
             Try
-                g.PageUnit = GraphicsUnit.Pixel
-                g.ScaleTransform(g.DpiX / 72.0F, g.DpiY / 72.0F)
+                If g.PageUnit <> GraphicsUnit.Point Then
+                    g.PageUnit = GraphicsUnit.Pixel
+                    g.ScaleTransform(g.DpiX / 72.0F, g.DpiY / 72.0F)
+                End If
                 g.TranslateTransform(origin.X, origin.Y)
                 g.ScaleTransform(scale, scale)
                 g.SmoothingMode = SmoothingMode.AntiAlias
