@@ -91,12 +91,15 @@ Namespace FreePhotomasterPro.NET
 
         Private Sub frmPreview_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
             cPublicVar.FlagPrintPreviewFormShown = True
-            emPageNum = 1
-            ShowPage()
         End Sub
 
         Private Sub frmPreview_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
             cPublicVar.FlagPrintPreviewFormShown = Me.Visible
+            '隠したあとまた見せるたびに（Shown は最初の一度だけ）、新しいプレビューの1ページ目から
+            If Me.Visible Then
+                emPageNum = 1
+                ShowPage()
+            End If
         End Sub
 
         Private Sub frmPreview_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
