@@ -111,13 +111,14 @@ Namespace FreePhotomasterPro.NET
         Public ReadOnly Responders As New Dictionary(Of String, Action(Of Form))
         Public ReadOnly Dialogs As New List(Of String)
 
-        Public Function Start() As Thumbnail
+        ''' <summary>The main window with an empty album: a new one (新規作成), or else the one the program starts with.</summary>
+        Public Function Start(Optional ByVal newAlbum As Boolean = True) As Thumbnail
             Dim main = TestSupport.StartMainWindow()
             Responders.Clear()
             Dialogs.Clear()
             TestSupport.Answered.Clear()
             TestSupport.Answer = AddressOf AnswerAlbumDialog
-            NewAlbum(main)
+            If newAlbum Then AlbumTest.NewAlbum(main)
             SelectGroup(main, 0)
             Return main
         End Function

@@ -1,7 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Drawing.Printing
 Imports System.IO
 Imports System.Reflection
 
@@ -20,11 +19,16 @@ Namespace FreePhotomasterPro.NET
         Public Shared ReadOnly Yellow As Color = Color.FromArgb(240, 220, 20)
 
         ''' <summary>
-        ''' The main window with a new album of the pictures 写真1.jpg … in these colours; frmPicReg puts the
-        ''' file names into the titles. The layout holds three pictures a page.
+        ''' The main window with a new album (or, newAlbum False, the album the program starts with) of the
+        ''' pictures 写真1.jpg … in these colours; frmPicReg puts the file names into the titles. The layout
+        ''' holds three pictures a page.
         ''' </summary>
         Public Shared Function AlbumOf(ByVal ParamArray colors() As Color) As Thumbnail
-            Dim main = AlbumTest.Start()
+            Return AlbumOf(True, colors)
+        End Function
+
+        Public Shared Function AlbumOf(ByVal newAlbum As Boolean, ByVal ParamArray colors() As Color) As Thumbnail
+            Dim main = AlbumTest.Start(newAlbum)
             AlbumTest.Responders("frmPicReg") = Sub(f)
                                                      CType(f, frmPicReg).OptTitleFileName.Checked = True
                                                      CType(f, frmPicReg).btnOK.PerformClick()
@@ -112,11 +116,6 @@ Namespace FreePhotomasterPro.NET
             Return hit / n
         End Function
 
-        ''' <summary>The report part of the print preview window (XlsxReport1), looked at on the UI thread.</summary>
-        Public Shared Function Report() As AxXlsxReport.AxXlsxReport
-            Return TestSupport.Ui(Function() cPrinterSetting.PrintPreviewForm.XlsxReport1)
-        End Function
-
         ''' <summary>The texts of the cells on report page n (1-based) of the preview window's report.</summary>
         Public Shared Function PageTexts(ByVal n As Integer) As List(Of String)
             Return TestSupport.Ui(Function()
@@ -131,6 +130,45 @@ Namespace FreePhotomasterPro.NET
                                   End Function)
         End Function
 
+
+        ''' <summary>
+        ''' The PDF files that the printer (stubs/Printer: cups-pdf, one file a job, in the ~/PDF of the
+        ''' printing user's passwd entry) wrote since `since`, in the order printed, once n of them are
+        ''' there and no job is left.
+        ''' </summary>
+        Public Shared Function PrintedPdfs(ByVal since As Date, ByVal n As Integer) As String()
+            Dim home = File.ReadLines("/etc/passwd").First(Function(l) l.StartsWith(Environment.UserName & ":")).Split(":"c)(5)
+            Dim dir = Path.Combine(home, "PDF")
+            Dim found() As String = {}
+            Dim until = Date.Now.AddSeconds(60)
+            Do
+                TestSupport.Pump(500)
+                If Directory.Exists(dir) Then found = New DirectoryInfo(dir).GetFiles("*.pdf").Where(Function(f) f.LastWriteTime >= since).OrderBy(Function(f) f.LastWriteTime).Select(Function(f) f.FullName).ToArray()
+            Loop Until (found.Length >= n AndAlso Run("lpstat", "-o") = String.Empty) OrElse Date.Now > until
+            Return found
+        End Function
+
+        ''' <summary>The lines of text of page n of a PDF (pdftotext).</summary>
+        Public Shared Function PdfLines(ByVal pdf As String, ByVal n As Integer) As String()
+            Return Run("pdftotext", "-f " & n & " -l " & n & " """ & pdf & """ -").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.Trim()).ToArray()
+        End Function
+
+        ''' <summary>Page n of a PDF drawn at 30 dpi (pdftoppm).</summary>
+        Public Shared Function PdfPage(ByVal pdf As String, ByVal n As Integer) As Bitmap
+            Dim png = Path.Combine(TestSupport.NewFolder("pdf"), "p")
+            Run("pdftoppm", "-r 30 -f " & n & " -l " & n & " -singlefile -png """ & pdf & """ """ & png & """")
+            Using b As New Bitmap(png & ".png")
+                Return New Bitmap(b)
+            End Using
+        End Function
+
+        Private Shared Function Run(ByVal exe As String, ByVal args As String) As String
+            Using p = Process.Start(New ProcessStartInfo(exe, args) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+                Dim out = p.StandardOutput.ReadToEnd()
+                p.WaitForExit()
+                Return out.Trim()
+            End Using
+        End Function
     End Class
 
     ''' <summary>Saving the album as an Excel workbook (J66): DoExcelSave, as the Excel save dialog calls it.</summary>
@@ -140,21 +178,14 @@ Namespace FreePhotomasterPro.NET
         Public Sub XlsxWorkbookHoldsTheTitlesAndPhotosOfTheFirstPageInTrialMode()
             Dim main = OutputTest.AlbumOf(OutputTest.Red, OutputTest.Green, OutputTest.Blue, OutputTest.Yellow)
             Dim xlsx = Path.Combine(TestSupport.NewFolder("xlsx"), "工事写真.xlsx")
-            ' As ShowExcelSaveDialog leaves it on a machine with Excel 2016: one sheet, every page, the groups
-            ' with pictures.
-            TestSupport.Ui(Sub()
-                               cPublicVar.m_ExcelVersion = cPublicVar.EnumExcelVersion.mm_Excel2016Over
-                               cPublicVar.m_CPSelection = cPublicVar.EnumSheet.mm_OneSheet
-                               cPublicVar.m_ExcelPageSelect = cPrinterSetting.PageSelect.MM_AllPage
-                               cPublicVar.m_FlagPageRollExcelSave = False
-                               cPublicVar.m_FlagPageFolderExcelSave = False
-                               cPublicVar.m_FlagExcelOpen = False
-                               cAlbumMultiShow.SetGroupOutPut(cPublicVar.EnumOutPut.MM_Excel)
-                           End Sub)
-            Assert.Equal(2, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
-
-            TestSupport.Ui(Sub() main.DoExcelSave(xlsx))
-            AlbumTest.WaitIdle()
+            OutputTest.PressOK(Of frmExcelSave)(Function(f) f.btnOK, Sub(f)
+                                                                         f.OptOneSheet.Checked = True
+                                                                         f.chkExcelOpen.Checked = False
+                                                                     End Sub)
+            OutputTest.FileDialogAnswers(xlsx)
+            ' the Excel stand-in (stubs/Tools/Excel) is an Excel 2016: the dialog offers .xlsx
+            AlbumTest.Click(main, "Excel保存_Click")
+            Assert.Equal(cPublicVar.EnumExcelVersion.mm_Excel2016Over, TestSupport.Ui(Function() cPublicVar.m_ExcelVersion))
 
             Dim sheets = OutputTest.XlsxTexts(xlsx)
             Assert.Equal({"グループ1"}, sheets.Keys.ToArray())
@@ -175,8 +206,16 @@ Namespace FreePhotomasterPro.NET
             Dim xls = Path.Combine(TestSupport.NewFolder("xls"), "album.xls")
             OutputTest.PressOK(Of frmExcelSave)(Function(f) f.btnOK)
             OutputTest.FileDialogAnswers(xls)
-            ' this machine has no Excel: GetExcelVersion gives Excel 97 and the dialog offers .xls
-            AlbumTest.Click(main, "Excel保存_Click")
+            ' a machine without Excel (the stand-in's App Paths entry taken away for this test): GetExcelVersion
+            ' gives Excel 97 and the dialog offers .xls
+            Const key = "HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\App Paths\excel.exe"
+            Dim excel = Microsoft.Win32.Registry.GetValue(key, "", Nothing)
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKey(key.Substring(key.IndexOf("\") + 1), False)
+            Try
+                AlbumTest.Click(main, "Excel保存_Click")
+            Finally
+                If excel IsNot Nothing Then Microsoft.Win32.Registry.SetValue(key, "", excel)
+            End Try
             Assert.Equal(cPublicVar.EnumExcelVersion.mm_Excel97, TestSupport.Ui(Function() cPublicVar.m_ExcelVersion))
             Dim sheets = OutputTest.XlsTexts(xls)
             Assert.Contains("写真1", sheets.Values.Single())
@@ -185,36 +224,28 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>The album's print preview (J64) and printing (J65).</summary>
+    ''' <summary>The album's print preview (J64) and printing (J65) from the menus, on the printer stand-in (stubs/Printer).</summary>
     Public Class PrintTests
 
         <Fact>
-        Public Sub WithoutPrinterPreviewAndPrintStopAtTheNotice()
-            Dim main = OutputTest.AlbumOf(OutputTest.Red)
-            AlbumTest.Click(main, "mnuNewAlbum5アルバムを印刷プレビュー_Click")
-            AlbumTest.Click(main, "mnuNewAlbum6アルバムを印刷_Click")
-            Assert.Equal(2, TestSupport.Answered.Where(Function(a) a.Contains("フリー版フォトマスターII Pro")).Count)
-            Assert.Empty(AlbumTest.Dialogs)
-            Assert.False(TestSupport.Ui(Function() cPublicVar.FlagPrintPreviewFormShown))
-        End Sub
-
-        <Fact>
-        Public Sub PreviewShowsEachPageWithItsPhotos()
+        Public Sub PreviewShowsEachPageWithItsPhotosFromTheFirstPageEachTime()
             Dim main = OutputTest.AlbumOf(OutputTest.Red, OutputTest.Green, OutputTest.Blue, OutputTest.Yellow)
-            ' what PrintPreview does once a printer is there: the print settings, then the preview
-            OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK, Sub(f) f.OptSinglePrint.Checked = True)
-            TestSupport.Ui(Sub()
-                               cAlbumMultiShow.SetGroupOutPut(cPublicVar.EnumOutPut.MM_Print)
-                               cPrinterSetting.m_FlagPrintFolderSelect = True
-                               My.MyProject.Forms.frmPrintSetting.ShowDialog()
-                           End Sub)
-            Assert.Equal(DialogResult.OK, TestSupport.Ui(Function() cDrawPicture.m_ReturnDialog))
-            TestSupport.Ui(Sub() main.DoPreview())
-            AlbumTest.WaitIdle()
-
             Dim preview = TestSupport.Ui(Function() cPrinterSetting.PrintPreviewForm)
+            ' a preview of the page shown, closed, then one of every page: each starts on its first page
+            ' with its own page buttons
+            OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK, Sub(f)
+                                                                           f.OptSinglePrint.Checked = True
+                                                                           f.OptShownPage.Checked = True
+                                                                       End Sub)
+            AlbumTest.Click(main, "mnuNewAlbum5アルバムを印刷プレビュー_Click")
+            Assert.Equal("1/1", TestSupport.Ui(Function() preview.txtPageNum.Text))
+            TestSupport.Ui(Sub() preview.btnClose.PerformClick())
+            OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK, Sub(f) f.OptAllPage.Checked = True)
+            AlbumTest.Click(main, "mnuNewAlbum5アルバムを印刷プレビュー_Click")
+
             Assert.True(TestSupport.Ui(Function() preview.Visible))
             Assert.Equal("1/2", TestSupport.Ui(Function() preview.txtPageNum.Text))
+            Assert.True(TestSupport.Ui(Function() preview.btnNext.Enabled AndAlso Not preview.btnPrev.Enabled))
             Assert.Equal({"写真1", "写真2", "写真3"}, OutputTest.PageTexts(1).Where(Function(s) s.StartsWith("写真")).ToArray())
             Assert.Equal({"写真4"}, OutputTest.PageTexts(2).Where(Function(s) s.StartsWith("写真")).ToArray())
 
@@ -240,45 +271,57 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
-        Public Sub PrintedPagesCarryTheirPhotosInOrder()
+        Public Sub FoldedPrintPutsTwoPagesOnALandscapeA3Sheet()
             Dim main = OutputTest.AlbumOf(OutputTest.Red, OutputTest.Green, OutputTest.Blue, OutputTest.Yellow)
-            ' what DoPrint does after its dialogs for one page a sheet, every page
-            TestSupport.Ui(Sub()
-                               cPrinterSetting.m_PrintLayoutType = cPrinterSetting.PrintType.SinglePrint
-                               cPrinterSetting.m_PrintPageSelect = cPrinterSetting.PageSelect.MM_AllPage
-                               cPrinterSetting.m_FlagPageRoll = False
-                               cPrinterSetting.m_FlagPageFolder = False
-                               cPrinterSetting.m_FlagShowCover = False
-                               cPrinterSetting.m_FlagShowGroupTitle = False
-                               cAlbumMultiShow.SetGroupOutPut(cPublicVar.EnumOutPut.MM_Print)
-                               cPrintPreviewEx.Print_Preview_ExcelSavePerOneSheet(cPrinterSetting.vbReportOutPut.MM_Print, "", 1, 2, 0)
-                           End Sub)
-            AlbumTest.WaitIdle()
-            ' no printer here: the report says so, and its pages are drawn through its print handler instead
-            Assert.Contains(TestSupport.Answered, Function(a) a.StartsWith("印刷"))
-            Dim doc = TestSupport.Ui(Function() OutputTest.Report().Out.Document)
-            Dim onPrintPage = GetType(PrintDocument).GetMethod("OnPrintPage", BindingFlags.NonPublic Or BindingFlags.Instance)
-            Dim more As New List(Of Boolean)
-            For Each expected In {OutputTest.Red, OutputTest.Yellow}
-                Using b As New Bitmap(794, 1123)
-                    TestSupport.Ui(Sub()
-                                       Using g = Graphics.FromImage(b)
-                                           g.Clear(Color.White)
-                                           Dim e As New PrintPageEventArgs(g, New Rectangle(0, 0, b.Width, b.Height), New Rectangle(0, 0, b.Width, b.Height), New PageSettings())
-                                           onPrintPage.Invoke(doc, New Object() {e})
-                                           more.Add(e.HasMorePages)
-                                       End Using
-                                   End Sub)
-                    Assert.True(OutputTest.Share(b, expected) > 0.003)
-                    Assert.Equal(0.0, OutputTest.Share(b, If(expected = OutputTest.Red, OutputTest.Yellow, OutputTest.Red)), 3)
-                End Using
-            Next
-            Assert.Equal({True, False}, more.ToArray())
+            OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK, Sub(f)
+                                                                           f.OptPageFolderPrint.Checked = True
+                                                                           f.OptAllPage.Checked = True
+                                                                       End Sub)
+            OutputTest.PressOK(Of frmPrint)(Function(f) f.btnOK)
+            Dim since = Date.Now.AddSeconds(-1)
+            AlbumTest.Click(main, "mnuNewAlbum6アルバムを印刷_Click")
+            ' 袋とじ: the album's pages 1 and 2 side by side on one A3 sheet across (1190 x 842 pt: 496 x 351 at 30 dpi)
+            Using b = OutputTest.PdfPage(OutputTest.PrintedPdfs(since, 1).Single(), 1)
+                Assert.Equal(New Size(496, 351), b.Size)
+                Assert.True(OutputTest.Share(b, OutputTest.Red) > 0.003)
+                Assert.True(OutputTest.Share(b, OutputTest.Yellow) > 0.003)
+            End Using
         End Sub
 
     End Class
 
-    ''' <summary>Printing the thumbnails of the folder shown (J14): a preview of file-name sheets.</summary>
+    ''' <summary>
+    ''' Printing the album the program starts with (J65) from the menu, on the printer stand-in (stubs/Printer):
+    ''' a class of its own, so that its album is the one of the program's start.
+    ''' </summary>
+    Public Class StartAlbumPrintTests
+
+        <Fact>
+        Public Sub PrintedPdfHoldsTheCoverAndThePagesWithTheirPhotosTitlesAndNumbersFromOne()
+            Dim main = OutputTest.AlbumOf(False, OutputTest.Red, OutputTest.Green, OutputTest.Blue, OutputTest.Yellow)
+            OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK, Sub(f)
+                                                                           f.OptSinglePrint.Checked = True
+                                                                           f.OptAllPage.Checked = True
+                                                                           f.chkShowCover.Checked = True
+                                                                       End Sub)
+            OutputTest.PressOK(Of frmPrint)(Function(f) f.btnOK)
+            Dim since = Date.Now.AddSeconds(-1)
+            AlbumTest.Click(main, "mnuNewAlbum6アルバムを印刷_Click")
+            ' one job on the PDF printer (a virtual printer to the program): the cover, then pages 1 and 2
+            Dim pdf = OutputTest.PrintedPdfs(since, 1).Single()
+            Assert.Contains("工事写真帳", OutputTest.PdfLines(pdf, 1))
+            Dim p1 = OutputTest.PdfLines(pdf, 2), p2 = OutputTest.PdfLines(pdf, 3)
+            Assert.Equal({"写真1", "写真2", "写真3", "1"}, p1.Where(Function(l) l.StartsWith("写真") OrElse IsNumeric(l)).ToArray())
+            Assert.Equal({"写真4", "2"}, p2.Where(Function(l) l.StartsWith("写真") OrElse IsNumeric(l)).ToArray())
+            Using b = OutputTest.PdfPage(pdf, 2)
+                Assert.True(OutputTest.Share(b, OutputTest.Red) > 0.003)
+                Assert.Equal(0.0, OutputTest.Share(b, OutputTest.Yellow), 3)
+            End Using
+        End Sub
+
+    End Class
+
+    ''' <summary>Printing the thumbnails of the folder shown (J14): a preview of file-name sheets, then printed.</summary>
     Public Class ThumbnailPrintTests
 
         <Fact>
@@ -305,6 +348,12 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({"p5.jpg"}, OutputTest.PageTexts(2).Where(Function(s) s.EndsWith(".jpg")).ToArray())
             ' the album's own pictures, pages and titles come back after the preview
             Assert.Equal(before, TestSupport.Ui(Function() String.Join("|", cPublicVar.PicArray) & "/" & cPublicVar.m_TotalpageNum & "/" & cPublicVar.TitleArray(1)))
+            ' printed from the preview on the printer stand-in (stubs/Printer): the two sheets with the names
+            Dim since = Date.Now.AddSeconds(-1)
+            TestSupport.Ui(Sub() cPrinterSetting.PrintPreviewForm.btnPrint.PerformClick())
+            Dim pdf = OutputTest.PrintedPdfs(since, 1).Single()
+            Assert.Contains("p1.jpg", OutputTest.PdfLines(pdf, 1))
+            Assert.Contains("p5.jpg", OutputTest.PdfLines(pdf, 2))
             TestSupport.Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
         End Sub
 
