@@ -530,6 +530,7 @@ Partial Module cAlbum1
         Dim strFolderPath As String
         intNo = 0
         strFolderPath = GetSettingFileFolderPath() & m_strPathSeparatorChar
+        If Not DirectoryExists(strFolderPath) Then My.Computer.FileSystem.CreateDirectory(strFolderPath)
         LogFilePath = strFolderPath & "photomaslog.txt"
         sw = New StreamWriter(LogFilePath, False, System.Text.Encoding.GetEncoding("shift_jis"))
         sw.Close()

@@ -101,7 +101,7 @@ Private Function GetProgramFilesCommonFolderPath() As String
   Dim strPath As String
 
   strPath = System.Environment.GetFolderPath(System.Environment.SpecialFolder.CommonProgramFiles)
-  If strPath.Substring(strPath.Length - 1, 1) <> m_strPathSeparatorChar Then strPath += m_strPathSeparatorChar
+  If Not strPath.EndsWith(m_strPathSeparatorChar) Then strPath += m_strPathSeparatorChar
   Return strPath
 End Function
 

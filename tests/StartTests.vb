@@ -7,6 +7,32 @@ Namespace FreePhotomasterPro.NET
     Public Class StartTests
 
         <Fact>
+        Public Sub TrialNoticeOpensTheTrialInfoWithItsOwnCheck()
+            Dim shown As String = Nothing
+            TestSupport.Ui(Sub()
+                               My.MyProject.Forms.frmPassword.Show()
+                               My.MyProject.Forms.frmPassword.btnTrial.PerformClick()
+                           End Sub)
+            TestSupport.Pump(300)
+            TestSupport.Answer = Function(f)
+                                     If f.Name <> "frmInfo" Then Return False
+                                     shown = CType(f, frmInfo).Label4.Text & " " & CType(f, frmInfo).lblOverUse.Visible
+                                     CType(f, frmInfo).btnOK.PerformClick()
+                                     Return True
+                                 End Function
+            Try
+                ' 製品版のお知らせ: no installation data here, so the check gives 0 days and the over-use notice
+                TestSupport.Ui(Sub() My.MyProject.Forms.Limit.btnInfo.PerformClick())
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+            Assert.Equal("本ソフトの使用期間は、残り 0日です。 True", shown)
+            Assert.False(cPublicVar.m_FlagPassWord)
+            TestSupport.Ui(Sub() My.MyProject.Forms.Limit.btnOK.PerformClick())
+            MainWindow()
+        End Sub
+
+        <Fact>
         Public Sub TrialStartOpensTheMainWindow()
             Dim n = TestSupport.Answered.Count
             Dim main = MainWindow()
