@@ -327,6 +327,7 @@ AddressOf SystemEvents_UserPreferencesChanged
         mFileOpenNew.SetAlbumPath(cPublicVar.m_strMyDocumentsPath & cPublicVar.m_strPathSeparatorChar, String.Empty, String.Empty)
 
         cDrawPicture.InitialSetting()
+        cAlbumBackUp.SetBackUpTimer()
         SetTVFontSize()
 
         ' Any size other than MM_16 gets 32-pixel images.

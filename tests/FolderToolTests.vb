@@ -375,6 +375,13 @@ Namespace FreePhotomasterPro.NET
     Public Class BackUpSettingTests
 
         <Fact>
+        Public Sub AtTheStartTheTimerFollowsTheSettings()
+            Dim main = StartMainWindow()
+            ' the settings of a new user: する, 10 分
+            Assert.Equal("True True 600000", Ui(Function() String.Join(" ", cPublicVar.m_FlagDoAlbumBackUp, main.BackUpTimer.Enabled, main.BackUpTimer.Interval)))
+        End Sub
+
+        <Fact>
         Public Sub OkSetsTheTimerCancelChangesNothing()
             Dim main = StartMainWindow()
             Dim before = Ui(Function() New Object() {cPublicVar.m_FlagDoAlbumBackUp, cPublicVar.m_BackUpIntervalIndex, cPublicVar.m_BackUpMethod})
