@@ -184,6 +184,13 @@ Partial Public Class Thumbnail
     If Not (WindowState = FormWindowState.Minimized) Then
       m_ThumbnailWindowState = Me.WindowState
     End If
+    ' The normal-state bounds are kept (Load applies them before the saved state).
+    If WindowState = FormWindowState.Normal Then
+      m_ThumbnailLeft = Me.Left
+      m_ThumbnailTop = Me.Top
+      m_ThumbnailWidth = Me.Width
+      m_ThumbnailHeight = Me.Height
+    End If
 
     strSettingFileSaveFolderPath = GetSettingFileFolderPath()
     ' If the folder cannot be created, the method returns here. No setting file is written and

@@ -62,7 +62,12 @@ Namespace FreePhotomasterPro.NET
             CloseMainWindow(main)
             ' a fresh settings folder: the window that was open wrote into the old one
             main = TestSupport.StartMainWindow()
-            TestSupport.Ui(Sub() cPublicVar.m_SlideShowInterval = 3500)
+            TestSupport.Ui(Sub()
+                               cPublicVar.m_SlideShowInterval = 3500
+                               ' moved and resized by the user
+                               main.WindowState = FormWindowState.Normal
+                               main.SetBounds(60, 40, 1300, 950)
+                           End Sub)
             CloseMainWindow(main)
             Assert.True(TestSupport.Ui(Function() main.IsDisposed))
             For Each f In {"Option.ini", "RecentFolder.ini", "FavoriteFolderFile.ini", "PrinterStatus.ini"}
@@ -75,6 +80,7 @@ Namespace FreePhotomasterPro.NET
             Dim main2 = TestSupport.StartMainWindow()
             Assert.NotSame(main, main2)
             Assert.Equal(3500.0!, cPublicVar.m_SlideShowInterval)
+            Assert.Equal(New Drawing.Rectangle(60, 40, 1300, 950), TestSupport.Ui(Function() main2.Bounds))
         End Sub
 
     End Class
