@@ -54,9 +54,12 @@ Partial Public Class Thumbnail
           MessageBeep(64)
           ' Both frmLastDoSave and frmAlbumSave report through the shared m_ReturnDialog field.
           ' The second dialog overwrites the first dialog's result.
+          ' The dialogs are disposed here: on Mono one left to the finalizer at the exit can throw there.
           Call frmLastDoSave.ShowDialog()
+          frmLastDoSave.Dispose()
           If m_ReturnDialog = DialogResult.OK Then
             frmAlbumSave.ShowDialog()
+            frmAlbumSave.Dispose()
             If m_ReturnDialog = DialogResult.OK Then
               ' Only a result of 1 lets the close go on. Any other value cancels the close, so the
               ' user can still save by hand.
@@ -96,6 +99,7 @@ Partial Public Class Thumbnail
         If IsAlbumDirty() = True Then
           MessageBeep(64)
           Call frmLastDoSave.ShowDialog()
+          frmLastDoSave.Dispose()
           If m_ReturnDialog = DialogResult.OK Then
             Call SaveAs(True)
             ' Same rule as for a new album: any result other than 1 keeps the window open.

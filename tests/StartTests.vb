@@ -48,6 +48,7 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J04, J01: closing the main window writes the settings files; the next start reads them.</summary>
     Public Class ExitAndRestartTests
+        Inherits AlbumTestClass
 
         ''' <summary>Closes the main window as the user does (the exit question is answered Yes).</summary>
         Friend Shared Sub CloseMainWindow(ByVal main As Thumbnail)
@@ -81,6 +82,28 @@ Namespace FreePhotomasterPro.NET
             Assert.NotSame(main, main2)
             Assert.Equal(3500.0!, cPublicVar.m_SlideShowInterval)
             Assert.Equal(New Drawing.Rectangle(60, 40, 1300, 950), TestSupport.Ui(Function() main2.Bounds))
+        End Sub
+
+        <Fact>
+        Public Sub SavingAnUnsavedAlbumAtTheCloseDisposesItsDialogs()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg")
+            Dim parent = TestSupport.NewFolder("exit")
+            Dim dialogs As New List(Of Form)
+            AlbumTest.Responders("frmLastDoSave") = Sub(f)
+                                                        dialogs.Add(f)
+                                                        CType(f, frmLastDoSave).btnSave.PerformClick()
+                                                    End Sub
+            AlbumTest.Responders("frmAlbumSave") = Sub(f)
+                                                       dialogs.Add(f)
+                                                       CType(f, frmAlbumSave).txtFolderPath.Text = parent
+                                                       CType(f, frmAlbumSave).txtAlbumName.Text = "終了時"
+                                                       CType(f, frmAlbumSave).btnOK.PerformClick()
+                                                   End Sub
+            CloseMainWindow(main)
+            Assert.True(IO.File.Exists(IO.Path.Combine(parent, "終了時", "終了時.alm")))
+            ' none is left to the finalizer, where Mono's Dispose can throw at the exit
+            Assert.Equal({"frmLastDoSave True", "frmAlbumSave True"}, TestSupport.Ui(Function() dialogs.Select(Function(f) f.Name & " " & f.IsDisposed).ToArray()))
         End Sub
 
     End Class
