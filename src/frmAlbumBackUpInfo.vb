@@ -48,7 +48,6 @@ Public Class frmAlbumBackUpInfo
         'frmAlbumBackUpInfo
         '
         Me.AcceptButton = Me.btnRestore
-        Me.ClientSize = New System.Drawing.Size(432, 144)
         Me.ControlBox = False
         Me.Controls.Add(Me.lblMessage)
         Me.Controls.Add(Me.btnRestore)
@@ -60,6 +59,8 @@ Public Class frmAlbumBackUpInfo
         Me.ShowInTaskbar = True
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "アルバムデータの復元"
+        ' After the caption: on Mono a caption given to a form without a control box takes its height from the client area.
+        Me.ClientSize = New System.Drawing.Size(432, 144)
         Me.TopMost = True
         Me.ResumeLayout(False)
     End Sub

@@ -41,7 +41,6 @@ Friend Class frmGPSAdd
         n.Size = New System.Drawing.Size(w, 19)
         n.Maximum = max
         n.DecimalPlaces = decimals
-        n.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Return n
     End Function
 

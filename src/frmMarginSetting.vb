@@ -53,7 +53,6 @@ Partial Public Class frmMarginSetting
         ud.Size = New System.Drawing.Size(60, 19)
         ud.Minimum = 0
         ud.Maximum = 99
-        ud.TextAlign = HorizontalAlignment.Right
         ud.TabIndex = tabIndex
         lblUnit.AutoSize = True
         lblUnit.Location = New System.Drawing.Point(146, y + 3)

@@ -44,7 +44,6 @@ Friend Class frmSlideShowSetting
         Me.numInterval.Minimum = New Decimal(New Integer() {5, 0, 0, 65536})
         Me.numInterval.Name = "numInterval"
         Me.numInterval.Size = New System.Drawing.Size(70, 19)
-        Me.numInterval.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.numInterval.Value = New Decimal(New Integer() {2, 0, 0, 0})
         '
         'Label2

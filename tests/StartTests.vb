@@ -129,7 +129,12 @@ Namespace FreePhotomasterPro.NET
             ExitAndRestartTests.CloseMainWindow(main)
             My.Computer.FileSystem.CopyDirectory(kept, parent, True)
 
-            AlbumTest.Responders("frmAlbumBackUpInfo") = Sub(f) CType(f, frmAlbumBackUpInfo).btnRestore.PerformClick()
+            Dim fits As Boolean = False
+            AlbumTest.Responders("frmAlbumBackUpInfo") = Sub(f)
+                                                             ' its buttons are not cut off at the bottom
+                                                             fits = CType(f, frmAlbumBackUpInfo).btnRestore.Bottom <= f.ClientSize.Height
+                                                             CType(f, frmAlbumBackUpInfo).btnRestore.PerformClick()
+                                                         End Sub
             main = TestSupport.StartMainWindow()
             ' the groups are read after the start has shown the window (ThumbnailShown)
             Dim until = Date.Now.AddSeconds(20)
@@ -137,6 +142,7 @@ Namespace FreePhotomasterPro.NET
                 TestSupport.Pump(200)
             Loop
             AlbumTest.WaitIdle()
+            Assert.True(fits)
             Assert.Equal("復元用", cPublicVar.TitleArray(1))
             Assert.Equal({"00001a.jpg", "00002b.jpg"}, {cPublicVar.PicArray(1), cPublicVar.PicArray(2)})
             ' the start kept the pictures of the temporary folder
