@@ -7,6 +7,32 @@ Namespace FreePhotomasterPro.NET
     Public Class StartTests
 
         <Fact>
+        Public Sub TrialNoticeOpensTheTrialInfoWithItsOwnCheck()
+            Dim shown As String = Nothing
+            TestSupport.Ui(Sub()
+                               My.MyProject.Forms.frmPassword.Show()
+                               My.MyProject.Forms.frmPassword.btnTrial.PerformClick()
+                           End Sub)
+            TestSupport.Pump(300)
+            TestSupport.Answer = Function(f)
+                                     If f.Name <> "frmInfo" Then Return False
+                                     shown = CType(f, frmInfo).Label4.Text & " " & CType(f, frmInfo).lblOverUse.Visible
+                                     CType(f, frmInfo).btnOK.PerformClick()
+                                     Return True
+                                 End Function
+            Try
+                ' 製品版のお知らせ: no installation data here, so the check gives 0 days and the over-use notice
+                TestSupport.Ui(Sub() My.MyProject.Forms.Limit.btnInfo.PerformClick())
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+            Assert.Equal("本ソフトの使用期間は、残り 0日です。 True", shown)
+            Assert.False(cPublicVar.m_FlagPassWord)
+            TestSupport.Ui(Sub() My.MyProject.Forms.Limit.btnOK.PerformClick())
+            MainWindow()
+        End Sub
+
+        <Fact>
         Public Sub TrialStartOpensTheMainWindow()
             Dim n = TestSupport.Answered.Count
             Dim main = MainWindow()
@@ -22,6 +48,7 @@ Namespace FreePhotomasterPro.NET
 
     ''' <summary>J04, J01: closing the main window writes the settings files; the next start reads them.</summary>
     Public Class ExitAndRestartTests
+        Inherits AlbumTestClass
 
         ''' <summary>Closes the main window as the user does (the exit question is answered Yes).</summary>
         Friend Shared Sub CloseMainWindow(ByVal main As Thumbnail)
@@ -36,7 +63,12 @@ Namespace FreePhotomasterPro.NET
             CloseMainWindow(main)
             ' a fresh settings folder: the window that was open wrote into the old one
             main = TestSupport.StartMainWindow()
-            TestSupport.Ui(Sub() cPublicVar.m_SlideShowInterval = 3500)
+            TestSupport.Ui(Sub()
+                               cPublicVar.m_SlideShowInterval = 3500
+                               ' moved and resized by the user
+                               main.WindowState = FormWindowState.Normal
+                               main.SetBounds(60, 40, 1300, 950)
+                           End Sub)
             CloseMainWindow(main)
             Assert.True(TestSupport.Ui(Function() main.IsDisposed))
             For Each f In {"Option.ini", "RecentFolder.ini", "FavoriteFolderFile.ini", "PrinterStatus.ini"}
@@ -49,6 +81,29 @@ Namespace FreePhotomasterPro.NET
             Dim main2 = TestSupport.StartMainWindow()
             Assert.NotSame(main, main2)
             Assert.Equal(3500.0!, cPublicVar.m_SlideShowInterval)
+            Assert.Equal(New Drawing.Rectangle(60, 40, 1300, 950), TestSupport.Ui(Function() main2.Bounds))
+        End Sub
+
+        <Fact>
+        Public Sub SavingAnUnsavedAlbumAtTheCloseDisposesItsDialogs()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg")
+            Dim parent = TestSupport.NewFolder("exit")
+            Dim dialogs As New List(Of Form)
+            AlbumTest.Responders("frmLastDoSave") = Sub(f)
+                                                        dialogs.Add(f)
+                                                        CType(f, frmLastDoSave).btnSave.PerformClick()
+                                                    End Sub
+            AlbumTest.Responders("frmAlbumSave") = Sub(f)
+                                                       dialogs.Add(f)
+                                                       CType(f, frmAlbumSave).txtFolderPath.Text = parent
+                                                       CType(f, frmAlbumSave).txtAlbumName.Text = "終了時"
+                                                       CType(f, frmAlbumSave).btnOK.PerformClick()
+                                                   End Sub
+            CloseMainWindow(main)
+            Assert.True(IO.File.Exists(IO.Path.Combine(parent, "終了時", "終了時.alm")))
+            ' none is left to the finalizer, where Mono's Dispose can throw at the exit
+            Assert.Equal({"frmLastDoSave True", "frmAlbumSave True"}, TestSupport.Ui(Function() dialogs.Select(Function(f) f.Name & " " & f.IsDisposed).ToArray()))
         End Sub
 
     End Class
@@ -74,7 +129,12 @@ Namespace FreePhotomasterPro.NET
             ExitAndRestartTests.CloseMainWindow(main)
             My.Computer.FileSystem.CopyDirectory(kept, parent, True)
 
-            AlbumTest.Responders("frmAlbumBackUpInfo") = Sub(f) CType(f, frmAlbumBackUpInfo).btnRestore.PerformClick()
+            Dim fits As Boolean = False
+            AlbumTest.Responders("frmAlbumBackUpInfo") = Sub(f)
+                                                             ' its buttons are not cut off at the bottom
+                                                             fits = CType(f, frmAlbumBackUpInfo).btnRestore.Bottom <= f.ClientSize.Height
+                                                             CType(f, frmAlbumBackUpInfo).btnRestore.PerformClick()
+                                                         End Sub
             main = TestSupport.StartMainWindow()
             ' the groups are read after the start has shown the window (ThumbnailShown)
             Dim until = Date.Now.AddSeconds(20)
@@ -82,6 +142,7 @@ Namespace FreePhotomasterPro.NET
                 TestSupport.Pump(200)
             Loop
             AlbumTest.WaitIdle()
+            Assert.True(fits)
             Assert.Equal("復元用", cPublicVar.TitleArray(1))
             Assert.Equal({"00001a.jpg", "00002b.jpg"}, {cPublicVar.PicArray(1), cPublicVar.PicArray(2)})
             ' the start kept the pictures of the temporary folder
