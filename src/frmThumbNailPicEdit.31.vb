@@ -79,7 +79,7 @@ Partial Friend Class frmThumbNailPicEdit
                 blnResult = cAPIFunctions.SetRectEmpty(tmpTrimBoundingRectEx)
             End If
             intError = cDrawPicture.MedianFilter(PicViewSubhBitmap, tmpTrimBoundingRectEx, PointCount, _
-                                            pntArray(0), AddressOf CommentInfo.ProgressCount)
+                                            pntArray(0), AddressOf ProgressCount)
             ' A result of 0 is treated as failure: the copy is deleted, the progress panel hidden
             ' and the trim cleared. hBitmap is left unchanged.
             If intError = 0 Then
@@ -161,7 +161,7 @@ Partial Friend Class frmThumbNailPicEdit
             Dim tmpTrimBoundingRectEx As cAPIFunctions.RECTEx
             blnResult = cAPIFunctions.SetRectEmpty(tmpTrimBoundingRectEx)
             intError = cDrawPicture.MedianFilter(PicViewSubhBitmap, tmpTrimBoundingRectEx, PointCount, _
-                                            pntArray(0), AddressOf CommentInfo.ProgressCount)
+                                            pntArray(0), AddressOf ProgressCount)
             If intError = 0 Then
                 If PicViewSubhBitmap <> 0 Then
                     blnResult = cAPIFunctions.DeleteObject(PicViewSubhBitmap)
