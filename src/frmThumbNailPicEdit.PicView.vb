@@ -86,6 +86,15 @@ Partial Friend Class frmThumbNailPicEdit
                     FlagTrimDraw = True
                     Exit Sub
                 End If
+                ' Freeform: a vertex on each release (a double click ends it); lasso: the drag.
+                If FlagTrimPolygonDrawStart And Not FlagTrimPolygonShown Then
+                    FlagTrimPolygonDraw = True
+                    Exit Sub
+                End If
+                If FlagTrimLassoDrawStart And Not FlagTrimLassoShown Then
+                    FlagTrimLassoDraw = True
+                    Exit Sub
+                End If
                 If FlagTrimShown Then
                     CursorInTrimRect(X, Y)
                     If TrimRectHandlePos = mRectObject.EnumRectHandlePos.mm_InRect Then
@@ -360,6 +369,10 @@ Partial Friend Class frmThumbNailPicEdit
                 If Button = MouseButtons.Left Then DrawTrimBorderLine(KeyCode, X, Y)
                 Exit Sub
             End If
+            If FlagTrimLassoDraw Then
+                If Button = MouseButtons.Left Then TrimDrawLassoBorderLine(PicView, X, Y, -HScrollValue, -VScrollvalue, PageScale)
+                Exit Sub
+            End If
             If FlagTrimMoveReady Then
                 If Button = MouseButtons.Left Then
                     FlagTrimMove = True
@@ -375,7 +388,7 @@ Partial Friend Class frmThumbNailPicEdit
                 CursorInTrimRect(X, Y)
                 If TrimRectHandlePos <> mRectObject.EnumRectHandlePos.mm_None Then Exit Sub
             End If
-            If FlagTrimDrawStart And Not FlagTrimShown Then
+            If (FlagTrimDrawStart And Not FlagTrimShown) Or (FlagTrimPolygonDrawStart And Not FlagTrimPolygonShown) Or (FlagTrimLassoDrawStart And Not FlagTrimLassoShown) Then
                 PicView.Cursor = Cursors.Cross
                 Exit Sub
             End If
@@ -499,6 +512,19 @@ Partial Friend Class frmThumbNailPicEdit
                     PicView.Refresh()
                     TrimDrawSelectedLine()
                 End If
+                Exit Sub
+            End If
+            If FlagTrimPolygonDraw Then
+                If Button = MouseButtons.Left Then
+                    mPolygonObject.m_AddPolygonPoint.x = X
+                    mPolygonObject.m_AddPolygonPoint.y = Y
+                    mPolygonObject.m_PolygonIndex += 1
+                    RegTrimPolygonClass()
+                End If
+                Exit Sub
+            End If
+            If FlagTrimLassoDraw Then
+                TrimLassoEnd()
                 Exit Sub
             End If
             If FlagTrimMoveReady Then
