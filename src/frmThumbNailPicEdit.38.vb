@@ -489,7 +489,10 @@ Partial Friend Class frmThumbNailPicEdit
 
                     Resulution = emPicInfo.x_dencity
 
+                    ' The caller passes no handle on this path (hBitmap 0): one is made from bmp.
+                    hBitmap = bmp.GetHbitmap.ToInt32
                     retint = cDrawPicture.SaveAsTiff(strSaveFilePath, hBitmap, Resulution, 0)
+                    cAPIFunctions.DeleteObject(hBitmap)
 
 
             End Select
