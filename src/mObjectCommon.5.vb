@@ -349,6 +349,9 @@ Partial Module mObjectCommon
                         .PY1 = fY1
                         .pX2 = fX2
                         .pY2 = fY2
+                        ' The length the bands are laid on (mPoleDraw): the pole's length on the
+                        ' page in cm, so that each band is PoleInterval cm long.
+                        .Distance = Math.Sqrt((fX2 - fX1) ^ 2 + (fY2 - fY1) ^ 2) / (cPublicVar.CMillToPixelX * 10)
 
                         .Zorder = MaxZorder(Index)
                         PoleNum(Index) = PoleNum(Index) + 1
