@@ -21,7 +21,7 @@ Partial Friend Class CommentInfo
     Friend PenStyle(4) As System.Windows.Forms.PictureBox
     Friend PoleWidth(6) As System.Windows.Forms.PictureBox
     Friend lblPoleWidthName(6) As System.Windows.Forms.Label
-    Friend mnuGroupe(GetUbound(RegWordArray, 1)) As System.Windows.Forms.ToolStripMenuItem
+    Public mnuGroupe(GetUbound(RegWordArray, 1)) As System.Windows.Forms.ToolStripMenuItem
     Friend mnuMamezuEdit2(19) As System.Windows.Forms.ToolStripMenuItem
     Friend OptGyokan(1) As System.Windows.Forms.RadioButton
     Friend FlagFormShown As Boolean = False
