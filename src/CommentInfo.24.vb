@@ -310,6 +310,7 @@ Partial Friend Class CommentInfo
         mYokoTextBoxObject.TextBoxSelectedMode = mYokoTextBoxObject.SelectedMode.mm_Move
         DrawAutoShape(Nothing)
         ToolBarFormatButtonsEnabledChange()
+        SetGroupingButton()
     End Sub
     ''' <summary>
     ''' Collects the slots in emUnGroupObjectArray whose group has a member of kind ObjType numbered

@@ -238,6 +238,28 @@ Namespace FreePhotomasterPro.NET
             Assert.InRange(TestSupport.Ui(Function() a.PX1), (100 + 60) / scale - 1, (100 + 60) / scale + 1)
         End Sub
 
+        ' J40: after オートシェイプをすべて選択 the toolbar's グループ化 groups the shapes.
+        <Fact>
+        Public Sub ToolbarGroupsAllSelectedShapes()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                For Each b In {ci.長方形ToolStripButton2, ci.楕円ToolStripButton2}
+                    Dim o = If(b Is ci.長方形ToolStripButton2, 0, 100)
+                    TestSupport.Ui(Sub() b.PerformClick())
+                    PictureEditorTests.Mouse(ci.PicView, "MouseDown", 100 + o, 80 + o)
+                    PictureEditorTests.Mouse(ci.PicView, "MouseMove", 300 + o, 240 + o)
+                    PictureEditorTests.Mouse(ci.PicView, "MouseUp", 300 + o, 240 + o)
+                Next
+                TestSupport.Ui(Sub() ci.mnuAllObjectSelect.PerformClick())
+                Assert.True(TestSupport.Ui(Function() ci.グループ化ToolStripButton2.Enabled))
+                TestSupport.Ui(Sub() ci.グループ化ToolStripButton2.PerformClick())
+                Assert.Equal(1, TestSupport.Ui(Function() mGroupObject.GroupNum(0)))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
     End Class
 
 
