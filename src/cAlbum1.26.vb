@@ -205,6 +205,10 @@ Partial Module cAlbum1
                 strFile = PicArray(PLeft + i)
                 If .ExPic(i - 1 + ip2) IsNot Nothing Then PictureShow(.ExPic(i - 1 + ip2), strFile, cAlbumObjectDraw.PictureFrom.MM_FromAlbum, PLeft + i, True)
             Next
+            ' The sketches (豆図) of the photos shown: slot i holds photo PLeft + 1 + i - ip2, each
+            ' page by its own setting.
+            SetMamezu(ip2, ip2 + If(R2, KosuRight, KosuLeft) - 1, PLeft + 1 - ip2, ip)
+            If R2 Then SetMamezu(KosuRight, KosuLeft - 1, PLeft + 1, ip + 1)
         End With
 
         AlbumStatusStripRefresh()

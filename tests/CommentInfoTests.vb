@@ -287,6 +287,13 @@ Namespace FreePhotomasterPro.NET
             Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(kept)))
                 Assert.Equal(New Size(80, 60), b.Size)
             End Using
+            ' with 豆図 on, the album pane shows it in the photo's comment box
+            TestSupport.Ui(Sub() main.CheckMamezu.Checked = True)
+            AlbumTest.WaitIdle()
+            Using b = TestSupport.Ui(Function() New Bitmap(main.ExMamezu(0).Image))
+                Dim c = b.GetPixel(b.Width \ 2, b.Height \ 2)
+                Assert.True(c.R > 200 AndAlso c.G > 200 AndAlso c.B < 80, c.ToString())
+            End Using
         End Sub
 
     End Class
