@@ -286,6 +286,115 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' J16: ノイズ除去 (a median filter) takes out a lone white pixel in the field.
+        <Fact>
+        Public Sub NoiseRemovalTakesOutALonePixel()
+            Dim file = NewPicture("a.bmp")
+            Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(file)))
+                b.SetPixel(100, 60, Color.White)
+                b.Save(file, Imaging.ImageFormat.Bmp)
+            End Using
+            Dim f = OpenEditor(file)
+            Try
+                Ui(Sub() f.ノイズ除去ToolStripButton4.PerformClick())
+                Using b = Pixels(Ui(Function() f.GethBitmap()))
+                    Assert.Equal(Field.ToArgb(), b.GetPixel(100, 60).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        ' J17: a freeform (clicks, ended by a double click) or lasso (a drag) selection over the
+        ' triangle (10, 10) (90, 10) (50, 70) trims the picture to its 80 x 60 bounding box, white
+        ' outside the outline.
+        <Theory>
+        <InlineData(False)>
+        <InlineData(True)>
+        Public Sub FreeformAndLassoSelectionTrimTheirOutline(ByVal lasso As Boolean)
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                Dim r = cPublicVar.m_PicRect
+                Dim k As Double = (r.intRight - r.intLeft) / 120.0
+                Dim pts = {New Point(10, 10), New Point(90, 10), New Point(50, 70)}.Select(Function(q) New Point(CInt(r.intLeft + q.X * k), CInt(r.intTop + q.Y * k))).ToArray()
+                If lasso Then
+                    Ui(Sub() f.投げ縄ToolStripButton1.PerformClick())
+                    Mouse(f.PicView, "MouseDown", pts(0).X, pts(0).Y)
+                    For Each q In pts.Concat({pts(0)})
+                        Mouse(f.PicView, "MouseMove", q.X, q.Y)
+                    Next
+                    Mouse(f.PicView, "MouseUp", pts(0).X, pts(0).Y)
+                Else
+                    Ui(Sub() f.任意形範囲設定ToolStripButton1.PerformClick())
+                    For Each q In pts
+                        Mouse(f.PicView, "MouseDown", q.X, q.Y)
+                        Mouse(f.PicView, "MouseUp", q.X, q.Y)
+                    Next
+                    Ui(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.PicView, {EventArgs.Empty}))
+                End If
+                Ui(Sub() f.トリミングToolStripMenuItem.PerformClick())
+                Using b = Pixels(Ui(Function() f.GethBitmap()))
+                    Assert.InRange(b.Width, 78, 82)
+                    Assert.InRange(b.Height, 58, 62)
+                    Assert.Equal(Field.ToArgb(), b.GetPixel(b.Width \ 2, b.Height \ 3).ToArgb())
+                    Assert.Equal(Color.White.ToArgb(), b.GetPixel(3, b.Height - 4).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        ' J18: a survey pole given by two clicks is drawn and saved into the picture; a lead line
+        ' after it is kept too.
+        <Fact>
+        Public Sub SurveyPoleIsSavedIntoThePicture()
+            Dim file = NewPicture("a.bmp")
+            Dim f = OpenEditor(file)
+            Try
+                Press(Of frmPoleSelect)("OK")
+                Ui(Sub() f.測量ポールToolStripButton5.PerformClick())
+                For Each x In {20, 100}
+                    Mouse(f.PicView, "MouseDown", x, 50)
+                    Mouse(f.PicView, "MouseUp", x, 50)
+                Next
+                Press(Of frmLeadSetting)("OK")
+                Ui(Sub() f.引き出し線ToolStripButton5.PerformClick())
+                For Each q In {New Point(30, 20), New Point(60, 10), New Point(90, 10)}
+                    Mouse(f.PicView, "MouseDown", q.X, q.Y)
+                    Mouse(f.PicView, "MouseUp", q.X, q.Y)
+                Next
+                Assert.Equal(1, Ui(Function() mLeadObject.LeadNum(0)))
+                Press(Of frmThumbNailPicEditSaved)("OK")
+                Ui(Sub() f.上書き保存ToolStripButton1.PerformClick())
+                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(file)))
+                    Assert.Contains(Enumerable.Range(46, 9), Function(y) b.GetPixel(60, y).ToArgb() <> Field.ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
+        ' J19: 名前を付けて保存 of a TIFF writes a TIFF that reads back.
+        <Fact>
+        Public Sub SaveAsWritesATiff()
+            Dim file = TestSupport.MakePicture(IO.Path.Combine(TestSupport.NewFolder("pe"), "a.tif"), 120, 80, Field)
+            Dim saved = IO.Path.Combine(TestSupport.NewFolder("pe"), "b.tif")
+            Dim f = OpenEditor(file)
+            Try
+                Ui(Sub() f.mnuR90Rotate.PerformClick())
+                Ui(Sub() mFileSave.m_frmThumbNailPicEditSaveAsFolderPath = IO.Path.GetDirectoryName(saved))
+                BlackboardTests.AnswerFileDialog(saved)
+                Press(Of frmThumbNailPicEditSaved)("OK")
+                Ui(Sub() f.名前を付けて保存ToolStripButton1.PerformClick())
+                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(saved)))
+                    Assert.Equal(New Size(80, 120), b.Size)
+                    Assert.Equal(Color.Black.ToArgb(), b.GetPixel(75, 5).ToArgb())
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>The auto-level wizard (J23): on the picture of the editor, and on a thumbnail.</summary>
