@@ -198,6 +198,20 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("前の写真の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(2)))
         End Sub
 
+        ' J35/J36: a right click on the title box gives it the text menu (前タイトルを入力,
+        ' 登録単語の編集).
+        <Fact>
+        Public Sub RightClickOnTheTitleGivesItsTextMenu()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                PictureEditorTests.Mouse(ci.TextTitle, "MouseDown", 5, 5, MouseButtons.Right)
+                Assert.Same(TestSupport.Ui(Function() ci.mnuTextEdit), TestSupport.Ui(Function() ci.TextTitle.ContextMenuStrip))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>J40: autoshapes drawn and moved on the photo with the mouse.</summary>
