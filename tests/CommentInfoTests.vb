@@ -198,6 +198,20 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("前の写真の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(2)))
         End Sub
 
+        ' J35/J36: a right click on the title box gives it the text menu (前タイトルを入力,
+        ' 登録単語の編集).
+        <Fact>
+        Public Sub RightClickOnTheTitleGivesItsTextMenu()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                PictureEditorTests.Mouse(ci.TextTitle, "MouseDown", 5, 5, MouseButtons.Right)
+                Assert.Same(TestSupport.Ui(Function() ci.mnuTextEdit), TestSupport.Ui(Function() ci.TextTitle.ContextMenuStrip))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>J40: autoshapes drawn and moved on the photo with the mouse.</summary>
@@ -238,6 +252,28 @@ Namespace FreePhotomasterPro.NET
             Assert.InRange(TestSupport.Ui(Function() a.PX1), (100 + 60) / scale - 1, (100 + 60) / scale + 1)
         End Sub
 
+        ' J40: after オートシェイプをすべて選択 the toolbar's グループ化 groups the shapes.
+        <Fact>
+        Public Sub ToolbarGroupsAllSelectedShapes()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                For Each b In {ci.長方形ToolStripButton2, ci.楕円ToolStripButton2}
+                    Dim o = If(b Is ci.長方形ToolStripButton2, 0, 100)
+                    TestSupport.Ui(Sub() b.PerformClick())
+                    PictureEditorTests.Mouse(ci.PicView, "MouseDown", 100 + o, 80 + o)
+                    PictureEditorTests.Mouse(ci.PicView, "MouseMove", 300 + o, 240 + o)
+                    PictureEditorTests.Mouse(ci.PicView, "MouseUp", 300 + o, 240 + o)
+                Next
+                TestSupport.Ui(Sub() ci.mnuAllObjectSelect.PerformClick())
+                Assert.True(TestSupport.Ui(Function() ci.グループ化ToolStripButton2.Enabled))
+                TestSupport.Ui(Sub() ci.グループ化ToolStripButton2.PerformClick())
+                Assert.Equal(1, TestSupport.Ui(Function() mGroupObject.GroupNum(0)))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
     End Class
 
 
@@ -264,6 +300,13 @@ Namespace FreePhotomasterPro.NET
             Dim kept = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cAlbumMamezuArray.MamezuFolder & name)
             Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(kept)))
                 Assert.Equal(New Size(80, 60), b.Size)
+            End Using
+            ' with 豆図 on, the album pane shows it in the photo's comment box
+            TestSupport.Ui(Sub() main.CheckMamezu.Checked = True)
+            AlbumTest.WaitIdle()
+            Using b = TestSupport.Ui(Function() New Bitmap(main.ExMamezu(0).Image))
+                Dim c = b.GetPixel(b.Width \ 2, b.Height \ 2)
+                Assert.True(c.R > 200 AndAlso c.G > 200 AndAlso c.B < 80, c.ToString())
             End Using
         End Sub
 
