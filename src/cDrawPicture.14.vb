@@ -203,7 +203,7 @@ Partial Module cDrawPicture
 
             Dim fs As New System.IO.FileStream(PicFile, System.IO.FileMode.Open, System.IO.FileAccess.Read)
             Try
-                bmp = New Bitmap(fs)
+                bmp = If(GetBitFieldsBitmap(PicFile), New Bitmap(fs))
             Catch
             End Try
             fs.Close()
@@ -216,6 +216,18 @@ Partial Module cDrawPicture
         rtn = GethBitmapFromImage(bmp, bW, bH, bitCount)
         Return (rtn)
 
+    End Function
+    ''' <summary>
+    ''' A 32 bpp BMP stored with bit masks (BI_BITFIELDS) in the plain blue, green, red, alpha order, as
+    ''' image editors write a picture with an alpha channel, holds the pixels of one stored without
+    ''' masks (BI_RGB), the only kind Mono's GDI+ reads: it is read as that. Nothing for other files.
+    ''' </summary>
+    Public Function GetBitFieldsBitmap(ByVal PicFile As String) As Bitmap
+        Dim b As Byte() = File.ReadAllBytes(PicFile)
+        If b.Length < 66 OrElse b(0) <> 66 OrElse BitConverter.ToInt16(b, 28) <> 32 OrElse BitConverter.ToInt32(b, 30) <> 3 Then Return Nothing
+        If BitConverter.ToInt32(b, 54) <> &HFF0000 OrElse BitConverter.ToInt32(b, 58) <> &HFF00 OrElse BitConverter.ToInt32(b, 62) <> &HFF Then Return Nothing
+        b(30) = 0
+        Return New Bitmap(New MemoryStream(b))
     End Function
     '関数名：GethBitmapFromImage
     '機能：BMP オブジェクトから　Vbnet 描画関数を利用

@@ -148,6 +148,7 @@ Partial Public Class frmLogoVerify
                     PicLogo.Image = New Bitmap(img)
                 End Using
             Catch
+                PicLogo.Image = cDrawPicture.GetBitFieldsBitmap(strPath)
             End Try
         End If
         CheckLogoApply.Checked = cPublicVar.m_FlagLogoApply

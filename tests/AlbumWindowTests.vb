@@ -401,7 +401,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J55: a logo image is registered for the header through ロゴマーク → 書式設定.</summary>
+    ''' <summary>J55: a logo image is registered for the header through ロゴマーク → 書式設定 and shown there.</summary>
     Public Class LogoTests
         Inherits AlbumWindowTest
 
@@ -409,7 +409,16 @@ Namespace FreePhotomasterPro.NET
         Public Sub LogoIsRegisteredAndAppliedToTheHeader()
             Dim main = MainWindow()
             TestSupport.FreshSettings()
-            Dim logo = TestSupport.MakePicture(Path.Combine(TestSupport.NewFolder("logo"), "logo.png"), 120, 40, Drawing.Color.Navy)
+            ' A logo as image editors write one with an alpha channel: a 32 bpp BMP with bit masks (BI_BITFIELDS), all navy.
+            Dim logo = Path.Combine(TestSupport.NewFolder("logo"), "logo.bmp")
+            Using w As New BinaryWriter(File.Create(logo))
+                w.Write("BM".ToCharArray())
+                ' file size, reserved, pixel offset; header size, width, height, 1 plane and 32 bits, BI_BITFIELDS, image size, 4 unused; masks
+                For Each v In {66 + 120 * 40 * 4, 0, 66, 40, 120, 40, &H200001, 3, 120 * 40 * 4, 0, 0, 0, 0, &HFF0000, &HFF00, &HFF}
+                    w.Write(v)
+                Next
+                For i = 1 To 120 * 40 : w.Write(&HFF000080) : Next
+            End Using
             Assert.False(cAlbum1.IsHeaderFooterLogoRegged(cPublicVar.EnumPHFTC.mm_TextHeader))
 
             ' No logo registered yet: the notice offers 「ロゴを登録する」, which opens 書式設定 on the header.
@@ -420,6 +429,7 @@ Namespace FreePhotomasterPro.NET
             Dim regged = Post(main, Sub() fmt.btnHeaderLogoReg.PerformClick())
             AnswerFileDialog(logo)
             Dim verify = CType(WaitForm("frmLogoVerify"), frmLogoVerify)
+            Assert.NotNull(Ui(Function() verify.PicLogo.Image))
             Ui(Sub()
                    verify.CheckLogoApply.Checked = True
                    verify.btnOK.PerformClick()
@@ -433,6 +443,9 @@ Namespace FreePhotomasterPro.NET
             Assert.NotEqual("", cPublicVar.m_HeaderFooterLogoInfo.HeaderLogoInfo.strFileName)
             Dim info = cPublicVar.tmPageInfo(cPublicVar.m_PageNumL)
             Assert.True(cPublicVar.tmStyle(info.tmLayoutStyle, info.tmSelectedPicSheetNum, info.tmFlagSelectedPaper).tmHeaderLogoinfo.FlagShow)
+            ' The header draws it (it keeps the logo's bitmap once it has read the file).
+            Ui(Sub() main.TextHeader(0).Refresh())
+            Assert.NotEqual(0, cPublicVar.m_HeaderFooterLogoInfo.HeaderLogoInfo.hBitmap)
         End Sub
 
     End Class
