@@ -3123,6 +3123,7 @@ Partial Public Class Thumbnail
         '
         Me.Split7.Dock = System.Windows.Forms.DockStyle.Fill
         Me.Split7.Orientation = System.Windows.Forms.Orientation.Horizontal
+        Me.Split7.Size = New System.Drawing.Size(324, 700)
         Me.Split7.SplitterDistance = 500
         Me.Split7.SplitterWidth = 4
         Me.Split7.Name = "Split7"

@@ -634,6 +634,14 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub PaneFitsItsWidthSoMergePreviewAndTheRecentButtonsCanBeReached()
+            Dim main = AlbumTest.Start()
+            TestSupport.Ui(Sub() main.TabControl1.SelectedIndex = 1)
+            AlbumTest.WaitIdle()
+            Assert.True(TestSupport.Ui(Function() main.btnPreview.Right <= main.ListView1.Right AndAlso main.ListView1.Right <= main.Split7.Panel1.ClientSize.Width AndAlso main.btnRecentAlbumFolderClean.Right <= main.Split7.Panel2.ClientSize.Width))
+        End Sub
+
+        <Fact>
         Public Sub SearchFindsAnAlbumInASubfolderAndTheListMovesThere()
             Dim main = AlbumTest.Start()
             Dim parent As String = Nothing
