@@ -417,13 +417,14 @@ Partial Public Class Thumbnail
     ''' <summary>Columns of the album-data list.</summary>
     Private Sub SetListView1()
         With ListView1
-            If .Columns.Count = 5 Then Exit Sub
+            If .Columns.Count = 6 Then Exit Sub
             .Columns.Clear()
             .Columns.Add("アルバム名", 160, HorizontalAlignment.Left)
             .Columns.Add("更新日時", 120, HorizontalAlignment.Left)
-            .Columns.Add("グループ数", 60, HorizontalAlignment.Right)
             .Columns.Add("写真数", 60, HorizontalAlignment.Right)
-            .Columns.Add("保存先", 200, HorizontalAlignment.Left)
+            .Columns.Add("グループ数", 60, HorizontalAlignment.Right)
+            .Columns.Add("用紙", 60, HorizontalAlignment.Left)
+            .Columns.Add("備考", 120, HorizontalAlignment.Left)
         End With
     End Sub
 

@@ -634,6 +634,15 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub ListedAlbumShowsItsCountsUnderTheirHeadings()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            Dim shown = TestSupport.Ui(Function() main.ListView1.Columns.Cast(Of ColumnHeader)().Select(Function(c) c.Text & "=" & If(c.Index < main.ListView1.Items(0).SubItems.Count, main.ListView1.Items(0).SubItems(c.Index).Text, "")).ToArray())
+            Assert.Equal({"写真枚数=2", "グループ数=1", "用紙=A4縦", "備考="}, shown.Skip(2))
+        End Sub
+
+        <Fact>
         Public Sub PaneFitsItsWidthSoMergePreviewAndTheRecentButtonsCanBeReached()
             Dim main = AlbumTest.Start()
             TestSupport.Ui(Sub() main.TabControl1.SelectedIndex = 1)
