@@ -228,6 +228,20 @@ Partial Public Class Thumbnail
         If cAlbumLayout.m_FlagDraw Or cAlbumLayout.m_FlagPrePrint Or m_FlagAlbumSaveOrOpenBusy Or FlagFormShown = False Then e.Cancel = True
         FlagSplitter = True
     End Sub
+    Private Sub TabControl1_SelectedIndexChanged(sender As Object, e As System.EventArgs) Handles TabControl1.SelectedIndexChanged
+        ' Code that sets FlagTab arranges the tab itself. The album-data tab is arranged, and the first
+        ' time it opens its tree shows the last album-data folder; each tab fills its own recent list.
+        If FlagTab Then Exit Sub
+        If TabControl1.SelectedIndex = 1 Then
+            TabPage2Arrange(Math.Max(ClientRectangle.Width, OldScaleWidth))
+            If FlagNewTab1 = False Then
+                FlagNewTab1 = True
+                TV2Refresh()
+            End If
+        End If
+        SetComboAddress()
+        FlagSplitter = False
+    End Sub
     Private Sub mnuAlbumDataCompress_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAlbumDataCompress.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub

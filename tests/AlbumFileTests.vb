@@ -596,6 +596,19 @@ Namespace FreePhotomasterPro.NET
         End Function
 
         <Fact>
+        Public Sub AlbumDataTabOpenedShowsTheLastFolderAndTheRecentAlbums()
+            Dim main = AlbumTest.Start()
+            Dim folder As String = Nothing
+            Dim path = AlbumTest.AlbumPaths("現場R", folder)
+            ' as RecentFolder.ini gave it at the start; the tab is opened for the first time (this test sorts first)
+            TestSupport.Ui(Sub() cPictureShow.strRecentAlbumFolderPath(0, 0) = path)
+            TestSupport.Ui(Sub() main.TabControl1.SelectedIndex = 1)
+            AlbumTest.WaitIdle()
+            Assert.Equal("現場R", TestSupport.Ui(Function() main.LVRecentAlbumData.Items(0).Text))
+            Assert.Equal(cPublicVar.m_Tree2LastVirtualPath, TestSupport.Ui(Function() main.Tv2.SelectedNode?.Name))
+        End Sub
+
+        <Fact>
         Public Sub ListedAlbumIsReadRenamedAndDeleted()
             Dim main = AlbumTest.Start()
             Dim parent As String = Nothing
