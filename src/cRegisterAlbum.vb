@@ -138,7 +138,6 @@ Namespace FreePhotomasterPro.NET
 
         ''' <summary>
         ''' アルバムデータ（またはそれを含むフォルダ）が表示中なら True。
-        ''' FlagOtherInstance が True のときはほかのインスタンスの表示だけを調べる。
         ''' </summary>
         Public Function IsAlbumDataAlreadyShown(ByVal strPath As String, ByVal FlagOtherInstance As Boolean) As Boolean
             If strPath Is Nothing OrElse strPath = String.Empty Then Return False
@@ -149,7 +148,6 @@ Namespace FreePhotomasterPro.NET
                 For Each strName As String In key.GetValueNames()
                     If Not strName.StartsWith("Album") Then Continue For
                     Dim strNo As String = strName.Substring(5)
-                    If FlagOtherInstance AndAlso strNo = ReturnInstanceNo().ToString() Then Continue For
                     Dim v As Object = key.GetValue("Instance" & strNo)
                     If strNo <> ReturnInstanceNo().ToString() AndAlso (v Is Nothing OrElse Not IsProcessAlive(CInt(Val(v)))) Then Continue For
                     Dim strShown As String = CStr(key.GetValue(strName, String.Empty))

@@ -619,6 +619,12 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("配筋", TestSupport.Ui(Function() main.ExTitle(1).Text))   ' on the shown page
             Assert.Equal(path, mFileSave.m_AlbumPath)
             Assert.Equal(path, cPictureShow.strRecentAlbumFolderPath(0, 0))
+            ' the open album is neither renamed nor deleted
+            TestSupport.Ui(Sub() main.ListView1.Items(0).Selected = True)
+            AlbumTest.Click(main, "mnuAlbumDataNameChange_Click")
+            AlbumTest.Click(main, "btnDelete_Click")
+            Assert.True(IO.File.Exists(path))
+            Assert.Equal(2, TestSupport.Answered.Where(Function(a) a.Contains("表示中のアルバムデータのファイル")).Count())
 
             ' an album that is open is not renamed: a new one first
             AlbumTest.NewAlbum(main)
