@@ -277,7 +277,6 @@ Partial Class PicAdd
         '
         Me.btnVerify.BackColor = System.Drawing.Color.White
         Me.btnVerify.Cursor = System.Windows.Forms.Cursors.Default
-        Me.btnVerify.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.btnVerify.Font = New System.Drawing.Font("ＭＳ Ｐゴシック", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(128, Byte))
         Me.btnVerify.ForeColor = System.Drawing.SystemColors.ControlText
         Me.btnVerify.Location = New System.Drawing.Point(225, 221)

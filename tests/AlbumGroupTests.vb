@@ -302,12 +302,16 @@ Namespace FreePhotomasterPro.NET
                                                            d.ComboStandardSize.SelectedIndex = 0   ' 1280 x 960
                                                            d.btnOK.PerformClick()
                                                        End Sub
+            Dim answered = False
             AlbumTest.Responders("PicAdd") = Sub(f)
+                                                 If answered Then Exit Sub
+                                                 answered = True
                                                  Dim d = CType(f, PicAdd)
                                                  AlbumGroupTest.WhenShown(f)
                                                  d.CheckResize.Checked = True
                                                  d.btnVerify.PerformClick()
-                                                 d.btnAdd.PerformClick()
+                                                 ' the add dialog is still open after the settings: the picture is added from it
+                                                 f.BeginInvoke(New MethodInvoker(Sub() If d.Visible Then d.btnAdd.PerformClick()))
                                              End Sub
             AlbumTest.Click(main, "写真追加_Click")
             Dim pics = AlbumTest.Pictures()
