@@ -479,6 +479,7 @@ Partial Module cAlbumPageEdit
             CopyPastePageInfo(PastePageNum, NKosu)
 
         End If
+        cPublicVar.LastPicNum = mFileOpenNew.GetLastPicNum()
 
         '保存を促す
         SetAlbumDirty()

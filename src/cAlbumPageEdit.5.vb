@@ -76,7 +76,7 @@ Partial Module cAlbumPageEdit
             cPublicVar.RTFFooterArray(i) = cPublicVar.RTFFooterArray(i + DeleteHani)
         Next i
         cPublicVar.m_TotalpageNum = cPublicVar.m_TotalpageNum - DeleteHani
-        cPublicVar.LastPicNum = cPublicVar.LastPicNum - iDeleteKosu
+        cPublicVar.LastPicNum = mFileOpenNew.GetLastPicNum()
 
         If tmpPageEdit = EnumPageEdit.MM_Cut Then
             ' 切り取りの場合

@@ -94,6 +94,12 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "mnuGroupMove_Click")
             Assert.True(TestSupport.Ui(Function() cAlbumMultiShow.IsAlbumGroupBlank(1)))
             Assert.Equal(group1.Where(Function(n) n <> "").Select(Function(n) n.Substring(5)), GroupPictures(main, 2).Where(Function(n) n <> "").Select(Function(n) n.Substring(5)))
+            ' pictures added to the emptied group 2 fill it from its first frame
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "c1.jpg", "c2.jpg")
+            Dim added = AlbumTest.Pictures()
+            Assert.Equal({"c1.jpg", "c2.jpg"}, added.Take(2).Select(Function(n) n.Substring(5)))
+            Assert.True(added.Take(2).All(Function(n) IO.File.Exists(cAlbumMultiShow.GetAlbumTempDataFolderPath(1) & n)))
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
