@@ -613,6 +613,19 @@ Namespace FreePhotomasterPro.NET
         End Function
 
         <Fact>
+        Public Sub AlbumDataTabOpenedShowsTheLastFolderAndTheRecentAlbums()
+            Dim main = AlbumTest.Start()
+            Dim folder As String = Nothing
+            Dim path = AlbumTest.AlbumPaths("現場R", folder)
+            ' as RecentFolder.ini gave it at the start; the tab is opened for the first time (this test sorts first)
+            TestSupport.Ui(Sub() cPictureShow.strRecentAlbumFolderPath(0, 0) = path)
+            TestSupport.Ui(Sub() main.TabControl1.SelectedIndex = 1)
+            AlbumTest.WaitIdle()
+            Assert.Equal("現場R", TestSupport.Ui(Function() main.LVRecentAlbumData.Items(0).Text))
+            Assert.Equal(cPublicVar.m_Tree2LastVirtualPath, TestSupport.Ui(Function() main.Tv2.SelectedNode?.Name))
+        End Sub
+
+        <Fact>
         Public Sub ListedAlbumIsReadRenamedAndDeleted()
             Dim main = AlbumTest.Start()
             Dim parent As String = Nothing
@@ -623,6 +636,12 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("配筋", TestSupport.Ui(Function() main.ExTitle(1).Text))   ' on the shown page
             Assert.Equal(path, mFileSave.m_AlbumPath)
             Assert.Equal(path, cPictureShow.strRecentAlbumFolderPath(0, 0))
+            ' the open album is neither renamed nor deleted
+            TestSupport.Ui(Sub() main.ListView1.Items(0).Selected = True)
+            AlbumTest.Click(main, "mnuAlbumDataNameChange_Click")
+            AlbumTest.Click(main, "btnDelete_Click")
+            Assert.True(IO.File.Exists(path))
+            Assert.Equal(2, TestSupport.Answered.Where(Function(a) a.Contains("表示中のアルバムデータのファイル")).Count())
 
             ' an album that is open is not renamed: a new one first
             AlbumTest.NewAlbum(main)
@@ -648,6 +667,23 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "btnRecentAlbumFolderClean_Click")
             Assert.DoesNotContain(path, Enumerable.Range(0, cPictureShow.strRecentAlbumFolderPath.GetLength(0)).Select(Function(n) cPictureShow.strRecentAlbumFolderPath(n, 0)))
             Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
+        Public Sub ListedAlbumShowsItsCountsUnderTheirHeadings()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            Dim shown = TestSupport.Ui(Function() main.ListView1.Columns.Cast(Of ColumnHeader)().Select(Function(c) c.Text & "=" & If(c.Index < main.ListView1.Items(0).SubItems.Count, main.ListView1.Items(0).SubItems(c.Index).Text, "")).ToArray())
+            Assert.Equal({"写真枚数=2", "グループ数=1", "用紙=A4縦", "備考="}, shown.Skip(2))
+        End Sub
+
+        <Fact>
+        Public Sub PaneFitsItsWidthSoMergePreviewAndTheRecentButtonsCanBeReached()
+            Dim main = AlbumTest.Start()
+            TestSupport.Ui(Sub() main.TabControl1.SelectedIndex = 1)
+            AlbumTest.WaitIdle()
+            Assert.True(TestSupport.Ui(Function() main.btnPreview.Right <= main.ListView1.Right AndAlso main.ListView1.Right <= main.Split7.Panel1.ClientSize.Width AndAlso main.btnRecentAlbumFolderClean.Right <= main.Split7.Panel2.ClientSize.Width))
         End Sub
 
         <Fact>

@@ -94,6 +94,12 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "mnuGroupMove_Click")
             Assert.True(TestSupport.Ui(Function() cAlbumMultiShow.IsAlbumGroupBlank(1)))
             Assert.Equal(group1.Where(Function(n) n <> "").Select(Function(n) n.Substring(5)), GroupPictures(main, 2).Where(Function(n) n <> "").Select(Function(n) n.Substring(5)))
+            ' pictures added to the emptied group 2 fill it from its first frame
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "c1.jpg", "c2.jpg")
+            Dim added = AlbumTest.Pictures()
+            Assert.Equal({"c1.jpg", "c2.jpg"}, added.Take(2).Select(Function(n) n.Substring(5)))
+            Assert.True(added.Take(2).All(Function(n) IO.File.Exists(cAlbumMultiShow.GetAlbumTempDataFolderPath(1) & n)))
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
@@ -326,12 +332,16 @@ Namespace FreePhotomasterPro.NET
                                                            d.ComboStandardSize.SelectedIndex = 0   ' 1280 x 960
                                                            d.btnOK.PerformClick()
                                                        End Sub
+            Dim answered = False
             AlbumTest.Responders("PicAdd") = Sub(f)
+                                                 If answered Then Exit Sub
+                                                 answered = True
                                                  Dim d = CType(f, PicAdd)
                                                  AlbumGroupTest.WhenShown(f)
                                                  d.CheckResize.Checked = True
                                                  d.btnVerify.PerformClick()
-                                                 d.btnAdd.PerformClick()
+                                                 ' the add dialog is still open after the settings: the picture is added from it
+                                                 f.BeginInvoke(New MethodInvoker(Sub() If d.Visible Then d.btnAdd.PerformClick()))
                                              End Sub
             AlbumTest.Click(main, "写真追加_Click")
             Dim pics = AlbumTest.Pictures()
