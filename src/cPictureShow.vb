@@ -128,7 +128,7 @@ Module cPictureShow
 
     ''' <summary>
     ''' Shows picture file strFile in picture box Pict, fitted to the box (an album picture in the
-    ''' album's data folder, any other a full path): an album picture takes its size rate and
+    ''' album's data folder, a thumbnail in mstrPath): an album picture takes its size rate and
     ''' alignment and gets its drawing objects on top. PicNum is the album picture number (0: the
     ''' picture of the album slot Pict.Tag). FlagRefresh repaints the box.
     ''' </summary>
@@ -142,6 +142,7 @@ Module cPictureShow
         If strFile Is Nothing OrElse strFile = String.Empty Then Exit Sub
         Dim FilePath As String = strFile
         If From = cAlbumObjectDraw.PictureFrom.MM_FromAlbum Then FilePath = cPublicVar.m_AlbumTempDataFolderPath & strFile
+        If From = cAlbumObjectDraw.PictureFrom.MM_FromThumbnail Then FilePath = cDrawPicture.mstrPath & strFile
         If Not IO.File.Exists(FilePath) Then Exit Sub
         Dim hBitmap, nWidth, nHeight As Integer
         If cDrawPicture.DrawPic(FilePath, hBitmap, W, H, , nWidth, nHeight) <> 0 Or hBitmap = 0 Then Exit Sub

@@ -353,7 +353,6 @@ Module cPrintPreviewEx
         If Not cPrinterSetting.m_FlagPrintFolderSelect AndAlso Not IO.File.Exists(strFile) Then
             From = cAlbumObjectDraw.PictureFrom.MM_FromThumbnail
             strFile = cDrawPicture.mstrPath & strName
-            strName = strFile
         End If
         If Not IO.File.Exists(strFile) Then Return String.Empty
         Dim W As Integer = PixelsOf(Wmm, OutPut)

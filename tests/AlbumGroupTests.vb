@@ -319,6 +319,20 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub AddButtonOnAnEmptyAlbumDrawsThePicturesInTheirFrames()
+            Dim main = AlbumTest.Start()
+            ShowPictures("x1.jpg", "x2.jpg")
+            TestSupport.Ui(Sub() main.btnAllSelect_Click(main.btnAllSelect, EventArgs.Empty))
+            AlbumTest.Click(main, "写真追加_Click")
+            Assert.Equal(2, AlbumTest.Pictures().Length)
+            ' the first frame shows the photo (steel blue at its centre) at once
+            Using b = TestSupport.Ui(Function() New Bitmap(main.ExPic(0).Image))
+                Dim c = b.GetPixel(b.Width \ 2, b.Height \ 2)
+                Assert.True(ImageSupport.Near(c, 70, 130, 180), c.ToString())
+            End Using
+        End Sub
+
+        <Fact>
         Public Sub AddWithResizeStoresThePictureAtTheChosenSize()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg")
