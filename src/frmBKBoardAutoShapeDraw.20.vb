@@ -456,6 +456,30 @@ NextNum:
 
     End Sub
 
+    Private Sub mnuMoveToTopMostZorder_Click(sender As Object, e As EventArgs) Handles mnuMoveToTopMostZorder.Click
+
+        Call CommentInfo.MoveToMostTop()
+
+    End Sub
+
+    Private Sub mnuMoveToBottomMostZorder_Click(sender As Object, e As EventArgs) Handles mnuMoveToBottomMostZorder.Click
+
+        Call CommentInfo.MoveToMostBottom()
+
+    End Sub
+
+    Private Sub mnuMoveToTopZorder_Click(sender As Object, e As EventArgs) Handles mnuMoveToTopZorder.Click
+
+        Call CommentInfo.MoveToTop()
+
+    End Sub
+
+    Private Sub mnuMoveToBottomZorder_Click(sender As Object, e As EventArgs) Handles mnuMoveToBottomZorder.Click
+
+        Call CommentInfo.MoveToBottom()
+
+    End Sub
+
     Private Sub mnuObjectFormat_Click(sender As Object, e As EventArgs) Handles mnuObjectFormat.Click
 
         Call ObjectFormatSetting()

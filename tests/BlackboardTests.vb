@@ -179,6 +179,50 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' J40: in the sketch, the right-click menu's 順序 → 最背面へ移動 sends the ellipse drawn last
+        ' (and selected) under the rectangle.
+        <Fact>
+        Public Sub SketchMenuSendsTheEllipseUnderTheRectangle()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
+                                                        End Sub
+            AlbumTest.Responders("frmBKBoardAutoShapeDraw") = Sub(d)
+                                                              End Sub
+            Dim style = Ui(Function() mBKBoard.m_BKBoardStyleIndex)
+            Ui(Sub() mBKBoard.m_BKBoardStyleIndex = 3)
+            Dim board As frmBKBoardSetting = Nothing, draw As frmBKBoardAutoShapeDraw = Nothing
+            Dim boardShown As Task = Nothing, drawShown As Task = Nothing
+            Try
+                boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
+                board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
+                drawShown = ShowModal(Sub() board.btnDraftDraw.PerformClick(), Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
+                draw = Ui(Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
+                For Each b In {draw.長方形ToolStripButton2, draw.楕円ToolStripButton2}
+                    Dim o = If(b Is draw.長方形ToolStripButton2, 0, 30)
+                    Ui(Sub() b.PerformClick())
+                    PictureEditorTests.Mouse(draw.PicView, "MouseDown", 40 + o, 30 + o)
+                    PictureEditorTests.Mouse(draw.PicView, "MouseMove", 70 + o, 50 + o)
+                    PictureEditorTests.Mouse(draw.PicView, "MouseUp", 100 + o, 70 + o)
+                Next
+                Ui(Sub() draw.mnuMoveToBottomMostZorder.PerformClick())
+                Assert.True(Ui(Function() mEllipseObject.colEllipse(0)("1").Zorder < mRectObject.colRect(0)("1").Zorder))
+            Finally
+                If drawShown IsNot Nothing Then
+                    Ui(Sub() draw.btnCancel.PerformClick())
+                    drawShown.Wait(20000)
+                End If
+                If boardShown IsNot Nothing Then
+                    Ui(Sub() board.Close())
+                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
+                End If
+                Ui(Sub() mBKBoard.m_BKBoardStyleIndex = style)
+                AlbumTest.Responders.Remove("frmBKBoardSetting")
+                AlbumTest.Responders.Remove("frmBKBoardAutoShapeDraw")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
