@@ -136,9 +136,10 @@ Namespace FreePhotomasterPro.NET
                                                              CType(f, frmAlbumBackUpInfo).btnRestore.PerformClick()
                                                          End Sub
             main = TestSupport.StartMainWindow()
-            ' the groups are read after the start has shown the window (ThumbnailShown)
-            Dim until = Date.Now.AddSeconds(20)
-            Do Until TestSupport.Ui(Function() cPublicVar.TitleArray(1) = "復元用" AndAlso cAlbumMultiShow.m_AlbumTabIndex = 0) OrElse Date.Now > until
+            ' the groups are read one after another after the start has shown the window (ThumbnailShown),
+            ' pumping messages meanwhile: a look from within that reading would see a group half read
+            Dim until = Date.Now.AddSeconds(120)
+            Do Until TestSupport.Ui(Function() Not Environment.StackTrace.Contains("ThumbnailShown") AndAlso cPublicVar.TitleArray(1) = "復元用" AndAlso cAlbumMultiShow.m_AlbumTabIndex = 0) OrElse Date.Now > until
                 TestSupport.Pump(200)
             Loop
             AlbumTest.WaitIdle()
