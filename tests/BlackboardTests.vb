@@ -135,10 +135,10 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J39: a sketch (略図挿入/編集) drawn on a board whose style has a sketch area (style 3,
-        ' 略図（下）) becomes a member of the board on OK.
-        <Fact>
-        Public Sub SketchDrawnOnTheBoardBecomesItsMember()
+        ''' <summary>Opens the sketch editor (略図挿入/編集) of a board whose style has a sketch area (style 3,
+        ''' 略図（下）) from CommentInfo, draws a shape with each tool button given, one below the other, runs
+        ''' work on the board, the editor and the editor's ShowDialog, and closes what is left open.</summary>
+        Private Sub InSketchEditor(ByVal tools As Func(Of frmBKBoardAutoShapeDraw, ToolStripButton()), ByVal work As Action(Of frmBKBoardSetting, frmBKBoardAutoShapeDraw, Task))
             Dim main As Thumbnail = Nothing, shown As Task = Nothing
             Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
             AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
@@ -154,17 +154,17 @@ Namespace FreePhotomasterPro.NET
                 board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
                 drawShown = ShowModal(Sub() board.btnDraftDraw.PerformClick(), Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
                 draw = Ui(Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
-                Ui(Sub() draw.長方形ToolStripButton2.PerformClick())
-                PictureEditorTests.Mouse(draw.PicView, "MouseDown", 40, 30)
-                PictureEditorTests.Mouse(draw.PicView, "MouseMove", 70, 50)
-                PictureEditorTests.Mouse(draw.PicView, "MouseUp", 100, 70)
-                Ui(Sub() draw.btnOK.PerformClick())
-                Assert.True(drawShown.Wait(20000), "frmBKBoardAutoShapeDraw did not close")
-                drawShown = Nothing
-                Assert.Equal(1, Ui(Function() board.emBKBoardClipPicObject.m_cBKBoard.MemberNum))
-                Assert.Equal(mObjectCommon.EnumObjectSelect.mm_Rect, Ui(Function() board.emBKBoardClipPicObject.m_cBKBoard.MemberClass(0)))
+                Dim o = 0
+                For Each b In tools(draw)
+                    Ui(Sub() b.PerformClick())
+                    PictureEditorTests.Mouse(draw.PicView, "MouseDown", 40 + o, 30 + o)
+                    PictureEditorTests.Mouse(draw.PicView, "MouseMove", 70 + o, 50 + o)
+                    PictureEditorTests.Mouse(draw.PicView, "MouseUp", 100 + o, 70 + o)
+                    o += 30
+                Next
+                work(board, draw, drawShown)
             Finally
-                If drawShown IsNot Nothing Then
+                If drawShown IsNot Nothing AndAlso Not drawShown.IsCompleted Then
                     Ui(Sub() draw.btnCancel.PerformClick())
                     drawShown.Wait(20000)
                 End If
@@ -179,48 +179,27 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' J39: a sketch drawn on the board becomes a member of the board on OK.
+        <Fact>
+        Public Sub SketchDrawnOnTheBoardBecomesItsMember()
+            InSketchEditor(Function(draw) {draw.長方形ToolStripButton2},
+                           Sub(board, draw, drawShown)
+                               Ui(Sub() draw.btnOK.PerformClick())
+                               Assert.True(drawShown.Wait(20000), "frmBKBoardAutoShapeDraw did not close")
+                               Assert.Equal(1, Ui(Function() board.emBKBoardClipPicObject.m_cBKBoard.MemberNum))
+                               Assert.Equal(mObjectCommon.EnumObjectSelect.mm_Rect, Ui(Function() board.emBKBoardClipPicObject.m_cBKBoard.MemberClass(0)))
+                           End Sub)
+        End Sub
+
         ' J40: in the sketch, the right-click menu's 順序 → 最背面へ移動 sends the ellipse drawn last
         ' (and selected) under the rectangle.
         <Fact>
         Public Sub SketchMenuSendsTheEllipseUnderTheRectangle()
-            Dim main As Thumbnail = Nothing, shown As Task = Nothing
-            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
-            AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
-                                                        End Sub
-            AlbumTest.Responders("frmBKBoardAutoShapeDraw") = Sub(d)
-                                                              End Sub
-            Dim style = Ui(Function() mBKBoard.m_BKBoardStyleIndex)
-            Ui(Sub() mBKBoard.m_BKBoardStyleIndex = 3)
-            Dim board As frmBKBoardSetting = Nothing, draw As frmBKBoardAutoShapeDraw = Nothing
-            Dim boardShown As Task = Nothing, drawShown As Task = Nothing
-            Try
-                boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
-                board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
-                drawShown = ShowModal(Sub() board.btnDraftDraw.PerformClick(), Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
-                draw = Ui(Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
-                For Each b In {draw.長方形ToolStripButton2, draw.楕円ToolStripButton2}
-                    Dim o = If(b Is draw.長方形ToolStripButton2, 0, 30)
-                    Ui(Sub() b.PerformClick())
-                    PictureEditorTests.Mouse(draw.PicView, "MouseDown", 40 + o, 30 + o)
-                    PictureEditorTests.Mouse(draw.PicView, "MouseMove", 70 + o, 50 + o)
-                    PictureEditorTests.Mouse(draw.PicView, "MouseUp", 100 + o, 70 + o)
-                Next
-                Ui(Sub() draw.mnuMoveToBottomMostZorder.PerformClick())
-                Assert.True(Ui(Function() mEllipseObject.colEllipse(0)("1").Zorder < mRectObject.colRect(0)("1").Zorder))
-            Finally
-                If drawShown IsNot Nothing Then
-                    Ui(Sub() draw.btnCancel.PerformClick())
-                    drawShown.Wait(20000)
-                End If
-                If boardShown IsNot Nothing Then
-                    Ui(Sub() board.Close())
-                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
-                End If
-                Ui(Sub() mBKBoard.m_BKBoardStyleIndex = style)
-                AlbumTest.Responders.Remove("frmBKBoardSetting")
-                AlbumTest.Responders.Remove("frmBKBoardAutoShapeDraw")
-                CommentInfoTest.Close(ci, shown)
-            End Try
+            InSketchEditor(Function(draw) {draw.長方形ToolStripButton2, draw.楕円ToolStripButton2},
+                           Sub(board, draw, drawShown)
+                               Ui(Sub() draw.mnuMoveToBottomMostZorder.PerformClick())
+                               Assert.True(Ui(Function() mEllipseObject.colEllipse(0)("1").Zorder < mRectObject.colRect(0)("1").Zorder))
+                           End Sub)
         End Sub
 
     End Class

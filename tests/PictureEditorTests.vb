@@ -230,30 +230,32 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J19: 名前を付けて保存 writes the edited picture to the name chosen and leaves the file
-        ' it was opened from as it was.
+        ' J19: 名前を付けて保存 writes the edited picture to the name chosen, as a BMP and as a TIFF that
+        ' read back, and leaves the file it was opened from as it was.
         <Fact>
         Public Sub SaveAsWritesTheNewFileAndKeepsTheOriginal()
-            Dim file = NewPicture("a.bmp")
-            Dim before = IO.File.ReadAllBytes(file)
-            Dim saved = IO.Path.Combine(TestSupport.NewFolder("pe"), "b.bmp")
-            Dim f = OpenEditor(file)
-            Try
-                Ui(Sub() f.mnuR90Rotate.PerformClick())
-                ' the dialog opens in an empty folder (Mono's file dialog hangs closing on a folder
-                ' of pictures while it makes their thumbnails)
-                Ui(Sub() mFileSave.m_frmThumbNailPicEditSaveAsFolderPath = IO.Path.GetDirectoryName(saved))
-                BlackboardTests.AnswerFileDialog(saved)
-                Press(Of frmThumbNailPicEditSaved)("OK")
-                Ui(Sub() f.名前を付けて保存ToolStripButton1.PerformClick())
-                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(saved)))
-                    Assert.Equal(New Size(80, 120), b.Size)
-                    Assert.Equal(Color.Black.ToArgb(), b.GetPixel(75, 5).ToArgb())
-                End Using
-                Assert.Equal(before, IO.File.ReadAllBytes(file))
-            Finally
-                CloseEditor(f)
-            End Try
+            For Each ext In {".bmp", ".tif"}
+                Dim file = NewPicture("a" & ext)
+                Dim before = IO.File.ReadAllBytes(file)
+                Dim saved = IO.Path.Combine(TestSupport.NewFolder("pe"), "b" & ext)
+                Dim f = OpenEditor(file)
+                Try
+                    Ui(Sub() f.mnuR90Rotate.PerformClick())
+                    ' the dialog opens in an empty folder (Mono's file dialog hangs closing on a folder
+                    ' of pictures while it makes their thumbnails)
+                    Ui(Sub() mFileSave.m_frmThumbNailPicEditSaveAsFolderPath = IO.Path.GetDirectoryName(saved))
+                    BlackboardTests.AnswerFileDialog(saved)
+                    Press(Of frmThumbNailPicEditSaved)("OK")
+                    Ui(Sub() f.名前を付けて保存ToolStripButton1.PerformClick())
+                    Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(saved)))
+                        Assert.Equal(New Size(80, 120), b.Size)
+                        Assert.Equal(Color.Black.ToArgb(), b.GetPixel(75, 5).ToArgb())
+                    End Using
+                    Assert.Equal(before, IO.File.ReadAllBytes(file))
+                Finally
+                    CloseEditor(f)
+                End Try
+            Next
         End Sub
 
         ' J19: overwriting a JPEG asks for its save conditions first; Cancel there writes nothing,
@@ -368,27 +370,6 @@ Namespace FreePhotomasterPro.NET
                 Ui(Sub() f.上書き保存ToolStripButton1.PerformClick())
                 Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(file)))
                     Assert.Contains(Enumerable.Range(46, 9), Function(y) b.GetPixel(60, y).ToArgb() <> Field.ToArgb())
-                End Using
-            Finally
-                CloseEditor(f)
-            End Try
-        End Sub
-
-        ' J19: 名前を付けて保存 of a TIFF writes a TIFF that reads back.
-        <Fact>
-        Public Sub SaveAsWritesATiff()
-            Dim file = TestSupport.MakePicture(IO.Path.Combine(TestSupport.NewFolder("pe"), "a.tif"), 120, 80, Field)
-            Dim saved = IO.Path.Combine(TestSupport.NewFolder("pe"), "b.tif")
-            Dim f = OpenEditor(file)
-            Try
-                Ui(Sub() f.mnuR90Rotate.PerformClick())
-                Ui(Sub() mFileSave.m_frmThumbNailPicEditSaveAsFolderPath = IO.Path.GetDirectoryName(saved))
-                BlackboardTests.AnswerFileDialog(saved)
-                Press(Of frmThumbNailPicEditSaved)("OK")
-                Ui(Sub() f.名前を付けて保存ToolStripButton1.PerformClick())
-                Using b As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(saved)))
-                    Assert.Equal(New Size(80, 120), b.Size)
-                    Assert.Equal(Color.Black.ToArgb(), b.GetPixel(75, 5).ToArgb())
                 End Using
             Finally
                 CloseEditor(f)
