@@ -21,11 +21,9 @@ for f in tests/*Tests.vb; do
       HOME=$home http_proxy=http://127.0.0.1:9 timeout 600 dotnet test tests/Tests.vbproj --no-build -nologo --filter "FullyQualifiedName~$ns$c." \
         --logger "console;verbosity=normal" >"$log" 2>&1 &
       pid=$!
-      # once xunit has finished, a host that does not end (its app domain not unloading) is stopped
-      while kill -0 $pid 2>/dev/null && ! grep -q 'Finished: *Tests' "$log"; do
-        sleep 1
-        grep -q 'Native Crash Reporting' "$log" && { sleep 20; break; }
-      done
+      # once xunit has finished, or the host has reported a native crash, a host that does not end
+      # (its app domain not unloading, its crash report waiting) is stopped
+      while kill -0 $pid 2>/dev/null && ! grep -qE 'Finished: *Tests|Native Crash Reporting' "$log"; do sleep 1; done
       for i in $(seq 30); do kill -0 $pid 2>/dev/null || break; sleep 1; done
       if kill -0 $pid 2>/dev/null; then
         for h in $(pgrep -f testhost); do [[ $(readlink /proc/$h/cwd) == "$PWD"/* ]] && kill $h; done
