@@ -403,6 +403,7 @@ AddressOf SystemEvents_UserPreferencesChanged
                 End If
 
             End If
+            cPublicVar.PhotomasterInfoKind = cPublicVar.EnumPhotomasterInfoKind.MM_Boot
             DownLoadPhotomasterInfo()
 
 

@@ -339,6 +339,7 @@ Public Module cPublicVar
 
     Public Enum EnumPhotomasterInfoKind
         MM_Running = 0
+        MM_Boot = 1
     End Enum
 
     Public Enum EnumPoleKind

@@ -271,8 +271,10 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
-        Public Sub FoldedPrintPutsTwoPagesOnALandscapeA3Sheet()
-            Dim main = OutputTest.AlbumOf(OutputTest.Red, OutputTest.Green, OutputTest.Blue, OutputTest.Yellow)
+        Public Sub FoldedPrintPutsTwoPagesOnEachLandscapeA3Sheet()
+            ' four pages: page 3 all green, 写真10 alone on page 4
+            Dim main = OutputTest.AlbumOf(OutputTest.Red, OutputTest.Green, OutputTest.Blue, OutputTest.Yellow, OutputTest.Green, OutputTest.Green,
+                                          OutputTest.Green, OutputTest.Green, OutputTest.Green, OutputTest.Yellow)
             OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK, Sub(f)
                                                                            f.OptPageFolderPrint.Checked = True
                                                                            f.OptAllPage.Checked = True
@@ -280,12 +282,16 @@ Namespace FreePhotomasterPro.NET
             OutputTest.PressOK(Of frmPrint)(Function(f) f.btnOK)
             Dim since = Date.Now.AddSeconds(-1)
             AlbumTest.Click(main, "mnuNewAlbum6アルバムを印刷_Click")
-            ' 袋とじ: the album's pages 1 and 2 side by side on one A3 sheet across (1190 x 842 pt: 496 x 351 at 30 dpi)
-            Using b = OutputTest.PdfPage(OutputTest.PrintedPdfs(since, 1).Single(), 1)
-                Assert.Equal(New Size(496, 351), b.Size)
-                Assert.True(OutputTest.Share(b, OutputTest.Red) > 0.003)
-                Assert.True(OutputTest.Share(b, OutputTest.Yellow) > 0.003)
-            End Using
+            ' 袋とじ: the album's pages 1 and 2 side by side on one A3 sheet across (1190 x 842 pt: 496 x 351 at 30 dpi),
+            ' pages 3 and 4 on the second sheet, as whole
+            Dim pdf = OutputTest.PrintedPdfs(since, 1).Single()
+            For Each sheet In {1, 2}
+                Using b = OutputTest.PdfPage(pdf, sheet)
+                    Assert.Equal(New Size(496, 351), b.Size)
+                    Assert.True(OutputTest.Share(b, If(sheet = 1, OutputTest.Red, OutputTest.Green)) > 0.003)
+                    Assert.True(OutputTest.Share(b, OutputTest.Yellow) > 0.003)
+                End Using
+            Next
         End Sub
 
     End Class

@@ -350,21 +350,44 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
-        Public Sub NoticeOfTheServerIsShown()
-            Dim main = TestSupport.StartMainWindow()
+        Public Sub NoticeOfTheServerIsShownAtTheStartUntilReadAndFromTheMenu()
             Dim shown As String = Nothing
-            OutsideProgramTest.Answer(New Dictionary(Of Type, Action(Of Form)) From {
-                {GetType(frmPhotomasterInfo), Sub(f)
-                                                  Dim d = CType(f, frmPhotomasterInfo)
-                                                  shown = d.lblTitle.Text & vbLf & d.lblStart.Text & vbLf & d.txtContents.Text
-                                                  d.btnClose.PerformClick()
-                                              End Sub}})
             Using web = OutsideProgramTest.ServeStandIn()
+                Dim running = TestSupport.Ui(Function() My.MyProject.Forms.m_Thumbnail)
+                If running IsNot Nothing AndAlso Not running.IsDisposed Then ExitAndRestartTests.CloseMainWindow(running)
+                ' a start shows the unread notice with 既読, which marks it read: the next start does not show it
+                Dim start = Function() As Thumbnail
+                                Dim m = TestSupport.StartMainWindow()
+                                ' until the start has ended (ThumbnailShown: the server's update notice last)
+                                Do While TestSupport.Ui(Function() Environment.StackTrace.Contains("ThumbnailShown"))
+                                    TestSupport.Pump(100)
+                                Loop
+                                Return m
+                            End Function
+                Dim read As Boolean = False
+                OutsideProgramTest.Answer(New Dictionary(Of Type, Action(Of Form)) From {
+                    {GetType(frmPhotomasterInfo), Sub(f)
+                                                      read = CType(f, frmPhotomasterInfo).btnAlreadyRead.Enabled
+                                                      CType(f, frmPhotomasterInfo).btnAlreadyRead.PerformClick()
+                                                  End Sub}})
+                ExitAndRestartTests.CloseMainWindow(start())
+                Assert.True(read)
+                Dim opened As New List(Of String)
+                OutsideProgramTest.Answer(New Dictionary(Of Type, Action(Of Form)), opened)
+                Dim main = start()
+                Assert.DoesNotContain("frmPhotomasterInfo", opened)
+                ' the menu shows it all the same, without 既読
+                OutsideProgramTest.Answer(New Dictionary(Of Type, Action(Of Form)) From {
+                    {GetType(frmPhotomasterInfo), Sub(f)
+                                                      Dim d = CType(f, frmPhotomasterInfo)
+                                                      shown = d.lblTitle.Text & vbLf & d.lblStart.Text & vbLf & d.txtContents.Text & vbLf & d.btnAlreadyRead.Enabled
+                                                      d.btnClose.PerformClick()
+                                                  End Sub}})
                 TestSupport.Ui(Sub() main.フリー版PhotomasterProに関するお知らせToolStripMenuItem.PerformClick())
             End Using
             Assert.Equal("ダウンロードサーバーの代役からのお知らせ" & vbLf & "2024/01/01" & vbLf &
                          "このお知らせは、メーカーのダウンロードサーバーの代役（stubs/Tools/DownloadServer）が返しています。" & vbCrLf &
-                         "既読にすると、次の起動からは表示されません。", shown)
+                         "既読にすると、次の起動からは表示されません。" & vbLf & "False", shown)
         End Sub
 
         <Fact>

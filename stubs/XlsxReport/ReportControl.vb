@@ -285,9 +285,11 @@ Namespace XlsxReport
             Dim cursor As Integer = 0
             AddHandler doc.BeginPrint, Sub(s As Object, be As PrintEventArgs) cursor = 0
             Dim setup As ReportPageSetup = Book.Pages(pages(0) - 1).PageSetup
-            doc.DefaultPageSettings.Landscape = (setup.Orientation = XLSX_ORIENTATION.XLSX_ORI_LANDSCAPE)
-            Dim want As PaperSize = FindPaper(doc.PrinterSettings, setup.PaperSize)
-            If want IsNot Nothing Then doc.DefaultPageSettings.PaperSize = want
+            Dim want As PaperSize = If(FindPaper(doc.PrinterSettings, setup.PaperSize), doc.DefaultPageSettings.PaperSize)
+            ' A Landscape document goes to CUPS with its "landscape" option, which turns the first page only:
+            ' landscape pages are printed upright on their paper turned across.
+            If setup.Orientation = XLSX_ORIENTATION.XLSX_ORI_LANDSCAPE Then want = New PaperSize(want.PaperName, want.Height, want.Width)
+            doc.DefaultPageSettings.PaperSize = want
             AddHandler doc.PrintPage,
                 Sub(s As Object, pe As PrintPageEventArgs)
                     Dim pg As ReportPageData = Book.Pages(pages(cursor) - 1)
