@@ -603,7 +603,7 @@ Partial Public Class Thumbnail
                                             ' Dates are collected only when FlagDate is set, so
                                             ' ThumbDateTime can be shorter than ThumbFileName.
                                             If Me.FlagDate Then
-                                                ColAddDate.Add(Directory.GetLastWriteTime(strPath))
+                                                ColAddDate.Add(CStr(Directory.GetLastWriteTime(strPath)))
                                             End If
 
                                         Else

@@ -170,6 +170,10 @@ Partial Public Class Thumbnail
                 If i <= GetUbound(ThumbFileName, 0) Then
                     ThumbFileName(i) = targetFF
                 End If
+                ' The date line (撮影日の表示) of the file, as mnuDate_Click fills it.
+                If FlagDate AndAlso i <= GetUbound(ThumbDateTime, 0) Then
+                    ThumbDateTime(i) = System.IO.File.GetLastWriteTime(mstrPath & strMyFile(FileNum + 1 - intFolderKen))
+                End If
             End If
         Next FileNum
     End Sub

@@ -648,6 +648,12 @@ Partial Public Class Thumbnail
             End Try
         Next
         If Tv1.SelectedNode IsNot Nothing Then RefreshNode(Tv1, Tv1.SelectedNode)
+        ' The folders of the tree that lost (the sources' parents) or got (the destination) a folder.
+        For Each p As String In files.Select(Function(s) cDrawPicture.GetParentFolderPath(s)).Concat({dest})
+            For Each node As TreeNode In Tv1.Nodes.Find(cDrawPicture.GetVirtualFolderPathFromFolderRealPath(p), True)
+                RefreshNode(Tv1, node)
+            Next
+        Next
         FlagFolderThumbNailShown = False
         btnThumbNailRefresh.PerformClick()
     End Sub

@@ -205,11 +205,13 @@ Partial Public Class Thumbnail
         frmAlbumFolderSearchInfo.ShowDialog(Me)
     End Sub
 
-    ''' <summary>The node of objTV whose virtual path is strVirtualPath, opening its parents on the way.</summary>
+    ''' <summary>The node of objTV whose virtual path is strVirtualPath, opening its parents on the way
+    ''' (a parent is read again once when the folder was made after it was read).</summary>
     Private Function FindTreeNode(ByVal objTV As TV, ByVal strVirtualPath As String) As TreeNode
         If strVirtualPath Is Nothing OrElse strVirtualPath = String.Empty Then Return Nothing
         Dim node As TreeNode = objTV.RetRoot
         Dim sep As String = objTV.PathSeparator
+        Dim refreshed As TreeNode = Nothing
         Do While node IsNot Nothing
             If String.Equals(node.Name, strVirtualPath, StringComparison.OrdinalIgnoreCase) Then Return node
             node.Expand()
@@ -221,6 +223,10 @@ Partial Public Class Thumbnail
                     Exit For
                 End If
             Next
+            If nextNode Is Nothing AndAlso refreshed IsNot node Then
+                refreshed = node
+                If objTV.RefreshParentNode(node) Then Continue Do
+            End If
             node = nextNode
         Loop
         Return Nothing

@@ -19,10 +19,7 @@ Namespace FreePhotomasterPro.NET
         Friend Sub ChooseFolder(ByVal main As Thumbnail, ByVal dir As String)
             TestSupport.Ui(Sub()
                                main.TabControl1.SelectedIndex = 0
-                               ' the tree read the temp folder's subfolders before this one was made
-                               main.TV1DoSelect(cDrawPicture.GetVirtualFolderPathFromFileRealPath(dir), False, False)
-                               main.Tv1.RefreshParentNode(main.Tv1.SelectedNode)
-                               main.TV1DoSelect(cDrawPicture.GetVirtualFolderPathFromFileRealPath(IO.Path.Combine(dir, "x")), True, False)
+                               main.TV1DoSelect(cDrawPicture.GetVirtualFolderPathFromFolderRealPath(dir), True, False)
                            End Sub)
             TestSupport.Pump(1500)
         End Sub
@@ -157,6 +154,14 @@ Namespace FreePhotomasterPro.NET
             TestSupport.Pump(1500)
             Assert.Equal(dir & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
             Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+            ' a folder made after the tree read its parent (the temp folder, read just now) is shown too
+            Dim made = FolderWithSubfolder()
+            TestSupport.Ui(Sub()
+                               main.ComboAddress.Text = made
+                               main.btnAddressMove.PerformClick()
+                           End Sub)
+            TestSupport.Pump(1500)
+            Assert.Equal(made & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
         End Sub
 
         ''' <summary>A double click on a folder's tile in the thumbnail pane opens that folder.</summary>
@@ -185,6 +190,26 @@ Namespace FreePhotomasterPro.NET
             TestSupport.Ui(Sub() main.mnuByInc.PerformClick())
             TestSupport.Pump(500)
             Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+        End Sub
+
+        ''' <summary>With 撮影日の表示 on, a folder opened and the size changed show the date lines as switching it on does.</summary>
+        <Fact>
+        Public Sub DatesShowInAFolderOpenedAndAfterTheSizeChanges()
+            Dim main = MainWindow()
+            ChooseFolder(main, PictureFolder())
+            TestSupport.Ui(Sub() main.mnuDate.PerformClick())
+            ChooseFolder(main, FolderWithSubfolder())
+            For Each bigger In {False, True}
+                If bigger Then TestSupport.Ui(Sub() main.mnuBigger.PerformClick())
+                TestSupport.Pump(1000)
+                Using shown = ThumbnailPane(main)
+                    TestSupport.Ui(Sub() main.mnuDate.PerformClick())
+                    TestSupport.Ui(Sub() main.mnuDate.PerformClick())
+                    Using dated = ThumbnailPane(main)
+                        Assert.True(Enumerable.Range(0, shown.Height).All(Function(y) Enumerable.Range(0, shown.Width).All(Function(x) shown.GetPixel(x, y) = dated.GetPixel(x, y))))
+                    End Using
+                End Using
+            Next
         End Sub
 
         ''' <summary>全選択 selects every picture of the folder; 全解除 clears them.</summary>
@@ -221,7 +246,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J08: a folder made, renamed and deleted from the folder tree.</summary>
+    ''' <summary>J08: a folder made, renamed, deleted and moved from the folder tree.</summary>
     Public Class FolderEditTests
 
         <Fact>
@@ -271,6 +296,34 @@ Namespace FreePhotomasterPro.NET
             Assert.False(IO.Directory.Exists(IO.Path.Combine(dir, "sub")))
             Assert.Equal(dir & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
             Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
+        End Sub
+
+        ''' <summary>A folder of the tree cut (切り取り) and pasted onto another (貼り付け) leaves its old place in the tree and comes under the other.</summary>
+        <Fact>
+        Public Sub CutFolderPastedOntoAnotherMovesInTheTree()
+            Dim main = MainWindow()
+            Dim dir = FolderWithSubfolder()
+            IO.Directory.CreateDirectory(IO.Path.Combine(dir, "dest"))
+            ChooseFolder(main, dir)
+            Dim parent = TestSupport.Ui(Function()
+                                            main.Tv1.SelectedNode.Expand()   ' its ＋ clicked
+                                            Return main.Tv1.SelectedNode
+                                        End Function)
+            Dim names = Function(n As TreeNode) TestSupport.Ui(Function() String.Join(" ", n.Nodes.Cast(Of TreeNode)().Select(Function(c) c.Text)))
+            Assert.Equal("dest sub", names(parent))
+            ChooseFolder(main, PictureFolder())
+            For Each menu In {Tuple.Create("sub", main.mnuFileFolderCut2), Tuple.Create("dest", main.mnuFileFolderPaste2)}
+                TestSupport.Ui(Sub()
+                                   ' the right button on the folder's node, as Tv1_MouseDown takes it
+                                   main.RightButtonClickedNode = parent.Nodes.Cast(Of TreeNode)().First(Function(c) c.Text = menu.Item1)
+                                   main.FlagFolderEditFrom = Thumbnail.FolderEditFrom.FromTreeView1
+                                   menu.Item2.PerformClick()
+                               End Sub)
+            Next
+            TestSupport.Pump(1000)
+            Assert.True(IO.Directory.Exists(IO.Path.Combine(dir, "dest", "sub")))
+            Assert.Equal("dest", names(parent))
+            Assert.Equal("sub", names(TestSupport.Ui(Function() parent.Nodes(0))))
         End Sub
 
     End Class
