@@ -660,6 +660,7 @@ Partial Public Class LayoutSetting
             End If
         End With
 
+        BackSheet1.Visible = True
         BackSheet1.Refresh()
 
     End Sub

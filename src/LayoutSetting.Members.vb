@@ -533,6 +533,7 @@ Partial Public Class LayoutSetting
             End If
         End With
 
+        BackSheet.Visible = True
         BackSheet.Refresh()
 
     End Sub

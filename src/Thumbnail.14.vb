@@ -515,7 +515,10 @@ Partial Public Class Thumbnail
 		Dim Width2 As Integer
 		Dim wRate As Single = cDrawPicture.GetDPIAdjustRatio()
 		' Split3 stays hidden while it is resized and made visible again at the end. On Error
-		' Resume Next ensures that last line still runs if an earlier step fails.
+		' Resume Next ensures that last line still runs if an earlier step fails. The two lists
+		' hold their drawing meanwhile and lay out again, column headers too, once it is shown.
+		ListView1.BeginUpdate()
+		LVRecentAlbumData.BeginUpdate()
 		Split3.Visible = False
 		FlagSplitter = True
 		FlagCheck = True
@@ -584,6 +587,8 @@ Partial Public Class Thumbnail
 			btnAlbumAdd.Visible = True
 			Panel1.Height = btnPreview.Top + btnPreview.Height + 5
 		End If
+		' The list starts 2 pixels below Panel1 and keeps its bottom.
+		ListView1.SetBounds(ListView1.Left, Panel1.Bottom + 2, ListView1.Width, ListView1.Bottom - Panel1.Bottom - 2)
 
 		GroupBox1.Width = Split3.Panel2.ClientRectangle.Width - GroupBox1.Left
 		OptAlbumTemplate.Top = OptAlbumData.Top
@@ -608,6 +613,8 @@ Partial Public Class Thumbnail
 		FlagCheck = False
 		FlagSplitter = False
 		Split3.Visible = True
+		ListView1.EndUpdate()
+		LVRecentAlbumData.EndUpdate()
 	End Sub
 
 End Class

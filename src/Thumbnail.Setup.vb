@@ -342,6 +342,7 @@ Partial Public Class Thumbnail
         cAlbum1.PictureRenewal()
         If FlagRenewal Then
             cAlbum1.AlbumStatusStripRefresh()
+            cAlbum1.SetPageAttribute(Me)
         End If
         TabControl2.Refresh()
     End Sub

@@ -128,9 +128,10 @@ Module cPictureShow
 
     ''' <summary>
     ''' Shows picture file strFile in picture box Pict, fitted to the box (an album picture in the
-    ''' album's data folder, a thumbnail in mstrPath): an album picture takes its size rate and
-    ''' alignment and gets its drawing objects on top. PicNum is the album picture number (0: the
-    ''' picture of the album slot Pict.Tag). FlagRefresh repaints the box.
+    ''' album's data folder, or in the previewed album's folder while m_PicFromWhere says so, a
+    ''' thumbnail in mstrPath): an album picture takes its stretch, size rate and alignment and gets
+    ''' its drawing objects on top. PicNum is the album picture number (0: the picture of the album
+    ''' slot Pict.Tag). FlagRefresh repaints the box.
     ''' </summary>
     Public Sub PictureShow(ByVal Pict As PictureBox, ByVal strFile As String, ByVal From As cAlbumObjectDraw.PictureFrom, _
                            ByVal PicNum As Integer, ByVal FlagRefresh As Boolean)
@@ -141,7 +142,7 @@ Module cPictureShow
         PictClear(Pict)
         If strFile Is Nothing OrElse strFile = String.Empty Then Exit Sub
         Dim FilePath As String = strFile
-        If From = cAlbumObjectDraw.PictureFrom.MM_FromAlbum Then FilePath = cPublicVar.m_AlbumTempDataFolderPath & strFile
+        If From = cAlbumObjectDraw.PictureFrom.MM_FromAlbum Then FilePath = If(cAlbumAddPreview.m_PicFromWhere = cAlbumAddPreview.EnumPicFromWhere.MM_AlbumFolder, cPublicVar.m_PreviewAlbumFolderPath, cPublicVar.m_AlbumTempDataFolderPath) & strFile
         If From = cAlbumObjectDraw.PictureFrom.MM_FromThumbnail Then FilePath = cDrawPicture.mstrPath & strFile
         If Not IO.File.Exists(FilePath) Then Exit Sub
         Dim hBitmap, nWidth, nHeight As Integer
@@ -164,6 +165,9 @@ Module cPictureShow
                 Catch
                     PicNum = 0
                 End Try
+            End If
+            If PicNum > 0 AndAlso cDrawPicture.GetUbound(cPublicVar.m_AlbumPicInfo, 0) >= PicNum AndAlso cPublicVar.m_AlbumPicInfo(PicNum).FlagPicStretch Then
+                L = 0 : T = 0 : PW = W : PH = H
             End If
             If PicNum > 0 AndAlso cDrawPicture.GetUbound(cPicSizeRate.m_PicSizeRates, 0) >= PicNum AndAlso _
                cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignH, 0) >= PicNum AndAlso cDrawPicture.GetUbound(cPicSizeRate.m_PicAlignV, 0) >= PicNum Then

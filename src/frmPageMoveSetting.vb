@@ -60,11 +60,8 @@ Friend Class frmPageMoveSetting
         Dim total As Integer = Math.Max(1, cPublicVar.m_TotalpageNum)
         numSrcFrom.Maximum = total
         numSrcTo.Maximum = total
-        Dim sel As Integer = cPublicVar.m_SelectedPageNum
-        If sel < 1 Then sel = 1
-        If sel > total Then sel = total
-        numSrcFrom.Value = sel
-        numSrcTo.Value = sel
+        numSrcFrom.Value = Math.Min(Math.Max(cPublicVar.m_PageMoveInfo.PageSrcFrom, 1), total)
+        numSrcTo.Value = Math.Min(Math.Max(cPublicVar.m_PageMoveInfo.PageSrcTo, 1), total)
         ComboDestGroup.Items.Clear()
         For i As Integer = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
             ComboDestGroup.Items.Add(cAlbumMultiShow.GetAlbumGroupName(i))

@@ -270,7 +270,9 @@ Namespace FreePhotomasterPro.NET
         <Fact>
         Public Sub PictureIsPlacedInItsFrameAndTheFrameTakesTheChosenRatio()
             Dim main = AlbumTest.Start()
-            AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
+            ' a tall green picture: white bars beside it in its frame until stretched
+            Dim dir = TestSupport.NewFolder("pics")
+            AlbumTest.AddFiles(main, {TestSupport.MakePicture(IO.Path.Combine(dir, "a.jpg"), 60, 120, Color.Green), TestSupport.MakePicture(IO.Path.Combine(dir, "b.jpg"), 160, 120, Color.Blue)})
             AlbumEditTest.SelectPictures(2)
             AlbumTest.Click(main, "mnuLeftHSelectedPic_Click")
             AlbumTest.Click(main, "mnuBottomVAllPic_Click")
@@ -288,6 +290,11 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "アルバム画像を写真欄一杯に拡大するToolStripMenuItem_Click")
             Assert.True(TestSupport.Ui(Function() cPublicVar.m_AlbumPicInfo(1).FlagPicStretch))
             Assert.False(TestSupport.Ui(Function() cPublicVar.m_AlbumPicInfo(2).FlagPicStretch))
+            ' the pane's frame of the picture is green up to its edge
+            Assert.True(TestSupport.Ui(Function() main.ExPic.Any(Function(p)
+                                                                     Dim b = TryCast(p?.Image, Bitmap)
+                                                                     Return b IsNot Nothing AndAlso {b.GetPixel(b.Width \ 2, b.Height \ 2), b.GetPixel(2, b.Height \ 2)}.All(Function(c) c.G > 90 AndAlso c.R < 60 AndAlso c.B < 60)
+                                                                 End Function)))
 
             ' the frame's ratio: 4:3
             AlbumTest.Responders("frmPicRatio") = Sub(f)

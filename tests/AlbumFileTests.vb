@@ -684,6 +684,19 @@ Namespace FreePhotomasterPro.NET
             TestSupport.Ui(Sub() main.TabControl1.SelectedIndex = 1)
             AlbumTest.WaitIdle()
             Assert.True(TestSupport.Ui(Function() main.btnPreview.Right <= main.ListView1.Right AndAlso main.ListView1.Right <= main.Split7.Panel1.ClientSize.Width AndAlso main.btnRecentAlbumFolderClean.Right <= main.Split7.Panel2.ClientSize.Width))
+            ' the list narrowed to about 300 pixels by the splitter: 追加 and ﾌﾟﾚﾋﾞｭｰ on a second row above the
+            ' list, and both lists keep their column headers on the screen
+            TestSupport.Ui(Sub() main.Split3.SplitterDistance = main.Split3.Width - 300)
+            TestSupport.Pump(500)
+            Assert.True(TestSupport.Ui(Function() main.btnPreview.Top > main.btnDelete.Top AndAlso main.Panel1.Bottom <= main.ListView1.Top))
+            For Each lv In {main.ListView1, main.LVRecentAlbumData}
+                Assert.True(TestSupport.Ui(Function()
+                                               Using b As New Bitmap(lv.ClientSize.Width, 16), g = Graphics.FromImage(b)
+                                                   g.CopyFromScreen(lv.PointToScreen(Point.Empty), Point.Empty, b.Size)
+                                                   Return Enumerable.Range(24, b.Width - 24).Any(Function(x) b.GetPixel(x, 8).GetBrightness() < 0.95)
+                                               End Using
+                                           End Function), lv.Name)
+            Next
         End Sub
 
         <Fact>
@@ -740,17 +753,22 @@ Namespace FreePhotomasterPro.NET
             Dim main = AlbumTest.Start()
             Dim parent As String = Nothing
             StoreAndList(main, parent)
-            AlbumTest.AddPictures(main, "c1.jpg")
+            ' another album open: a red picture of its own
+            AlbumTest.AddFiles(main, {TestSupport.MakePicture(IO.Path.Combine(TestSupport.NewFolder("pics"), "c1.jpg"), 160, 120, Color.Red)})
             Dim shown As String = Nothing
             AlbumTest.Responders("frmAlbumPreview") = Sub(f)
                                                            ' closed once its Shown has read the album
                                                            If Not CBool(f.GetType().GetField("FlagShown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) Then Exit Sub
                                                            Dim d = CType(f, frmAlbumPreview)
                                                            shown = d.lblAlbumDataName.Text.Trim() & "|" & (cAlbumAddPreview.m_hAlbumPreviewBitmap <> 0)
+                                                           ' the previewed album's (blue) pictures are drawn
+                                                           Using b = cDrawPicture.GetBitmapImage(cAlbumAddPreview.m_hAlbumPreviewBitmap)
+                                                               shown &= "|" & Enumerable.Range(0, b.Width * b.Height).Any(Function(i) b.GetPixel(i Mod b.Width, i \ b.Width).B > 150 AndAlso b.GetPixel(i Mod b.Width, i \ b.Width).R < 80)
+                                                           End Using
                                                            d.btnClose.PerformClick()
                                                        End Sub
             AlbumTest.Click(main, "btnPreview_Click")
-            Assert.Equal("現場A|True", shown)
+            Assert.Equal("現場A|True|True", shown)
             Assert.Equal({"00001c1.jpg"}, AlbumTest.Pictures())
             Assert.Equal(String.Empty, mFileSave.m_AlbumPath)
             Assert.Empty(AlbumTest.Dialogs)

@@ -263,6 +263,8 @@ Namespace FreePhotomasterPro.NET
             Dim target As Integer = If(before = 1, 2, 1)
             Dim closed = Post(main, Sub() main.レイアウト設定.PerformClick())
             Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            ' the open tab shows its style samples
+            Assert.True(Ui(Function() dlg.BackSheet1.Visible))
             Ui(Sub()
                    dlg.SSTab1.SelectedIndex = 0
                    MouseDownOn(CType(CallByName(dlg, "PicSheet1" & target, CallType.Get), Control))
@@ -273,8 +275,12 @@ Namespace FreePhotomasterPro.NET
             For p = 0 To cPublicVar.m_TotalpageNum
                 Assert.Equal(target, cPublicVar.tmPageInfo(p).tmSelectedPicSheetNum)
             Next
-            ' the pane's side label names the new layout
-            Assert.Equal(cPageAttribute.GetLayoutName(1), Ui(Function() main.LabelLayoutName.Text))
+            ' the pane's side label names the new layout, and that of the group whose tab is chosen
+            Dim chosen = Ui(Function() main.LabelLayoutName.Text)
+            Assert.Equal(cPageAttribute.GetLayoutName(1), chosen)
+            AlbumTest.SelectGroup(main, 1)
+            Assert.NotEqual(chosen, Ui(Function() cPageAttribute.GetLayoutName(1)))
+            Assert.Equal(Ui(Function() cPageAttribute.GetLayoutName(1)), Ui(Function() main.LabelLayoutName.Text))
         End Sub
 
         ''' <summary>レイアウト編集 stores the edited style; キャンセル of the layout dialog puts the styles back.</summary>
@@ -497,6 +503,16 @@ Namespace FreePhotomasterPro.NET
             Dim pages = cPublicVar.m_TotalpageNum
             Ui(Sub() overview.ページ追加ToolStripButton1.PerformClick())
             Assert.Equal(pages + 1, cPublicVar.m_TotalpageNum)
+            ' pages 1-2 chosen in the list (as clicks on them do): the page move dialog opens on them
+            Ui(Sub()
+                   GetType(frmAlbumThumbnail).GetField("SelectedPageArray", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(overview, New Integer() {1, 2})
+                   overview.SelectedPageNum = 2
+               End Sub)
+            Dim moved = Post(overview, Sub() overview.ページ入れ替えToolStripButton1.PerformClick())
+            Dim move = CType(WaitForm("frmPageMoveSetting"), frmPageMoveSetting)
+            Assert.Equal({1D, 2D}, Ui(Function() {move.numSrcFrom.Value, move.numSrcTo.Value}))
+            Ui(Sub() move.btnCancel.PerformClick())
+            WaitUntil(moved, "page move closed")
             Ui(Sub() overview.Close())
         End Sub
 
