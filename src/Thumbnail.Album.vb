@@ -338,7 +338,7 @@ Partial Public Class Thumbnail
         ' format for undo.
         If mAlbumReDoUnDoDef.m_FlagKeyDown Then
             '文字書式が変わったか変わってないかは文字入裂場生しない限り不明のため2行目でセット
-            SetUnDoToolStripButtonText(EnumPHFTC.mm_TextHeader)
+            If Not mAlbumReDoUnDoDef.m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(EnumPHFTC.mm_TextHeader)
 
             mAlbumReDoUnDoDef.m_FlagTextFormatChanged = True                 'フォントサイズ、フォント名、Byte、Italic,カラーインデックス
         End If

@@ -691,7 +691,7 @@ Partial Public Class Thumbnail
         ' m_FlagKeyDown is set in KeyDown and cleared in KeyUp, so only changes made while a key
         ' is held mark an undo step; changes from menus or code do not.
         If m_FlagKeyDown Then
-            SetUnDoToolStripButtonText(cPublicVar.EnumPHFTC.mm_ExComment)
+            If Not m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(cPublicVar.EnumPHFTC.mm_ExComment)
             m_FlagTextFormatChanged = True
         End If
 
@@ -1283,7 +1283,7 @@ Partial Public Class Thumbnail
             ' are never recorded.
             If m_FlagKeyDown Then
 
-                SetUnDoToolStripButtonText(EnumPHFTC.mm_ExTitle)
+                If Not m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(EnumPHFTC.mm_ExTitle)
 
                 m_FlagTextFormatChanged = True
             End If
@@ -1844,7 +1844,7 @@ Partial Public Class Thumbnail
 
         If mAlbumReDoUnDoDef.m_FlagKeyDown Then
             '文字書式が変わったか変わってないかは文字入裂場生しない限り不明のため2行目でセット
-            SetUnDoToolStripButtonText(EnumPHFTC.mm_TextFooter)
+            If Not mAlbumReDoUnDoDef.m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(EnumPHFTC.mm_TextFooter)
 
             mAlbumReDoUnDoDef.m_FlagTextFormatChanged = True                 'フォントサイズ、フォント名、Byte、Italic,カラーインデックス
 

@@ -338,6 +338,7 @@ Partial Public Class Thumbnail
         cAlbumMultiShow.m_AlbumTabIndex = TabIndex
         SetAlbumCanvasPage(TabIndex, OldTabIndex)
         emOldAlbumTabIndex = TabIndex
+        mAlbumReDoUnDoDef.SetAlbumReDoUnDoToolTipText()
         LayoutChange(True)
         cAlbum1.PictureRenewal()
         If FlagRenewal Then

@@ -350,9 +350,9 @@ Module cAlbumGroupNum
 
         tempAlbumSelectedTabNum(Index) = tempAlbumSelectedTabNum(tmpCopyIndex)
 
-        '口数（枚数の逆）でデフォルト値はページ数×１ページ枚数（切り出しで可変に可能性）
-        tempAlbumLastPicNum(Index) = LastPicNum
-        tempAlbumTotalpageNum(Index) = m_TotalpageNum
+        ' The new group starts empty, not with the shown group's count of pictures; its number of
+        ' pages (one spread, lrC) is set below with its first page.
+        tempAlbumLastPicNum(Index) = 0
 
         tempAlbumFlagPaperSize(Index) = tempAlbumFlagPaperSize(tmpCopyIndex)
 
@@ -398,48 +398,48 @@ Module cAlbumGroupNum
 
         ' ReDim Preserve keeps any entries this index already had, up to the new bound.
         ReDim Preserve tempAlbumPicArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(PicArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumPicArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumTitleArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(TitleArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumTitleArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumCommentArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(CommentArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumCommentArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumHeaderArray(Index)(lrC)
-        For j = 0 To GetUbound(HeaderArray, 0)
+        For j = 0 To lrC
             tempAlbumHeaderArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumFooterArray(Index)(lrC)
-        For j = 0 To GetUbound(FooterArray, 0)
+        For j = 0 To lrC
             tempAlbumFooterArray(Index)(j) = String.Empty
         Next j
 
         'RTF
         ReDim Preserve tempAlbumRTFCommentArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(RTFCommentArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumRTFCommentArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumRTFTitleArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(RTFTitleArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumRTFTitleArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumRTFHeaderArray(Index)(lrC)
-        For j = 0 To GetUbound(RTFHeaderArray, 0)
+        For j = 0 To lrC
             tempAlbumRTFHeaderArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumRTFFooterArray(Index)(lrC)
-        For j = 0 To GetUbound(RTFFooterArray, 0)
+        For j = 0 To lrC
             tempAlbumRTFFooterArray(Index)(j) = String.Empty
         Next j
 
@@ -454,17 +454,17 @@ Module cAlbumGroupNum
         Next jjC
 
         ReDim Preserve tempAlbumMamezuPicArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(MamezuPicArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumMamezuPicArray(Index)(j) = String.Empty
         Next j
 
         ReDim Preserve tempAlbumMamezuShowArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(MamezuShowArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumMamezuShowArray(Index)(j) = False
         Next j
 
         ReDim Preserve tempAlbumMamezuSizeArray(Index)(tmpArrayKosu)
-        For j = 0 To GetUbound(MamezuSizeArray, 0)
+        For j = 0 To tmpArrayKosu
             tempAlbumMamezuSizeArray(Index)(j) = cAlbumMamezuArray.EnumMamezuSize.MM_Medium
         Next j
 
@@ -615,6 +615,7 @@ Module cAlbumGroupNum
         ' Stores 1 for single and single/double layouts and 0 for double pages, as set in the
         ' branches above.
         tempAlbumPageNumL(Index) = tmpPageInfoIndexC
+        tempAlbumTotalpageNum(Index) = lrC
         tempAlbumChangeIndex(Index) = tempAlbumChangeIndex(tmpCopyIndex)
         tempFlagColStyle(Index) = tempFlagColStyle(tmpCopyIndex)
 

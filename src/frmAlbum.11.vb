@@ -713,7 +713,7 @@ Partial Public Class frmAlbum
         ' m_FlagKeyDown is set in KeyDown and cleared in KeyUp, so only changes made while a key
         ' is held mark an undo step; changes from menus or code do not.
         If m_FlagKeyDown Then
-            SetUnDoToolStripButtonText(cPublicVar.EnumPHFTC.mm_ExComment)
+            If Not m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(cPublicVar.EnumPHFTC.mm_ExComment)
             m_FlagTextFormatChanged = True
         End If
 

@@ -532,7 +532,7 @@ Namespace FreePhotomasterPro.NET
             ' are never recorded.
             If m_FlagKeyDown Then
 
-                SetUnDoToolStripButtonText(EnumPHFTC.mm_ExTitle)
+                If Not m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(EnumPHFTC.mm_ExTitle)
 
                 m_FlagTextFormatChanged = True
             End If

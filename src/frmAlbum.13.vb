@@ -142,7 +142,7 @@ Partial Public Class frmAlbum
         ' format for undo.
         If mAlbumReDoUnDoDef.m_FlagKeyDown Then
             '文字書式が変わったか変わってないかは文字入裂場生しない限り不明のため2行目でセット
-            SetUnDoToolStripButtonText(EnumPHFTC.mm_TextHeader)
+            If Not mAlbumReDoUnDoDef.m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(EnumPHFTC.mm_TextHeader)
 
             mAlbumReDoUnDoDef.m_FlagTextFormatChanged = True                 'フォントサイズ、フォント名、Byte、Italic,カラーインデックス
         End If
@@ -707,7 +707,7 @@ Partial Public Class frmAlbum
 
         If mAlbumReDoUnDoDef.m_FlagKeyDown Then
             '文字書式が変わったか変わってないかは文字入裂場生しない限り不明のため2行目でセット
-            SetUnDoToolStripButtonText(EnumPHFTC.mm_TextFooter)
+            If Not mAlbumReDoUnDoDef.m_FlagTextFormatChanged Then SetUnDoToolStripButtonText(EnumPHFTC.mm_TextFooter)
 
             mAlbumReDoUnDoDef.m_FlagTextFormatChanged = True                 'フォントサイズ、フォント名、Byte、Italic,カラーインデックス
 

@@ -840,6 +840,7 @@ Partial Public Class frmAlbum
         cAlbumMultiShow.m_AlbumTabIndex = TabIndex
         SetAlbumCanvasPage(TabIndex, OldTabIndex)
         emOldAlbumTabIndex = TabIndex
+        mAlbumReDoUnDoDef.SetAlbumReDoUnDoToolTipText()
         LayoutChange(True)
         cAlbum1.PictureRenewal()
         If FlagRenewal Then

@@ -2047,12 +2047,14 @@ Partial Public Class frmAlbum
         Me.ToolStrip3.Dock = System.Windows.Forms.DockStyle.Top
         Me.ToolStrip3.Visible = False
         Me.ToolStrip3.ShowItemToolTips = True
+        Me.ToolStrip3.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow
         Me.ToolStrip3.Name = "ToolStrip3"
         '
         'ToolStrip2
         '
         Me.ToolStrip2.Dock = System.Windows.Forms.DockStyle.Top
         Me.ToolStrip2.ShowItemToolTips = True
+        Me.ToolStrip2.LayoutStyle = System.Windows.Forms.ToolStripLayoutStyle.Flow
         Me.ToolStrip2.Name = "ToolStrip2"
         '
         'BackPanel4

@@ -526,10 +526,37 @@ Namespace FreePhotomasterPro.NET
             Dim pages = TestSupport.Ui(Function() cPublicVar.m_TotalpageNum)
             AlbumTest.Click(main, "btnPageAdd_Click")
             Assert.Equal(pages + 1, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+            ' the buttons follow the group shown: group 2 has nothing to undo
+            AlbumTest.SelectGroup(main, 1)
+            Assert.False(TestSupport.Ui(Function() main.アンドゥToolStripButton.Enabled))
+            AlbumTest.SelectGroup(main, 0)
+            Assert.True(TestSupport.Ui(Function() main.アンドゥToolStripButton.Enabled))
             AlbumTest.Click(main, "アンドゥToolStripButton_Click")
             Assert.Equal(pages, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
             AlbumTest.Click(main, "リドゥToolStripButton_Click")
             Assert.Equal(pages + 1, TestSupport.Ui(Function() cPublicVar.m_TotalpageNum))
+        End Sub
+
+        <Fact>
+        Public Sub TitleTypedKeyByKeyIsOneUndoStepWhenTheBoxIsLeft()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            Dim box = TestSupport.Ui(Function() main.ExTitle.First(Function(t) t IsNot Nothing AndAlso cPageAttribute.GetPicNum(CInt(t.Tag)) = 1))
+            Dim handler = Sub(name As String, e As EventArgs) GetType(Thumbnail).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {box, e})
+            For Each word In {"site2", "KisoA"}
+                TestSupport.Ui(Sub()
+                                   handler("ExTitle_Enter", EventArgs.Empty)
+                                   For Each c In word
+                                       handler("ExTitle_KeyDown", New KeyEventArgs(Keys.A))
+                                       box.AppendText(c)
+                                       handler("ExTitle_KeyUp", New KeyEventArgs(Keys.A))
+                                   Next
+                                   handler("ExTitle_Leave", EventArgs.Empty)
+                               End Sub)
+            Next
+            Assert.Equal("site2KisoA", TestSupport.Ui(Function() cPublicVar.TitleArray(1)))
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.Equal("site2", TestSupport.Ui(Function() cPublicVar.TitleArray(1)))
         End Sub
 
         <Fact>

@@ -120,12 +120,15 @@ Namespace FreePhotomasterPro.NET
         <Fact>
         Public Sub FifteenGroupsThenBackToTenDropsGroupsElevenToFifteen()
             Dim main = AlbumTest.Start()
+            ' the group shown holds more pictures than one spread
+            AlbumTest.AddPictures(main, Enumerable.Range(1, 2 * TestSupport.Ui(Function() cPageAttribute.GetKosu(1)) + 1).Select(Function(i) "p" & i & ".jpg").ToArray())
             AlbumGroupTest.AnswerOK()
             AlbumTest.Click(main, "mnu15Group_Click")
             Assert.Equal(15, TestSupport.Ui(Function() cAlbumMultiShow.m_AlbumTabNum))
             Assert.Equal(15, TestSupport.Ui(Function() main.TabControl2.TabCount))
             AlbumTest.SelectGroup(main, 12)
             AlbumTest.AddPictures(main, "m1.jpg")
+            Assert.EndsWith("m1.jpg", AlbumTest.Pictures()(0))
             AlbumTest.SelectGroup(main, 0)
             AlbumTest.Click(main, "mnu10Group_Click")
             Assert.Contains(TestSupport.Answered, Function(a) a.Contains("15→10"))

@@ -530,6 +530,14 @@ Namespace FreePhotomasterPro.NET
             Assert.Same(album, cAlbum1.m_AlbumForm)
             Assert.Equal(cPublicVar.AlbumModeSelection.AlbumSplitMode, cPublicVar.m_FlagMode)
             Assert.True(Ui(Function() album.PagePanel(0) IsNot Nothing AndAlso album.PagePanel(0).Visible))
+            ' Every button of its tool bar lies on the bar, none under another (the bar wraps, J63).
+            Ui(Sub()
+                   Dim shown = album.ToolStrip2.Items.Cast(Of ToolStripItem)().Where(Function(i) i.Available AndAlso Not TypeOf i Is ToolStripSeparator).ToList()
+                   For Each i In shown
+                       Assert.True(i.Placement = ToolStripItemPlacement.Main AndAlso album.ToolStrip2.ClientRectangle.Contains(i.Bounds), i.Text & " " & i.Bounds.ToString)
+                       Assert.False(shown.Any(Function(o) o IsNot i AndAlso o.Bounds.IntersectsWith(i.Bounds)), i.Text)
+                   Next
+               End Sub)
 
             ' A page added in the split window is a page of the album.
             Dim pages = cPublicVar.m_TotalpageNum
