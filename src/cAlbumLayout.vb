@@ -263,7 +263,7 @@ Namespace FreePhotomasterPro.NET
             End If
             g.CommentH = g.PicH - g.TitleH - g.TitleGap
             If g.CommentH < 0 Then g.CommentH = 0
-            If g.FlagMamezu AndAlso g.CommentH > 0 AndAlso g.ComW > 0 Then
+            If g.CommentH > 0 AndAlso g.ComW > 0 Then
                 ' マメ図はコメント欄の文字の高さ（tmCommentH）の下の残り。文字の高さが欄を超えるか 0 なら半分。
                 Dim textH As Single = cPageAttribute.GetCommentH(pg)
                 If textH <= 0 Or textH >= g.CommentH Then textH = g.CommentH / 2
@@ -323,7 +323,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Function
 
-        ''' <summary>ページ PageNum のマメ図の大きさ（100% 表示のピクセル）。マメ図を使わないページは 0。</summary>
+        ''' <summary>ページ PageNum のマメ図の大きさ（100% 表示のピクセル）。マメ図を表示しないページも同じ大きさ（文字欄の無いページは 0）。</summary>
         Public Sub GetMamezuRealSize(ByVal PageNum As Integer, ByRef MamezuSize As SizeF, ByVal FlagPaperSize As Integer)
             Try
                 Dim g As PageGeometry = GetPageGeometry(PageNum)

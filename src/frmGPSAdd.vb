@@ -183,8 +183,11 @@ Friend Class frmGPSAdd
         Me.PerformLayout()
     End Sub
 
-    Private Sub SetDMS(ByVal value As Double, ByVal numDeg As System.Windows.Forms.NumericUpDown, ByVal numMin As System.Windows.Forms.NumericUpDown, ByVal numSec As System.Windows.Forms.NumericUpDown)
-        value = Math.Abs(value)
+    Private Sub SetDMS(ByVal text As String, ByVal numDeg As System.Windows.Forms.NumericUpDown, ByVal numMin As System.Windows.Forms.NumericUpDown, ByVal numSec As System.Windows.Forms.NumericUpDown)
+        ' text is the position as cGPS gives it, e.g. "北緯 35度40分48.00秒": its degrees as a Single
+        ' would lose the seconds' decimals.
+        Dim p() As String = text.Substring(text.IndexOf(" ") + 1).Split("度"c, "分"c, "秒"c)
+        Dim value As Double = Val(p(0)) + Val(p(1)) / 60 + Val(p(2)) / 3600
         Dim d As Integer = CInt(Math.Floor(value))
         Dim m As Integer = CInt(Math.Floor((value - d) * 60))
         Dim s As Decimal = CDec(Math.Round(((value - d) * 60 - m) * 60, 3))
@@ -233,8 +236,19 @@ Friend Class frmGPSAdd
             If cGPS.GetGPSIDOKEIDOInfo(strTargetFilePath, tmIDO, tmKEIDO, strIDO, strKEIDO, strDirection) Then
                 ComboIDORef.SelectedIndex = If(tmIDO < 0, 1, 0)
                 ComboKEIDORef.SelectedIndex = If(tmKEIDO < 0, 1, 0)
-                SetDMS(tmIDO, numIDODeg, numIDOMin, numIDOSec)
-                SetDMS(tmKEIDO, numKEIDODeg, numKEIDOMin, numKEIDOSec)
+                SetDMS(strIDO, numIDODeg, numIDOMin, numIDOSec)
+                SetDMS(strKEIDO, numKEIDODeg, numKEIDOMin, numKEIDOSec)
+                ' The direction comes as "撮影方向：45度(真北)", the altitude as the line "高度 : 25m" of
+                ' the photo's GPS text.
+                chkDirection.Checked = strDirection <> String.Empty
+                If chkDirection.Checked Then
+                    numDirection.Value = CDec(Val(strDirection.Substring(strDirection.IndexOf("：") + 1)))
+                    ComboDirectionRef.SelectedIndex = If(strDirection.Contains("磁北"), 1, 0)
+                End If
+                Dim strInfo As New String(CChar(vbNullChar), cDrawPicture.GetGPSIDOKEIDO(strTargetFilePath, Nothing) + 10)
+                cDrawPicture.GetGPSIDOKEIDO(strTargetFilePath, strInfo)
+                chkAltitude.Checked = strInfo.Contains("高度 :")
+                If chkAltitude.Checked Then numAltitude.Value = CDec(Val(strInfo.Substring(strInfo.IndexOf("高度 :") + 4)))
             End If
         Catch
         End Try

@@ -291,6 +291,13 @@ Namespace FreePhotomasterPro.NET
                 CommentInfoTest.AnswerFileDialog(sketch)
                 TestSupport.Ui(Sub() ci.btnMamezuOpenFile.PerformClick())
                 Assert.NotEqual("", TestSupport.Ui(Function() ci.emMamezuPicArray))
+                ' J38: a rectangle drawn on it while 豆図 is off in the pane, at the sketch's own scale
+                TestSupport.Ui(Sub() ci.長方形ToolStripButton2.PerformClick())
+                PictureEditorTests.Mouse(ci.ExMamezu, "MouseDown", 20, 20)
+                PictureEditorTests.Mouse(ci.ExMamezu, "MouseMove", 60, 50)
+                PictureEditorTests.Mouse(ci.ExMamezu, "MouseUp", 60, 50)
+                Dim r As cRect = TestSupport.Ui(Function() mRectObject.colRect(1)("1"))
+                Assert.InRange(TestSupport.Ui(Function() r.PX1 * ci.MamezuPageScale), 19, 21)
             Finally
                 CommentInfoTest.Close(ci, shown)
             End Try
@@ -445,19 +452,28 @@ Namespace FreePhotomasterPro.NET
                 PictureEditorTests.Press(Of frmGPSAdd)("OK", Sub(d)
                                                                  Dim g = CType(d, frmGPSAdd)
                                                                  g.numIDODeg.Value = 35 : g.numIDOMin.Value = 30 : g.numIDOSec.Value = 0
-                                                                 g.numKEIDODeg.Value = 139 : g.numKEIDOMin.Value = 45 : g.numKEIDOSec.Value = 0
+                                                                 g.numKEIDODeg.Value = 139 : g.numKEIDOMin.Value = 45 : g.numKEIDOSec.Value = 36
+                                                                 g.chkDirection.Checked = True : g.numDirection.Value = 45
+                                                                 g.chkAltitude.Checked = True : g.numAltitude.Value = 25
                                                              End Sub)
                 TestSupport.Ui(Sub()
                                    ci.SSTab1.SelectedIndex = 1
                                    ci.btnAddGPSData.PerformClick()
                                End Sub)
+                ' opened again and OK without a change: the photo's GPS stays as it was
+                PictureEditorTests.Press(Of frmGPSAdd)("OK")
+                TestSupport.Ui(Sub() ci.btnAddGPSData.PerformClick())
             Finally
                 CommentInfoTest.Close(ci, shown)
             End Try
             Dim ido, keido As Single
             Assert.True(TestSupport.Ui(Function() cGPS.GetGPSIDOKEIDOInfo(path, ido, keido, "", "", "")))
             Assert.InRange(ido, 35.49, 35.51)
-            Assert.InRange(keido, 139.74, 139.76)
+            Dim info = New String(ChrW(0), 300)
+            TestSupport.Ui(Sub() cDrawPicture.GetGPSIDOKEIDO(path, info))
+            Assert.Contains("139度45分36.00秒", info)
+            Assert.Contains("高度 : 25m", info)
+            Assert.Contains("撮影方向 : 45度(真北)", info)
             PictureEditorTests.Press(Of frmGPSDeleteVerify)("削除")
             ' as the image viewer deletes it (ImageView.Members.vb; for one photo the function returns False)
             TestSupport.Ui(Sub() cGPS.DeleteGPSData(path, IO.File.GetLastWriteTime(path)))
