@@ -421,6 +421,9 @@ AddressOf SystemEvents_UserPreferencesChanged
         PublicVarSetting()
         ArrayInitialize()
         cAlbumMultiShow.SetAlbumMultiArrays(0, cAlbumMultiShow.m_AlbumTabNum - 1)
+        ' Every group starts with the page view (幅で見る/高さで見る) of the screen mode the window
+        ' starts in, which ScreenChange gives only the group shown.
+        If OrgFlagMode <= cPublicVar.AlbumModeSelection.FolderThumbnailUpDownMode Then cPublicVar.OptWH = cPublicVar.psOptWH(OrgFlagMode)
         cAlbumMultiShow.SetInitializeEachGroupData()
 
         cAlbumGroupNum.InitializeTabPageText(TabControl2)

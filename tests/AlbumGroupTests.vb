@@ -107,7 +107,10 @@ Namespace FreePhotomasterPro.NET
         Public Sub GroupClearedFromItsTabMenuEmptiesOnlyThatGroup()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg")
+            Dim pageWidth = TestSupport.Ui(Function() main.PagePanel(0).Width)
             AlbumTest.SelectGroup(main, 1)
+            ' a group shown for the first time is drawn at the size of the group shown before it
+            Assert.Equal(pageWidth, TestSupport.Ui(Function() main.PagePanel(0).Width))
             AlbumTest.AddPictures(main, "b1.jpg", "b2.jpg")
             AlbumGroupTest.AnswerOK()
             AlbumGroupTest.MouseOnTab(main, 1, MouseButtons.Right)
