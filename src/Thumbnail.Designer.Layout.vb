@@ -4021,6 +4021,8 @@ Partial Public Class Thumbnail
         AddHandler Me.CheckFavorite.CheckedChanged, AddressOf Me.CheckFavorite_CheckedChanged
         AddHandler Me.mnuByPageWidth.Click, AddressOf Me.mnuByPageWidth_Click
         AddHandler Me.mnuByPageHeight.Click, AddressOf Me.mnuByPageHeight_Click
+        AddHandler Me.Option1.CheckedChanged, AddressOf Me.Option1_CheckedChanged
+        AddHandler Me.Option2.CheckedChanged, AddressOf Me.Option2_CheckedChanged
         AddHandler Me.写真追加.Paint, AddressOf Me.写真追加_Paint
         AddHandler Me.写真追加.MouseEnter, AddressOf Me.写真追加_MouseEnter
         AddHandler Me.写真追加.MouseLeave, AddressOf Me.写真追加_MouseLeave

@@ -111,6 +111,11 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.SelectGroup(main, 1)
             ' a group shown for the first time is drawn at the size of the group shown before it
             Assert.Equal(pageWidth, TestSupport.Ui(Function() main.PagePanel(0).Width))
+            ' 高さで見る fits the page to the pane's height, 幅で見る to its width again
+            TestSupport.Ui(Sub() main.Option2.Checked = True)
+            Assert.True(TestSupport.Ui(Function() main.PagePanel(0).Width) > pageWidth)
+            TestSupport.Ui(Sub() main.Option1.Checked = True)
+            Assert.Equal(pageWidth, TestSupport.Ui(Function() main.PagePanel(0).Width))
             AlbumTest.AddPictures(main, "b1.jpg", "b2.jpg")
             AlbumGroupTest.AnswerOK()
             AlbumGroupTest.MouseOnTab(main, 1, MouseButtons.Right)
