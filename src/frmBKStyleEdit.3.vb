@@ -14,7 +14,6 @@ Partial Public Class frmBKStyleEdit
         ByVal sender As Object, _
         ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
-        emBKBoardObject = Nothing
         emBKBoardStyleInfo = Nothing
 
         Call ControlHandlerDispose()

@@ -62,6 +62,11 @@ Namespace FreePhotomasterPro.NET
                 Ui(Sub() f.btnStyleEdit.PerformClick())
                 TestSupport.Answer = album
                 Assert.Equal("検査用", Ui(Function() f.emBKBoardStyleInfo(3).tmStyleName))
+                ' the style editor left by Cancel
+                PictureEditorTests.Press(Of frmBKStyleEdit)("Cancel")
+                Ui(Sub() f.btnStyleEdit.PerformClick())
+                TestSupport.Answer = album
+                TestSupport.Pump(500)
                 AnswerFileDialog(file)
                 Ui(Sub() f.btnSave.PerformClick())
                 TestSupport.Answer = album
