@@ -508,7 +508,13 @@ Namespace FreePhotomasterPro.NET
                    GetType(frmAlbumThumbnail).GetField("SelectedPageArray", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(overview, New Integer() {1, 2})
                    overview.SelectedPageNum = 2
                End Sub)
-            Dim moved = Post(overview, Sub() overview.ページ入れ替えToolStripButton1.PerformClick())
+            ' the list ignores the click while the album pane still draws the added page: it is clicked again
+            Dim moved As Func(Of Boolean) = Nothing
+            Do
+                TestSupport.WaitUntilDrawn()
+                moved = Post(overview, Sub() overview.ページ入れ替えToolStripButton1.PerformClick())
+                WaitUntil(Function() moved() OrElse IsShown("frmPageMoveSetting"), "page move")
+            Loop Until IsShown("frmPageMoveSetting")
             Dim move = CType(WaitForm("frmPageMoveSetting"), frmPageMoveSetting)
             Assert.Equal({1D, 2D}, Ui(Function() {move.numSrcFrom.Value, move.numSrcTo.Value}))
             Ui(Sub() move.btnCancel.PerformClick())

@@ -42,10 +42,19 @@ Namespace FreePhotomasterPro.NET
         Friend Shared Function OpenEditor(ByVal file As String) As frmThumbNailPicEdit
             Dim main = ShowFolder(IO.Path.GetDirectoryName(file))
             ClickThumbnail(main, 0)
-            Ui(Sub() main.BeginInvoke(New MethodInvoker(Sub() main.btnThumbNailPicEdit.PerformClick())))
             Dim f As frmThumbNailPicEdit = Nothing
             Dim until = Date.Now.AddSeconds(20)
+            Dim clicked As Boolean = True
             Do
+                ' the main window ignores the click while its album pane draws: then it is clicked again
+                If clicked Then
+                    clicked = False
+                    TestSupport.WaitUntilDrawn()
+                    Ui(Sub() main.BeginInvoke(New MethodInvoker(Sub()
+                                                                    main.btnThumbNailPicEdit.PerformClick()
+                                                                    clicked = True
+                                                                End Sub)))
+                End If
                 Pump(200)
                 f = Ui(Function() My.MyProject.Forms.frmThumbNailPicEdit)
             Loop Until Ui(Function() f.Visible AndAlso f.GethBitmap() <> 0) OrElse Date.Now > until
