@@ -147,21 +147,18 @@ Namespace FreePhotomasterPro.NET
         Public Sub AddressBoxShowsTheTypedFolder()
             Dim dir = PictureFolder()
             Dim main = MainWindow()
-            TestSupport.Ui(Sub()
-                               main.ComboAddress.Text = dir
-                               main.btnAddressMove.PerformClick()
-                           End Sub)
-            TestSupport.Pump(1500)
-            Assert.Equal(dir & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            Dim typeIn = Sub(path As String)
+                             TestSupport.Ui(Sub()
+                                                main.ComboAddress.Text = path
+                                                main.btnAddressMove.PerformClick()
+                                            End Sub)
+                             TestSupport.Pump(1500)
+                             Assert.Equal(path & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+                         End Sub
+            typeIn(dir)
             Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
             ' a folder made after the tree read its parent (the temp folder, read just now) is shown too
-            Dim made = FolderWithSubfolder()
-            TestSupport.Ui(Sub()
-                               main.ComboAddress.Text = made
-                               main.btnAddressMove.PerformClick()
-                           End Sub)
-            TestSupport.Pump(1500)
-            Assert.Equal(made & IO.Path.DirectorySeparatorChar, cPublicVar.m_Tree1NodePath)
+            typeIn(FolderWithSubfolder())
         End Sub
 
         ''' <summary>A double click on a folder's tile in the thumbnail pane opens that folder.</summary>
