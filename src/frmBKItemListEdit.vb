@@ -139,7 +139,9 @@ Public Class frmBKItemListEdit
 
         ' Runs after the copy so the style editor formats with the new list.
         frmBKStyleEdit.ControlFormatting()
-        Me.Close()
+        ' Closed by its result, as 黒板スタイル's 適用 (Mono refuses Close() while another modal
+        ' window holds the input focus).
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

@@ -538,7 +538,9 @@ Partial Friend Class frmBKStyle
 
         m_BKBoardStyleIndex = emBKBoardStyleIndex
         
-        Me.Close()
+        ' The dialog closes by its result, as キャンセル does: Mono refuses Close() while another
+        ' modal window (the board dialog) holds the input focus, and the click then did nothing.
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 

@@ -784,7 +784,9 @@ Partial Public Class frmBKStyleEdit
             frmBKStyle.emRowItemList(i) = emRowItemList(i)
         Next
 
-        Me.Close()
+        ' Closed by its result, as 黒板スタイル's 適用 (Mono refuses Close() while another modal
+        ' window holds the input focus).
+        Me.DialogResult = Windows.Forms.DialogResult.OK
     End Sub
 
     Private Sub ComboStyle_SelectedIndexChanged( _

@@ -95,8 +95,22 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr
+        Private Declare Function XSetInputFocus Lib "libX11" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+        Private Declare Function XCloseDisplay Lib "libX11" (ByVal display As IntPtr) As Integer
+
+        ''' <summary>Puts the X input focus on a window, as a driver that types into it does; with no
+        ''' window manager nothing moves it to a dialog shown later, and Mono takes its form for the
+        ''' active one. IntPtr 1 (PointerRoot) gives it back to the pointer.</summary>
+        Private Shared Sub FocusWindow(ByVal window As IntPtr)
+            Dim display = XOpenDisplay(IntPtr.Zero)
+            XSetInputFocus(display, window, 1, IntPtr.Zero)
+            XCloseDisplay(display)
+        End Sub
+
         ' J39: the item list edited in 項目リスト (frmBKItemListEdit, from the style editor) reaches the
-        ' board's item combos on 適用 and the default style file BKBoardStyle.ini on 既定にする.
+        ' board's item combos on 適用 and the default style file BKBoardStyle.ini on 既定にする; the three
+        ' dialogs close while the board dialog holds the input focus.
         <Fact>
         Public Sub EditedItemListReachesTheBoardAndTheDefaultStyleFile()
             Dim main As Thumbnail = Nothing, shown As Task = Nothing
@@ -111,13 +125,17 @@ Namespace FreePhotomasterPro.NET
             Try
                 boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
                 board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
+                FocusWindow(Ui(Function() board.Handle))
                 styleShown = ShowModal(Sub() board.btnBKStyleChange.PerformClick(), Function() My.MyProject.Forms.frmBKStyle)
                 f = Ui(Function() My.MyProject.Forms.frmBKStyle)
                 PictureEditorTests.Press(Of frmBKItemListEdit)("閉じる", Sub(d) d.Controls.OfType(Of TextBox)().First().Text = "検査項目")
                 PictureEditorTests.Press(Of frmBKStyleEdit)("OK", Sub(d) DirectCast(d, frmBKStyleEdit).btnItemList.PerformClick())
                 Ui(Sub() f.btnStyleEdit.PerformClick())
                 TestSupport.Answer = album
+                ' the test closes 既定にする's message box with Close(), which the focus on the board would stop
+                FocusWindow(New IntPtr(1))
                 Ui(Sub() f.btnRegged.PerformClick())
+                FocusWindow(Ui(Function() board.Handle))
                 Ui(Sub() f.btnAdapt.PerformClick())
                 Assert.True(styleShown.Wait(20000), "frmBKStyle did not close")
                 styleShown = Nothing
@@ -127,6 +145,7 @@ Namespace FreePhotomasterPro.NET
                 Assert.True(Ui(Function() mBKBoard.ReadBKBoardStyleInfo(ini, index, info, list)))
                 Assert.Equal({"検査項目", "工種"}, list.Take(2).ToArray())
             Finally
+                FocusWindow(New IntPtr(1))
                 TestSupport.Answer = album
                 If styleShown IsNot Nothing Then
                     Ui(Sub() f.btnCancel.PerformClick())
