@@ -359,6 +359,8 @@ Partial Public Class Thumbnail
         cAlbumMultiShow.AlbumMultiShowRestoreData(emOldAlbumTabIndex, True)
         cAlbumMultiShow.m_AlbumTabIndex = NewIndex
         cAlbumMultiShow.AlbumMultiShowSetData(NewIndex)
+        ' The selected page becomes the chosen group's left page (page 1 for a left page of 0).
+        cPublicVar.m_SelectedPageNum = If(cPublicVar.m_PageNumL <> 0, cPublicVar.m_PageNumL, 1)
         SetTabIndex(NewIndex, emOldAlbumTabIndex, True)
         If cAlbum1.IsFormShown("frmAlbumThumbNail") Then
             frmAlbumThumbnail.TabControl2.SelectedIndex = NewIndex

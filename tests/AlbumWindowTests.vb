@@ -283,6 +283,26 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(Ui(Function() cPageAttribute.GetLayoutName(1)), Ui(Function() main.LabelLayoutName.Text))
         End Sub
 
+        ''' <summary>適用 right after a switch from a later page of a longer group changes the group switched to.</summary>
+        <Fact>
+        Public Sub ChosenStyleReachesTheShownGroupAfterATabSwitch()
+            Dim main = MainWithPages(8)
+            Ui(Sub() main.btnLastPage.PerformClick())
+            AlbumTest.SelectGroup(main, 2)
+            Dim target As Integer = If(cPublicVar.tmPageInfo(1).tmSelectedPicSheetNum = 1, 2, 1)
+            Dim closed = Post(main, Sub() main.レイアウト設定.PerformClick())
+            Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            Ui(Sub()
+                   dlg.SSTab1.SelectedIndex = 0
+                   MouseDownOn(CType(CallByName(dlg, "PicSheet1" & target, CallType.Get), Control))
+                   dlg.btnAdapt.PerformClick()
+               End Sub)
+            WaitUntil(closed, "layout dialog closed")
+            For p = 1 To cPublicVar.m_TotalpageNum
+                Assert.Equal(target, cPublicVar.tmPageInfo(p).tmSelectedPicSheetNum)
+            Next
+        End Sub
+
         ''' <summary>レイアウト編集 stores the edited style; キャンセル of the layout dialog puts the styles back.</summary>
         <Fact>
         Public Sub EditedStyleIsStoredAndCancelPutsItBack()
