@@ -13,7 +13,9 @@ Module cAlbumGroupNum
     'ページパネルをVisible=falseにする（ページパネルコントロール配列があって現在表現可能な電子アルバム以外のタブが表示されてない場合であれば切り替えタブがある場合必要）
     Private Sub PagePanelControlVisibleFalse()
         ' Any exception ends the clearing at that control and is ignored, so the caller goes on
-        ' with whatever controls were already hidden.
+        ' with whatever controls were already hidden. m_FlagText keeps the boxes' TextChanged
+        ' handlers from storing the emptied texts into the shown group's data.
+        cAlbum1.m_FlagText = True
         Try
             Dim i As Integer
             Dim OldPagePanelNum As Integer
@@ -207,6 +209,7 @@ Module cAlbumGroupNum
             End With
         Catch
         End Try
+        cAlbum1.m_FlagText = False
     End Sub
 
     ''' <summary>

@@ -126,6 +126,22 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub FifteenGroupsKeepTheTextsOfTheShownPage()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            TestSupport.Ui(Sub()
+                               main.TextHeader(0).Text = "ヘッダ"
+                               main.ExTitle(0).Text = "題名"
+                               main.ExComment(0).Text = "説明"
+                               main.TextFooter(0).Text = "フッタ"
+                           End Sub)
+            AlbumGroupTest.AnswerOK()
+            AlbumTest.Click(main, "mnu15Group_Click")
+            Assert.Equal({"ヘッダ", "題名", "説明", "フッタ"}, TestSupport.Ui(Function() {cPublicVar.HeaderArray(1), cPublicVar.TitleArray(1), cPublicVar.CommentArray(1), cPublicVar.FooterArray(1)}))
+            AlbumTest.Click(main, "mnu10Group_Click")
+        End Sub
+
+        <Fact>
         Public Sub FifteenGroupsThenBackToTenDropsGroupsElevenToFifteen()
             Dim main = AlbumTest.Start()
             ' the group shown holds more pictures than one spread
