@@ -685,6 +685,9 @@ Partial Public Class Thumbnail
         Me.FlagSplitter = True
 
         Me.Split1.Visible = True
+        ' TabPage2Arrange laid the album-data lists out while Split1 was hidden, and Mono then stacks
+        ' a list's rows over its column header: they lay out again now that they are shown.
+        If Me.TabControl1.SelectedIndex = 1 Then ListView1.EndUpdate() : LVRecentAlbumData.EndUpdate()
         Me.Split1.Refresh()
         Me.ComboAddress.SelectionLength = 0
         Me.ComboAddress.Refresh()

@@ -716,6 +716,11 @@ Namespace FreePhotomasterPro.NET
             TestSupport.Ui(Sub() main.Split3.SplitterDistance = main.Split3.Width - 300)
             TestSupport.Pump(500)
             Assert.True(TestSupport.Ui(Function() main.btnPreview.Top > main.btnDelete.Top AndAlso main.Panel1.Bottom <= main.ListView1.Top))
+            AssertHeadersShown(main)
+        End Sub
+
+        ''' <summary>Both lists show their column headers on the screen (dark text in their top rows).</summary>
+        Private Shared Sub AssertHeadersShown(ByVal main As Thumbnail)
             For Each lv In {main.ListView1, main.LVRecentAlbumData}
                 Assert.True(TestSupport.Ui(Function()
                                                Using b As New Bitmap(lv.ClientSize.Width, 16), g = Graphics.FromImage(b)
@@ -723,6 +728,19 @@ Namespace FreePhotomasterPro.NET
                                                    Return Enumerable.Range(24, b.Width - 24).Any(Function(x) b.GetPixel(x, 8).GetBrightness() < 0.95)
                                                End Using
                                            End Function), lv.Name)
+            Next
+        End Sub
+
+        <Fact>
+        Public Sub ListsKeepTheirHeadersWhenTheMainSplitterIsDragged()
+            Dim main = AlbumTest.Start()
+            TestSupport.Ui(Sub() main.TabControl1.SelectedIndex = 1)
+            AlbumTest.WaitIdle()
+            ' narrowed, then widened back, as drags of the splitter beside the album pane do
+            For Each d In {-60, 60}
+                TestSupport.Ui(Sub() main.Split1.SplitterDistance += d)
+                TestSupport.Pump(500)
+                AssertHeadersShown(main)
             Next
         End Sub
 
