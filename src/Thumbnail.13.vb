@@ -398,7 +398,8 @@ Partial Public Class Thumbnail
 
         Me.PanelThumbNailMode.Parent = Me.TabPage1
 
-        cAlbum1.m_AlbumForm = Me
+        ' In the split mode the album stays in frmAlbum, which keeps it as m_AlbumForm.
+        If cPublicVar.m_FlagMode <> cPublicVar.AlbumModeSelection.AlbumSplitMode Then cAlbum1.m_AlbumForm = Me
         ' Adding btnMaximize to tab page 0's Controls moves it there from its current parent.
         Me.TabControl1.TabPages(0).Controls.Add(Me.btnMaximize)
 

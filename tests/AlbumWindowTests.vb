@@ -629,6 +629,28 @@ Namespace FreePhotomasterPro.NET
             Assert.True(Ui(Function() main.新規作成ToolStripButton1.Enabled AndAlso main.mnuNewAlbum7アルバムをExcel保存.Enabled))
         End Sub
 
+        ''' <summary>With the main window's folder pane hidden meanwhile, 右寄せ there right-aligns the
+        ''' header of the split window (J63).</summary>
+        <Fact>
+        Public Sub HeaderAlignsThereAfterTheMainWindowHidesItsFolderPane()
+            Dim main = MainWindow()
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            Ui(Sub() main.btnFolderMinimize.PerformClick())
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Dim aligned = Ui(Function()
+                                 album.TextHeader(0).Focus()
+                                 MouseDownOn(album.TextHeader(0))
+                                 album.右寄せToolStripButton2.PerformClick()
+                                 album.TextHeader(0).SelectAll()
+                                 Return album.TextHeader(0).SelectionAlignment
+                             End Function)
+            Ui(Sub() main.btnMaximize.PerformClick())
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            Assert.Equal(HorizontalAlignment.Right, aligned)
+        End Sub
+
     End Class
 
 End Namespace
