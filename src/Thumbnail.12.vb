@@ -491,7 +491,7 @@ AddressOf SystemEvents_UserPreferencesChanged
         SetComboAddress()
 
         mAlbumReDoUnDoDef.ResetReDoUnDoAlbumGroup(-1)
-        mAlbumReDoUnDoDef.SetAlbumReDoUnDoToolTipText()
+        mAlbumReDoUnDoReserve.ReserveInitialReDoUnDo(-1)
 
         FlagCombo = True
         ComboAddress.Text = String.Empty

@@ -238,7 +238,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>The album the program starts with, never made anew, saved or opened: a photo is turned (J43, J49, J50).</summary>
+    ''' <summary>The album the program starts with, never made anew, saved or opened: a photo is turned (J43, J49, J50), a group's first change is undone.</summary>
     Public Class AlbumAtStartTests
         Inherits AlbumTestClass
 
@@ -259,6 +259,15 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(New Size(before.Height, before.Width), AlbumEditTest.PictureSize(1))
             ' the frame shows the turned picture at once
             Assert.NotSame(shown, TestSupport.Ui(Function() main.ExPic(0).Image))
+        End Sub
+
+        <Fact>
+        Public Sub UndoTakesBackTheFirstChangeOfAGroupUntouchedSinceTheStart()
+            Dim main = AlbumTest.Start(False)
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "a.jpg")
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.Empty(AlbumTest.Pictures())
         End Sub
 
     End Class
