@@ -174,7 +174,8 @@ Partial Module cAlbumPicCopyCut
     End Sub
 
     ''' <summary>
-    ''' 切り取った写真（tmCutPicInfo）を、タブ TabIndex の別のグループの写真番号 PicNum の位置に貼る（そのグループの
+    ''' 切り取った写真（tmCutPicInfo）を、タブ TabIndex の別のグループの写真番号 PicNum の位置（後方
+    ''' （m_PageMoveInfo.PageMoveWhere）なら最後の写真の次）に貼る（そのグループの
     ''' 以降の写真は 1 つずつ後ろへ、入りきらなければページを足す）。写真とマメ図のファイルはそのグループの一時フォルダへ
     ''' 新しい番号の名前で移す。貼付物・縮小画像・大きさの比率も移す。
     ''' </summary>
@@ -194,7 +195,7 @@ Partial Module cAlbumPicCopyCut
             End If
             Dim pos As Integer = PicNum
             If pos < 1 Then pos = 1
-            If pos > last + 1 Then pos = last + 1
+            If pos > last + 1 Or cPublicVar.m_PageMoveInfo.PageMoveWhere = cPublicVar.EnumPageMoveWhere.MM_MoveBackward Then pos = last + 1
 
             ' 入りきらなければページを足す
             If last + 1 > totalKosu Then

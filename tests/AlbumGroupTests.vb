@@ -104,6 +104,32 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub PictureDroppedOnAGroupTabInTheOverviewWithBackwardFollowsThatGroupsPictures()
+            Dim main = AlbumTest.Start()
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "b1.jpg")
+            AlbumTest.SelectGroup(main, 0)
+            AlbumTest.AddPictures(main, "a1.jpg")
+            TestSupport.Ui(Sub() main.アルバム欄詳細表示ToolStripButton2.PerformClick())
+            AlbumTest.WaitIdle()
+            Dim overview = TestSupport.Ui(Function() My.MyProject.Forms.frmAlbumThumbnail)
+            AlbumTest.Responders("frmGroupMoveDragDropInfo") = Sub(f)
+                                                                   CType(f, frmGroupMoveDragDropInfo).OptBackward.Checked = True
+                                                                   CType(f, frmGroupMoveDragDropInfo).btnOK.PerformClick()
+                                                               End Sub
+            ' picture 1 chosen in the list (as a click on it does) and dropped on group 2's tab
+            TestSupport.Ui(Sub()
+                               GetType(frmAlbumThumbnail).GetField("SelectedDetailArray", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(overview, New Integer() {1})
+                               overview.SelectedDetailNum = 1
+                               Dim r = overview.TabControl2.GetTabRect(1)
+                               Dim p = overview.TabControl2.PointToScreen(New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+                               GetType(frmAlbumThumbnail).GetMethod("TabControl2_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(overview, New Object() {overview.TabControl2, New DragEventArgs(Nothing, 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move)})
+                               overview.Close()
+                           End Sub)
+            Assert.Equal({"b1.jpg", "a1.jpg"}, AlbumEditTest.Bare(GroupPictures(main, 1)))
+        End Sub
+
+        <Fact>
         Public Sub GroupClearedFromItsTabMenuEmptiesOnlyThatGroup()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg")
