@@ -243,6 +243,9 @@ Partial Friend Class frmThumbNailPicEdit
                     End If
                     bmp.Dispose()
 
+                Case Else
+                    g.ReleaseHdc(PaperSizeBitmapSrc_hDC)
+                    g.Dispose()
             End Select
 
             ' An existing file at this path also counts as success. An extension outside the

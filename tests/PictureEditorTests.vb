@@ -267,6 +267,25 @@ Namespace FreePhotomasterPro.NET
             Next
         End Sub
 
+        ' J19: a save as a type the editor can't write (.xyz) fails and gives back the device context
+        ' it took of its Graphics: one left taken can't be disposed by the collector's finalizer,
+        ' which ends the program (the Win32 stand-in keeps a DC under each hdc value until released).
+        <Fact>
+        Public Sub FailedSaveAsGivesBackItsDeviceContext()
+            Dim saved = IO.Path.Combine(TestSupport.NewFolder("pe"), "b.xyz")
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                Ui(Sub() mFileSave.m_frmThumbNailPicEditSaveAsFolderPath = IO.Path.GetDirectoryName(saved))
+                BlackboardTests.AnswerFileDialog(saved)
+                Ui(Sub() f.名前を付けて保存ToolStripButton1.PerformClick())
+                Assert.False(IO.File.Exists(saved))
+                Dim table = CType(GetType(GdiHandles).GetField("table", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing), IDictionary)
+                Assert.DoesNotContain(table.Values.OfType(Of GdiDC)(), Function(d) d.Surface <> IntPtr.Zero AndAlso NativeAddress.HdcOut(d.Surface))
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
         ' J19: overwriting a JPEG asks for its save conditions first; Cancel there writes nothing,
         ' OK writes the corrected picture over the file.
         <Fact>
