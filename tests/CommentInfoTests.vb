@@ -480,6 +480,33 @@ Namespace FreePhotomasterPro.NET
             Assert.False(TestSupport.Ui(Function() cGPS.GetGPSIDOKEIDOInfo(path, ido, keido, "", "", "")))
         End Sub
 
+        ' OK writes the number a box shows: 分 typed 5 and left, then 7 typed over it, writes 7.
+        <Fact>
+        Public Sub NumberTypedLastIsWhatOKWrites()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim path = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(1))
+            Try
+                PictureEditorTests.Press(Of frmGPSAdd)("OK", Sub(d)
+                                                                 Dim g = CType(d, frmGPSAdd)
+                                                                 g.numIDODeg.Value = 35 : g.numKEIDODeg.Value = 139
+                                                                 Dim box = g.numIDOMin.Controls.OfType(Of TextBox)().First()
+                                                                 box.Text = "4" : box.Text = "5"
+                                                                 GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {EventArgs.Empty})
+                                                                 box.Text = "7"
+                                                             End Sub)
+                TestSupport.Ui(Sub()
+                                   ci.SSTab1.SelectedIndex = 1
+                                   ci.btnAddGPSData.PerformClick()
+                               End Sub)
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Dim info = New String(ChrW(0), 300)
+            TestSupport.Ui(Sub() cDrawPicture.GetGPSIDOKEIDO(path, info))
+            Assert.Contains("35度7分", info)
+        End Sub
+
     End Class
 
     ''' <summary>J42: an image correction made in the editor, undone, made again and kept.</summary>
