@@ -369,8 +369,9 @@ Partial Module cAlbumObjectArray
                         hPic = GetClipEmf(cClipPicAlbum.FileName)
                     End If
                     ' A handle of 0 means the image did not load. That picture is not added, and
-                    ' its order does not count toward MaxZorder.
-                    If hPic <> 0 Then
+                    ' its order does not count toward MaxZorder; a board is added all the same,
+                    ' without its image as on page 1, so that ClipPicNum counts no missing key.
+                    If hPic <> 0 OrElse cClipPicAlbum.m_cBKboard IsNot Nothing Then
                         cClipPicAlbum.Handle = hPic
                         colClipPic(Index).Add(CStr(iIndex), cClipPicAlbum)
                         '最大Zorderをチェック

@@ -161,8 +161,9 @@ Namespace FreePhotomasterPro.NET
 
         ''' <summary>Opens the sketch editor (略図挿入/編集) of a board whose style has a sketch area (style 3,
         ''' 略図（下）) from CommentInfo, draws a shape with each tool button given, one below the other, runs
-        ''' work on the board, the editor and the editor's ShowDialog, and closes what is left open.</summary>
-        Private Sub InSketchEditor(ByVal tools As Func(Of frmBKBoardAutoShapeDraw, ToolStripButton()), ByVal work As Action(Of frmBKBoardSetting, frmBKBoardAutoShapeDraw, Task))
+        ''' work on the board, the editor and the editor's ShowDialog, and closes what is left open. With
+        ''' photoBoard the photo gets a board first, and the detail editor is opened on it again.</summary>
+        Private Sub InSketchEditor(ByVal tools As Func(Of frmBKBoardAutoShapeDraw, ToolStripButton()), ByVal work As Action(Of frmBKBoardSetting, frmBKBoardAutoShapeDraw, Task), Optional ByVal photoBoard As Boolean = False)
             Dim main As Thumbnail = Nothing, shown As Task = Nothing
             Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
             AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
@@ -174,6 +175,14 @@ Namespace FreePhotomasterPro.NET
             Dim board As frmBKBoardSetting = Nothing, draw As frmBKBoardAutoShapeDraw = Nothing
             Dim boardShown As Task = Nothing, drawShown As Task = Nothing
             Try
+                If photoBoard Then
+                    boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
+                    Ui(Sub() My.MyProject.Forms.frmBKBoardSetting.btnBKAdd.PerformClick())
+                    Ui(Sub() My.MyProject.Forms.frmBKBoardSetting.Close())
+                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
+                    CommentInfoTest.Close(ci, shown)
+                    ci = CommentInfoTest.Open(main, shown)
+                End If
                 boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
                 board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
                 drawShown = ShowModal(Sub() board.btnDraftDraw.PerformClick(), Function() My.MyProject.Forms.frmBKBoardAutoShapeDraw)
@@ -216,14 +225,16 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ' J40: in the sketch, the right-click menu's 順序 → 最背面へ移動 sends the ellipse drawn last
-        ' (and selected) under the rectangle.
-        <Fact>
-        Public Sub SketchMenuSendsTheEllipseUnderTheRectangle()
+        ' (and selected) under the rectangle, also on a photo that holds a board.
+        <Theory>
+        <InlineData(False)>
+        <InlineData(True)>
+        Public Sub SketchMenuSendsTheEllipseUnderTheRectangle(ByVal photoBoard As Boolean)
             InSketchEditor(Function(draw) {draw.長方形ToolStripButton2, draw.楕円ToolStripButton2},
                            Sub(board, draw, drawShown)
                                Ui(Sub() draw.mnuMoveToBottomMostZorder.PerformClick())
                                Assert.True(Ui(Function() mEllipseObject.colEllipse(0)("1").Zorder < mRectObject.colRect(0)("1").Zorder))
-                           End Sub)
+                           End Sub, photoBoard)
         End Sub
 
     End Class
