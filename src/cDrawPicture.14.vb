@@ -175,7 +175,6 @@ Partial Module cDrawPicture
                             ' Alpha images are flattened onto white: the clone is cleared to white
                             ' and the original is drawn over it. If any of this throws, the
                             ' unflattened bitmap is used as is.
-                            bmp.MakeTransparent()
                             '20160613
                             Dim tmpbmp As Bitmap = CType(bmp.Clone, Bitmap)
                             Dim tg As Graphics = Graphics.FromImage(tmpbmp)

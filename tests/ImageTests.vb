@@ -2,8 +2,8 @@ Option Strict Off
 Option Explicit On
 
 ' Tests of the image operations of the drawing layer (part 2) as the program calls them: the
-' thumbnail rotate-and-save (J12) and saving a picture with a quality and EXIF, or in the format
-' of its extension.
+' thumbnail rotate-and-save (J12), saving a picture with a quality and EXIF, or in the format
+' of its extension, and drawing a PNG with an alpha channel (J06).
 Namespace FreePhotomasterPro.NET
 
     Public MustInherit Class ImageSupport
@@ -169,6 +169,31 @@ Namespace FreePhotomasterPro.NET
                            Assert.True(Near(b.GetPixel(60, 40), 0, 0, 255), ext)
                        End Using
                    Next
+                   cAPIFunctions.DeleteObject(h)
+               End Sub)
+        End Sub
+
+    End Class
+
+    Public Class PngDrawTests
+        Inherits ImageSupport
+
+        ' J06/J13/J19: a PNG with an alpha channel, every pixel opaque, is drawn (thumbnail, viewer)
+        ' as its pixels are: its corner colour is not made transparent and so white.
+        <Fact>
+        Public Sub OpaquePngWithAlphaKeepsItsColours()
+            Dim file = IO.Path.Combine(NewFolder("png"), "a.png")
+            Using b As New Bitmap(40, 30, Imaging.PixelFormat.Format32bppArgb), g = Graphics.FromImage(b)
+                g.Clear(Color.Red) : g.FillRectangle(Brushes.White, 10, 10, 10, 10)
+                b.Save(file, Imaging.ImageFormat.Png)
+            End Using
+            Ui(Sub()
+                   Dim h, w, hh As Integer
+                   Assert.Equal(0, cDrawPicture.DrawPic(file, h, 0, 0, False, w, hh))
+                   Using b = cDrawPicture.GetBitmapImage(h)
+                       Assert.True(Near(b.GetPixel(2, 2), 255, 0, 0), b.GetPixel(2, 2).ToString())
+                       Assert.True(Near(b.GetPixel(15, 15), 255, 255, 255))
+                   End Using
                    cAPIFunctions.DeleteObject(h)
                End Sub)
         End Sub
