@@ -15,7 +15,6 @@ Namespace FreePhotomasterPro.NET
         Private Class AlbumSnapshot
             Public Kind As mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind
             Public Values As New Dictionary(Of FieldInfo, Object)
-            Public GroupName As String
             Public Cover As cReDoUnDoCover
             Public RegWord As cReDoUnDoRegWord
         End Class
@@ -108,9 +107,6 @@ Namespace FreePhotomasterPro.NET
                 If n > arr.GetUpperBound(arr.Rank - 1) Then Continue For
                 s.Values(fi) = DeepCopy(GetSlice(arr, n))
             Next
-            If cAlbumMultiShow.m_AlbumGroupName IsNot Nothing AndAlso n <= UBound(cAlbumMultiShow.m_AlbumGroupName) Then
-                s.GroupName = cAlbumMultiShow.m_AlbumGroupName(n)
-            End If
             Try
                 s.Cover = New cReDoUnDoCover
                 s.Cover.ReserveCover()
@@ -133,7 +129,6 @@ Namespace FreePhotomasterPro.NET
                 If n > arr.GetUpperBound(arr.Rank - 1) Then Continue For
                 SetSlice(arr, n, DeepCopy(kv.Value))
             Next
-            If s.GroupName IsNot Nothing Then cAlbumMultiShow.m_AlbumGroupName(n) = s.GroupName
             Try
                 If s.Cover IsNot Nothing Then s.Cover.SetCover()
             Catch

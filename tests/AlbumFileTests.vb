@@ -576,6 +576,24 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub RenamedGroupKeepsItsNameWhenItsDeletionIsUndone()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            Dim names = AlbumTest.Pictures()
+            AlbumTest.Responders("frmMessage") = Sub(f)
+                                                      CType(f, frmMessage).FolderNameText.Text = "Kiso1"
+                                                      CType(f, frmMessage).btnOK.PerformClick()
+                                                  End Sub
+            AlbumTest.Click(main, "mnuGroupReName_Click")
+            AlbumGroupTest.AnswerOK()
+            AlbumGroupTest.MouseOnTab(main, 0, MouseButtons.Right)
+            AlbumTest.Click(main, "mnuGroupDelete_Click")
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.Equal(names, AlbumTest.Pictures())
+            Assert.StartsWith("Kiso1", TestSupport.Ui(Function() main.TabControl2.TabPages(0).Text))
+        End Sub
+
+        <Fact>
         Public Sub SortByNameDescendingOrdersByTheNameAfterTheNumber()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "b.jpg", "c.jpg", "a.jpg")
