@@ -249,9 +249,12 @@ Namespace FreePhotomasterPro.NET
 
         Private Sub ApplyAndShow(ByVal TabIndex As Integer, ByVal n As Integer, ByVal s As AlbumSnapshot)
             Dim PageNumL As Integer = cPublicVar.m_PageNumL
+            Dim OptWH As Boolean = cPublicVar.OptWH
             ApplySnapshot(n, s)
             If TabIndex = cAlbumMultiShow.m_AlbumTabIndex Then
                 cAlbumMultiShow.AlbumMultiShowSetData(TabIndex)
+                'ページの表示（幅で見る/高さで見る）はボタンの示すまま
+                cPublicVar.OptWH = OptWH
                 '表示していたページが残っていれば、そのページを表示する
                 If PageNumL <= cPublicVar.m_TotalpageNum Then cPublicVar.m_PageNumL = PageNumL
                 cAlbumLayout.m_FlagDraw = True

@@ -594,6 +594,17 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub UndoKeepsThePageViewItsButtonsShow()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            TestSupport.Ui(Sub() main.Option2.Checked = True)   ' 高さで見る
+            Dim pageWidth = TestSupport.Ui(Function() main.PagePanel(0).Width)
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.True(TestSupport.Ui(Function() main.Option2.Checked AndAlso Not cPublicVar.OptWH))
+            Assert.Equal(pageWidth, TestSupport.Ui(Function() main.PagePanel(0).Width))
+        End Sub
+
+        <Fact>
         Public Sub SortByNameDescendingOrdersByTheNameAfterTheNumber()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "b.jpg", "c.jpg", "a.jpg")
