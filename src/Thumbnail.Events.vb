@@ -434,6 +434,7 @@ Partial Public Class Thumbnail
                 RightButtonClickedNode = node
                 clickedNode = node
                 FlagFolderEditFrom = FolderEditFrom.FromTreeView1
+                cDrawPicture.m_strNodePath = cDrawPicture.GetPathFromPIDL(CType(node.Tag, cShItem).PIDL)
                 node.ContextMenuStrip = mnuFolderEdit
             End If
         End If

@@ -172,6 +172,25 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({"s.jpg"}, ShownFiles(main))
         End Sub
 
+        ''' <summary>The tree's right-click menu makes a new folder in the folder right-clicked, not the one shown.</summary>
+        <Fact>
+        Public Sub RightClickedFolderGetsTheNewFolder()
+            Dim main = MainWindow()
+            Dim dir = FolderWithSubfolder()
+            ChooseFolder(main, dir)
+            ClickAndAnswer(Sub()
+                               main.Tv1.SelectedNode.Expand()
+                               Dim b = main.Tv1.SelectedNode.Nodes(0).Bounds   ' sub
+                               GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.Tv1, New Object() {New MouseEventArgs(MouseButtons.Right, 1, b.X + 5, b.Y + 5, 0)})
+                               main.mnuFolderSetting3.PerformClick()
+                           End Sub, "frmMessage",
+                           Sub(f)
+                               DirectCast(f, frmMessage).FolderNameText.Text = "工区B"
+                               DirectCast(f, frmMessage).btnOK.PerformClick()
+                           End Sub)
+            Assert.True(IO.Directory.Exists(IO.Path.Combine(dir, "sub", "工区B")), String.Join(" | ", TestSupport.Answered))
+        End Sub
+
     End Class
 
     ''' <summary>J06: the sort order and the view of the thumbnail pane.</summary>
