@@ -175,6 +175,9 @@ Partial Public Class Thumbnail
         m_FlagTYArray = False
         m_FlagYohakuShow = False
         m_FlagPrintFolderSelect = False
+        ' A thumbnail sheet prints one page to a sheet, whatever 印刷方法 the album print used last (put back below).
+        Dim OldPrintLayoutType As PrintType = m_PrintLayoutType
+        m_PrintLayoutType = PrintType.SinglePrint
 
         With tmStyle(tmPageInfo(0).tmLayoutStyle, tmPageInfo(0).tmSelectedPicSheetNum, tmPageInfo(0).tmFlagSelectedPaper)
             .tmTatenum = ThumbNailTateNum
@@ -294,6 +297,7 @@ Partial Public Class Thumbnail
 
             ' frmThumbNailPrint ReShowDialog()時にここに来るために必要
             m_FlagPrintFolderSelect = True
+            m_PrintLayoutType = OldPrintLayoutType
             ReDim PicArray(GetUbound(strPicArray, 0))
             For a = 1 To GetUbound(strPicArray, 0)
                 PicArray(a) = strPicArray(a)
@@ -373,6 +377,7 @@ Partial Public Class Thumbnail
         m_FlagShowGroupTitle = bGroupTitle
         ' frmThumbNailPrint ReShowDialog()時にここに来るために必要
         m_FlagPrintFolderSelect = True
+        m_PrintLayoutType = OldPrintLayoutType
         ReDim PicArray(GetUbound(strPicArray, 0))
         For a = 1 To GetUbound(strPicArray, 0)
             PicArray(a) = strPicArray(a)

@@ -363,6 +363,28 @@ Namespace FreePhotomasterPro.NET
             TestSupport.Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
         End Sub
 
+        ''' <summary>After an album print 袋とじ, the thumbnails still print one page a sheet, and the album print keeps 袋とじ.</summary>
+        <Fact>
+        Public Sub ThumbnailsPrintOnePageASheetAfterAFoldedAlbumPrint()
+            Dim main = OutputTest.AlbumOf(OutputTest.Red)
+            Dim dir = TestSupport.NewFolder("thumbs")
+            For i = 1 To 5
+                TestSupport.MakePicture(Path.Combine(dir, "p" & i & ".jpg"), 200, 150, OutputTest.Blue)
+            Next
+            TestSupport.ShowFolderThumbnails(dir)
+            TestSupport.Ui(Sub() cPrinterSetting.m_PrintLayoutType = cPrinterSetting.PrintType.PageFolderPrint)   ' the album's last 印刷方法
+            OutputTest.PressOK(Of frmThumbNailPrint)(Function(f) f.btnOK, Sub(f)
+                                                                               f.OptAllPic.Checked = True
+                                                                               f.NumTate.Value = 2
+                                                                               f.NumYoko.Value = 2
+                                                                           End Sub)
+            OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnOK)
+            AlbumTest.Click(main, "mnuThumbnailPrint_Click")
+            Assert.Equal("1/2", TestSupport.Ui(Function() cPrinterSetting.PrintPreviewForm.txtPageNum.Text))
+            Assert.Equal(cPrinterSetting.PrintType.PageFolderPrint, cPrinterSetting.m_PrintLayoutType)
+            TestSupport.Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
+        End Sub
+
     End Class
 
     ''' <summary>Packing the album into a zip for sending (J69 through ZipCompress, the stand-in program).</summary>
