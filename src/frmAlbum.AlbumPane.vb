@@ -845,6 +845,7 @@ Partial Public Class frmAlbum
         cAlbum1.PictureRenewal()
         If FlagRenewal Then
             cAlbum1.AlbumStatusStripRefresh()
+            cAlbum1.SetPageAttribute(Me)
         End If
         TabControl2.Refresh()
     End Sub

@@ -651,6 +651,35 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(HorizontalAlignment.Right, aligned)
         End Sub
 
+        ''' <summary>There a group tab switch shows the chosen group's layout in the 用紙/レイアウト label (J52).</summary>
+        <Fact>
+        Public Sub LayoutLabelFollowsAGroupTabSwitchThere()
+            Dim main = MainWindow()
+            AlbumTest.SelectGroup(main, 1)
+            Dim closed = Post(main, Sub() main.レイアウト設定.PerformClick())
+            Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            Ui(Sub()
+                   dlg.SSTab1.SelectedIndex = 0
+                   MouseDownOn(dlg.PicSheet11)
+                   dlg.btnAdapt.PerformClick()
+               End Sub)
+            WaitUntil(closed, "layout dialog closed")
+            Dim second = Ui(Function() main.LabelLayoutName.Text)
+            AlbumTest.SelectGroup(main, 0)
+            Assert.NotEqual(second, Ui(Function() main.LabelLayoutName.Text))
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Ui(Sub()
+                   GetType(frmAlbum).GetField("FlagTabControl2Changed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(album, True)
+                   album.TabControl2.SelectedIndex = 1
+               End Sub)
+            Dim shown = Ui(Function() album.LabelLayoutName.Text)
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            Assert.Equal(second, shown)
+        End Sub
+
     End Class
 
 End Namespace
