@@ -187,10 +187,9 @@ Friend Class frmGPSAdd
         ' text is the position as cGPS gives it, e.g. "北緯 35度40分48.00秒": its degrees as a Single
         ' would lose the seconds' decimals.
         Dim p() As String = text.Substring(text.IndexOf(" ") + 1).Split("度"c, "分"c, "秒"c)
-        Dim value As Double = Val(p(0)) + Val(p(1)) / 60 + Val(p(2)) / 3600
-        Dim d As Integer = CInt(Math.Floor(value))
-        Dim m As Integer = CInt(Math.Floor((value - d) * 60))
-        Dim s As Decimal = CDec(Math.Round(((value - d) * 60 - m) * 60, 3))
+        Dim d As Integer = CInt(Val(p(0)))
+        Dim m As Integer = CInt(Val(p(1)))
+        Dim s As Decimal = CDec(Val(p(2)))
         If s >= 60 Then s = 59.999D
         numDeg.Value = Math.Min(d, CInt(numDeg.Maximum))
         numMin.Value = Math.Min(m, 59)

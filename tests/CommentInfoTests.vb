@@ -480,6 +480,34 @@ Namespace FreePhotomasterPro.NET
             Assert.False(TestSupport.Ui(Function() cGPS.GetGPSIDOKEIDOInfo(path, ido, keido, "", "", "")))
         End Sub
 
+        ' J26: a position on a whole minute opens as the photo holds it, and OK without a change keeps it.
+        <Fact>
+        Public Sub WholeMinuteOpensAsThePhotoHoldsIt()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim path = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(1))
+            Dim minute As Decimal
+            Try
+                PictureEditorTests.Press(Of frmGPSAdd)("OK", Sub(d)
+                                                                 Dim g = CType(d, frmGPSAdd)
+                                                                 g.numIDODeg.Value = 35 : g.numIDOMin.Value = 41 : g.numIDOSec.Value = 0
+                                                                 g.numKEIDODeg.Value = 139
+                                                             End Sub)
+                TestSupport.Ui(Sub()
+                                   ci.SSTab1.SelectedIndex = 1
+                                   ci.btnAddGPSData.PerformClick()
+                               End Sub)
+                PictureEditorTests.Press(Of frmGPSAdd)("OK", Sub(d) minute = CType(d, frmGPSAdd).numIDOMin.Value)
+                TestSupport.Ui(Sub() ci.btnAddGPSData.PerformClick())
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal(41D, minute)
+            Dim info = New String(ChrW(0), 300)
+            TestSupport.Ui(Sub() cDrawPicture.GetGPSIDOKEIDO(path, info))
+            Assert.Contains("35度41分0.00秒", info)
+        End Sub
+
         ' OK writes the number a box shows: 分 typed 5 and left, then 7 typed over it, writes 7.
         <Fact>
         Public Sub NumberTypedLastIsWhatOKWrites()
