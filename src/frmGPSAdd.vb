@@ -266,11 +266,7 @@ Friend Class frmGPSAdd
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
-        ' Mono's NumericUpDown may not have taken a text typed into it yet (its Value is the earlier
-        ' one): its text, given to it again after an empty one, is taken as typed.
-        For Each n As System.Windows.Forms.NumericUpDown In {numIDODeg, numIDOMin, numIDOSec, numKEIDODeg, numKEIDOMin, numKEIDOSec, numDirection, numAltitude}
-            Dim t As String = n.Text : n.Text = "" : n.Text = t
-        Next
+        DlgTakeTypedNumbers(numIDODeg, numIDOMin, numIDOSec, numKEIDODeg, numKEIDOMin, numKEIDOSec, numDirection, numAltitude)
         If numIDODeg.Value = 0 And numIDOMin.Value = 0 And numIDOSec.Value = 0 _
             Or numKEIDODeg.Value = 0 And numKEIDOMin.Value = 0 And numKEIDOSec.Value = 0 Then
             MessageBox.Show("緯度と経度を入力して下さい。", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

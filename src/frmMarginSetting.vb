@@ -153,6 +153,7 @@ Partial Public Class frmMarginSetting
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim n As Integer = LayoutSetting.emFlagSelectedPaper
+        DlgTakeTypedNumbers(UpDownUMargin, UpDownDMargin, UpDownLMargin, UpDownRMargin)
         cPublicVar.Umargin(n) = CSng(UpDownUMargin.Value)
         cPublicVar.Dmargin(n) = CSng(UpDownDMargin.Value)
         cPublicVar.Lmargin(n) = CSng(UpDownLMargin.Value)

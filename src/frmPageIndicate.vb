@@ -101,6 +101,7 @@ Public Class frmPageIndicate
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        DlgTakeTypedNumbers(NumPage)
         Dim PageNum As Integer = CInt(NumPage.Value)
         cDrawPicture.m_ReturnDialog = System.Windows.Forms.DialogResult.OK
         Me.Close()

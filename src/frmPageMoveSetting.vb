@@ -89,6 +89,7 @@ Friend Class frmPageMoveSetting
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        DlgTakeTypedNumbers(numSrcFrom, numSrcTo, numDest)
         With cPublicVar.m_PageMoveInfo
             .PageSrcFrom = CInt(numSrcFrom.Value)
             .PageSrcTo = CInt(numSrcTo.Value)

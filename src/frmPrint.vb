@@ -122,6 +122,7 @@ Public Class frmPrint
             Exit Sub
         End If
         cPrinterSetting.PrinterDeviceName = CStr(ComboPrinter.SelectedItem)
+        DlgTakeTypedNumbers(NumCopies)
         cPrinterSetting.cPrintSet.emCopies = CInt(NumCopies.Value)
         cPrinterSetting.cPrintSet.emFlagCollate = chkCollate.Checked
         cDrawPicture.m_ReturnDialog = System.Windows.Forms.DialogResult.OK

@@ -367,6 +367,7 @@ Public Class frmPrintSetting
         End If
 
         cPrinterSetting.PrinterDeviceName = CStr(ComboPrinter.SelectedItem)
+        DlgTakeTypedNumbers(NumCopies)
         cPrinterSetting.cPrintSet.emCopies = CInt(NumCopies.Value)
         cDrawPicture.m_ReturnDialog = System.Windows.Forms.DialogResult.OK
         Me.Close()

@@ -271,6 +271,7 @@ Public Class frmSearchAndReplace
             StartPage = 1
             EndPage = TotalPage
         Else
+            DlgTakeTypedNumbers(NumStartPage, NumEndPage)
             StartPage = CInt(NumStartPage.Value)
             EndPage = Math.Min(CInt(NumEndPage.Value), TotalPage)
         End If

@@ -99,6 +99,7 @@ Friend Class frmSlideShowSetting
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        DlgTakeTypedNumbers(numInterval)
         cPublicVar.m_SlideShowInterval = CSng(numInterval.Value * 1000)
         m_ReturnDialog = System.Windows.Forms.DialogResult.OK
         Me.Close()

@@ -352,6 +352,7 @@ Public Class frmTagSetting
             info.tmpTagSize = cPublicVar.EnumTagSize.MM_Standard
         End If
         info.tmpTagFontName = Math.Max(ComboFontName.SelectedIndex, 0)
+        DlgTakeTypedNumbers(NumFontSize)
         info.tmpTagFontSize = CInt(NumFontSize.Value)
         info.tmpTagFontBold = chkFontBold.Checked
         info.tmpTagFontColorIndex = Math.Max(ComboFontColor.SelectedIndex, 0)

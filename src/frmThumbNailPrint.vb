@@ -222,6 +222,7 @@ Public Class frmThumbNailPrint
             Exit Sub
         End If
         Thumbnail.ThumbNailPageIndex = Math.Max(ComboPaper.SelectedIndex, 0)
+        DlgTakeTypedNumbers(NumTate, NumYoko)
         Thumbnail.ThumbNailTateNum = CInt(NumTate.Value)
         Thumbnail.ThumbNailYokoNum = CInt(NumYoko.Value)
         Thumbnail.FlagThumbNailFileName = chkFileName.Checked

@@ -82,6 +82,17 @@ Friend Module mDrawSettingDialog
         n.Value = d
     End Sub
 
+    ''' <summary>
+    ''' Mono's NumericUpDown may not have taken a text typed into it yet (its Value is the earlier
+    ''' one): each box's text, given to it again after an empty one, is taken as typed. OK calls this
+    ''' before it reads the boxes.
+    ''' </summary>
+    Friend Sub DlgTakeTypedNumbers(ByVal ParamArray boxes() As NumericUpDown)
+        For Each n As NumericUpDown In boxes
+            Dim t As String = n.Text : n.Text = "" : n.Text = t
+        Next
+    End Sub
+
 #Region "色"
     ''' <summary>
     ''' Palette indexes 0 to 39, and -1 (none) first when allowNone.

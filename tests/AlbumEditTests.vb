@@ -134,6 +134,27 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        ' J48: 3 typed as the destination and left, then 2 typed over it: page 1 goes behind page 2.
+        <Fact>
+        Public Sub PageMoveUsesTheDestinationTypedLast()
+            Dim main = AlbumTest.Start()
+            Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
+            AlbumTest.AddPictures(main, Enumerable.Range(1, 2 * per + 1).Select(Function(i) "p" & i & ".jpg").ToArray())
+            Dim bare = AlbumEditTest.Bare(AlbumTest.Pictures())
+            AlbumTest.Responders("frmPageMoveSetting") = Sub(f)
+                                                             Dim d = CType(f, frmPageMoveSetting)
+                                                             Dim box = d.numDest.Controls.OfType(Of TextBox)().First()
+                                                             box.Text = "" : box.Text = "3"
+                                                             GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(box, {EventArgs.Empty})
+                                                             box.Text = "2"
+                                                             d.OptBackward.Checked = True
+                                                             d.btnOK.PerformClick()
+                                                         End Sub
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPageMove_Click")
+            Assert.Equal(bare.Skip(per).Take(per).Concat(bare.Take(per)), AlbumEditTest.Bare(AlbumTest.Pictures()).Take(2 * per))
+        End Sub
+
     End Class
 
     ''' <summary>Several album pictures at once: copy, cut, move, delete, rotate, flip, fit (J49).</summary>
