@@ -360,13 +360,13 @@ AddressOf SystemEvents_UserPreferencesChanged
             .Panel2MinSize = ToolStrip2.Left + レイアウト変更ToolStripButton2.Bounds.Left + レイアウト変更ToolStripButton2.Bounds.Width + btnAlbumWindowMinimize.Width
         End With
 
-        ' Temp data folders are kept when starting from an album backup. Otherwise every tab's
-        ' folder, from index 0 to the upper bound inclusive, is emptied.
+        ' Temp data folders are kept when starting from an album backup. Otherwise the folders of
+        ' all 15 groups an album (and so its backup) can have are emptied.
         If cPublicVar.m_FlagBootFromFile <> cPublicVar.BootFileType.MM_ALBUMBACKUP Then
 
 
             Dim i As Integer
-            For i = 0 To cDrawPicture.GetUbound(cAlbumMultiShow.tempAlbumTempDataFolderPath, 0)
+            For i = 0 To 14
                 DeleteTempFolderFile(cAlbumMultiShow.GetAlbumTempDataFolderPath(i))
             Next
         End If

@@ -84,6 +84,11 @@ Partial Public Class Thumbnail
     ''' pictures are there already), into its own tab; then the first group is shown.
     ''' </summary>
     Private Sub OpenAlbumBackUp()
+        ' the group count of the backup (10 or 15), as the 最大グループ数 menu sets it
+        If cAlbumMultiShow.m_AlbumTabNum <> cAlbumBackUp.GetBackUpAlbumTabNum() Then
+            cAlbumMultiShow.m_AlbumTabNum = cAlbumBackUp.GetBackUpAlbumTabNum()
+            cAlbumGroupNum.ChangeCustomTabControlTabNum(TabControl2)
+        End If
         For i As Integer = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
             Dim strFolder As String = cAlbumMultiShow.GetAlbumTempDataFolderPath(i)
             Dim strFile As String = strFolder & cAlbumMultiShow.GetDefaultGroupFolderName(cAlbumMultiShow.GetAlbumIndex(i)) & ".alb"

@@ -85,6 +85,15 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ''' <summary>
+        ''' バックアップしたアルバムのグループ数（backupdata.alm の総グループ数）。読めなければ今のグループ数。
+        ''' </summary>
+        Public Function GetBackUpAlbumTabNum() As Integer
+            Dim n, c As Integer, f() As Boolean = Nothing, g() As String = Nothing, no() As Integer = Nothing
+            If mFileOpenNewest.GetGroupAlbumDataInfo(cPublicVar.m_AlbumTempDataParentFolderPath & m_BackUpDataFileName, n, f, g, no, c, False) Then Return g.Length
+            Return cAlbumMultiShow.m_AlbumTabNum
+        End Function
+
+        ''' <summary>
         ''' バックアップ中のアルバムのパス、名前とグループ名を一時データ親フォルダに書き込む。
         ''' 復元のときに、どのアルバムのバックアップかを知るために使う。
         ''' </summary>

@@ -327,16 +327,16 @@ Partial Module cDrawPicture
 
 
     ''' <summary>
-    ''' Returns True if the first existing, non-empty album backup file holds any picture, title,
-    ''' comment, header or footer text. A read error returns False at once, and later tabs are not
-    ''' checked. The same happens once a non-empty file yields no text.
+    ''' Returns True if any existing, non-empty album backup file of the backed-up groups holds any
+    ''' picture, title, comment, header or footer text. A read error returns False at once, and later
+    ''' tabs are not checked.
     ''' </summary>
     Public Function IsAlbumBackUpDataValid() As Boolean
         Dim lIndex As Integer
         Dim lineStream As System.IO.StreamReader = Nothing
 
-        For i As Integer = 0 To m_AlbumTabNum - 1 Step 1
-            Dim strLAbumFilePath As String = tempAlbumTempDataFolderPath(i) & GetDefaultGroupFolderName(GetAlbumIndex(i)) & ".alb"
+        For i As Integer = 0 To cAlbumBackUp.GetBackUpAlbumTabNum() - 1 Step 1
+            Dim strLAbumFilePath As String = GetAlbumTempDataFolderPath(i) & GetDefaultGroupFolderName(GetAlbumIndex(i)) & ".alb"
 
             If My.Computer.FileSystem.FileExists(strLAbumFilePath) Then
                 ' A fresh list per tab keeps lines from one album file out of the next.
@@ -480,9 +480,6 @@ Partial Module cDrawPicture
                     Next lineIndex
 
                     mFileOpenNewestByBlock.ClearArrayList()
-                    ' Returning here ends the tab loop, so tabs after the first non-empty file are
-                    ' never examined.
-                    Return False
                 Catch
                     mFileOpenNewestByBlock.ClearArrayList()
                     Return False

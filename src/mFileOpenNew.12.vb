@@ -182,6 +182,11 @@ Partial Module mFileOpenNew
             ReadGroupInfoSettings(tmpAlbumPath)
 
             Dim strDataExt As String = mFileOpenNewest.GetAlbumDataExtFor(tmpAlbumPath)
+            'アルバムの総グループ数（10 か 15）にタブをそろえる（最大グループ数メニューと同じ）
+            If FlagBackUp = False AndAlso FlagAlbumAdd = False AndAlso FlagAlbumPreview = False AndAlso cAlbumMultiShow.m_AlbumTabNum <> Math.Max(GroupName.Length, 10) Then
+                cAlbumMultiShow.m_AlbumTabNum = Math.Max(GroupName.Length, 10)
+                cAlbumGroupNum.ChangeCustomTabControlTabNum(cAlbum1.m_AlbumForm.TabControl2)
+            End If
             Dim GroupNum As Integer = Math.Min(GroupName.Length, cAlbumMultiShow.m_AlbumTabNum)
             If FlagBackUp = False Then cAlbumMultiShow.ResetmP()
             Dim strSaveTempFolder As String = cPublicVar.m_AlbumTempDataFolderPath

@@ -151,6 +151,47 @@ Namespace FreePhotomasterPro.NET
             Assert.True(IO.File.Exists(folder & "00001a.jpg"), folder)
         End Sub
 
+        ''' <summary>The process dies (its temporary folder stays as it is); the next start restores the backup.</summary>
+        Private Shared Function KilledAndRestored(ByVal main As Thumbnail, ByVal restored As Func(Of Boolean)) As Thumbnail
+            Dim parent = cPublicVar.m_AlbumTempDataParentFolderPath
+            Dim kept = TestSupport.NewFolder("kept")
+            My.Computer.FileSystem.CopyDirectory(parent, kept)
+            AlbumTest.Responders("frmLastDoSave") = Sub(f) CType(f, frmLastDoSave).btnNotSave.PerformClick()
+            ExitAndRestartTests.CloseMainWindow(main)
+            My.Computer.FileSystem.CopyDirectory(kept, parent, True)
+            AlbumTest.Responders("frmAlbumBackUpInfo") = Sub(f) CType(f, frmAlbumBackUpInfo).btnRestore.PerformClick()
+            main = TestSupport.StartMainWindow()
+            Dim until = Date.Now.AddSeconds(120)
+            Do Until TestSupport.Ui(Function() Not Environment.StackTrace.Contains("ThumbnailShown") AndAlso restored()) OrElse Date.Now > until
+                TestSupport.Pump(200)
+            Loop
+            AlbumTest.WaitIdle()
+            Return main
+        End Function
+
+        ''' <summary>J27/J28/J59: an album saved with 15 groups opens with 15, and their backup restores 15.</summary>
+        <Fact>
+        Public Sub FifteenGroupsComeBackOnOpenAndOnRestore()
+            Dim main = AlbumTest.Start()
+            AlbumGroupTest.AnswerOK()
+            AlbumTest.Click(main, "mnu15Group_Click")
+            AlbumTest.SelectGroup(main, 11)
+            AlbumTest.AddPictures(main, "m.jpg")
+            Dim folder As String = Nothing
+            Dim path = AlbumTest.AlbumPaths("十五", folder)
+            Assert.Equal(1, AlbumTest.Save(path, folder))
+            AlbumTest.SelectGroup(main, 0)
+            AlbumTest.Click(main, "mnu10Group_Click")
+            ' the open also backs every group up (SaveMultiAlbumBackUpData)
+            Assert.Equal(1, AlbumTest.Open(path, folder))
+            Assert.Equal(15, TestSupport.Ui(Function() main.TabControl2.TabCount))
+            Assert.Equal({"m.jpg"}, AlbumEditTest.Bare(AlbumGroupTest.GroupPictures(main, 11)))
+            main = KilledAndRestored(main, Function() cAlbumMultiShow.m_AlbumTabNum = 15)
+            Assert.Equal(15, TestSupport.Ui(Function() main.TabControl2.TabCount))
+            Assert.Equal({"m.jpg"}, AlbumEditTest.Bare(AlbumGroupTest.GroupPictures(main, 11)))
+            AlbumTest.Click(main, "mnu10Group_Click")
+        End Sub
+
     End Class
 
 End Namespace
