@@ -218,6 +218,7 @@ Level30:
         ' Both groups changed, so an undo step is reserved for each.
         mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_GroupMove, 0, 0)
         mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(tmpDragOverTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_GroupMove, 0, 0)
+        If cPublicVar.m_FlagDoAlbumBackUp = True Then Thumbnail.SaveMultiAlbumBackUpData()
     End Sub
     ''' <summary>
     ''' Same flow as the move, except nothing is deleted from the current group and no layout styles
@@ -259,6 +260,7 @@ Level30:
         SetAlbumDirty()
         mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_GroupCopy, 0, 0)
         mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(tmpDragOverTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_GroupCopy, 0, 0)
+        If cPublicVar.m_FlagDoAlbumBackUp = True Then Thumbnail.SaveMultiAlbumBackUpData()
     End Sub
     ''' <summary>
     ''' Returns the number of the last page in the current arrays that has any header, footer, drawn
@@ -509,9 +511,10 @@ Level30:
                 cAlbumLayout.m_FlagDraw = False
             End If
             m_AlbumForm.Cursor = System.Windows.Forms.Cursors.Default
-            ' The backup save, when enabled, runs before the album is marked as changed.
+            ' The backup save, when enabled, runs before the album is marked as changed; a move to
+            ' another group changed two groups, so every group is backed up.
             If cPublicVar.m_FlagDoAlbumBackUp = True Then
-                BackGroundSave(CType(m_AlbumForm, System.Windows.Forms.Form))
+                If tmpPageDestGroupIndex <> cAlbumMultiShow.m_AlbumTabIndex Then Thumbnail.SaveMultiAlbumBackUpData() Else BackGroundSave(CType(m_AlbumForm, System.Windows.Forms.Form))
             End If
             SetAlbumDirty()
             mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_PageMove, 0, 0)

@@ -134,7 +134,8 @@ Partial Public Class frmAlbumThumbnail
             ReserveAlbumReDoUnDo(tmpDragOverTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_PicMove, 0, 0)
             'カーソルを元に戻す
             Me.Cursor = Cursors.Default
-            If m_FlagDoAlbumBackUp = True Then BackGroundSave(Me)
+            ' both groups changed: every group is backed up, not only the shown one
+            If m_FlagDoAlbumBackUp = True Then Thumbnail.SaveMultiAlbumBackUpData()
         End If
     End Sub
     ''' <summary>

@@ -192,6 +192,32 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "mnu10Group_Click")
         End Sub
 
+        ''' <summary>J03: pictures dropped on another group's tab in the overview are in that group after a restore.</summary>
+        <Fact>
+        Public Sub PicturesDroppedOnAnotherGroupsTabAreThereAfterARestore()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            TestSupport.Ui(Sub() main.アルバム欄詳細表示ToolStripButton2.PerformClick())
+            AlbumTest.WaitIdle()
+            Dim overview = TestSupport.Ui(Function() My.MyProject.Forms.frmAlbumThumbnail)
+            AlbumTest.Responders("frmGroupMoveDragDropInfo") = Sub(f) CType(f, frmGroupMoveDragDropInfo).btnOK.PerformClick()
+            ' both pictures chosen in the list and dropped on group 3's tab
+            TestSupport.Ui(Sub()
+                               GetType(frmAlbumThumbnail).GetField("SelectedDetailArray", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(overview, New Integer() {1, 2})
+                               overview.SelectedDetailNum = 2
+                               Dim r = overview.TabControl2.GetTabRect(2)
+                               Dim p = overview.TabControl2.PointToScreen(New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
+                               GetType(frmAlbumThumbnail).GetMethod("TabControl2_DragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(overview, New Object() {overview.TabControl2, New DragEventArgs(Nothing, 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move)})
+                               overview.Close()
+                           End Sub)
+            AlbumTest.WaitIdle()
+            Dim group2 = AlbumEditTest.Bare(AlbumGroupTest.GroupPictures(main, 2))
+            Assert.Equal(2, group2.Length)
+            main = KilledAndRestored(main, Function() cAlbumMultiShow.GetPicFileNum(2, False) > 0 AndAlso cAlbumMultiShow.m_AlbumTabIndex = 0)
+            Assert.Empty(AlbumGroupTest.GroupPictures(main, 0))
+            Assert.Equal(group2, AlbumEditTest.Bare(AlbumGroupTest.GroupPictures(main, 2)))
+        End Sub
+
     End Class
 
 End Namespace
