@@ -1162,7 +1162,8 @@ Namespace FreePhotomasterPro.NET
 #Region "グループの初期化"
 
         ''' <summary>
-        ''' タブ TabIndex のグループを空のアルバムに戻す（写真、文字、図形、一時フォルダのファイルを消す）。
+        ''' タブ TabIndex のグループを空のアルバムに戻す（写真、文字、図形を消す。一時フォルダのファイルは
+        ''' FlagAllGroup のときだけ消し、グループ内全消去では元に戻すために残す）。
         ''' 表示中でないグループを初期化するときは、表示中のグループのデータを保ったまま行う。
         ''' FlagAllGroup はすべてのグループを順に初期化する途中であることを、FlagRefresh は
         ''' 初期化のあとタブ表示と編集中フラグを更新することを示す。
@@ -1184,7 +1185,7 @@ Namespace FreePhotomasterPro.NET
             cPublicVar.m_AlbumTempDataFolderPath = GetAlbumTempDataFolderPath(TabIndex)
 
             '公開変数を空のアルバムにして、そのグループとして保存する
-            Thumbnail.ResetPublicVar(TabIndex, False)
+            Thumbnail.ResetPublicVar(TabIndex, Not FlagAllGroup)
             ResetmPicInfo()
             AlbumMultiShowRestoreData(TabIndex, True)
 

@@ -152,6 +152,26 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub UndoOfAGroupClearBringsBackItsPicturesWhichThenSaveAndRedoClearsItAgain()
+            Dim main = AlbumTest.Start()
+            AlbumTest.SelectGroup(main, 2)
+            AlbumTest.AddPictures(main, "c1.jpg", "c2.jpg")
+            Dim names = AlbumTest.Pictures()
+            AlbumGroupTest.AnswerOK()
+            AlbumGroupTest.MouseOnTab(main, 2, MouseButtons.Right)
+            AlbumTest.Click(main, "mnuGroupDelete_Click")
+            Assert.Empty(AlbumTest.Pictures())
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.Equal(names, AlbumTest.Pictures())
+            Assert.All(names, Sub(n) Assert.True(IO.File.Exists(cAlbumMultiShow.GetAlbumTempDataFolderPath(2) & n), n))
+            Dim folder As String = Nothing
+            Assert.Equal(1, AlbumTest.Save(AlbumTest.AlbumPaths("全消去", folder), folder))
+            Assert.All(names, Sub(n) Assert.True(IO.File.Exists(folder & n), n))
+            AlbumTest.Click(main, "リドゥToolStripButton_Click")
+            Assert.Empty(AlbumTest.Pictures())
+        End Sub
+
+        <Fact>
         Public Sub FifteenGroupsKeepTheTextsOfTheShownPage()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg")
