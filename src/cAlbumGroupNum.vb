@@ -268,6 +268,8 @@ Module cAlbumGroupNum
                     SetAlbumGroupName(i + FormerAlbumTabNum, GetDefaultGroupFolderName(GetAlbumIndex(i + FormerAlbumTabNum)))
 
                     SetTabPageText(TabControl1, i + FormerAlbumTabNum, m_FlagMode, True, False)
+                    '追加したグループの今の状態を、元に戻すの起点として記録する（起動時のグループ1～10と同じ）
+                    mAlbumReDoUnDoReserve.ReserveInitialReDoUnDo(i + FormerAlbumTabNum)
                 Next i
             Else
                 '減少の場合

@@ -263,6 +263,15 @@ Namespace FreePhotomasterPro.NET
     Public Class AlbumAtStartTests
         Inherits AlbumTestClass
 
+        ''' <summary>元に戻す once the backup that the change started has ended (the button does nothing while it runs).</summary>
+        Private Shared Sub Undo(ByVal main As Thumbnail)
+            Dim until = Date.Now.AddSeconds(20)
+            Do While TestSupport.Ui(Function() main.BackgroundWorker1.IsBusy) AndAlso Date.Now < until
+                TestSupport.Pump(50)
+            Loop
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+        End Sub
+
         <Fact>
         Public Sub PhotoOfTheAlbumAtTheStartIsTurned()
             Dim main = TestSupport.StartMainWindow()
@@ -287,8 +296,21 @@ Namespace FreePhotomasterPro.NET
             Dim main = AlbumTest.Start(False)
             AlbumTest.SelectGroup(main, 1)
             AlbumTest.AddPictures(main, "a.jpg")
-            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Undo(main)
             Assert.Empty(AlbumTest.Pictures())
+        End Sub
+
+        <Fact>
+        Public Sub UndoTakesBackTheFirstChangeOfGroupTwelveAfterFifteenGroups()
+            Dim main = AlbumTest.Start(False)
+            AlbumGroupTest.AnswerOK()
+            AlbumTest.Click(main, "mnu15Group_Click")
+            AlbumTest.SelectGroup(main, 11)
+            AlbumTest.AddPictures(main, "a.jpg")
+            Undo(main)
+            Assert.Empty(AlbumTest.Pictures())
+            AlbumTest.SelectGroup(main, 0)
+            AlbumTest.Click(main, "mnu10Group_Click")
         End Sub
 
     End Class
