@@ -5,7 +5,8 @@ Partial Class frmAlbum
     ''' <summary>
     ''' Detaches the Click handlers from the menu item arrays, disposes each item and clears its
     ''' slot. The Nothing checks let half-filled arrays pass and make a second call harmless, but
-    ''' every array itself must already exist, because .Length is read on it.
+    ''' every array itself must already exist, because .Length is read on it; the registered-word
+    ''' arrays, which this window does not build, are walked through GetUbound.
     ''' </summary>
     Private Sub ControlHandlerDispose()
 
@@ -173,7 +174,7 @@ Partial Class frmAlbum
             End If
         Next Index
 
-        For Index = 0 To mnuRegWord.Length - 1
+        For Index = 0 To cDrawPicture.GetUbound(mnuRegWord, 0)
             If mnuRegWord(Index) IsNot Nothing Then
                 RemoveHandler mnuRegWord(Index).Click, AddressOf mnuRegWord_Click
                 Me.mnuRegWord(Index).Dispose()
@@ -181,7 +182,7 @@ Partial Class frmAlbum
             End If
         Next Index
 
-        For Index = 0 To mnuHFRegWord.Length - 1
+        For Index = 0 To cDrawPicture.GetUbound(mnuHFRegWord, 0)
             If mnuHFRegWord(Index) IsNot Nothing Then
                 RemoveHandler mnuHFRegWord(Index).Click, AddressOf mnuHFRegWord_Click
                 Me.mnuHFRegWord(Index).Dispose()

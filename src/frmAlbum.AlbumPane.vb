@@ -3543,6 +3543,45 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
+    ' from Thumbnail.Setup.vb:513-536, 562 (cAlbum1.AllAlbumControlDispose calls these on the closing form)
+    Public Sub DisposeTitle(ByVal i As Integer)
+        If ExTitle Is Nothing OrElse i > ExTitle.Length - 1 Then Exit Sub
+        If ExTitle(i) Is Nothing Then Exit Sub
+        ExTitle(i).Dispose()
+        ExTitle(i) = Nothing
+    End Sub
+
+    Public Sub DisposeComment(ByVal i As Integer)
+        If ExComment Is Nothing OrElse i > ExComment.Length - 1 Then Exit Sub
+        If ExComment(i) Is Nothing Then Exit Sub
+        ExComment(i).Dispose()
+        ExComment(i) = Nothing
+    End Sub
+
+    Public Sub DisposeExPic(ByVal i As Integer)
+        If ExPic Is Nothing OrElse i > ExPic.Length - 1 Then Exit Sub
+        If ExPic(i) Is Nothing Then Exit Sub
+        ExPic(i).Dispose()
+        ExPic(i) = Nothing
+    End Sub
+
+    Public Sub DisposeExMamezu(ByVal i As Integer)
+        If ExMamezu Is Nothing OrElse i > ExMamezu.Length - 1 Then Exit Sub
+        If ExMamezu(i) Is Nothing Then Exit Sub
+        ExMamezu(i).Dispose()
+        ExMamezu(i) = Nothing
+    End Sub
+
+    Public Sub DisposeLabelPageNum()
+        If LabelPageNum Is Nothing Then Exit Sub
+        For i As Integer = 0 To LabelPageNum.Length - 1
+            If LabelPageNum(i) IsNot Nothing Then
+                LabelPageNum(i).Dispose()
+                LabelPageNum(i) = Nothing
+            End If
+        Next
+    End Sub
+
     ' from Thumbnail.Setup.vb:405
     Public Sub DisposeFooter(ByVal i As Integer)
         If TextFooter Is Nothing OrElse i > TextFooter.Length - 1 Then Exit Sub

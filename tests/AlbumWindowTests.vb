@@ -680,6 +680,29 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(second, shown)
         End Sub
 
+        ''' <summary>Closed while it shows another group, the main window shows that group under its
+        ''' own tab and every group keeps its photos (J58/J63).</summary>
+        <Fact>
+        Public Sub ClosedOnAnotherGroupTheMainWindowShowsItUnderItsTab()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg")
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "d.jpg")
+            AlbumTest.SelectGroup(main, 0)
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Ui(Sub()
+                   GetType(frmAlbum).GetField("FlagTabControl2Changed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(album, True)
+                   album.TabControl2.SelectedIndex = 1
+               End Sub)
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            Assert.Equal({1, 1}, Ui(Function() {main.TabControl2.SelectedIndex, cPublicVar.LastPicNum}))
+            AlbumTest.SelectGroup(main, 0)
+            Assert.Equal(3, AlbumTest.Pictures().Length)
+        End Sub
+
     End Class
 
 End Namespace
