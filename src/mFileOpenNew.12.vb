@@ -185,7 +185,11 @@ Partial Module mFileOpenNew
             'アルバムの総グループ数（10 か 15）にタブをそろえる（最大グループ数メニューと同じ）
             If FlagBackUp = False AndAlso FlagAlbumAdd = False AndAlso FlagAlbumPreview = False AndAlso cAlbumMultiShow.m_AlbumTabNum <> Math.Max(GroupName.Length, 10) Then
                 cAlbumMultiShow.m_AlbumTabNum = Math.Max(GroupName.Length, 10)
+                '表示中のタブが消えるときのグループ1への切替をタブに取り消させない（読込中・描画中の切替は取り消される）
+                Dim FlagBusy As Boolean = cPublicVar.m_FlagAlbumSaveOrOpenBusy
+                cPublicVar.m_FlagAlbumSaveOrOpenBusy = False : cAlbumLayout.m_FlagDraw = False
                 cAlbumGroupNum.ChangeCustomTabControlTabNum(cAlbum1.m_AlbumForm.TabControl2)
+                cPublicVar.m_FlagAlbumSaveOrOpenBusy = FlagBusy : cAlbumLayout.m_FlagDraw = True
             End If
             Dim GroupNum As Integer = Math.Min(GroupName.Length, cAlbumMultiShow.m_AlbumTabNum)
             If FlagBackUp = False Then cAlbumMultiShow.ResetmP()
@@ -236,7 +240,8 @@ Partial Module mFileOpenNew
             Next
             If CP = True Then
                 ' every group is read: the shown page is renewed now (PictureRenewal waits for this flag)
-                m_FlagAlbumSaveOrOpenBusy = False
+                ' and グループ1's tab is selected (the tab refuses a switch while m_FlagDraw is set)
+                m_FlagAlbumSaveOrOpenBusy = False : cAlbumLayout.m_FlagDraw = False
                 cAlbum1.m_AlbumForm.OpenSubProc()
             End If
             Return 1

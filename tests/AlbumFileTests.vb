@@ -329,6 +329,24 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        <Fact>
+        Public Sub OpenedWhileAnotherGroupIsShownShowsGroupOneUnderItsSelectedTab()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            Dim folder As String = Nothing
+            Dim path = AlbumTest.AlbumPaths("十", folder)
+            Assert.Equal(1, AlbumTest.Save(path, folder))
+            AlbumGroupTest.AnswerOK()
+            AlbumTest.Click(main, "mnu15Group_Click")
+            ' the 10-group album opened over 15 groups shown on グループ15, then over 10 shown on グループ2
+            For Each index As Integer In {14, 1}
+                AlbumTest.SelectGroup(main, index)
+                Assert.Equal(1, AlbumTest.Open(path, folder))
+                Assert.Equal({0, 0, 10}, TestSupport.Ui(Function() {main.TabControl2.SelectedIndex, main.TabControl2.TabPages.IndexOf(TryCast(main.PageBackPanel.Parent, TabPage)), main.TabControl2.TabCount}))
+                Assert.EndsWith("a1.jpg", AlbumTest.Pictures()(0))
+            Next
+        End Sub
+
     End Class
 
     ''' <summary>Option.ini and RecentFolder.ini: written when the main window closes, read as the start reads them.</summary>
