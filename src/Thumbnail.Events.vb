@@ -81,13 +81,22 @@ Partial Public Class Thumbnail
     ''' <summary>
     ''' Reads back the album that the automatic backup left after an abnormal end: each group's data
     ''' in its temporary folder (the files IsAlbumBackUpDataValid checked) is opened as a backup (its
-    ''' pictures are there already), into its own tab; then the first group is shown.
+    ''' pictures are there already), into its own tab, in the order and with the names backupdata.alm
+    ''' lists; the tabs show their names and photo counts, then the first group is shown.
     ''' </summary>
     Private Sub OpenAlbumBackUp()
         ' the group count of the backup (10 or 15), as the 最大グループ数 menu sets it
         If cAlbumMultiShow.m_AlbumTabNum <> cAlbumBackUp.GetBackUpAlbumTabNum() Then
             cAlbumMultiShow.m_AlbumTabNum = cAlbumBackUp.GetBackUpAlbumTabNum()
             cAlbumGroupNum.ChangeCustomTabControlTabNum(TabControl2)
+        End If
+        ' the groups' order and names as backupdata.alm's group list holds them (album number and name, tab by tab)
+        Dim n, c As Integer, f() As Boolean = Nothing, g() As String = Nothing, no() As Integer = Nothing
+        If mFileOpenNewest.GetGroupAlbumDataInfo(cPublicVar.m_AlbumTempDataParentFolderPath & cAlbumBackUp.m_BackUpDataFileName, n, f, g, no, c, False) Then
+            For i As Integer = 0 To Math.Min(g.Length, cAlbumMultiShow.m_AlbumTabNum) - 1
+                cAlbumMultiShow.mP(i) = CInt(Val(g(i).Substring(0, 2))) - 1
+                cAlbumMultiShow.SetAlbumGroupName(i, g(i).Substring(2))
+            Next
         End If
         For i As Integer = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
             Dim strFolder As String = cAlbumMultiShow.GetAlbumTempDataFolderPath(i)
@@ -101,6 +110,9 @@ Partial Public Class Thumbnail
         cAlbumMultiShow.m_AlbumTabIndex = 0
         cPublicVar.m_AlbumTempDataFolderPath = cAlbumMultiShow.GetAlbumTempDataFolderPath(0)
         cAlbumMultiShow.AlbumMultiShowSetData(0)
+        For i As Integer = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
+            cAlbumMultiShow.SetTabPageText(TabControl2, i, cPublicVar.m_FlagMode, True, False)
+        Next
         OpenSubProc()
     End Sub
 

@@ -192,6 +192,34 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "mnu10Group_Click")
         End Sub
 
+        ''' <summary>J03: after a restore the tabs read, in name, photo count and order, as the backup holds them.</summary>
+        <Fact>
+        Public Sub RestoredTabsKeepTheGroupsNamesCountsAndOrder()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.Responders("frmMessage") = Sub(f)
+                                                      CType(f, frmMessage).FolderNameText.Text = "Kiso2"
+                                                      CType(f, frmMessage).btnOK.PerformClick()
+                                                  End Sub
+            AlbumTest.Click(main, "mnuGroupReName_Click")
+            AlbumTest.AddPictures(main, "k1.jpg", "k2.jpg")
+            AlbumTest.Responders("frmGroupShowOrderSetting") = Sub(f)
+                                                                   Dim d = CType(f, frmGroupShowOrderSetting)
+                                                                   d.ListGroup.SelectedIndex = 1
+                                                                   d.cmdTop.PerformClick()
+                                                                   d.btnOK.PerformClick()
+                                                               End Sub
+            AlbumTest.Click(main, "mnuGroupShowOrder_Click")
+            TestSupport.Ui(Sub() main.SaveMultiAlbumBackUpData())
+            AlbumTest.WaitIdle()
+            Dim tabs = Function() TestSupport.Ui(Function() main.TabControl2.TabPages.Cast(Of TabPage)().Select(Function(t) t.Text).ToArray())
+            Dim shown = tabs()
+            Assert.Equal({"Kiso2 (2)", "グループ1 (1)", "グループ3"}, shown.Take(3))
+            main = KilledAndRestored(main, Function() cAlbumMultiShow.GetPicFileNum(0, False) > 0 AndAlso cAlbumMultiShow.GetPicFileNum(1, False) > 0 AndAlso cAlbumMultiShow.m_AlbumTabIndex = 0)
+            Assert.Equal(shown, tabs())
+        End Sub
+
         ''' <summary>J03: pictures dropped on another group's tab in the overview are in that group after a restore.</summary>
         <Fact>
         Public Sub PicturesDroppedOnAnotherGroupsTabAreThereAfterARestore()
