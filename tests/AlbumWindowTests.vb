@@ -651,6 +651,18 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(HorizontalAlignment.Right, aligned)
         End Sub
 
+        ''' <summary>The split window opened, drawn, and switched there to グループ2 as a click on its tab does.</summary>
+        Private Shared Function SplitOnGroupTwo(ByVal main As Thumbnail) As frmAlbum
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Ui(Sub()
+                   GetType(frmAlbum).GetField("FlagTabControl2Changed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(album, True)
+                   album.TabControl2.SelectedIndex = 1
+               End Sub)
+            Return album
+        End Function
+
         ''' <summary>There a group tab switch shows the chosen group's layout in the 用紙/レイアウト label (J52).</summary>
         <Fact>
         Public Sub LayoutLabelFollowsAGroupTabSwitchThere()
@@ -667,13 +679,7 @@ Namespace FreePhotomasterPro.NET
             Dim second = Ui(Function() main.LabelLayoutName.Text)
             AlbumTest.SelectGroup(main, 0)
             Assert.NotEqual(second, Ui(Function() main.LabelLayoutName.Text))
-            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
-            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
-            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
-            Ui(Sub()
-                   GetType(frmAlbum).GetField("FlagTabControl2Changed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(album, True)
-                   album.TabControl2.SelectedIndex = 1
-               End Sub)
+            Dim album = SplitOnGroupTwo(main)
             Dim shown = Ui(Function() album.LabelLayoutName.Text)
             Ui(Sub() main.btnWindow.PerformClick())
             WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
@@ -689,13 +695,7 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.SelectGroup(main, 1)
             AlbumTest.AddPictures(main, "d.jpg")
             AlbumTest.SelectGroup(main, 0)
-            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
-            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
-            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
-            Ui(Sub()
-                   GetType(frmAlbum).GetField("FlagTabControl2Changed", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(album, True)
-                   album.TabControl2.SelectedIndex = 1
-               End Sub)
+            SplitOnGroupTwo(main)
             Ui(Sub() main.btnWindow.PerformClick())
             WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
             Assert.Equal({1, 1}, Ui(Function() {main.TabControl2.SelectedIndex, cPublicVar.LastPicNum}))
