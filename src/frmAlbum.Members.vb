@@ -286,7 +286,7 @@ Partial Public Class frmAlbum
     ''' Joins the menu items that share one handler into the arrays (ControlHandlerDispose releases
     ''' them). The number at the end of an item's name is its place in its array, kept in Tag for the
     ''' handler; gaps are the menu's separators. The recent album folders are listed under
-    ''' mnuAlbumFolder.
+    ''' mnuAlbumFolder, the registered words at the end of mnuTextEdit and mnuHeaderFooter.
     ''' </summary>
     Private Sub AlbumMenuSetting()
         mnuPageEdit = MenuArray(AddressOf mnuPageEdit_Click, mnuPageEdit0, mnuPageEdit1, mnuPageEdit2)
@@ -323,6 +323,29 @@ Partial Public Class frmAlbum
         mnuRecentAlbumFolderReset = New ToolStripMenuItem("履歴のクリア(&C)")
         AddHandler mnuRecentAlbumFolderReset.Click, AddressOf mnuRecentAlbumFolderReset_Click
         mnuAlbumFolder.DropDownItems.Add(mnuRecentAlbumFolderReset)
+
+        ' 登録単語（メイン画面と同じく 20 項目: 15 項目はメニューに、16～20 はその下に。文字は SetmnuRegWord が書く）
+        ReDim mnuRegWord(19)
+        ReDim mnuHFRegWord(19)
+        mnuOtherRegWord = New ToolStripMenuItem("16～20 その他")
+        mnuHFOtherRegWord = New ToolStripMenuItem("16～20 その他")
+        For i As Integer = 0 To 19
+            mnuRegWord(i) = New ToolStripMenuItem
+            mnuRegWord(i).Tag = i
+            AddHandler mnuRegWord(i).Click, AddressOf mnuRegWord_Click
+            mnuHFRegWord(i) = New ToolStripMenuItem
+            mnuHFRegWord(i).Tag = i
+            AddHandler mnuHFRegWord(i).Click, AddressOf mnuHFRegWord_Click
+            If i < 15 Then
+                mnuTextEdit.Items.Add(mnuRegWord(i))
+                mnuHeaderFooter.Items.Add(mnuHFRegWord(i))
+            Else
+                mnuOtherRegWord.DropDownItems.Add(mnuRegWord(i))
+                mnuHFOtherRegWord.DropDownItems.Add(mnuHFRegWord(i))
+            End If
+        Next
+        mnuTextEdit.Items.Add(mnuOtherRegWord)
+        mnuHeaderFooter.Items.Add(mnuHFOtherRegWord)
     End Sub
 
     ''' <summary>Puts the items in an array at their own index, with Tag = index and the handler wired.</summary>
