@@ -108,6 +108,21 @@ Partial Public Class frmAlbum
             .ContextMenuStrip = mnuHeaderFooter
             PagePanel(i).Controls.Add(TextFooter(i))
             .BringToFront()
+            ' the footer's own handlers (frmAlbum.13.vb), as CreateHeader's
+            AddHandler .Click, AddressOf TextFooter_Click
+            AddHandler .MouseDown, AddressOf TextFooter_MouseDown
+            AddHandler .MouseMove, AddressOf TextFooter_MouseMove
+            AddHandler .MouseUp, AddressOf TextFooter_MouseUp
+            AddHandler .TextChanged, AddressOf TextFooter_TextChanged
+            AddHandler .GotFocus, AddressOf TextFooter_GotFocus
+            AddHandler .LostFocus, AddressOf TextFooter_LostFocus
+            AddHandler .DragDrop, AddressOf TextFooter_DragDrop
+            AddHandler .DragEnter, AddressOf TextFooter_DragEnter
+            AddHandler .Enter, AddressOf TextFooter_Enter
+            AddHandler .Leave, AddressOf TextFooter_Leave
+            AddHandler .KeyDown, AddressOf TextFooter_KeyDown
+            AddHandler .KeyUp, AddressOf TextFooter_KeyUp
+            AddHandler .DrawTextBoxLine, AddressOf TextFooter_DrawTextBoxLine
         End With
     End Sub
 

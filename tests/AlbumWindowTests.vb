@@ -651,10 +651,10 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(HorizontalAlignment.Right, aligned)
         End Sub
 
-        ''' <summary>There a title box's menu lists the registered words, and a click on one puts it
-        ''' into the title (J36/J62).</summary>
+        ''' <summary>There a title box's and a footer's menu list the registered words, and a click on one
+        ''' puts it into that box (J36/J62).</summary>
         <Fact>
-        Public Sub RegisteredWordGoesIntoATitleThere()
+        Public Sub RegisteredWordGoesIntoATitleAndAFooterThere()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a.jpg")
             cPublicVar.RegWordArray(1, cPublicVar.m_RegWordTabTC) = "Concrete"
@@ -662,16 +662,18 @@ Namespace FreePhotomasterPro.NET
             Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
             Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
             WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
-            Dim word = Ui(Function()
-                              GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(album.ExTitle(0), {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
-                              Return album.ExTitle(0).ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().FirstOrDefault(Function(i) i.Text = " 1 Concrete")
+            Dim PutWord = Function(box As Control) Ui(Function()
+                              GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0)})
+                              Dim word = box.ContextMenuStrip.Items.OfType(Of ToolStripMenuItem)().FirstOrDefault(Function(i) i.Text = " 1 Concrete")
+                              If word IsNot Nothing Then word.PerformClick()
+                              Return box.Text
                           End Function)
-            If word IsNot Nothing Then Ui(Sub() word.PerformClick())
-            Dim title = Ui(Function() album.ExTitle(0).Text)
+            Dim title = PutWord(album.ExTitle(0))
+            Dim footer = PutWord(album.TextFooter(0))
             Ui(Sub() main.btnWindow.PerformClick())
             WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
-            Assert.NotNull(word)
             Assert.Contains("Concrete", title)
+            Assert.Contains("Concrete", footer)
         End Sub
 
         ''' <summary>The split window opened, drawn, and switched there to グループ2 as a click on its tab does.</summary>
