@@ -728,6 +728,21 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(3, AlbumTest.Pictures().Length)
         End Sub
 
+        ''' <summary>After a tab switch the 幅で見る/高さで見る buttons show the view the group is drawn
+        ''' with, there and back in the main window, so 幅で見る then draws by width (J63).</summary>
+        <Fact>
+        Public Sub ViewButtonsFollowTheShownGroupAfterATabSwitch()
+            Dim main = AlbumTest.Start()
+            Dim album = SplitOnGroupTwo(main)
+            Assert.Equal({True, True}, Ui(Function() {cPublicVar.OptWH, album.Option1.Checked}))
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            AlbumTest.SelectGroup(main, 0)
+            Assert.Equal({False, True, True}, Ui(Function() {cPublicVar.OptWH, main.Option2.Checked, main.mnuByPageHeight.Checked}))
+            Ui(Sub() main.Option1.Checked = True)
+            Assert.True(cPublicVar.OptWH)
+        End Sub
+
     End Class
 
 End Namespace
