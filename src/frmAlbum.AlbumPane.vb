@@ -3338,7 +3338,7 @@ PictureAdd:
     Private Sub PageBackPanel_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PageBackPanel.MouseDown
         '
         '       '初期化が終了していない場合
-        If FlagFormShown = False Then Exit Sub
+        If FlagfrmAlbumShown = False Then Exit Sub
         Try
 
             ' Exceptions in this handler are swallowed.
@@ -3373,7 +3373,7 @@ PictureAdd:
     ''' </summary>
     Private Sub PageBackPanel_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PageBackPanel.Resize
 
-        If FlagFormShown = False Then Exit Sub
+        If FlagfrmAlbumShown = False Then Exit Sub
 
         If FlagPageBackPanelResize Then Exit Sub
 

@@ -55,7 +55,6 @@ Partial Public Class frmAlbum
 #End Region
 
 #Region "フォームの表示・大きさ"
-    Private FlagFormShown As Boolean
     Private OldClientSize As Size
     ''' <summary>The group tab last under the mouse (TabControl2_MouseMove shows its tool tip once).</summary>
     Private m_OldTabIndex As Integer = -1
@@ -136,7 +135,7 @@ Partial Public Class frmAlbum
 
     ''' <summary>The window is on screen: the album is laid out for its size.</summary>
     Private Sub frmAlbum_Shown(ByVal sender As Object, ByVal e As EventArgs)
-        FlagFormShown = True
+        FlagfrmAlbumShown = True
         OldClientSize = Me.ClientSize
         OnlyAlbumShow()
         cAlbum1.AlbumStatusStripRefresh()
@@ -144,7 +143,7 @@ Partial Public Class frmAlbum
 
     ''' <summary>The album follows the window's size (not while minimized or being dragged).</summary>
     Private Sub frmAlbum_Resize(ByVal sender As Object, ByVal e As EventArgs)
-        If FlagFormShown = False Then Exit Sub
+        If FlagfrmAlbumShown = False Then Exit Sub
         If FlagResize Then Exit Sub
         If Me.WindowState = FormWindowState.Minimized Then
             FlagOldWindowStateMinimized = True
@@ -164,7 +163,7 @@ Partial Public Class frmAlbum
 
     Private Sub frmAlbum_ResizeEnd(ByVal sender As Object, ByVal e As EventArgs)
         FlagResizing = False
-        If FlagFormShown = False Then Exit Sub
+        If FlagfrmAlbumShown = False Then Exit Sub
         If Me.ClientSize <> OldClientSize Then
             OldClientSize = Me.ClientSize
             OnlyAlbumShow()

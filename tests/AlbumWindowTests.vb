@@ -729,12 +729,14 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ''' <summary>After a tab switch the 幅で見る/高さで見る buttons show the view the group is drawn
-        ''' with, there and back in the main window, so 幅で見る then draws by width (J63).</summary>
+        ''' with, there and back in the main window, and a click on one changes the view in either (J63).</summary>
         <Fact>
         Public Sub ViewButtonsFollowTheShownGroupAfterATabSwitch()
             Dim main = AlbumTest.Start()
             Dim album = SplitOnGroupTwo(main)
             Assert.Equal({True, True}, Ui(Function() {cPublicVar.OptWH, album.Option1.Checked}))
+            Ui(Sub() album.Option2.Checked = True)
+            Assert.False(cPublicVar.OptWH)
             Ui(Sub() main.btnWindow.PerformClick())
             WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
             AlbumTest.SelectGroup(main, 0)
