@@ -120,6 +120,9 @@ Partial Public Class Thumbnail
             SetCheckShowAlbumDataNum()
             Tv2.ShowPicNum = m_FlagShowAlbumDataNumOnOff
 
+            CheckPageNumber.Checked = m_FlagShowNumber
+            CheckCommentKeisen.Checked = m_FlagCommentKeisenDraw
+
             FlagCheck = False
 
             '   表示順序を記憶

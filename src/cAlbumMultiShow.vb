@@ -726,8 +726,7 @@ Namespace FreePhotomasterPro.NET
                 If j <= cDrawPicture.GetUbound(cPublicVar.tmNumberInfomation, 0) Then cPublicVar.tmNumberInfomation(j) = tempAlbumNumberInfomations(j, n)
             Next
             cPublicVar.m_PageNumFormat = tempAlbumPageNumFormat(n)
-            ' 開始番号をまだ持たないグループ（起動時のアルバム）は1ページから
-            cPublicVar.m_PageStartNum = If(tempAlbumPageStartNum(n) = 0, 1, tempAlbumPageStartNum(n))
+            cPublicVar.m_PageStartNum = tempAlbumPageStartNum(n)
             cPublicVar.OptWH = tempAlbumOptWH(n)
             cPublicVar.m_FlagKeisenShow = tempAlbumFlagKeisenShow(n)
             cPublicVar.m_FlagYohakuShow = tempAlbumFlagYohakuShow(n)

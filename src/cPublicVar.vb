@@ -1211,7 +1211,7 @@ Public Module cPublicVar
     Public m_PageMoveInfo As PageMoveInfo
     Public m_PageNumFormat As String
     Public m_PageNumL As Integer
-    Public m_PageStartNum As Integer
+    Public m_PageStartNum As Integer = 1
     Public m_PanoramaThumbNailIndex As Integer
     Public m_PicAddIndex As Integer
     Public m_PicAddPageNum As Integer

@@ -272,6 +272,19 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "アンドゥToolStripButton_Click")
         End Sub
 
+        ''' <summary>J53: the album of the start numbers its first page 1, and ページ番号 and 罫線 show its page numbers and comment rules as on: a first click on each turns them off.</summary>
+        <Fact>
+        Public Sub PageNumbersAndRulesOfTheAlbumAtTheStartShowInTheirBoxes()
+            Dim main = AlbumTest.Start(False)
+            Assert.Equal("1", TestSupport.Ui(Function() cAlbum1.GetFormattedPageNum(cPublicVar.m_PageNumL)))
+            TestSupport.Ui(Sub()
+                               main.CheckPageNumber.Checked = Not main.CheckPageNumber.Checked
+                               main.CheckCommentKeisen.Checked = Not main.CheckCommentKeisen.Checked
+                           End Sub)
+            Assert.False(cPublicVar.m_FlagShowNumber)
+            Assert.False(cPublicVar.m_FlagCommentKeisenDraw)
+        End Sub
+
         <Fact>
         Public Sub PhotoOfTheAlbumAtTheStartIsTurned()
             Dim main = TestSupport.StartMainWindow()
