@@ -744,7 +744,7 @@ Partial Public Class Thumbnail
             SetAlbumDirty()
 
             '元に戻す/やり直し
-            ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_OneGroupeDelete)
+            ReserveAlbumReDoUnDo(emMouseOnTabIndex, EnumAlbumReDoUnDoKind.MM_OneGroupeDelete)
         End If
 
     End Sub

@@ -447,7 +447,7 @@ Partial Class frmAlbum
         SetLabelAlbumDataText(Me.LabelAlbumData, AlbumName)
 
         ' The undo entry is recorded only after the group has been cleared and relabelled.
-        ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_OneGroupeDelete, 0, 0)
+        ReserveAlbumReDoUnDo(emMouseOnTabIndex, EnumAlbumReDoUnDoKind.MM_OneGroupeDelete, 0, 0)
 
     End Sub
 

@@ -172,6 +172,26 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub UndoOfAGroupClearedFromItsTabWhileAnotherIsShownBringsBackItsPictures()
+            Dim main = AlbumTest.Start()
+            AlbumTest.SelectGroup(main, 2)
+            AlbumTest.AddPictures(main, "c1.jpg", "c2.jpg")
+            Dim names = AlbumTest.Pictures()
+            AlbumTest.SelectGroup(main, 0)
+            AlbumTest.AddPictures(main, "a1.jpg")
+            Dim shownUndo = TestSupport.Ui(Function() mAlbumReDoUnDo.GetUnDoKind(cAlbumMultiShow.GetAlbumIndex(0)))
+            AlbumGroupTest.AnswerOK()
+            AlbumGroupTest.MouseOnTab(main, 2, MouseButtons.Right)
+            AlbumTest.Click(main, "mnuGroupDelete_Click")
+            ' the shown group's undo steps are left as they were
+            Assert.Equal(shownUndo, TestSupport.Ui(Function() mAlbumReDoUnDo.GetUnDoKind(cAlbumMultiShow.GetAlbumIndex(0))))
+            AlbumTest.SelectGroup(main, 2)
+            Assert.Empty(AlbumTest.Pictures())
+            AlbumTest.Click(main, "アンドゥToolStripButton_Click")
+            Assert.Equal(names, AlbumTest.Pictures())
+        End Sub
+
+        <Fact>
         Public Sub FifteenGroupsKeepTheTextsOfTheShownPage()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg")
