@@ -703,15 +703,18 @@ Partial Public Class Thumbnail
             Application.DoEvents()
 
             Dim myFolder, myFullPath, myFileName As String
+            Dim FlagSaveAs As Boolean
 
             If m_AlbumDataKind = EnumAlbumDataKind.MM_AlbumData Then
                 myFolder = m_AlbumFolderPath
                 myFullPath = m_AlbumPath
                 myFileName = m_AlbumName
+                FlagSaveAs = m_AlbumSaveAs
             Else
                 myFolder = m_AlbumFrameFolderPath
                 myFullPath = m_AlbumFramePath
                 myFileName = m_AlbumFrameName
+                FlagSaveAs = m_AlbumFrameSaveAs
             End If
 
 
@@ -737,6 +740,7 @@ Partial Public Class Thumbnail
                 m_AlbumFramePath = myFullPath
                 m_AlbumFrameName = myFileName
             End If
+            mFileOpenNew.SetAlbumSaveAs(FlagSaveAs)
 
             SetLabelAlbumDataText(LabelAlbumData, myFileName)
 

@@ -382,6 +382,7 @@ Partial Class frmAlbum
         Dim AlbumFolderPath As String
         Dim AlbumPath As String
         Dim AlbumName As String
+        Dim FlagSaveAs As Boolean
 
         ' Group actions are refused while the layout is drawing or pre-printing.
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
@@ -409,17 +410,19 @@ Partial Class frmAlbum
 
             AlbumFolderPath = mFileSave.m_AlbumFolderPath
             ' The album paths are copied here and written back after the group reset, so the open
-            ' album keeps its folder, path and name whatever the reset does to these fields. Which
+            ' album keeps its folder, path, name and saved flag whatever the reset does to these. Which
             ' set is used depends on the album data kind, and the restore below must follow the
             ' same branch.
             AlbumPath = mFileSave.m_AlbumPath
             AlbumName = mFileSave.m_AlbumName
+            FlagSaveAs = cPublicVar.m_AlbumSaveAs
 
         Else
 
             AlbumFolderPath = mFileSave.m_AlbumFrameFolderPath
             AlbumPath = mFileSave.m_AlbumFramePath
             AlbumName = mFileSave.m_AlbumFrameName
+            FlagSaveAs = cPublicVar.m_AlbumFrameSaveAs
 
         End If
 
@@ -443,6 +446,7 @@ Partial Class frmAlbum
             mFileSave.m_AlbumFramePath = AlbumPath
             mFileSave.m_AlbumFrameName = AlbumName
         End If
+        mFileOpenNew.SetAlbumSaveAs(FlagSaveAs)
 
         SetLabelAlbumDataText(Me.LabelAlbumData, AlbumName)
 

@@ -192,6 +192,30 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub OverwriteSaveAfterAGroupClearSavesInPlaceWithoutTheSaveDialog()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "b1.jpg")
+            Dim parent = TestSupport.NewFolder("cleared")
+            AlbumTest.Responders("frmAlbumSave") = Sub(f)
+                                                       CType(f, frmAlbumSave).txtFolderPath.Text = parent
+                                                       CType(f, frmAlbumSave).txtAlbumName.Text = "alb1"
+                                                       CType(f, frmAlbumSave).btnOK.PerformClick()
+                                                   End Sub
+            TestSupport.Ui(Sub() main.DoSave())
+            AlbumTest.WaitIdle()
+            AlbumTest.Responders.Remove("frmAlbumSave")
+            AlbumGroupTest.AnswerOK()
+            AlbumGroupTest.MouseOnTab(main, 1, MouseButtons.Right)
+            AlbumTest.Click(main, "mnuGroupDelete_Click")
+            TestSupport.Ui(Sub() main.SaveAs(False))
+            AlbumTest.WaitIdle()
+            Assert.Empty(AlbumTest.Dialogs)
+            Assert.Equal(IO.Path.Combine(parent, "alb1", "alb1.alm"), mFileSave.m_AlbumPath)
+        End Sub
+
+        <Fact>
         Public Sub FifteenGroupsKeepTheTextsOfTheShownPage()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg")
