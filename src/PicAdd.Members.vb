@@ -21,7 +21,7 @@ Partial Friend Class PicAdd
             End If
         End With
         cAlbum1.PageStripeVisible()
-        cAlbum1.LabelPageNumShow(cPublicVar.m_PageNumL, cPublicVar.m_TotalpageNum)
+        cAlbum1.m_AlbumForm.LabelPageNumShow(cPublicVar.m_PageNumL, cPublicVar.m_TotalpageNum)
     End Sub
 
 End Class

@@ -844,7 +844,7 @@ Partial Module cAlbum1
                 End If
             End If
             m_TotalpageNum = wkNum
-            Call LabelPageNumShow(PageNumL, m_TotalpageNum)
+            Call m_AlbumForm.LabelPageNumShow(PageNumL, m_TotalpageNum)
 
             'アルバムの総頁数が増えた時は頁情報を更新
             cPageAttribute.AddArraySizeWithPageInfo(wkNum, TotalpageNum, wkInt2)

@@ -450,6 +450,21 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub AddButtonOnAnEmptyAlbumLabelsThePagesAsATabSwitchDoes()
+            Dim main = AlbumTest.Start()
+            ShowPictures("x1.jpg", "x2.jpg", "x3.jpg", "x4.jpg", "x5.jpg", "x6.jpg", "x7.jpg")
+            TestSupport.Ui(Sub() main.btnAllSelect_Click(main.btnAllSelect, EventArgs.Empty))
+            AlbumTest.Click(main, "写真追加_Click")
+            Assert.Equal(7, AlbumTest.Pictures().Length)
+            Dim labels = TestSupport.Ui(Function() main.LabelPageNum(0).Text & "|" & main.LabelPageNum(1).Text)
+            ' no page number box apart from the labels
+            Assert.False(TestSupport.Ui(Function() main.txtLeftPageNum.Visible))
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.SelectGroup(main, 0)
+            Assert.Equal(TestSupport.Ui(Function() main.LabelPageNum(0).Text & "|" & main.LabelPageNum(1).Text), labels)
+        End Sub
+
+        <Fact>
         Public Sub AddWithResizeStoresThePictureAtTheChosenSize()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg")
