@@ -199,7 +199,7 @@ Partial Module cAlbum1
             '' サムネイル
             PictureRenewal()
             ' ページ番号
-            LabelPageNumShow(cPublicVar.m_PageNumL, cPublicVar.m_TotalpageNum)
+            m_AlbumForm.LabelPageNumShow(cPublicVar.m_PageNumL, cPublicVar.m_TotalpageNum)
             ' 表示モード　メニュー項目の可能/不能 制御
             m_AlbumForm.MenuEnablePageHandle()
             '20130712

@@ -462,6 +462,9 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.SelectGroup(main, 1)
             AlbumTest.SelectGroup(main, 0)
             Assert.Equal(TestSupport.Ui(Function() main.LabelPageNum(0).Text & "|" & main.LabelPageNum(1).Text), labels)
+            ' nor after a switch to 1頁
+            AlbumTest.Click(main, "単ページ表示ToolStripButton3_Click")
+            Assert.False(TestSupport.Ui(Function() main.txtLeftPageNum.Visible))
         End Sub
 
         <Fact>
