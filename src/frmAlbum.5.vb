@@ -87,6 +87,12 @@ Partial Public Class frmAlbum
         End If
         m_FlagOpt = False
 
+        ' ページ番号 and 罫線 show what the album draws, as OpenSubProc sets them
+        FlagCheck = True
+        Me.CheckPageNumber.Checked = m_FlagShowNumber
+        Me.CheckCommentKeisen.Checked = m_FlagCommentKeisenDraw
+        FlagCheck = False
+
         縮小ToolStripButton2.Enabled = False '縮小をオフに設定 今は 全部オフにしておく 
         縮小ToolStripButton3.Enabled = False '縮小をオフに設定 今は 全部オフにしておく 
 

@@ -676,6 +676,19 @@ Namespace FreePhotomasterPro.NET
             Assert.Contains("Concrete", footer)
         End Sub
 
+        ''' <summary>There ページ番号 and 罫線 show the page numbers and comment rules that the album draws (J53).</summary>
+        <Fact>
+        Public Sub PageNumberAndRuleBoxesThereShowWhatTheAlbumDraws()
+            Dim main = AlbumTest.Start()
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            Dim boxes = Ui(Function() {album.CheckPageNumber.Checked, album.CheckCommentKeisen.Checked})
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            Assert.Equal({cPublicVar.m_FlagShowNumber, cPublicVar.m_FlagCommentKeisenDraw}, boxes)
+            Assert.True(cPublicVar.m_FlagShowNumber)
+        End Sub
+
         ''' <summary>The split window opened, drawn, and switched there to グループ2 as a click on its tab does.</summary>
         Private Shared Function SplitOnGroupTwo(ByVal main As Thumbnail) As frmAlbum
             Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
