@@ -234,6 +234,8 @@ Partial Public Class Thumbnail
             Exit Sub
         End If
 
+        ' the comment rules (cAlbum1.CommentDrawLine) are drawn once the window has been activated
+        FlagFormActivated = True
         If Me.WindowState <> FormWindowState.Minimized Then
             If cPublicVar.m_FlagNextInstance Then
                 If cPublicVar.m_FlagBootFromNextInstance = cPublicVar.BootFileType.MM_ALBUMTYPE Then

@@ -13,6 +13,7 @@ Partial Public Class frmAlbum
         WireAlbumHandlers()
         AddHandler Me.Load, AddressOf frmAlbum_Load
         AddHandler Me.Shown, AddressOf frmAlbum_Shown
+        AddHandler Me.Activated, AddressOf frmAlbum_Activated
         AddHandler Me.Resize, AddressOf frmAlbum_Resize
         AddHandler Me.ResizeBegin, AddressOf frmAlbum_ResizeBegin
         AddHandler Me.ResizeEnd, AddressOf frmAlbum_ResizeEnd

@@ -141,6 +141,11 @@ Partial Public Class frmAlbum
         cAlbum1.AlbumStatusStripRefresh()
     End Sub
 
+    ''' <summary>The comment rules (cAlbum1.CommentDrawLine) are drawn once the window has been activated.</summary>
+    Private Sub frmAlbum_Activated(ByVal sender As Object, ByVal e As EventArgs)
+        FlagFormActivated = True
+    End Sub
+
     ''' <summary>The album follows the window's size (not while minimized or being dragged).</summary>
     Private Sub frmAlbum_Resize(ByVal sender As Object, ByVal e As EventArgs)
         If FlagfrmAlbumShown = False Then Exit Sub
