@@ -4283,17 +4283,7 @@ PictureAdd:
         cAlbumMultiShow.m_AlbumTabIndex = NewIndex
         cAlbumMultiShow.AlbumMultiShowSetData(NewIndex)
         ' The option buttons and menu checks show the chosen group's view, as the open sets them.
-        cPublicVar.m_FlagOpt = True
-        If cPublicVar.OptWH Then
-            Option1.Checked = True
-            mnuByPageWidth.Checked = True
-            mnuByPageHeight.Checked = False
-        Else
-            Option2.Checked = True
-            mnuByPageWidth.Checked = False
-            mnuByPageHeight.Checked = True
-        End If
-        cPublicVar.m_FlagOpt = False
+        ShowPageView()
         ' The selected page becomes the chosen group's left page (page 1 for a left page of 0).
         cPublicVar.m_SelectedPageNum = If(cPublicVar.m_PageNumL <> 0, cPublicVar.m_PageNumL, 1)
         SetTabIndex(NewIndex, emOldAlbumTabIndex, True)

@@ -141,6 +141,21 @@ Partial Public Class frmAlbum
         cAlbum1.AlbumStatusStripRefresh()
     End Sub
 
+    ''' <summary>幅で見る/高さで見る and their menu checks show the shown group's view (OptWH).</summary>
+    Private Sub ShowPageView()
+        cPublicVar.m_FlagOpt = True
+        If OptWH = True Then
+            Option1.Checked = True
+            mnuByPageWidth.Checked = True
+            mnuByPageHeight.Checked = False
+        Else
+            Option2.Checked = True
+            mnuByPageWidth.Checked = False
+            mnuByPageHeight.Checked = True
+        End If
+        cPublicVar.m_FlagOpt = False
+    End Sub
+
     ''' <summary>The comment rules (cAlbum1.CommentDrawLine) are drawn once the window has been activated.</summary>
     Private Sub frmAlbum_Activated(ByVal sender As Object, ByVal e As EventArgs)
         FlagFormActivated = True
@@ -252,17 +267,7 @@ Partial Public Class frmAlbum
         PageSlideButttonVisibleFalse()
         ComboPicPageViewRowVisible(cPublicVar.m_FlagPageViewShow)
 
-        cPublicVar.m_FlagOpt = True
-        If OptWH = True Then
-            Option1.Checked = True
-            mnuByPageWidth.Checked = True
-            mnuByPageHeight.Checked = False
-        Else
-            Option2.Checked = True
-            mnuByPageWidth.Checked = False
-            mnuByPageHeight.Checked = True
-        End If
-        cPublicVar.m_FlagOpt = False
+        ShowPageView()
 
         mAlbumTab.SetTabWidth(TabControl2, cPublicVar.m_FlagMode, True)
         TabControl2.Visible = True
