@@ -5,8 +5,7 @@ Partial Class frmAlbum
     ''' <summary>
     ''' Detaches the Click handlers from the menu item arrays, disposes each item and clears its
     ''' slot. The Nothing checks let half-filled arrays pass and make a second call harmless, but
-    ''' every array itself must already exist, because .Length is read on it; the registered-word
-    ''' arrays, which this window does not build, are walked through GetUbound.
+    ''' every array itself must already exist, because .Length is read on it.
     ''' </summary>
     Private Sub ControlHandlerDispose()
 
@@ -174,7 +173,7 @@ Partial Class frmAlbum
             End If
         Next Index
 
-        For Index = 0 To cDrawPicture.GetUbound(mnuRegWord, 0)
+        For Index = 0 To mnuRegWord.Length - 1
             If mnuRegWord(Index) IsNot Nothing Then
                 RemoveHandler mnuRegWord(Index).Click, AddressOf mnuRegWord_Click
                 Me.mnuRegWord(Index).Dispose()
@@ -182,7 +181,7 @@ Partial Class frmAlbum
             End If
         Next Index
 
-        For Index = 0 To cDrawPicture.GetUbound(mnuHFRegWord, 0)
+        For Index = 0 To mnuHFRegWord.Length - 1
             If mnuHFRegWord(Index) IsNot Nothing Then
                 RemoveHandler mnuHFRegWord(Index).Click, AddressOf mnuHFRegWord_Click
                 Me.mnuHFRegWord(Index).Dispose()
