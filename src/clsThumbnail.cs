@@ -92,9 +92,9 @@ namespace FreePhotomasterPro.NET
                 //縮小画像の取得
                 int priority = (int)IEIFLAG.ORIGSIZE;
                 IntPtr ptrFile = default(IntPtr);
-                // The buffer is MAX_PATH bytes, but GetLocation receives MAX_PATH as its character
-                // count, so the two must stay in step if either changes.
-                IntPtr _pszPathBuffer = Marshal.AllocHGlobal(MAX_PATH);
+                // The buffer holds MAX_PATH wide characters, and GetLocation receives MAX_PATH as its
+                // character count, so the two must stay in step if either changes.
+                IntPtr _pszPathBuffer = Marshal.AllocHGlobal(MAX_PATH * 2);
                 try
                 {
                     int pdwPriority = 0;
