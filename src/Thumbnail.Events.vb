@@ -33,7 +33,7 @@ Partial Public Class Thumbnail
         ' The start folder, on which MainFormControlInitialize put the tree without showing it
         ' (m_FlagTVSelected), is shown once, as choosing it in the tree does.
         TV1DoSelect(cPublicVar.m_Tree1LastVirtualPath, True, False)
-        ' J02: a file given on the command line (cDrawPicture.IsBootFromFile, during Load).
+        ' A file given on the command line (cDrawPicture.IsBootFromFile, during Load).
         Select Case cPublicVar.m_FlagBootFromFile
             Case cPublicVar.BootFileType.MM_PICTYPE
                 ' its folder is the one shown: the picture is selected
@@ -47,7 +47,7 @@ Partial Public Class Thumbnail
             Case cPublicVar.BootFileType.MM_ALBUMTYPE
                 OpenBootAlbumFile(cDrawPicture.m_BootFilePath)
             Case cPublicVar.BootFileType.MM_ALBUMBACKUP
-                ' J03: 「復元する」 in frmAlbumBackUpInfo (Load kept the temporary folders)
+                ' 「復元する」 in frmAlbumBackUpInfo (Load kept the temporary folders)
                 OpenAlbumBackUp()
         End Select
         ' A downloaded update notice waits until the window is shown.
