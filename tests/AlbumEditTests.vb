@@ -78,7 +78,7 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 
-    ''' <summary>Album pages: copy, cut, paste before/after and move (J48).</summary>
+    ''' <summary>Album pages: copy, cut, paste before/after and move.</summary>
     Public Class PageEditTests
         Inherits AlbumTestClass
 
@@ -134,7 +134,7 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
-        ' J48: 3 typed as the destination and left, then 2 typed over it: page 1 goes behind page 2.
+        ' 3 typed as the destination and left, then 2 typed over it: page 1 goes behind page 2.
         <Fact>
         Public Sub PageMoveUsesTheDestinationTypedLast()
             Dim main = AlbumTest.Start()
@@ -157,7 +157,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Several album pictures at once: copy, cut, move, delete, rotate, flip, fit (J49).</summary>
+    ''' <summary>Several album pictures at once: copy, cut, move, delete, rotate, flip, fit.</summary>
     Public Class MultiPictureEditTests
         Inherits AlbumTestClass
 
@@ -259,7 +259,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>The album the program starts with, never made anew, saved or opened: a photo is turned (J43, J49, J50), a group's first change is undone.</summary>
+    ''' <summary>The album the program starts with, never made anew, saved or opened: a photo is turned, a group's first change is undone.</summary>
     Public Class AlbumAtStartTests
         Inherits AlbumTestClass
 
@@ -272,7 +272,7 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "アンドゥToolStripButton_Click")
         End Sub
 
-        ''' <summary>J53: the album of the start numbers its first page 1, and ページ番号 and 罫線 show its page numbers and comment rules as on: a first click on each turns them off.</summary>
+        ''' <summary>The album of the start numbers its first page 1, and ページ番号 and 罫線 show its page numbers and comment rules as on: a first click on each turns them off.</summary>
         <Fact>
         Public Sub PageNumbersAndRulesOfTheAlbumAtTheStartShowInTheirBoxes()
             Dim main = AlbumTest.Start(False)
@@ -328,7 +328,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>A picture in its frame: position, fit, the frame's aspect ratio (J50).</summary>
+    ''' <summary>A picture in its frame: position, fit, the frame's aspect ratio.</summary>
     Public Class PictureFrameTests
         Inherits AlbumTestClass
 
@@ -376,7 +376,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Shrinking the album's pictures (J68).</summary>
+    ''' <summary>Shrinking the album's pictures.</summary>
     Public Class AlbumResizeTests
         Inherits AlbumTestClass
 

@@ -256,7 +256,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>An album of two groups written by FileSave and read by AlbumFileOpen (J28, J30).</summary>
+    ''' <summary>An album of two groups written by FileSave and read by AlbumFileOpen.</summary>
     Public Class AlbumSaveOpenTests
         Inherits AlbumTestClass
 
@@ -409,7 +409,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>新規作成, save as / overwrite save, templates, and the open's refusals (J27, J30, J31, J28).</summary>
+    ''' <summary>新規作成, save as / overwrite save, templates, and the open's refusals.</summary>
     Public Class AlbumFileCommandTests
         Inherits AlbumTestClass
 
@@ -512,7 +512,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Pages, undo/redo and the picture sort on the album arrays (J47, J60, J51).</summary>
+    ''' <summary>Pages, undo/redo and the picture sort on the album arrays.</summary>
     Public Class AlbumEditTests
         Inherits AlbumTestClass
 
@@ -643,7 +643,7 @@ Namespace FreePhotomasterPro.NET
         End Sub
     End Class
 
-    ''' <summary>The album-data pane: the stored albums of a folder listed, read, renamed, deleted (J29), merged into the open album (J33), previewed (J34).</summary>
+    ''' <summary>The album-data pane: the stored albums of a folder listed, read, renamed, deleted, merged into the open album, previewed.</summary>
     Public Class AlbumDataPaneTests
         Inherits AlbumTestClass
 

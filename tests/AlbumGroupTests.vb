@@ -58,7 +58,7 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 
-    ''' <summary>Groups (the album's tabs): copy, move, clear, number of groups, order (J58; the rename is in AlbumFileTests).</summary>
+    ''' <summary>Groups (the album's tabs): copy, move, clear, number of groups, order (the rename is in AlbumFileTests).</summary>
     Public Class AlbumGroupTests
         Inherits AlbumTestClass
 
@@ -291,7 +291,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Sticky tags on album pictures: set, copy, paste, delete, kept in the album file (J59).</summary>
+    ''' <summary>Sticky tags on album pictures: set, copy, paste, delete, kept in the album file.</summary>
     Public Class AlbumTagTests
         Inherits AlbumTestClass
 
@@ -389,7 +389,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Thumbnails added to the album: the add button with its dialog, and a drop on a picture frame (J32).</summary>
+    ''' <summary>Thumbnails added to the album: the add button with its dialog, and a drop on a picture frame.</summary>
     Public Class AlbumPictureAddTests
         Inherits AlbumTestClass
 

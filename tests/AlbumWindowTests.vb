@@ -132,7 +132,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J36: the registered-word dialog saves its words to a CSV file and reads them back.</summary>
+    ''' <summary>The registered-word dialog saves its words to a CSV file and reads them back.</summary>
     Public Class RegisteredWordTests
         Inherits AlbumWindowTest
 
@@ -182,7 +182,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J57: the cover dialog's item list is edited, registered as default in CoverFormatSetting.ini and read back.</summary>
+    ''' <summary>The cover dialog's item list is edited, registered as default in CoverFormatSetting.ini and read back.</summary>
     Public Class CoverTests
         Inherits AlbumWindowTest
 
@@ -228,7 +228,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J57: a cover row switched on is drawn in the window colour; the cover preview opens.</summary>
+    ''' <summary>A cover row switched on is drawn in the window colour; the cover preview opens.</summary>
     Public Class CoverPreviewTests
         Inherits AlbumWindowTest
 
@@ -252,7 +252,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J52: a layout chosen in レイアウト設定 becomes the album's page layout.</summary>
+    ''' <summary>A layout chosen in レイアウト設定 becomes the album's page layout.</summary>
     Public Class LayoutSettingTests
         Inherits AlbumWindowTest
 
@@ -326,7 +326,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J54: the header text of the current page is copied to every page.</summary>
+    ''' <summary>The header text of the current page is copied to every page.</summary>
     Public Class HeaderFooterTests
         Inherits AlbumWindowTest
 
@@ -371,7 +371,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J56: the picture-number format chosen in the dialog becomes the album's format.</summary>
+    ''' <summary>The picture-number format chosen in the dialog becomes the album's format.</summary>
     Public Class PicNumFormatTests
         Inherits AlbumWindowTest
 
@@ -412,7 +412,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J56: 写真番号を付ける/付けない are offered where they act, in the menu of a title or comment box.</summary>
+    ''' <summary>写真番号を付ける/付けない are offered where they act, in the menu of a title or comment box.</summary>
     Public Class PicNumIncludeMenuTests
         Inherits AlbumWindowTest
 
@@ -427,7 +427,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J55: a logo image is registered for the header through ロゴマーク → 書式設定 and shown there.</summary>
+    ''' <summary>A logo image is registered for the header through ロゴマーク → 書式設定 and shown there.</summary>
     Public Class LogoTests
         Inherits AlbumWindowTest
 
@@ -476,7 +476,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J37: the search result window steps through the album's matches with 次を検索.</summary>
+    ''' <summary>The search result window steps through the album's matches with 次を検索.</summary>
     Public Class SearchAndReplaceTests
         Inherits AlbumWindowTest
 
@@ -511,7 +511,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J61: the album overview window lists the pages and edits them.</summary>
+    ''' <summary>The album overview window lists the pages and edits them.</summary>
     Public Class AlbumOverviewWindowTests
         Inherits AlbumWindowTest
 
@@ -544,7 +544,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J62: the album pane moves into its own window and comes back.</summary>
+    ''' <summary>The album pane moves into its own window and comes back.</summary>
     Public Class SplitAlbumWindowTests
         Inherits AlbumWindowTest
 
@@ -556,7 +556,7 @@ Namespace FreePhotomasterPro.NET
             Assert.Same(album, cAlbum1.m_AlbumForm)
             Assert.Equal(cPublicVar.AlbumModeSelection.AlbumSplitMode, cPublicVar.m_FlagMode)
             Assert.True(Ui(Function() album.PagePanel(0) IsNot Nothing AndAlso album.PagePanel(0).Visible))
-            ' Every button of its tool bar lies on the bar, none under another (the bar wraps, J63).
+            ' Every button of its tool bar lies on the bar, none under another (the bar wraps).
             Ui(Sub()
                    Dim shown = album.ToolStrip2.Items.Cast(Of ToolStripItem)().Where(Function(i) i.Available AndAlso Not TypeOf i Is ToolStripSeparator).ToList()
                    For Each i In shown
@@ -630,7 +630,7 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ''' <summary>With the main window's folder pane hidden meanwhile, 右寄せ there right-aligns the
-        ''' header of the split window (J63).</summary>
+        ''' header of the split window.</summary>
         <Fact>
         Public Sub HeaderAlignsThereAfterTheMainWindowHidesItsFolderPane()
             Dim main = MainWindow()
@@ -652,7 +652,7 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ''' <summary>There a title box's and a footer's menu list the registered words, and a click on one
-        ''' puts it into that box (J36/J62).</summary>
+        ''' puts it into that box.</summary>
         <Fact>
         Public Sub RegisteredWordGoesIntoATitleAndAFooterThere()
             Dim main = AlbumTest.Start()
@@ -676,7 +676,7 @@ Namespace FreePhotomasterPro.NET
             Assert.Contains("Concrete", footer)
         End Sub
 
-        ''' <summary>There ページ番号 and 罫線 show the page numbers and comment rules that the album draws (J53).</summary>
+        ''' <summary>There ページ番号 and 罫線 show the page numbers and comment rules that the album draws.</summary>
         <Fact>
         Public Sub PageNumberAndRuleBoxesThereShowWhatTheAlbumDraws()
             Dim main = AlbumTest.Start()
@@ -701,7 +701,7 @@ Namespace FreePhotomasterPro.NET
             Return album
         End Function
 
-        ''' <summary>There a group tab switch shows the chosen group's layout in the 用紙/レイアウト label (J52).</summary>
+        ''' <summary>There a group tab switch shows the chosen group's layout in the 用紙/レイアウト label.</summary>
         <Fact>
         Public Sub LayoutLabelFollowsAGroupTabSwitchThere()
             Dim main = MainWindow()
@@ -725,7 +725,7 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ''' <summary>Closed while it shows another group, the main window shows that group under its
-        ''' own tab and every group keeps its photos (J58/J63).</summary>
+        ''' own tab and every group keeps its photos.</summary>
         <Fact>
         Public Sub ClosedOnAnotherGroupTheMainWindowShowsItUnderItsTab()
             Dim main = AlbumTest.Start()
@@ -742,7 +742,7 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ''' <summary>After a tab switch the 幅で見る/高さで見る buttons show the view the group is drawn
-        ''' with, there and back in the main window, and a click on one changes the view in either (J63).</summary>
+        ''' with, there and back in the main window, and a click on one changes the view in either.</summary>
         <Fact>
         Public Sub ViewButtonsFollowTheShownGroupAfterATabSwitch()
             Dim main = AlbumTest.Start()

@@ -5,7 +5,7 @@ Imports System.Threading.Tasks
 
 Namespace FreePhotomasterPro.NET
 
-    ''' <summary>The electronic blackboard's styles (frmBKStyle, J39), opened as the program does:
+    ''' <summary>The electronic blackboard's styles (frmBKStyle), opened as the program does:
     ''' CommentInfo → 電子黒板 (frmBKBoardSetting) → スタイル変更 (frmBKStyle).</summary>
     Public Class BlackboardTests
         Inherits AlbumTestClass
@@ -108,7 +108,7 @@ Namespace FreePhotomasterPro.NET
             XCloseDisplay(display)
         End Sub
 
-        ' J39: the item list edited in 項目リスト (frmBKItemListEdit, from the style editor) reaches the
+        ' The item list edited in 項目リスト (frmBKItemListEdit, from the style editor) reaches the
         ' board's item combos on 適用 and the default style file BKBoardStyle.ini on 既定にする; the three
         ' dialogs close while the board dialog holds the input focus.
         <Fact>
@@ -212,7 +212,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J39: a sketch drawn on the board becomes a member of the board on OK.
+        ' A sketch drawn on the board becomes a member of the board on OK.
         <Fact>
         Public Sub SketchDrawnOnTheBoardBecomesItsMember()
             InSketchEditor(Function(draw) {draw.長方形ToolStripButton2},
@@ -224,7 +224,7 @@ Namespace FreePhotomasterPro.NET
                            End Sub)
         End Sub
 
-        ' J40: in the sketch, the right-click menu's 順序 → 最背面へ移動 sends the ellipse drawn last
+        ' In the sketch, the right-click menu's 順序 → 最背面へ移動 sends the ellipse drawn last
         ' (and selected) under the rectangle, also on a photo that holds a board.
         <Theory>
         <InlineData(False)>

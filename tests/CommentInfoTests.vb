@@ -120,7 +120,7 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 
-    ''' <summary>J35: the editor opens from the main window on an album photo; title and comment.</summary>
+    ''' <summary>The editor opens from the main window on an album photo; title and comment.</summary>
     Public Class CommentInfoTitleCommentTests
         Inherits AlbumTestClass
 
@@ -198,7 +198,7 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("前の写真の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(2)))
         End Sub
 
-        ' J35/J36: a right click on the title box gives it the text menu (前タイトルを入力,
+        ' A right click on the title box gives it the text menu (前タイトルを入力,
         ' 登録単語の編集).
         <Fact>
         Public Sub RightClickOnTheTitleGivesItsTextMenu()
@@ -214,7 +214,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J40: autoshapes drawn and moved on the photo with the mouse.</summary>
+    ''' <summary>Autoshapes drawn and moved on the photo with the mouse.</summary>
     Public Class CommentInfoAutoShapeTests
         Inherits AlbumTestClass
 
@@ -252,7 +252,7 @@ Namespace FreePhotomasterPro.NET
             Assert.InRange(TestSupport.Ui(Function() a.PX1), (100 + 60) / scale - 1, (100 + 60) / scale + 1)
         End Sub
 
-        ' J40: after オートシェイプをすべて選択 the toolbar's グループ化 groups the shapes.
+        ' After オートシェイプをすべて選択 the toolbar's グループ化 groups the shapes.
         <Fact>
         Public Sub ToolbarGroupsAllSelectedShapes()
             Dim main As Thumbnail = Nothing, shown As Task = Nothing
@@ -277,7 +277,7 @@ Namespace FreePhotomasterPro.NET
     End Class
 
 
-    ''' <summary>J38: a mamezu (small sketch) for a photo taken from a file.</summary>
+    ''' <summary>A mamezu (small sketch) for a photo taken from a file.</summary>
     Public Class CommentInfoMamezuTests
         Inherits AlbumTestClass
 
@@ -291,7 +291,7 @@ Namespace FreePhotomasterPro.NET
                 CommentInfoTest.AnswerFileDialog(sketch)
                 TestSupport.Ui(Sub() ci.btnMamezuOpenFile.PerformClick())
                 Assert.NotEqual("", TestSupport.Ui(Function() ci.emMamezuPicArray))
-                ' J38: a rectangle drawn on it while 豆図 is off in the pane, at the sketch's own scale
+                ' A rectangle drawn on it while 豆図 is off in the pane, at the sketch's own scale
                 TestSupport.Ui(Sub() ci.長方形ToolStripButton2.PerformClick())
                 PictureEditorTests.Mouse(ci.ExMamezu, "MouseDown", 20, 20)
                 PictureEditorTests.Mouse(ci.ExMamezu, "MouseMove", 60, 50)
@@ -319,7 +319,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J44: a stamp (撮影日 or a text) written onto photos by frmCommentInfoPicInfoFormat.</summary>
+    ''' <summary>A stamp (撮影日 or a text) written onto photos by frmCommentInfoPicInfoFormat.</summary>
     Public Class CommentInfoStampTests
         Inherits AlbumTestClass
 
@@ -381,7 +381,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J45: the slide show steps through the album's photos until stopped.</summary>
+    ''' <summary>The slide show steps through the album's photos until stopped.</summary>
     Public Class CommentInfoSlideShowTests
         Inherits AlbumTestClass
 
@@ -411,7 +411,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J46: the photo's EXIF rows copied and pasted into its comment.</summary>
+    ''' <summary>The photo's EXIF rows copied and pasted into its comment.</summary>
     Public Class CommentInfoExifTests
         Inherits AlbumTestClass
 
@@ -438,7 +438,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J26: GPS data added to the photo's EXIF from the editor, then deleted.</summary>
+    ''' <summary>GPS data added to the photo's EXIF from the editor, then deleted.</summary>
     Public Class CommentInfoGpsTests
         Inherits AlbumTestClass
 
@@ -480,7 +480,7 @@ Namespace FreePhotomasterPro.NET
             Assert.False(TestSupport.Ui(Function() cGPS.GetGPSIDOKEIDOInfo(path, ido, keido, "", "", "")))
         End Sub
 
-        ' J26: a position on a whole minute opens as the photo holds it, and OK without a change keeps it.
+        ' A position on a whole minute opens as the photo holds it, and OK without a change keeps it.
         <Fact>
         Public Sub WholeMinuteOpensAsThePhotoHoldsIt()
             Dim main As Thumbnail = Nothing, shown As Task = Nothing
@@ -537,7 +537,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J42: an image correction made in the editor, undone, made again and kept.</summary>
+    ''' <summary>An image correction made in the editor, undone, made again and kept.</summary>
     Public Class CommentInfoCorrectionTests
         Inherits AlbumTestClass
 
@@ -567,7 +567,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J41: a dimension, a survey pole and a lead line placed on the photo by clicks.</summary>
+    ''' <summary>A dimension, a survey pole and a lead line placed on the photo by clicks.</summary>
     Public Class CommentInfoMeasureTests
         Inherits AlbumTestClass
 
@@ -631,7 +631,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J39: an electronic blackboard added to the photo from the editor (frmBKBoardSetting).</summary>
+    ''' <summary>An electronic blackboard added to the photo from the editor (frmBKBoardSetting).</summary>
     Public Class CommentInfoBlackboardTests
         Inherits AlbumTestClass
 
@@ -659,7 +659,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J43: rotate and trim an album photo in the editor.</summary>
+    ''' <summary>Rotate and trim an album photo in the editor.</summary>
     Public Class CommentInfoRotateTrimTests
         Inherits AlbumTestClass
 
@@ -697,7 +697,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J41: 印刷 of the help window on the measurement tools (frmWhatisMeasure, from
+    ''' <summary>印刷 of the help window on the measurement tools (frmWhatisMeasure, from
     ''' CommentInfo's menu) previews its sample picture alone and gives the album back.</summary>
     Public Class WhatisMeasurePrintTests
         Inherits AlbumTestClass

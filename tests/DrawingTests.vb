@@ -3,7 +3,7 @@ Option Explicit On
 
 ' Tests of the drawing layer (part 2): selection of the drawing objects and their handles, saving
 ' and reading them back through the album's writer and reader, drawing them through the GDI
-' stand-in, and saving an album picture with its objects (J40, J67).
+' stand-in, and saving an album picture with its objects.
 Namespace FreePhotomasterPro.NET
 
     ''' <summary>Shared set-up: empty object tables on both pages, 96 dpi, page scale 1.</summary>
@@ -213,7 +213,7 @@ Namespace FreePhotomasterPro.NET
     Public Class CommentInfoObjectTests
         Inherits DrawingSetup
 
-        ' J40: 最前面へ移動 of the photo editor brings the selected rectangle above the one it
+        ' 最前面へ移動 of the photo editor brings the selected rectangle above the one it
         ' overlaps, so a click on the overlap takes it from then on.
         <Fact>
         Public Sub BringToFrontPutsTheSelectedObjectOverTheOneItCovers()
@@ -243,7 +243,7 @@ Namespace FreePhotomasterPro.NET
     Public Class PictureWithObjectsSaveTests
         Inherits DrawingSetup
 
-        ' J67: 画像を別名で保存(オブジェクトを含む) saves the selected album picture at its own size
+        ' 画像を別名で保存(オブジェクトを含む) saves the selected album picture at its own size
         ' with its objects drawn where they lie on its frame, and keeps its shooting date.
         <Fact>
         Public Sub SavedPictureCarriesItsObjectsScaledToThePicture()

@@ -137,7 +137,7 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 
-    ''' <summary>Batch rename (J20): frmThumbNailRename opened from the main window on a folder the test fills.</summary>
+    ''' <summary>Batch rename: frmThumbNailRename opened from the main window on a folder the test fills.</summary>
     Public Class ThumbNailRenameTests
         Implements IDisposable
 
@@ -226,7 +226,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Batch resize (J21): frmThumbNailResize from the main window, run by frmThumbNailResizeStart.</summary>
+    ''' <summary>Batch resize: frmThumbNailResize from the main window, run by frmThumbNailResizeStart.</summary>
     Public Class ThumbNailResizeTests
         Implements IDisposable
 
@@ -271,7 +271,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>One file (J09): 名前の変更 on the selected thumbnail opens frmRename; 削除 sends it to the trash.</summary>
+    ''' <summary>One file: 名前の変更 on the selected thumbnail opens frmRename; 削除 sends it to the trash.</summary>
     Public Class RenameOneFileTests
         Implements IDisposable
 
@@ -313,7 +313,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Settings package (J75): the main window's 設定ファイルの書込み / 読込み through frmSettingFileReadWrite.</summary>
+    ''' <summary>Settings package: the main window's 設定ファイルの書込み / 読込み through frmSettingFileReadWrite.</summary>
     Public Class SettingPackageTests
         Implements IDisposable
 
@@ -351,7 +351,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Temporary work folder (J72): the main window's 一時作業フォルダの設定 opens frmTempFolder.</summary>
+    ''' <summary>Temporary work folder: the main window's 一時作業フォルダの設定 opens frmTempFolder.</summary>
     Public Class TempFolderTests
 
         <Fact>
@@ -379,7 +379,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Thumbnail cache (J11): 一時ファイルの作成 / 削除 on the folder shown in the main window.</summary>
+    ''' <summary>Thumbnail cache: 一時ファイルの作成 / 削除 on the folder shown in the main window.</summary>
     Public Class CatalogTests
         Implements IDisposable
 
@@ -403,7 +403,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Automatic album backup settings (J71): バックアップ設定 opens frmBackUpSetting; the main window's timer follows.</summary>
+    ''' <summary>Automatic album backup settings: バックアップ設定 opens frmBackUpSetting; the main window's timer follows.</summary>
     Public Class BackUpSettingTests
 
         <Fact>
@@ -449,7 +449,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Import pictures into the album from a file (J15): アルバム欄に写真取り込み with the file picked in the open dialog.</summary>
+    ''' <summary>Import pictures into the album from a file: アルバム欄に写真取り込み with the file picked in the open dialog.</summary>
     Public Class ImportPictureTests
         Implements IDisposable
 

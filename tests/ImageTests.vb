@@ -2,8 +2,8 @@ Option Strict Off
 Option Explicit On
 
 ' Tests of the image operations of the drawing layer (part 2) as the program calls them: the
-' thumbnail rotate-and-save (J12), saving a picture with a quality and EXIF, or in the format
-' of its extension, and drawing a PNG with an alpha channel (J06).
+' thumbnail rotate-and-save, saving a picture with a quality and EXIF, or in the format
+' of its extension, and drawing a PNG with an alpha channel.
 Namespace FreePhotomasterPro.NET
 
     Public MustInherit Class ImageSupport
@@ -85,7 +85,7 @@ Namespace FreePhotomasterPro.NET
     Public Class ThumbnailRotateTests
         Inherits ImageSupport
 
-        ' J12: the thumbnail menu 右90度回転して保存 turns the selected pictures and overwrites them, a
+        ' The thumbnail menu 右90度回転して保存 turns the selected pictures and overwrites them, a
         ' JPEG keeping its EXIF shooting date, a GIF staying a GIF.
         <Fact>
         Public Sub Right90RotateSaveTurnsTheFileAndKeepsItsDate()
@@ -178,7 +178,7 @@ Namespace FreePhotomasterPro.NET
     Public Class PngDrawTests
         Inherits ImageSupport
 
-        ' J06/J13/J19: a PNG with an alpha channel, every pixel opaque, is drawn (thumbnail, viewer)
+        ' A PNG with an alpha channel, every pixel opaque, is drawn (thumbnail, viewer)
         ' as its pixels are: its corner colour is not made transparent and so white.
         <Fact>
         Public Sub OpaquePngWithAlphaKeepsItsColours()

@@ -124,7 +124,7 @@ Namespace FreePhotomasterPro.NET
 
     End Module
 
-    ''' <summary>J05: a folder chosen in the tree, typed in the address box or double-clicked in the pane shows its pictures.</summary>
+    ''' <summary>A folder chosen in the tree, typed in the address box or double-clicked in the pane shows its pictures.</summary>
     Public Class FolderTreeTests
 
         <Fact>
@@ -193,7 +193,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J06: the sort order and the view of the thumbnail pane.</summary>
+    ''' <summary>The sort order and the view of the thumbnail pane.</summary>
     Public Class ThumbnailViewTests
 
         <Fact>
@@ -262,7 +262,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J08: a folder made, renamed, deleted and moved from the folder tree.</summary>
+    ''' <summary>A folder made, renamed, deleted and moved from the folder tree.</summary>
     Public Class FolderEditTests
 
         <Fact>
@@ -344,7 +344,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J07: a favourite folder registered from the folder tree, kept over a restart, moved to and deleted.</summary>
+    ''' <summary>A favourite folder registered from the folder tree, kept over a restart, moved to and deleted.</summary>
     Public Class FavoriteFolderTests
 
         <Fact>
@@ -387,7 +387,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J79: pictures of the thumbnail pane moved to another folder by the clipboard and by drag and drop.</summary>
+    ''' <summary>Pictures of the thumbnail pane moved to another folder by the clipboard and by drag and drop.</summary>
     Public Class FileMoveTests
 
         <Fact>
@@ -444,7 +444,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J53, J63, J70: the page elements and the display of the album pane.</summary>
+    ''' <summary>The page elements and the display of the album pane.</summary>
     Public Class AlbumDisplayTests
 
         <Fact>
@@ -550,7 +550,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J73, J74, J76: the settings dialogs and the version window of the main menu.</summary>
+    ''' <summary>The settings dialogs and the version window of the main menu.</summary>
     Public Class SettingDialogTests
 
         <Fact>
@@ -613,7 +613,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Issue 6's open point: a title typed in place in the main window's album pane reaches the album.</summary>
+    ''' <summary>A title typed in place in the main window's album pane reaches the album.</summary>
     Public Class AlbumPaneEditTests
 
         <Fact>

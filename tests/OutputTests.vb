@@ -171,7 +171,7 @@ Namespace FreePhotomasterPro.NET
         End Function
     End Class
 
-    ''' <summary>Saving the album as an Excel workbook (J66): DoExcelSave, as the Excel save dialog calls it.</summary>
+    ''' <summary>Saving the album as an Excel workbook: DoExcelSave, as the Excel save dialog calls it.</summary>
     Public Class ExcelSaveTests
 
         <Fact>
@@ -224,7 +224,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>The album's print preview (J64) and printing (J65) from the menus, on the printer stand-in (stubs/Printer).</summary>
+    ''' <summary>The album's print preview and printing from the menus, on the printer stand-in (stubs/Printer).</summary>
     Public Class PrintTests
 
         <Fact>
@@ -297,7 +297,7 @@ Namespace FreePhotomasterPro.NET
     End Class
 
     ''' <summary>
-    ''' Printing the album the program starts with (J65) from the menu, on the printer stand-in (stubs/Printer):
+    ''' Printing the album the program starts with from the menu, on the printer stand-in (stubs/Printer):
     ''' a class of its own, so that its album is the one of the program's start.
     ''' </summary>
     Public Class StartAlbumPrintTests
@@ -327,7 +327,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Printing the thumbnails of the folder shown (J14): a preview of file-name sheets, then printed.</summary>
+    ''' <summary>Printing the thumbnails of the folder shown: a preview of file-name sheets, then printed.</summary>
     Public Class ThumbnailPrintTests
 
         <Fact>
@@ -387,7 +387,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>Packing the album into a zip for sending (J69 through ZipCompress, the stand-in program).</summary>
+    ''' <summary>Packing the album into a zip for sending (through ZipCompress, the stand-in program).</summary>
     Public Class AlbumZipTests
 
         <Fact>

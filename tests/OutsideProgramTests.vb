@@ -149,7 +149,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J24: the shooting positions of the photos shown on the map viewer (Sky-eye2.exe).</summary>
+    ''' <summary>The shooting positions of the photos shown on the map viewer (Sky-eye2.exe).</summary>
     Public Class SkyEyeTests
         Inherits AlbumTestClass
 
@@ -225,7 +225,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J25: the shooting-position map made by Mapget Pro from the chosen photos.</summary>
+    ''' <summary>The shooting-position map made by Mapget Pro from the chosen photos.</summary>
     Public Class MapgetProTests
         Inherits AlbumTestClass
 
@@ -295,7 +295,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J77: the check for a new version (UpdateInfoFile.txt) and the notices.</summary>
+    ''' <summary>The check for a new version (UpdateInfoFile.txt) and the notices.</summary>
     Public Class UpdateCheckTests
         Implements IDisposable
 

@@ -5,7 +5,7 @@ Imports System.Reflection
 
 Namespace FreePhotomasterPro.NET
 
-    ''' <summary>The panorama of two photos (frmMakePanorama → frmPanoramaSave, J22).</summary>
+    ''' <summary>The panorama of two photos (frmMakePanorama → frmPanoramaSave).</summary>
     Public Class PanoramaTests
 
         ' A 200 x 100 photo: colour a left of x = 100, colour b from there.

@@ -5,7 +5,7 @@ Imports System.Reflection
 
 Namespace FreePhotomasterPro.NET
 
-    ''' <summary>The picture editor (frmThumbNailPicEdit) on a picture drawn by the test: J16-J19.</summary>
+    ''' <summary>The picture editor (frmThumbNailPicEdit) on a picture drawn by the test.</summary>
     Public Class PictureEditorTests
 
         ' 120 x 80, colour (100, 150, 200) with a black 30 x 20 square at the top left.
@@ -211,7 +211,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J18: the format dialog of a selected rectangle moves it to the position typed (its left
+        ' The format dialog of a selected rectangle moves it to the position typed (its left
         ' edge to 0 cm: the 60 x 40 box at (40, 30) goes to (0, 30)).
         <Fact>
         Public Sub FormatDialogMovesTheSelectedRectangle()
@@ -239,7 +239,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J19: 名前を付けて保存 writes the edited picture to the name chosen, as a BMP and as a TIFF that
+        ' 名前を付けて保存 writes the edited picture to the name chosen, as a BMP and as a TIFF that
         ' read back, and leaves the file it was opened from as it was.
         <Fact>
         Public Sub SaveAsWritesTheNewFileAndKeepsTheOriginal()
@@ -267,7 +267,7 @@ Namespace FreePhotomasterPro.NET
             Next
         End Sub
 
-        ' J19: a save as a type the editor can't write (.xyz) fails and gives back the device context
+        ' A save as a type the editor can't write (.xyz) fails and gives back the device context
         ' it took of its Graphics: one left taken can't be disposed by the collector's finalizer,
         ' which ends the program (the Win32 stand-in keeps a DC under each hdc value until released).
         <Fact>
@@ -286,7 +286,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J19: overwriting a JPEG asks for its save conditions first; Cancel there writes nothing,
+        ' Overwriting a JPEG asks for its save conditions first; Cancel there writes nothing,
         ' OK writes the corrected picture over the file.
         <Fact>
         Public Sub JpegOverwriteAsksItsConditionsAndCancelWritesNothing()
@@ -316,7 +316,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J16: ノイズ除去 (a median filter) takes out a lone white pixel in the field.
+        ' ノイズ除去 (a median filter) takes out a lone white pixel in the field.
         <Fact>
         Public Sub NoiseRemovalTakesOutALonePixel()
             Dim file = NewPicture("a.bmp")
@@ -335,7 +335,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J17: a freeform (clicks, ended by a double click) or lasso (a drag) selection over the
+        ' A freeform (clicks, ended by a double click) or lasso (a drag) selection over the
         ' triangle (10, 10) (90, 10) (50, 70) trims the picture to its 80 x 60 bounding box, white
         ' outside the outline.
         <Theory>
@@ -374,7 +374,7 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
-        ' J18: a survey pole given by two clicks is drawn and saved into the picture; a lead line
+        ' A survey pole given by two clicks is drawn and saved into the picture; a lead line
         ' after it is kept too.
         <Fact>
         Public Sub SurveyPoleIsSavedIntoThePicture()
@@ -406,7 +406,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>The auto-level wizard (J23): on the picture of the editor, and on a thumbnail.</summary>
+    ''' <summary>The auto-level wizard: on the picture of the editor, and on a thumbnail.</summary>
     Public Class AutoLevelWizardTests
 
         ' 120 x 80 in two greys, 60 and 180: a narrow range of levels.

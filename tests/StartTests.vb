@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 
-    ''' <summary>J78, J01: the start behind the trial check opens the main window.</summary>
+    ''' <summary>The start behind the trial check opens the main window.</summary>
     Public Class StartTests
 
         <Fact>
@@ -46,7 +46,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J04, J01: closing the main window writes the settings files; the next start reads them.</summary>
+    ''' <summary>Closing the main window writes the settings files; the next start reads them.</summary>
     Public Class ExitAndRestartTests
         Inherits AlbumTestClass
 
@@ -108,7 +108,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>J03: after an abnormal end the next start offers the automatic backup and restores the album.</summary>
+    ''' <summary>After an abnormal end the next start offers the automatic backup and restores the album.</summary>
     Public Class AlbumBackUpTests
         Inherits AlbumTestClass
 
@@ -169,7 +169,7 @@ Namespace FreePhotomasterPro.NET
             Return main
         End Function
 
-        ''' <summary>J27/J28/J59: an album saved with 15 groups opens with 15, and their backup restores 15.</summary>
+        ''' <summary>An album saved with 15 groups opens with 15, and their backup restores 15.</summary>
         <Fact>
         Public Sub FifteenGroupsComeBackOnOpenAndOnRestore()
             Dim main = AlbumTest.Start()
@@ -192,7 +192,7 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "mnu10Group_Click")
         End Sub
 
-        ''' <summary>J03: after a restore the tabs read, in name, photo count and order, as the backup holds them.</summary>
+        ''' <summary>After a restore the tabs read, in name, photo count and order, as the backup holds them.</summary>
         <Fact>
         Public Sub RestoredTabsKeepTheGroupsNamesCountsAndOrder()
             Dim main = AlbumTest.Start()
@@ -220,7 +220,7 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(shown, tabs())
         End Sub
 
-        ''' <summary>J03: pictures dropped on another group's tab in the overview are in that group after a restore.</summary>
+        ''' <summary>Pictures dropped on another group's tab in the overview are in that group after a restore.</summary>
         <Fact>
         Public Sub PicturesDroppedOnAnotherGroupsTabAreThereAfterARestore()
             Dim main = AlbumTest.Start()

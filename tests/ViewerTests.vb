@@ -5,7 +5,7 @@ Imports System.IO
 
 Namespace FreePhotomasterPro.NET
 
-    ''' <summary>View one image (J13): ImageView opened from the main window on the selected thumbnail.</summary>
+    ''' <summary>View one image: ImageView opened from the main window on the selected thumbnail.</summary>
     Public Class ImageViewTests
         Implements IDisposable
 
@@ -89,7 +89,7 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>EXIF information of a thumbnail (J10): サムネイルExif撮影情報表示 opens frmExifShow on the selected file.</summary>
+    ''' <summary>EXIF information of a thumbnail: サムネイルExif撮影情報表示 opens frmExifShow on the selected file.</summary>
     Public Class ExifShowTests
 
         <Fact>
