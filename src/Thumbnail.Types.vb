@@ -150,7 +150,7 @@ Partial Public Class Thumbnail
     Friend m_OldFlagFooterSelectedIndex As Integer
     Dim SplitAlbumFolderAndMain As Boolean
 
-    ''' <summary>The width of a thumbnail cell in pixels (MyW), for the album catalog (cAlbum1.9.vb).</summary>
+    ''' <summary>The width of a thumbnail cell in pixels (MyW), for the album catalog (cAlbum1.ThumbBitmap.vb).</summary>
     Public ReadOnly Property GetMyW() As Integer
         Get
             Return MyW

@@ -908,7 +908,7 @@ Public Module cPublicVar
     Public FooterLogoFolder As String
     Public HeaderArray() As String
     Public HeaderLogoFolder As String
-    '最後の写真番号（cAlbum1.26 では LastPicNum() と書かれているのでプロパティにしてある）
+    '最後の写真番号（cAlbum1.PictureRenewal では LastPicNum() と書かれているのでプロパティにしてある）
     Public Property LastPicNum As Integer
     Public LayoutSettingChangeFromWhere As EnumLayoutSettingChangeFromWhere
     Public LayoutStyle As Integer

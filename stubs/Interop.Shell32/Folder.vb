@@ -1,5 +1,5 @@
 ' Stand-in for the shell automation interop assembly (Interop.Shell32.dll): the type Shell32.Folder
-' that cAlbum1.5.vb GetShell32NameSpace returns, with the members used on it (ParseName, GetDetailsOf,
+' that cAlbum1.PaperSizeAndFit.vb GetShell32NameSpace returns, with the members used on it (ParseName, GetDetailsOf,
 ' Items). The program makes such a folder through the "Shell.Application" COM class, which does not
 ' exist on this machine; nothing here creates one.
 Option Strict Off

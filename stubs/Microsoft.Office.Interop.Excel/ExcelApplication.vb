@@ -1,5 +1,5 @@
 ' Stand-in for the Excel interop assembly (Microsoft.Office.Interop.Excel.dll): the members of
-' Excel.Application that cAlbum1.3.vb GetExcelPath uses (Path, Quit). Excel is started through COM
+' Excel.Application that cAlbum1.AddAtEnd.vb GetExcelPath uses (Path, Quit). Excel is started through COM
 ' there only to read its folder; there is no Excel on this machine, so creating the application fails
 ' as COM does when the class is not registered, and GetExcelPath then returns an empty string.
 ' The program names these types as Excel.Application / Excel.ApplicationClass, through the project

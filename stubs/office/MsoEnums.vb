@@ -1,5 +1,5 @@
 ' Stand-in for the Office interop assembly (office.dll, namespace Microsoft.Office.Core): the line dash
-' styles that cAlbum1.15.vb GetExcelKeisenStyle2 returns (as Office.MsoLineDashStyle, through the
+' styles that cAlbum1.LineStyleAndLogo.vb GetExcelKeisenStyle2 returns (as Office.MsoLineDashStyle, through the
 ' project import alias Office = Microsoft.Office.Core). The values are those of the Office type library.
 Option Strict Off
 Option Explicit On

@@ -1,5 +1,5 @@
 ' Stand-in for an installed Microsoft Excel 2016 (excel.exe). The album program only reads its file
-' version (16.0.0.0) to choose between .xlsx and .xls (cAlbum1.3.vb GetExcelVersion, which finds the
+' version (16.0.0.0) to choose between .xlsx and .xls (cAlbum1.AddAtEnd.vb GetExcelVersion, which finds the
 ' program through App Paths\excel.exe); nothing starts it. "/register" is its install step: it writes
 ' its own path as the default value of HKEY_CURRENT_USER\Software\Microsoft\Windows\CurrentVersion\App
 ' Paths\excel.exe, where GetExcelVersion looks first.
