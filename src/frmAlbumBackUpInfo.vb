@@ -4,7 +4,7 @@ Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' 起動時、前回フォトマスターが正しく終了せず、一時データ親フォルダに自動バックアップ（backupdata.alm）が
-''' 残っているとき（cDrawPicture.4.vb）、アルバムデータを復元するか尋ねる。「復元する」は一時データを残して
+''' 残っているとき（cDrawPicture.InitialSetting.vb）、アルバムデータを復元するか尋ねる。「復元する」は一時データを残して
 ''' バックアップから開くように cPublicVar.m_FlagBootFromFile を MM_ALBUMBACKUP にし、「復元しない」は
 ''' バックアップを消す。結果は cDrawPicture.m_ReturnDialog。
 ''' </summary>

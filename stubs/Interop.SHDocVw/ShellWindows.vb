@@ -1,5 +1,5 @@
 ' Stand-in for the shell windows interop assembly (Interop.SHDocVw.dll): the open Explorer windows
-' that mFileSave.2.vb ExploreOpenWithOverWriteFolderPath looks through (ShellWindows, the
+' that mFileSave.ExplorerAndGroupInfo.vb ExploreOpenWithOverWriteFolderPath looks through (ShellWindows, the
 ' InternetExplorer window object with LocationURL, HWND, Quit, Document). This machine has no
 ' Windows shell, so no Explorer window is ever open: the list is empty.
 Option Strict Off

@@ -3,7 +3,7 @@
 ' they are expanded. Each node's Tag is its cShItem, its Text the display name and its Name the
 ' virtual path from the desktop joined by PathSeparator (as the program's GetPIDLNames writes it).
 ' Choosing a folder raises ExpTreeNodeSelected(path, node, item) unless TVSelectedCancel is set.
-' Written from its callers (Thumbnail.*, cDrawPicture.15.vb).
+' Written from its callers (Thumbnail.*, cDrawPicture.ExifAndTreeView.vb).
 Option Strict Off
 Option Explicit On
 

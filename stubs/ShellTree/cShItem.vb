@@ -3,7 +3,7 @@
 ' its fully qualified and relative PIDLs, path and display name, the picture count and album-data flag
 ' the program sets on it, and the PIDL helpers the program calls (PIDLClone, concatPidls, TrimPidl,
 ' PidlCount, DecomposePIDL). Written from its callers (Thumbnail.*, cAlbum1.vb, cAlbum1.FileAndDriveChecks.vb,
-' cDrawPicture.15.vb). PIDLs are those of ShellPidl.vb; each returned PIDL is new and the caller frees it.
+' cDrawPicture.ExifAndTreeView.vb). PIDLs are those of ShellPidl.vb; each returned PIDL is new and the caller frees it.
 Option Strict Off
 Option Explicit On
 

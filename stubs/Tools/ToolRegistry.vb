@@ -1,7 +1,7 @@
 ' Part of the stand-in programs of stubs/Tools (ZipCompress.exe, Sky-eye2.exe, Mapget Pro.exe): their
 ' install step. "/register" writes where the program is (HKEY_CURRENT_USER\<key>, string value
 ' InstallPath = its folder with a trailing separator), which is where the album program looks for it
-' (cRegisterAlbum.GetOtherApplicationInstalledPath with the keys of cDrawPicture.18.vb and
+' (cRegisterAlbum.GetOtherApplicationInstalledPath with the keys of cDrawPicture.ExternalApps.vb and
 ' mGPSThumbNail.vb). Used by each program's Main.
 Option Strict Off
 Option Explicit On

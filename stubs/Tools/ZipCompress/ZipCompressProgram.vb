@@ -1,5 +1,5 @@
 ' Stand-in for the external program ZipCompress.exe, which the album program starts to pack an album
-' (cDrawPicture.18.vb BootZipCompress, from mSendAlbumData): the arguments are "Photomaster", the zip
+' (cDrawPicture.ExternalApps.vb BootZipCompress, from mSendAlbumData): the arguments are "Photomaster", the zip
 ' file to make, the album folder to pack and its number of files. It makes that zip (the folder, under
 ' its own name, with everything in it) and then removes the folder, which the album program made only
 ' for packing (it removes it itself when the compressor is missing). "/register" is its install step.
