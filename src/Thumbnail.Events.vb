@@ -13,7 +13,7 @@ Partial Public Class Thumbnail
     ''' </summary>
     Private Sub Thumbnail_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
         ' .NET raises Shown once Load has returned (a posted message); Mono raises it inside Load,
-        ' where Load shows the form (Thumbnail.12.vb), so the work is posted here the same way.
+        ' where Load shows the form (Thumbnail.FormLoad.vb), so the work is posted here the same way.
         BeginInvoke(New MethodInvoker(AddressOf ThumbnailShown))
     End Sub
 

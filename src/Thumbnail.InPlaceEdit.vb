@@ -13,7 +13,7 @@ Partial Public Class Thumbnail
     ' Thumbnail.Album.vb): cAlbumLayout hooks ExTitle_<Event>, ExComment_<Event>,
     ' ExMamezu_<Event> by name when it makes those controls, so the titles and comments typed in
     ' place reach the album data, and the main window's code that selects them
-    ' (m_GetFocusPTCIndex, Thumbnail.37.vb/39.vb) finds them focused.
+    ' (m_GetFocusPTCIndex, Thumbnail.PageNavigation.vb/TextFormat.vb) finds them focused.
 
     Private Sub ExComment_DragDrop(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         Dim Index As Integer

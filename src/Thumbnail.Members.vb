@@ -652,7 +652,7 @@ Partial Public Class Thumbnail
 #Region "終了時の解放"
     ''' <summary>
     ''' Empties the album pane's drawing-object tables (both page slots, 0 and 1) when the window
-    ''' closes (Thumbnail.9.vb). The tables are kept, only emptied, as CommentInfo.FreeCollection does
+    ''' closes (Thumbnail.FormClosed.vb). The tables are kept, only emptied, as CommentInfo.FreeCollection does
     ''' for its own; a table that was never made is skipped.
     ''' </summary>
     Public Sub FreeCollection()

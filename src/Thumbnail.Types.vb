@@ -22,7 +22,7 @@ Partial Public Class Thumbnail
         FromListThumbNail = 1
     End Enum
 
-    ''' <summary>The slot of cAlbumLayout.m_AlbumAngleInfo for a page: the left page of a spread, the right one, or a single page (which uses the left slot, as frmAlbum and Thumbnail.57 do).</summary>
+    ''' <summary>The slot of cAlbumLayout.m_AlbumAngleInfo for a page: the left page of a spread, the right one, or a single page (which uses the left slot, as frmAlbum and Thumbnail.OuterLine.vb do).</summary>
     Public Enum EnumAngle
         mm_Left = 0
         mm_Right = 1
@@ -107,7 +107,7 @@ Partial Public Class Thumbnail
     Public m_FlagPERPROCESSSYSTEMDPIFORCEOFF_HIGHDPIAWARE As Boolean
     Public m_FlagWow64bit As Boolean
 
-    ' スクロール前の位置（thumbnail.51.vb のスクロール処理が使う）
+    ' スクロール前の位置（Thumbnail.FavoritePane.vb のスクロール処理が使う）
     Dim currLabelAlbumDataLeft As Integer
     Dim currLabelAlbumDataTop As Integer
     Dim currLabelGroupNameLeft As Integer

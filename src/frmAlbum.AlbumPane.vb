@@ -9,7 +9,7 @@ Imports System.IO
 Namespace FreePhotomasterPro.NET
 Partial Public Class frmAlbum
 
-    ' from Thumbnail.52.vb:9
+    ' from Thumbnail.AlbumMenus.vb:9
     Private Sub ComboBoxOuterLine2_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs)
         ' DrawItem can arrive with Index -1 when there is no item to draw, and indexing Items with
         ' it would throw.
@@ -56,7 +56,7 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.52.vb:55
+    ' from Thumbnail.AlbumMenus.vb:55
     Private Sub ComboBoxOuterLine3_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs)
         If e.Index = -1 Then Exit Sub
         Dim imgX As Integer, imgY As Integer
@@ -126,7 +126,7 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail31.vb:548
+    ' from Thumbnail.HeaderControls.vb:548
     '------------------------------------------------------------------------------
     ' 関数名：　ヘッダーコントロール作成
     '------------------------------------------------------------------------------
@@ -367,7 +367,7 @@ Partial Public Class frmAlbum
         mnuSelectedLayout.Enabled = en
     End Sub
 
-    ' from Thumbnail.17.vb:598
+    ' from Thumbnail.ScreenChange.vb:598
     ''' <summary>
     ''' Disables the album editing menus and buttons. Each menu array is indexed only when GetUbound
     ''' reports a high enough upper bound: at least 2 for mnuSubAlbum1 and at least 7 for
@@ -405,7 +405,7 @@ Partial Public Class frmAlbum
         End Try
     End Sub
 
-    ' from Thumbnail.40.vb:285
+    ' from Thumbnail.Colors.vb:285
     Private Sub PanelColorVisibleFalse()
         ' The flag guards the hide, so repeated calls do nothing while the palette is closed.
         If FlagPanelColorShow = True Then
@@ -414,17 +414,17 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.34.vb:213
+    ' from Thumbnail.SlideBar.vb:213
     Private Sub PanelFirstPageButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         PanelPageMove(1)
     End Sub
 
-    ' from Thumbnail.34.vb:216
+    ' from Thumbnail.SlideBar.vb:216
     Private Sub PanelLastPageButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         PanelPageMove(m_TotalpageNum)
     End Sub
 
-    ' from Thumbnail.34.vb:564
+    ' from Thumbnail.SlideBar.vb:564
     Private Sub PanelPageView_Paint(ByVal sender As Object, _
                              ByVal e As System.Windows.Forms.PaintEventArgs)
 
@@ -451,7 +451,7 @@ Partial Public Class frmAlbum
         PanelSlideBar.Focus()
     End Sub
 
-    ' from Thumbnail.34.vb:59
+    ' from Thumbnail.SlideBar.vb:59
     Private Sub PanelSlideButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Select Case e.Button
             Case System.Windows.Forms.MouseButtons.Left
@@ -484,7 +484,7 @@ Partial Public Class frmAlbum
         End Select
     End Sub
 
-    ' from Thumbnail.34.vb:90
+    ' from Thumbnail.SlideBar.vb:90
     Private Sub PanelSlideButton_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim tmpY As Single
         Dim tmpPageNum As Integer
@@ -545,7 +545,7 @@ Partial Public Class frmAlbum
         OldPanelSlideButtonY = e.Y
     End Sub
 
-    ' from Thumbnail.34.vb:162
+    ' from Thumbnail.SlideBar.vb:162
     Private Sub PanelSlideButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim tmpPageNum As Integer
         ' The page is read from the drop position before the preview is disposed. The page number
@@ -727,7 +727,7 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.34.vb:598
+    ' from Thumbnail.SlideBar.vb:598
     Private Sub PicSlideBar_Paint(ByVal sender As Object, _
                        ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim CenterPageNum As Integer
@@ -763,7 +763,7 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.34.vb:456
+    ' from Thumbnail.SlideBar.vb:456
     Private Sub SetPageSlideBar()
         Dim i As Integer
         Dim PageWidth As Integer
@@ -910,7 +910,7 @@ Partial Public Class frmAlbum
         Next
     End Sub
 
-    ' from thumbnail.51.vb:568
+    ' from Thumbnail.FavoritePane.vb:568
 	Private Sub VScroll2Proc(ByVal newScrollValue As Integer)
 		' While FlagScroll is set, scroll events move nothing.
 		If FlagScroll Then Exit Sub
@@ -974,7 +974,7 @@ Partial Public Class frmAlbum
 		cAlbumTag.LabelIndexMove()
 	End Sub
 
-    ' from Thumbnail.34.vb:585
+    ' from Thumbnail.SlideBar.vb:585
     Private Sub btnPageView_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The page view can only be toggled in OnlyAlbumMode; in other modes the button is
         ' disabled by SetPageSlideBar.
@@ -989,7 +989,7 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.55.vb:419
+    ' from Thumbnail.PictureMenus.vb:419
 	Private Sub mnuAlbumPageEdit_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1018,7 +1018,7 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.52.vb:614
+    ' from Thumbnail.AlbumMenus.vb:614
     Private Sub mnuCommentStep_Click(sender As Object, e As EventArgs)
 
         Dim MenuIndex As Integer
@@ -1061,7 +1061,7 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from thumbnail.51.vb:698
+    ' from Thumbnail.FavoritePane.vb:698
 	Private Sub mnuPageEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 		' Tag 0 inserts, 1 deletes and 2 adds a page. Ignored while a page is drawn or a print
 		' preview is prepared.
@@ -1078,7 +1078,7 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.55.vb:384
+    ' from Thumbnail.PictureMenus.vb:384
 	Private Sub mnuPictureAttribute_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1114,7 +1114,7 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.55.vb:346
+    ' from Thumbnail.PictureMenus.vb:346
 	Private Sub mnuPictureChange_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1153,7 +1153,7 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.55.vb:164
+    ' from Thumbnail.PictureMenus.vb:164
 	Private Sub mnuPictureEdit_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1336,7 +1336,7 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.55.vb:508
+    ' from Thumbnail.PictureMenus.vb:508
 	Private Sub mnuSelectedLayoutChange_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 		If cAlbumLayout.m_FlagDraw = True Then
@@ -1361,7 +1361,7 @@ Partial Public Class frmAlbum
 		mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_LayoutSetting, 0, 0)
 	End Sub
 
-    ' from Thumbnail.52.vb:449
+    ' from Thumbnail.AlbumMenus.vb:449
     Private Sub mnuTextSetting1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim n As Integer
         Dim MenuIndex As Integer
@@ -1527,7 +1527,7 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.34.vb:149
+    ' from Thumbnail.SlideBar.vb:149
     Private Sub TimerPageSlideView_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerPageSlideView.Tick
         ' The timer is one-shot. It stops without redrawing if the page now being viewed already
         ' has its full render.
@@ -1542,7 +1542,7 @@ Partial Public Class frmAlbum
         DirectCast(sender, System.Windows.Forms.Timer).Enabled = False
     End Sub
 
-    ' from Thumbnail.67.vb:560
+    ' from Thumbnail.HeaderFooterMenu.vb:560
     Private Sub btnAutoLevel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoLevel.Click
         '---------------------
         '----- 同期整合値自動レベル補正
@@ -1562,12 +1562,12 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.42.vb:184
+    ' from Thumbnail.AlbumSave.vb:184
 	Private Sub btnBackWard_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnBackWard.Click
 		PageBackward()
 	End Sub
 
-    ' from Thumbnail.59.vb:498
+    ' from Thumbnail.RecentFolders.vb:498
     Private Sub btnBackWard_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnBackWard.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1575,12 +1575,12 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.42.vb:187
+    ' from Thumbnail.AlbumSave.vb:187
 	Private Sub btnFirstPage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnFirstPage.Click
 		PageFirst()
 	End Sub
 
-    ' from Thumbnail.59.vb:505
+    ' from Thumbnail.RecentFolders.vb:505
     Private Sub btnFirstPage_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnFirstPage.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1588,12 +1588,12 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.42.vb:181
+    ' from Thumbnail.AlbumSave.vb:181
 	Private Sub btnForward_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnForward.Click
 		PageForward()
 	End Sub
 
-    ' from Thumbnail.59.vb:491
+    ' from Thumbnail.RecentFolders.vb:491
     Private Sub btnForward_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnForward.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1601,12 +1601,12 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.42.vb:190
+    ' from Thumbnail.AlbumSave.vb:190
 	Private Sub btnLastPage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnLastPage.Click
 		PageLast()
 	End Sub
 
-    ' from Thumbnail.59.vb:512
+    ' from Thumbnail.RecentFolders.vb:512
     Private Sub btnLastPage_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnLastPage.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1614,7 +1614,7 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.42.vb:171
+    ' from Thumbnail.AlbumSave.vb:171
 	Private Sub btnPageIndicate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnPageIndicate.Click
 
         PanelColorVisibleFalse()
@@ -1626,7 +1626,7 @@ Partial Public Class frmAlbum
         frmPageIndicate.ShowDialog()
 	End Sub
 
-    ' from Thumbnail.63.vb:453
+    ' from Thumbnail.ViewMenus.vb:453
     '------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
     '   画面モードメニュークリック
     '------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
@@ -1648,7 +1648,7 @@ Partial Public Class frmAlbum
         AlbumPictureSort(True)
     End Sub
 
-    ' from Thumbnail.66.vb:146
+    ' from Thumbnail.PicTagMenu.vb:146
     Private Sub mnu10Group_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu10Group.Click
 
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
@@ -1687,7 +1687,7 @@ Partial Public Class frmAlbum
         cAlbum1.SetAlbumDirty()
     End Sub
 
-    ' from Thumbnail.66.vb:183
+    ' from Thumbnail.PicTagMenu.vb:183
     Private Sub mnu15Group_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu15Group.Click
 
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
@@ -1704,7 +1704,7 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.59.vb:18
+    ' from Thumbnail.RecentFolders.vb:18
 Private Sub mnuAlbumFolder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAlbumFolder.Click
     '****************************************
     ' ｱﾙﾊﾞﾑ最近使ったﾌｫﾙﾀﾞ ｸﾘｯｸ時の処理
@@ -1721,7 +1721,7 @@ Private Sub mnuAlbumFolder_Click(ByVal sender As Object, ByVal e As System.Event
     Thumbnail.SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
 End Sub
 
-    ' from Thumbnail.59.vb:34
+    ' from Thumbnail.RecentFolders.vb:34
 Private Sub mnuAlbumFolder_DropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAlbumFolder.DropDownOpened
     '***************************************************
     ' ｱﾙﾊﾞﾑ最近更新したﾌｫﾙﾀﾞ ドロップダウン オープン時処理
@@ -1736,17 +1736,17 @@ Private Sub mnuAlbumFolder_DropDownOpened(ByVal sender As System.Object, ByVal e
     Thumbnail.SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
 End Sub
 
-    ' from Thumbnail.60.vb:123
+    ' from Thumbnail.ErrorBackup.vb:123
 	Private Sub mnuAllCTSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllCTSelect.Click
 		AllControlSelect()
 	End Sub
 
-    ' from Thumbnail.60.vb:127
+    ' from Thumbnail.ErrorBackup.vb:127
 	Private Sub mnuAllHFSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllHFSelect.Click
 		AllControlSelect()
 	End Sub
 
-    ' from Thumbnail.52.vb:323
+    ' from Thumbnail.AlbumMenus.vb:323
     Private Sub mnuAllTextDelete_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuAllTextDelete.Click
         Dim n As Integer, x As Integer
         Dim TitleShowKosu As Integer
@@ -1872,12 +1872,12 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.67.vb:579
+    ' from Thumbnail.HeaderFooterMenu.vb:579
     Private Sub mnuAutoLevel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAutoLevel.Click
         btnAutoLevel.PerformClick()
     End Sub
 
-    ' from Thumbnail.52.vb:312
+    ' from Thumbnail.AlbumMenus.vb:312
     Private Sub mnuExcludePicNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExcludePicNum.Click
 
         mnuIncludePicNum.Checked = False
@@ -1886,7 +1886,7 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.67.vb:503
+    ' from Thumbnail.HeaderFooterMenu.vb:503
     Private Sub mnuHFRegWordChangeGroupe_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHFRegWordChangeGroupe.DropDownOpening
         ' Same six group names as the print-page menu, with the same accelerators.
         mnuHFGroupe(0).Text = m_RegWordGroupName(0) + "(&A)"
@@ -1897,7 +1897,7 @@ End Sub
         mnuHFGroupe(5).Text = m_RegWordGroupName(5) + "(&F)"
     End Sub
 
-    ' from Thumbnail.67.vb:116
+    ' from Thumbnail.HeaderFooterMenu.vb:116
     Private Sub mnuHeaderFooterEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHeaderFooterEdit.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
@@ -1907,7 +1907,7 @@ End Sub
         frmHeaderFooterEdit.ShowDialog(Me)
     End Sub
 
-    ' from Thumbnail.52.vb:302
+    ' from Thumbnail.AlbumMenus.vb:302
     Private Sub mnuIncludePicNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIncludePicNum.Click
 
         ' The two items act as a pair with exactly one checked, and the checks are set before the
@@ -1918,7 +1918,7 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.67.vb:346
+    ' from Thumbnail.HeaderFooterMenu.vb:346
     Private Sub mnuLogoSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLogoSave.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
@@ -1929,7 +1929,7 @@ End Sub
         cAlbum1.SaveLogoFile(m_PHFTCSelect)
     End Sub
 
-    ' from Thumbnail.67.vb:241
+    ' from Thumbnail.HeaderFooterMenu.vb:241
     '----- メニュー→ヘッダーフッター→ロゴ表示・非表示
     Private Sub mnuLogoShowChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLogoShowChange.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
@@ -2033,7 +2033,7 @@ End Sub
         cAlbum1.SetAlbumDirty()
     End Sub
 
-    ' from Thumbnail.66.vb:198
+    ' from Thumbnail.PicTagMenu.vb:198
     Private Sub mnuMaxGroupNum_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMaxGroupNum.DropDownOpening
         ' Any value other than MaxStep is shown as the 15-group setting.
         If cAlbumMultiShow.m_AlbumTabNum = MaxStep Then
@@ -2046,7 +2046,7 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.67.vb:202
+    ' from Thumbnail.HeaderFooterMenu.vb:202
     '----- メニュー→ヘッダーフッター→ページノンブル
     Private Sub mnuPicInfoFormat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPicInfoFormat.Click
         '----- ページノンブル記号
@@ -2086,12 +2086,12 @@ End Sub
         mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_PicInfo, 0, 0)
     End Sub
 
-    ' from Thumbnail.68.vb:655
+    ' from Thumbnail.PicAlignment.vb:655
     Private Sub mnuPicturePLusObjectSave2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicturePLusObjectSave2.Click
         Thumbnail.mnuPicturePLusObjectSave.PerformClick()
     End Sub
 
-    ' from Thumbnail.67.vb:494
+    ' from Thumbnail.HeaderFooterMenu.vb:494
     Private Sub mnuRegWordChangeGroupe_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRegWordChangeGroupe.DropDownOpening
         ' Six groups with accelerators A to F, so mnuGroupe must hold at least six items.
         mnuGroupe(0).Text = m_RegWordGroupName(0) + "(&A)"
@@ -2102,7 +2102,7 @@ End Sub
         mnuGroupe(5).Text = m_RegWordGroupName(5) + "(&F)"
     End Sub
 
-    ' from Thumbnail.67.vb:513
+    ' from Thumbnail.HeaderFooterMenu.vb:513
     ''' <summary>
     ''' The menu item mirrors the button, so enabling or disabling the button also governs the menu.
     ''' </summary>
@@ -2110,7 +2110,7 @@ End Sub
         アンドゥToolStripMenuItem.Enabled = CType(sender, System.Windows.Forms.ToolStripButton).Enabled
     End Sub
 
-    ' from Thumbnail.67.vb:548
+    ' from Thumbnail.HeaderFooterMenu.vb:548
     ''' <summary>
     ''' PerformClick raises Click only when the button is enabled, so the menu follows the button's
     ''' state.
@@ -2119,17 +2119,17 @@ End Sub
         アンドゥToolStripButton.PerformClick()
     End Sub
 
-    ' from Thumbnail.67.vb:520
+    ' from Thumbnail.HeaderFooterMenu.vb:520
     Private Sub リドゥToolStripButton_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles リドゥToolStripButton.EnabledChanged
         リドゥToolStripMenuItem.Enabled = CType(sender, System.Windows.Forms.ToolStripButton).Enabled
     End Sub
 
-    ' from Thumbnail.67.vb:556
+    ' from Thumbnail.HeaderFooterMenu.vb:556
     Private Sub リドゥToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles リドゥToolStripMenuItem.Click
         リドゥToolStripButton.PerformClick()
     End Sub
 
-    ' from Thumbnail.67.vb:125
+    ' from Thumbnail.HeaderFooterMenu.vb:125
     Private Sub ロゴマークToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ロゴマークToolStripButton2.Click, ロゴマークToolStripButton3.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
@@ -2194,7 +2194,7 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.67.vb:453
+    ' from Thumbnail.HeaderFooterMenu.vb:453
     Private Sub 写真の自動回転ToolStripMenuItem_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles 写真の自動回転ToolStripMenuItem.DropDownOpening
         ' The check marks are rebuilt from the flag each time the menu opens, so exactly one item
         ' is checked.
@@ -2207,7 +2207,7 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.17.vb:417
+    ' from Thumbnail.ScreenChange.vb:417
     ''' <summary>
     ''' Rebuilds the visible album pages for the current LayoutType. Any exception ends the method
     ''' silently, and the steps after the failing one don't run.
@@ -2388,7 +2388,7 @@ End Sub
         End Try
     End Sub
 
-    ' from Thumbnail.4.vb:335
+    ' from Thumbnail.LabelIndex.vb:335
     ''' <summary>
     ''' Enables or disables the alignment, style, colour and font tools on both text toolbars
     ''' together.
@@ -2417,7 +2417,7 @@ End Sub
         Me.ComboOuterLine3.Enabled = blnWk
     End Sub
 
-    ' from Thumbnail.42.vb:31
+    ' from Thumbnail.AlbumSave.vb:31
 	Public Sub AddPastelastPage()
 
         PanelColorVisibleFalse()
@@ -2642,7 +2642,7 @@ End Sub
         FlagTabControl2Changed = True
     End Sub
 
-    ' from Thumbnail.18.vb:519
+    ' from Thumbnail.MenuEnable.vb:519
     Private Sub SetPicButtons()
 
         With PicLineButton2
@@ -2700,7 +2700,7 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.34.vb:241
+    ' from Thumbnail.SlideBar.vb:241
     Private Sub ComboPicPageViewRowVisible(ByVal blnWk As Boolean)
         If LabelPicPageViewRow IsNot Nothing Then
             With LabelPicPageViewRow
@@ -2728,7 +2728,7 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.58.vb:482
+    ' from Thumbnail.ButtonControl.vb:482
     ''' <summary>
     ''' 撮影日時等挿入・削除ボタンの利用制限　20101023
     ''' </summary>
@@ -2741,7 +2741,7 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.38.vb:19
+    ' from Thumbnail.NewAlbum.vb:19
     Private Sub 新規作成_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 新規作成.Click
         Dim FlagNewlyMadeBlank As Boolean = True      '新規に作られたグループかのフラグ
         Dim ReturnValue As DialogResult
@@ -2956,7 +2956,7 @@ End Sub
         cDrawPicture.LockWindow(0)
     End Sub
 
-    ' from Thumbnail.36.vb:604
+    ' from Thumbnail.PagePanelPaint.vb:604
     Private Sub レイアウト設定_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles レイアウト設定.Click
         'レイアウト設定　印刷中に行えない 2010/09/09
 
@@ -2975,7 +2975,7 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.40.vb:292
+    ' from Thumbnail.Colors.vb:292
     '表紙設定ボタン
     Private Sub 表紙設定_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 表紙設定.Click
         PanelColorVisibleFalse()
@@ -2989,7 +2989,7 @@ End Sub
         My.Forms.frmCover.ShowDialog(Me)
     End Sub
 
-    ' from Thumbnail.37.vb:267
+    ' from Thumbnail.PageNavigation.vb:267
     ''' <summary>
     ''' 写真追加
     ''' </summary>
@@ -3079,7 +3079,7 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.38.vb:513
+    ' from Thumbnail.NewAlbum.vb:513
     Private Sub コメント入力_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles コメント入力.Click
 
 
@@ -3137,7 +3137,7 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.40.vb:305
+    ' from Thumbnail.Colors.vb:305
     Private Sub Excel保存_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Excel保存.Click
         If m_FlagAlbumSaveOrOpenBusy Then
             Return
@@ -3145,7 +3145,7 @@ PictureAdd:
         Thumbnail.ShowExcelSaveDialog()
     End Sub
 
-    ' from Thumbnail.58.vb:306
+    ' from Thumbnail.ButtonControl.vb:306
     Private Sub レイアウト既定登録_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles レイアウト既定登録.Click
         ' Panels are hidden even when the guards below then reject the command.
         PanelColorVisibleFalse()
@@ -3154,13 +3154,13 @@ PictureAdd:
         cAlbum1.RayoutRegularReg()
     End Sub
 
-    ' from Thumbnail.41.vb:630
+    ' from Thumbnail.ExcelSave.vb:630
     Private Sub btnAddPasteLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddPasteLastPage.Click
         If cPublicVar.m_FlagAlbumSaveOrOpenBusy Then Exit Sub
         Call AddPastelastPage()
     End Sub
 
-    ' from Thumbnail.55.vb:447
+    ' from Thumbnail.PictureMenus.vb:447
 	Private Sub レイアウト変更ToolStripButton2_Click(sender As Object, e As EventArgs) Handles レイアウト変更ToolStripButton2.Click
 		If cAlbumLayout.m_FlagPrePrint = True Then
 			Exit Sub
@@ -3217,7 +3217,7 @@ PictureAdd:
 		mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_LayoutSetting, 0, 0)
 	End Sub
 
-    ' from Thumbnail.58.vb:466
+    ' from Thumbnail.ButtonControl.vb:466
     Private Sub mnuTurnPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTurnPage.Click
         If cAlbumLayout.m_FlagDraw Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint Then Exit Sub
@@ -3227,7 +3227,7 @@ PictureAdd:
         cAlbum1.SetAlbumDirty()
     End Sub
 
-    ' from Thumbnail.58.vb:459
+    ' from Thumbnail.ButtonControl.vb:459
     Private Sub mnuPageInsertForward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPageInsertForward.Click
         If cAlbumLayout.m_FlagDraw Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint Then Exit Sub
@@ -3244,7 +3244,7 @@ PictureAdd:
         Refresh()
     End Sub
 
-    ' from Thumbnail.39.vb:473
+    ' from Thumbnail.TextFormat.vb:473
     '区切る
     Private Sub フォントの色ToolStripSplitButton2_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles フォントの色ToolStripSplitButton2.ButtonClick
         ' Clicking the button face only focuses ToolStrip2 and hides the colour panel. The colour
@@ -3253,13 +3253,13 @@ PictureAdd:
         PanelColorVisibleFalse()
     End Sub
 
-    ' from Thumbnail.39.vb:480
+    ' from Thumbnail.TextFormat.vb:480
     Private Sub フォントの色ToolStripSplitButton3_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles フォントの色ToolStripSplitButton3.ButtonClick
         ToolStrip2.Select()
         PanelColorVisibleFalse()
     End Sub
 
-    ' from Thumbnail.59.vb:587
+    ' from Thumbnail.RecentFolders.vb:587
     Private Sub BackPanel3_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
         ' Panel and tab presses also hide the colour panel before disabling the toolbars.
@@ -3269,17 +3269,17 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.45.vb:549
+    ' from Thumbnail.FolderEdit.vb:549
     Private Sub ComboFontName2_DropDown(ByVal sender As Object, ByVal e As System.EventArgs)
 
     End Sub
 
-    ' from Thumbnail.45.vb:564
+    ' from Thumbnail.FolderEdit.vb:564
     Private Sub ComboOuterLine2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
     End Sub
 
-    ' from Thumbnail.59.vb:715
+    ' from Thumbnail.RecentFolders.vb:715
     Private Sub Excel保存_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Excel保存.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3287,23 +3287,23 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.58.vb:705
+    ' from Thumbnail.ButtonControl.vb:705
     Private Sub Frame1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Frame1.MouseDown
         PanelColorVisibleFalse()
     End Sub
 
-    ' from Thumbnail.59.vb:777
+    ' from Thumbnail.RecentFolders.vb:777
     Private Sub Frame1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Frame1.Paint
         cAlbum1.GroupBoxDraw3DStyle(Frame1, e.Graphics)
 
     End Sub
 
-    ' from Thumbnail.59.vb:783
+    ' from Thumbnail.RecentFolders.vb:783
     Private Sub Frame2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         cAlbum1.GroupBoxDraw3DStyle(Frame2, e.Graphics)
     End Sub
 
-    ' from thumbnail.51.vb:720
+    ' from Thumbnail.FavoritePane.vb:720
 	Private Sub Frame3_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Frame3.Paint
 		Dim colLine As Color
 		colLine = cAlbum2.ToColor(RGB(129, 129, 129))
@@ -3323,17 +3323,17 @@ PictureAdd:
 		cAlbum1.GroupBoxDraw3DStyle(Frame3, e.Graphics)
 	End Sub
 
-    ' from Thumbnail.59.vb:787
+    ' from Thumbnail.RecentFolders.vb:787
     Private Sub Frame4_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Frame4.Paint
         cAlbum1.GroupBoxDraw3DStyle(Frame4, e.Graphics)
     End Sub
 
-    ' from thumbnail.51.vb:631
+    ' from Thumbnail.FavoritePane.vb:631
 	Private Sub HScroll2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles HScroll2.ValueChanged
 		HScroll2Proc(CType(sender, HScrollBar).Value)
 	End Sub
 
-    ' from Thumbnail31.vb:349
+    ' from Thumbnail.HeaderControls.vb:349
     '
     Private Sub PageBackPanel_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PageBackPanel.MouseDown
         '
@@ -3358,14 +3358,14 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.35.vb:404
+    ' from Thumbnail.PagePanelMouse.vb:404
 	Private Sub PageBackPanel_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PageBackPanel.MouseWheel
 		
 		AlbumMouseWheel(e)
 		
 	End Sub
 
-    ' from Thumbnail.38.vb:461
+    ' from Thumbnail.NewAlbum.vb:461
     ''' <summary>
     ''' Page parts are only hidden here and never shown again by this handler. Nothing happens
     ''' before the form is shown or while FlagPageBackPanelResize is set. Each element is checked
@@ -3408,7 +3408,7 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.59.vb:738
+    ' from Thumbnail.RecentFolders.vb:738
     Private Sub Panel2_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel2.MouseDown
 
         PanelColorVisibleFalse()
@@ -3417,12 +3417,12 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.42.vb:193
+    ' from Thumbnail.AlbumSave.vb:193
 	Private Sub PanelButton_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles PanelButton.MouseDown
 		PanelColorVisibleFalse()
 	End Sub
 
-    ' from Thumbnail.66.vb:419
+    ' from Thumbnail.PicTagMenu.vb:419
     Private Sub PanelButton_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles PanelButton.Paint
         Dim SepaColor As Color = m_SeparatorColor
         ' The separator sits in the middle of the gap after btnTurnPage. For example, Left 10 and
@@ -3434,7 +3434,7 @@ PictureAdd:
         e.Graphics.DrawLine(New Pen(SepaColor), x, y1, x, y2)
     End Sub
 
-    ' from Thumbnail.66.vb:429
+    ' from Thumbnail.PicTagMenu.vb:429
     Private Sub PanelButton1_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles PanelButton1.Paint
         Dim SepaColor As Color = m_SeparatorColor
         ' Any exception while drawing is discarded. Separators after the failing one are not
@@ -3465,19 +3465,19 @@ PictureAdd:
         End Try
     End Sub
 
-    ' from Thumbnail.45.vb:538
+    ' from Thumbnail.FolderEdit.vb:538
     Private Sub ToolStrip2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         PanelColorVisibleFalse()
 
     End Sub
 
-    ' from Thumbnail.45.vb:544
+    ' from Thumbnail.FolderEdit.vb:544
     Private Sub ToolStrip3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         PanelColorVisibleFalse()
 
     End Sub
 
-    ' from Thumbnail.59.vb:539
+    ' from Thumbnail.RecentFolders.vb:539
     Private Sub btnPageAdd_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageAdd.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3485,7 +3485,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:545
+    ' from Thumbnail.RecentFolders.vb:545
     Private Sub btnPageDelete_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageDelete.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3493,7 +3493,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:559
+    ' from Thumbnail.RecentFolders.vb:559
     Private Sub btnPageIndicate_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageIndicate.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3501,7 +3501,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:566
+    ' from Thumbnail.RecentFolders.vb:566
     Private Sub btnPageInsert_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageInsert.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3509,7 +3509,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:552
+    ' from Thumbnail.RecentFolders.vb:552
     Private Sub btnTurnPage_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnTurnPage.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3517,7 +3517,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:708
+    ' from Thumbnail.RecentFolders.vb:708
     Private Sub コメント入力_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles コメント入力.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3525,7 +3525,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:573
+    ' from Thumbnail.RecentFolders.vb:573
     Private Sub レイアウト既定登録_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles レイアウト既定登録.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3533,7 +3533,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:580
+    ' from Thumbnail.RecentFolders.vb:580
     Private Sub レイアウト設定_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles レイアウト設定.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3541,7 +3541,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:483
+    ' from Thumbnail.RecentFolders.vb:483
     Private Sub 写真追加_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' MouseDown is raised before Click, so both toolbars are disabled before the pressed
         ' control's click action runs. The handlers below follow the same pattern.
@@ -3550,7 +3550,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.59.vb:701
+    ' from Thumbnail.RecentFolders.vb:701
     Private Sub 表紙設定_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles 表紙設定.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3605,7 +3605,7 @@ PictureAdd:
         TextFooter(i) = Nothing
     End Sub
 
-    ' from Thumbnail31.vb:589
+    ' from Thumbnail.HeaderControls.vb:589
     ''' <summary>
     ''' Does nothing for an empty slot. Setting the slot to Nothing lets CreateHeader and later
     ''' checks see it as free.
@@ -3654,7 +3654,7 @@ PictureAdd:
         PagePanel(i) = Nothing
     End Sub
 
-    ' from Thumbnail.36.vb:12
+    ' from Thumbnail.PagePanelPaint.vb:12
     Private Sub PagePanel_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         '===================================================================================
         'スプリッターバー（パネルSplitterBar）でマウスUPしたとき 追加 2016/01/08
@@ -3951,12 +3951,12 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.35.vb:410
+    ' from Thumbnail.PagePanelMouse.vb:410
 	Private Sub PagePanel_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 		
 	End Sub
 
-    ' from Thumbnail.36.vb:369
+    ' from Thumbnail.PagePanelPaint.vb:369
     '=================================================================================
     '関数名等 : PagePanel_Paint
     '=================================================================================
@@ -4192,7 +4192,7 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.35.vb:10
+    ' from Thumbnail.PagePanelMouse.vb:10
 	Public Sub DisposePageStripe(ByVal i As Integer)
 		
 		' A second call for the same slot does nothing, because the slot is set to Nothing after
@@ -4211,7 +4211,7 @@ PictureAdd:
 		
 	End Sub
 
-    ' from Thumbnail.35.vb:523
+    ' from Thumbnail.PagePanelMouse.vb:523
 	Private Sub PageStripe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Dim Index As Integer
 		
@@ -4226,7 +4226,7 @@ PictureAdd:
 		End Select
 	End Sub
 
-    ' from Thumbnail.35.vb:537
+    ' from Thumbnail.PagePanelMouse.vb:537
 	Private Sub PageStripe_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 		Dim Index As Integer
 		
@@ -4309,7 +4309,7 @@ PictureAdd:
         End If
     End Sub
 
-    ' from Thumbnail.34.vb:526
+    ' from Thumbnail.SlideBar.vb:526
     Private Sub PicSlideView_Paint(ByVal sender As Object, _
                              ByVal e As System.Windows.Forms.PaintEventArgs)
 
@@ -4349,7 +4349,7 @@ PictureAdd:
         End With
     End Sub
 
-    ' from Thumbnail.34.vb:176
+    ' from Thumbnail.SlideBar.vb:176
     Private Sub PanelPageMove(ByVal tmpPageNum As Integer)
         Dim i As Integer
 
@@ -4387,7 +4387,7 @@ PictureAdd:
         cAlbum1.PagePanelRefresh()
     End Sub
 
-    ' from Thumbnail.34.vb:15
+    ' from Thumbnail.SlideBar.vb:15
     Private Sub AlbumPageVisibleChange(ByVal blnWk As Boolean)
         Dim i As Integer
 
@@ -4490,7 +4490,7 @@ PictureAdd:
     ' from Thumbnail.Types.vb:137
     Public m_emPicSlideViewInfo As Thumbnail.PicSlideViewInfo
 
-    ' from Thumbnail.34.vb:268
+    ' from Thumbnail.SlideBar.vb:268
     ''' <summary>
     ''' Returns 0 if a slider button is missing or the arithmetic throws, and 1 when there are one
     ''' or no pages. Otherwise the result is in 1..m_TotalpageNum.
@@ -4528,10 +4528,10 @@ PictureAdd:
         End Try
     End Function
 
-    ' from Thumbnail.7.vb:16
+    ' from Thumbnail.FavoriteItems.vb:16
     Private Const IconColWidth As Integer = 20
 
-    ' from Thumbnail.34.vb:220
+    ' from Thumbnail.SlideBar.vb:220
     Private Sub PageSlideButttonVisibleFalse()
         ' If any of the controls is missing, the method stops early, and any control already
         ' hidden stays hidden.
@@ -4601,10 +4601,10 @@ PictureAdd:
     ' from Thumbnail.vb:773
     Dim emTempPHFTCSelect As cPublicVar.EnumPHFTC
 
-    ' from Thumbnail.6.vb:7
+    ' from Thumbnail.FolderCopyMove.vb:7
     Private Const MaxStep As Integer = 10
 
-    ' from Thumbnail.60.vb:14
+    ' from Thumbnail.ErrorBackup.vb:14
     Private Sub AllControlSelect()
         ' Formatting is refused while a draw or print preparation is running.
         If cAlbumLayout.m_FlagPrePrint Then Exit Sub    'Add 080425
@@ -4737,7 +4737,7 @@ PictureAdd:
         Return False
     End Function
 
-    ' from thumbnail.51.vb:635
+    ' from Thumbnail.FavoritePane.vb:635
 	''' <summary>
 	''' Horizontal counterpart of VScroll2Proc, using the saved Left origins.
 	''' </summary>
@@ -4801,7 +4801,7 @@ PictureAdd:
 
 	End Sub
 
-    ' from Thumbnail31.vb:372
+    ' from Thumbnail.HeaderControls.vb:372
     Private Sub PagePanelSelect()
         'フォーカス移動用
         Try
@@ -4820,7 +4820,7 @@ PictureAdd:
         End Try
     End Sub
 
-    ' from Thumbnail.35.vb:414
+    ' from Thumbnail.PagePanelMouse.vb:414
 	Private Sub AlbumMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
 		
 		Dim Shift As System.Windows.Forms.Keys = System.Windows.Forms.Control.ModifierKeys
@@ -4930,7 +4930,7 @@ TateScroll:
 		End With
 	End Sub
 
-    ' from Thumbnail.36.vb:308
+    ' from Thumbnail.PagePanelPaint.vb:308
     '=================================================================================
     '関数名等 : PagePanelSelectedRectVisibleFalse
     '=================================================================================
@@ -5059,7 +5059,7 @@ TateScroll:
         Next
     End Sub
 
-    ' from Thumbnail.22.vb:10
+    ' from Thumbnail.PicPanelMouse.vb:10
     Private Const CatalogHeaderRowHeight As Integer = 25
 
     ' from Thumbnail.Types.vb:128

@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' Excel 保存の条件（Thumbnail.40.vb ShowExcelSaveDialog → DoExcelSave が読む）：保存するページ
+''' Excel 保存の条件（Thumbnail.Colors.vb ShowExcelSaveDialog → DoExcelSave が読む）：保存するページ
 ''' （cPublicVar.m_ExcelPageSelect / m_strExcelPageRange）、ページの並べ方（1ページずつ・見開き・袋とじ：
 ''' m_FlagPageRollExcelSave / m_FlagPageFolderExcelSave）、シートの分け方（m_CPSelection）、保存するグループ
 ''' （m_GroupTabOutPut）、写真を JPEG で保存する（m_FlagExcelSaveAsJPEG）、保存後に Excel で開く

@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' 処理されなかった例外の知らせ（Thumbnail.60.vb）：アルバムデータを自動で保存して終了することと、
+''' 処理されなかった例外の知らせ（Thumbnail.ErrorBackup.vb）：アルバムデータを自動で保存して終了することと、
 ''' 例外の内容（Thumbnail.m_Exception の Message / Source / StackTrace）を示す。
 ''' </summary>
 Public Class frmExceptionDialog

@@ -4,7 +4,7 @@ Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' グループ数を 15 から 10 に変えようとしたとき、グループの表示順が変えてあるので変えられないことを知らせる
-''' （Thumbnail.66.vb mnu10Group_Click）。
+''' （Thumbnail.PicTagMenu.vb mnu10Group_Click）。
 ''' </summary>
 Public Class frmGroupNumChangeMessage
     Inherits System.Windows.Forms.Form

@@ -4,7 +4,7 @@ Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' レイアウト変更の対象（選択中の写真・ページ・ページ以降など）を選ぶ。cPublicVar.m_LayoutChangeKind と
-''' cDrawPicture.m_ReturnDialog に残し、呼び出し側（Thumbnail.55.vb）が変更する。
+''' cDrawPicture.m_ReturnDialog に残し、呼び出し側（Thumbnail.PictureMenus.vb）が変更する。
 ''' </summary>
 Public Class frmLayoutChangeOption
     Inherits System.Windows.Forms.Form

@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' アルバムの新規作成の確認（他のグループに写真がないとき、Thumbnail.38.vb 新規作成_Click）。
+''' アルバムの新規作成の確認（他のグループに写真がないとき、Thumbnail.NewAlbum.vb 新規作成_Click）。
 ''' 結果は cDrawPicture.m_ReturnDialog（OK / Cancel）。
 ''' </summary>
 Public Class frmMakeNewSingleFile

@@ -3,8 +3,8 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' 「画像ビューアのダウンロード」（Thumbnail.66.vb:462）：アルバムデータを受け取った人が見るためのビューアの
-''' 案内。「ダウンロードページを開く」で作者のホームページ（Thumbnail.58.vb の「ホームページにGO」と同じ
+''' 「画像ビューアのダウンロード」（Thumbnail.PicTagMenu.vb:462）：アルバムデータを受け取った人が見るためのビューアの
+''' 案内。「ダウンロードページを開く」で作者のホームページ（Thumbnail.ButtonControl.vb の「ホームページにGO」と同じ
 ''' アドレス）を開く。結果は cDrawPicture.m_ReturnDialog。
 ''' </summary>
 Public Class frmPhotomasterViewerDownLoad

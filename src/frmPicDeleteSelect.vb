@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' Delete キーで、アルバム欄の写真とサムネイル欄の写真のどちらを削除するかを尋ねる（Thumbnail.11.vb）。
+''' Delete キーで、アルバム欄の写真とサムネイル欄の写真のどちらを削除するかを尋ねる（Thumbnail.KeyDown.vb）。
 ''' 選んだ方を Thumbnail.FlagDeleteSelect に、結果を cDrawPicture.m_ReturnDialog に残す。
 ''' </summary>
 Public Class frmPicDeleteSelect

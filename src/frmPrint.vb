@@ -4,7 +4,7 @@ Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' 印刷：使うプリンタ（cPrinterSetting.PrinterDeviceName）、部数と部単位（cPrinterSetting.cPrintSet）を決めて
-''' 印刷を始める（Thumbnail.47.vb DoPrint）。キャンセルは cDrawPicture.m_ReturnDialog = Cancel。
+''' 印刷を始める（Thumbnail.Print.vb DoPrint）。キャンセルは cDrawPicture.m_ReturnDialog = Cancel。
 ''' </summary>
 Public Class frmPrint
     Inherits System.Windows.Forms.Form

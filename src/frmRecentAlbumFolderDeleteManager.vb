@@ -5,7 +5,7 @@ Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' 「最近使ったアルバムデータ」の整理：すべて消すか、見つからないアルバムデータだけを消すかを
 ''' cPublicVar.m_RecentAlbumFolderDeleteKind に残す（キャンセルは MM_None）。消すのは呼び出し側
-''' （Thumbnail.68.vb btnRecentAlbumFolderClean_Click）。
+''' （Thumbnail.PicAlignment.vb btnRecentAlbumFolderClean_Click）。
 ''' </summary>
 Public Class frmRecentAlbumFolderDeleteManager
     Inherits System.Windows.Forms.Form

@@ -6,8 +6,8 @@ Namespace FreePhotomasterPro.NET
     ''' The start window (the main form of My.MyApplication): shown while the program starts
     ''' (cPublicVar.m_FlagfrmSplashShow), it opens the password window (frmPassword unlocks or
     ''' continues as trial, then shows Thumbnail or the trial notice Limit). The main window closes it
-    ''' once it is shown (Thumbnail_Shown), or when the main window cannot start (Thumbnail.12.vb,
-    ''' Thumbnail.4.vb). If the password window or the trial notice is closed without going on, the
+    ''' once it is shown (Thumbnail_Shown), or when the main window cannot start (Thumbnail.FormLoad.vb,
+    ''' Thumbnail.LabelIndex.vb). If the password window or the trial notice is closed without going on, the
     ''' splash closes too and the program ends. (Look: P4b's splash, title, version, message.)
     ''' </summary>
     Public Class frmSplash

@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' サムネイルの印刷（Thumbnail.48.vb ThumbNailPrint）の条件：対象（フォルダのすべての写真・選択中の写真：
+''' サムネイルの印刷（Thumbnail.ThumbNailPrint.vb ThumbNailPrint）の条件：対象（フォルダのすべての写真・選択中の写真：
 ''' Thumbnail.ThumbNailPrintTargetIndex 0/1）、用紙（ThumbNailPageIndex 0:A4縦 1:A4横 2:A3縦 3:A3横）、1枚の
 ''' 縦横の枚数（ThumbNailTateNum / ThumbNailYokoNum、1枚ずつの印刷では 1×1）、ファイル名の印刷
 ''' （FlagThumbNailFileName）、余白（m_FlagThumbNailPrintYOHAKU）。結果は cDrawPicture.m_ReturnDialog。

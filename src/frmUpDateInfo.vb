@@ -4,7 +4,7 @@ Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' 新しいバージョンのお知らせ：ダウンロードした更新情報（Thumbnail.DownLoadedNewVerName と
-''' DownLoadedUpDateInfo）を示す。「更新する」はホームページ（Thumbnail.58.vb の「ホームページにGO」と同じ
+''' DownLoadedUpDateInfo）を示す。「更新する」はホームページ（Thumbnail.ButtonControl.vb の「ホームページにGO」と同じ
 ''' アドレス）を開き、更新するためにこのソフトを終わらせる（Thumbnail.FlagInstall = True で、呼び出し側が
 ''' 保存の確認なしに閉じる）。
 ''' </summary>

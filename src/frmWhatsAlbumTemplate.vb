@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' アルバムデータ欄の「？」：アルバムテンプレートの説明（Thumbnail.66.vb btnHelp_Click）。
+''' アルバムデータ欄の「？」：アルバムテンプレートの説明（Thumbnail.PicTagMenu.vb btnHelp_Click）。
 ''' </summary>
 Public Class frmWhatsAlbumTemplate
     Inherits System.Windows.Forms.Form

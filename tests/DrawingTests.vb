@@ -30,7 +30,7 @@ Namespace FreePhotomasterPro.NET
             Next
             mObjectCommon.SelectedObjectClass = Nothing
             m_FlagAddLineShow = False
-            ' the values the main window sets at start for a 96 dpi screen (Thumbnail.19.vb:351)
+            ' the values the main window sets at start for a 96 dpi screen (Thumbnail.ControlInit.vb:351)
             cPublicVar.CMillToPixelX = 96 / 25.4F : cPublicVar.CMillToPixelY = 96 / 25.4F
             cPublicVar.CPointToPixelX = 96 / 72.0F : cPublicVar.CPointToPixelY = 96 / 72.0F
             mFontName.SetFontNameArray()

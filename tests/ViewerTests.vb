@@ -9,7 +9,7 @@ Namespace FreePhotomasterPro.NET
     Public Class ImageViewTests
         Implements IDisposable
 
-        ' As the thumbnail's double click does (Thumbnail.62.vb:229): ImageView.Show() on the selected picture.
+        ' As the thumbnail's double click does (Thumbnail.ThumbView.vb:229): ImageView.Show() on the selected picture.
         Private Function OpenViewer(ByVal dir As String) As ImageView
             FolderToolTestHelpers.ShowFolder(dir)
             Ui(Sub() My.MyProject.Forms.ImageView.Show())

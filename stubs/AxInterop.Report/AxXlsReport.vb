@@ -1,5 +1,5 @@
 ' Stand-in for VB-Report's Excel 97 ActiveX wrapper (AxInterop.Report.dll): the control type
-' AxReport.AxXlsReport for the program's PrintPreviewForm.XlsReport1 (Thumbnail.41.vb uses it when the
+' AxReport.AxXlsReport for the program's PrintPreviewForm.XlsReport1 (Thumbnail.ExcelSave.vb uses it when the
 ' Excel version is before 2007). It is the report control of XlsxReport.dll saving Excel 97-2003 books
 ' (.xls) through XlsReport.dll; every member is the report control's.
 Option Strict Off

@@ -1,7 +1,7 @@
 ' Stand-in for the Windows API Code Pack shell assembly (Microsoft.WindowsAPICodePack.Shell.dll). The
 ' program imports its namespaces in many files (Microsoft.WindowsAPICodePack.Shell, .Dialogs,
 ' .Shell.PropertySystem, .Taskbar) but calls none of their members; only ShellObject is named (in a
-' comment of Thumbnail.3.vb's imports). The namespace therefore holds just that type, with no members.
+' comment of Thumbnail.AddressCombo.vb's imports). The namespace therefore holds just that type, with no members.
 Option Strict Off
 Option Explicit On
 

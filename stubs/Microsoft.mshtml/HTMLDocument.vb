@@ -1,4 +1,4 @@
-' Stand-in for the HTML document interop assembly (Microsoft.mshtml.dll). Thumbnail.12.vb imports its
+' Stand-in for the HTML document interop assembly (Microsoft.mshtml.dll). Thumbnail.FormLoad.vb imports its
 ' namespace mshtml but names none of its types or members; the namespace holds just the document type,
 ' with no members, so that the import resolves.
 Option Strict Off

@@ -1,5 +1,5 @@
 ' Stand-in for the shell interop class ShellDll of the folder-tree library that the program uses
-' unqualified in its namespace (Thumbnail.26/27/32/63.vb, cAlbum1.vb, cAlbum1.FolderAndPicSelection.vb, cDrawPicture.ExifAndTreeView.vb,
+' unqualified in its namespace (Thumbnail.FolderSearch/AddAlbumFile/CatalogTable/ViewMenus.vb, cAlbum1.vb, cAlbum1.FolderAndPicSelection.vb, cDrawPicture.ExifAndTreeView.vb,
 ' mListViewCompare.vb, frmThumbNailRename.FormLoad.vb): IShellFolder / IEnumIDList over the shell namespace
 ' of ShellPidl.vb, SHGetDesktopFolder, SHGetFileInfo (display name, type name, attributes, icon index)
 ' and the flags and structure they take. Written from those callers.

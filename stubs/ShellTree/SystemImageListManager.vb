@@ -1,7 +1,7 @@
 ' Stand-in for the folder-tree library's SystemImageListManager, which hands Windows' system image
 ' list (the shell's file and folder icons) to a tree view. There is no system image list here: the
 ' tree gets an image list of its own with one blank 16x16 (or 32x32) image, so that every node keeps
-' the icon space it has on Windows. Written from its caller (Thumbnail.19.vb).
+' the icon space it has on Windows. Written from its caller (Thumbnail.ControlInit.vb).
 Option Strict Off
 Option Explicit On
 

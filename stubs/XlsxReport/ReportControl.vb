@@ -6,7 +6,7 @@
 '   .Cell(address).Value / .Attr / .Picture cells, fonts, fills, borders, merged ranges, pictures
 '   .Out.PreView / .Out.DoPrint / .Out.Save preview in the control, printing (System.Drawing.Printing),
 '                                           saving (.xlsx through ClosedXML, .xls through XlsReport.dll)
-'   .Option.*, .Printer.*, .ErrorNo         as Thumbnail.41/46/47.vb, frmCover.CoverPreview.vb, frmCover.GroupNameList.vb, cVirtualPrint.vb use them
+'   .Option.*, .Printer.*, .ErrorNo         as Thumbnail.ExcelSave/Preview/Print.vb, frmCover.CoverPreview.vb, frmCover.GroupNameList.vb, cVirtualPrint.vb use them
 ' Like the real control, a failing call does not throw: it sets ErrorNo (0 = no error) and
 ' ErrorMessage, which the program reads after each output.
 Option Strict Off

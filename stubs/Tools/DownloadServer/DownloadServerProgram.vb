@@ -1,6 +1,6 @@
 ' Stand-in for the maker's download server, from which the album program fetches three texts through
 ' WebClient: the map viewer's newest version before it starts the viewer (cDrawPicture.ExternalApps.vb
-' BootSky_Eye, .../freetool/skyeye/skyeye.txt), the update information (Thumbnail.11.vb
+' BootSky_Eye, .../freetool/skyeye/skyeye.txt), the update information (Thumbnail.KeyDown.vb
 ' UpDateInfoTextDownLoad, .../downloadfiles/photomaster2prof.txt) and the notices (Thumbnail.Members.vb
 ' DownLoadPhotomasterInfo, .../downloadfiles/photomaster2proinfo.txt). Their addresses reach no machine
 ' here, so this answers the program's requests as a web proxy on the loopback address does (the program's
