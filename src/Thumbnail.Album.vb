@@ -6,7 +6,8 @@ Partial Public Class Thumbnail
 
 #Region "アルバム欄: frmAlbum と同じ処理"
     ' The album pane of this window and frmAlbum's share their handlers; these are the twins of
-    ' frmAlbum.3/4/6/11/12/13.vb for this window's controls.
+    ' frmAlbum.PageSlideBar/PictureDrop/CloseAndTabs/CommentEvents/TitleHeaderEvents/
+    ' FooterMamezuEvents.vb for this window's controls.
 
     Private Sub PicPageView_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
 

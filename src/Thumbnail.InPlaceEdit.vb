@@ -9,7 +9,8 @@ Namespace FreePhotomasterPro.NET
 Partial Public Class Thumbnail
 
 #Region "アルバム欄のタイトル・コメント・フッター・豆図: frmAlbum と同じ処理"
-    ' The twins of frmAlbum.11/12/13.vb for this window's album pane (the TextHeader ones are in
+    ' The twins of frmAlbum.CommentEvents/TitleHeaderEvents/FooterMamezuEvents.vb for this window's
+    ' album pane (the TextHeader ones are in
     ' Thumbnail.Album.vb): cAlbumLayout hooks ExTitle_<Event>, ExComment_<Event>,
     ' ExMamezu_<Event> by name when it makes those controls, so the titles and comments typed in
     ' place reach the album data, and the main window's code that selects them

@@ -108,7 +108,7 @@ Partial Public Class frmAlbum
             .ContextMenuStrip = mnuHeaderFooter
             PagePanel(i).Controls.Add(TextFooter(i))
             .BringToFront()
-            ' the footer's own handlers (frmAlbum.13.vb), as CreateHeader's
+            ' the footer's own handlers (frmAlbum.FooterMamezuEvents.vb), as CreateHeader's
             AddHandler .Click, AddressOf TextFooter_Click
             AddHandler .MouseDown, AddressOf TextFooter_MouseDown
             AddHandler .MouseMove, AddressOf TextFooter_MouseMove

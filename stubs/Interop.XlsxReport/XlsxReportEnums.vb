@@ -1,6 +1,7 @@
 ' Stand-in for the type library of the VB-Report Excel report control (Interop.XlsxReport.dll): the
 ' enumerations that the program and the report control stand-in (XlsxReport.dll, AxInterop.XlsxReport.dll)
-' use. Written from the callers: frmAlbumThumbnail.9/10/11.vb (XLSX_ORIENTATION), frmCover.CoverPreview.vb and frmCover.GroupNameList.vb
+' use. Written from the callers: frmAlbumThumbnail.PaintScroll/TemplateDraw/MultiMoveDelete.vb
+' (XLSX_ORIENTATION), frmCover.CoverPreview.vb and frmCover.GroupNameList.vb
 ' (XLSX_ZOOMMODE, XLSX_VERSION), Thumbnail.Print.vb (XLSX_PRINTQUALITY). Two spellings of some members
 ' (XLSX_ORI_LANDSCAPE / xlLandscape, XLSX_VERSION_EXCEL2007 / XLSX_2007) come from two versions of the
 ' library used by different pieces of the program; both stand for the same value.
