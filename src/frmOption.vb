@@ -4,7 +4,7 @@ Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
 ''' 動作設定：Option.ini に保存されるオプション（cPublicVar / cDrawPicture の m_* 設定）を変える。終了時の
-''' Option.ini の書き込み（Thumbnail.FormClosing.vb）がそのまま保存し、次の起動で読み戻す（cDrawPicture.10.vb）。
+''' Option.ini の書き込み（Thumbnail.FormClosing.vb）がそのまま保存し、次の起動で読み戻す（cDrawPicture.OptionFileSeventh.vb）。
 ''' OK で設定を書き、キャンセルは何も変えない（呼び出し側はサムネイルの自動回転が変わったときに表示し直す）。
 ''' </summary>
 Public Class frmOption
