@@ -138,7 +138,7 @@ Partial Module cAlbumPageEdit
         For j As Integer = 0 To ub
             Dim obj As Object = src(k)(j)
             If obj Is Nothing Then Continue For
-            col.Add(CStr((Target - 1) * 1000 + j + 1), obj)
+            col.Add(CStr((Target - 1) * cAlbumObjectArray.ObjectNumPerPic + j + 1), obj)
             src(k)(j) = Nothing
         Next
     End Sub
@@ -189,7 +189,7 @@ Partial Module cAlbumPageEdit
                 obj.FileName = newName
                 CopyClipPicFileToAlbumTempFolder(emAlbumTempDataFolderPath & cAlbumObjectDraw.ClipFolder, oldName, newName, EnumCopyOrCut.MM_Cut)
             End If
-            cAlbumObjectDraw.m_colClipPic(1).Add(CStr((target - 1) * 1000 + j + 1), obj)
+            cAlbumObjectDraw.m_colClipPic(1).Add(CStr((target - 1) * cAlbumObjectArray.ObjectNumPerPic + j + 1), obj)
             SubPicClipPicObject(k)(j) = Nothing
         Next
     End Sub

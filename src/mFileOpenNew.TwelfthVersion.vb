@@ -739,49 +739,49 @@ Partial Module mFileOpenNew
                 ExpectBlock(L, k, "矩形")
                 obj = New cRect
                 ReadcRectObjectData(k, obj, VerName, True)
-                m_colRect(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colRect(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To BracketsArray(Index, i)
                 ExpectBlock(L, k, "大括弧")
                 obj = New cRect
                 ReadcRectObjectData(k, obj, VerName, True)
-                m_colBrackets(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colBrackets(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To CurlyBraceArray(Index, i)
                 ExpectBlock(L, k, "中括弧")
                 obj = New cRect
                 ReadcRectObjectData(k, obj, VerName, True)
-                m_colCurlyBrace(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colCurlyBrace(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To LeftBracketArray(Index, i)
                 ExpectBlock(L, k, "左大括弧")
                 obj = New cRect
                 ReadcRectObjectData(k, obj, VerName, True)
-                m_colLeftBracket(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colLeftBracket(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To LineArray(Index, i)
                 ExpectBlock(L, k, "直線")
                 obj = New cLine
                 ReadcLineObjectData(k, obj, VerName, True)
-                m_colLine(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colLine(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To ArrowArray(Index, i)
                 ExpectBlock(L, k, "矢印")
                 obj = New cLine
                 ReadcLineObjectData(k, obj, VerName, True)
-                m_colArrow(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colArrow(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To EllipseArray(Index, i)
                 ExpectBlock(L, k, "楕円")
                 obj = New cEllipse
                 ReadcEllipseObjectData(k, obj, VerName, True)
-                m_colEllipse(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colEllipse(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To TateTextBoxArray(Index, i)
                 ExpectBlock(L, k, "縦テキストボックス")
                 obj = New cTextBox
                 ReadcTextBoxObjectData(k, obj, VerName, True)
-                m_colTateTextBox(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colTateTextBox(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To YokoTextBoxArray(Index, i)
                 ExpectBlock(L, k, "横テキストボックス")
@@ -795,25 +795,25 @@ Partial Module mFileOpenNew
                     m_SATUEIBIFontColorIndex = obj.RectFontColorIndex
                     FlagArrow = True
                 End If
-                m_colYokoTextBox(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colYokoTextBox(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To ClipPicArray(Index, i)
                 ExpectBlock(L, k, "画像")
                 obj = New cClipPic
                 ReadcClipPicObjectData(k, obj, VerName, True)
-                m_colClipPic(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colClipPic(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To LineBalloonArray(Index, i)
                 ExpectBlock(L, k, "線吹き出し")
                 obj = New cLineBalloon
                 ReadcLineBalloonObjectData(k, obj, VerName, True)
-                m_colLineBalloon(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colLineBalloon(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To PolygonArray(Index, i)
                 ExpectBlock(L, k, "多角形")
                 obj = New cPolygon
                 ReadPolygonObjectDataEx(k, obj, VerName, True)
-                m_colPolygon(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colPolygon(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             '書けなかったグループと寸法は書かれていないので、見出しのある分だけ読む
             Dim n2 As Integer = 0
@@ -822,7 +822,7 @@ Partial Module mFileOpenNew
                 obj = New cGroup
                 ReadcGroupObjectData(k, obj, VerName, True)
                 n2 = n2 + 1
-                m_colGroup(Index).Add(CStr((i - 1) * 1000 + n2), obj)
+                m_colGroup(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + n2), obj)
             Next
             GroupArray(Index, i) = n2
             n2 = 0
@@ -831,26 +831,26 @@ Partial Module mFileOpenNew
                 obj = New cMeasure
                 ReadcMeasureObjectData(k, obj, VerName, True)
                 n2 = n2 + 1
-                m_colMeasure(Index).Add(CStr((i - 1) * 1000 + n2), obj)
+                m_colMeasure(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + n2), obj)
             Next
             MeasureArray(Index, i) = n2
             For j = 1 To PoleArray(Index, i)
                 ExpectBlock(L, k, "ポール")
                 obj = New cPole
                 ReadcPoleObjectData(k, obj, VerName, True)
-                m_colPole(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colPole(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To LeadArray(Index, i)
                 ExpectBlock(L, k, "傾斜文字")
                 obj = New cLead
                 ReadcLeadObjectData(k, obj, VerName, True)
-                m_colLead(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colLead(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
             For j = 1 To AddLineArray(Index, i)
                 ExpectBlock(L, k, "補助線")
                 obj = New cLine
                 ReadcAddLineObjectData(k, obj, VerName, True)
-                m_colAddLine(Index).Add(CStr((i - 1) * 1000 + j), obj)
+                m_colAddLine(Index).Add(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + j), obj)
             Next
         Next
     End Sub

@@ -13,7 +13,7 @@ Module mReMakeBKBoard
             For ClipNum = 1 To ClipPicArray(PageNum, i)
                 ' The key is (picture - 1) * 1000 + clip, so picture 3, clip 2 reads "2002". Keys
                 ' stay distinct while no picture has more than 1000 clips.
-                objClass = CType(m_colClipPic(PageNum)(CStr((i - 1) * 1000 + ClipNum)), cClipPic)
+                objClass = CType(m_colClipPic(PageNum)(CStr((i - 1) * cAlbumObjectArray.ObjectNumPerPic + ClipNum)), cClipPic)
 
                 If objClass.m_cBKBoard Is Nothing Then Continue For
 
