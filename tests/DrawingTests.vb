@@ -302,7 +302,7 @@ Namespace FreePhotomasterPro.NET
     Public Class ObjectSaveReadTests
         Inherits DrawingSetup
 
-        Private Shared Function Module_(ByVal name As String) As Type
+        Private Shared Function ModuleType(ByVal name As String) As Type
             Return GetType(cRect).Assembly.GetType("FreePhotomasterPro.NET." & name)
         End Function
 
@@ -388,9 +388,9 @@ Namespace FreePhotomasterPro.NET
                    put(m_colGroup(0), GroupArray, grp, "")
                    Dim file = IO.Path.Combine(dir, "obj.alb")
                    Using sw As New IO.StreamWriter(file, False, cAlbum1.GetPhotomasEncoding(file, cAlbum1.EnumFileReadOrSave.MM_FileSave))
-                       Module_("mFileSave").GetMethod("WriteObjectInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, New Object() {0, sw})
+                       ModuleType("mFileSave").GetMethod("WriteObjectInfo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, New Object() {0, sw})
                    End Using
-                   Dim reader = Module_("mFileOpenNew")
+                   Dim reader = ModuleType("mFileOpenNew")
                    Const np = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static
                    reader.GetMethod("LoadXDataArrayList", np).Invoke(Nothing, New Object() {file})
                    Dim args As Object() = {0, 0, mFileSave.NewVersion, False, False}

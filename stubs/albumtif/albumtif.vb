@@ -66,8 +66,7 @@ Namespace FreePhotomasterPro.NET
         ''' <summary>A picture of its own (not tied to a stream), indexed ones kept indexed.</summary>
         Friend Shared Function CopyPicture(ByVal img As Image) As Bitmap
             If (img.PixelFormat And PixelFormat.Indexed) <> 0 Then
-                Dim c As Bitmap = CType(img, Bitmap).Clone(New Rectangle(0, 0, img.Width, img.Height), img.PixelFormat)
-                Return c
+                Return CType(img, Bitmap).Clone(New Rectangle(0, 0, img.Width, img.Height), img.PixelFormat)
             End If
             Dim b As New Bitmap(img.Width, img.Height, PixelFormat.Format24bppRgb)
             GdiHandles.SameResolution(b, img)
