@@ -341,15 +341,15 @@ Class cBKBoard
     ''' its two item names and its two contents. RowDesign, Design, SelectedItemArray and
     ''' LineLocation are names for the same row designs; RowDesign is the default property.
     ''' </summary>
-    Private m_RowDesign(6) As String
-    Private m_RowItem1ListString(6) As String
-    Private m_RowItem2ListString(6) As String
-    Private m_RowContents1(6) As String
-    Private m_RowContents2(6) As String
+    Private m_RowDesign(mBKBoard.BKRowNum - 1) As String
+    Private m_RowItem1ListString(mBKBoard.BKRowNum - 1) As String
+    Private m_RowItem2ListString(mBKBoard.BKRowNum - 1) As String
+    Private m_RowContents1(mBKBoard.BKRowNum - 1) As String
+    Private m_RowContents2(mBKBoard.BKRowNum - 1) As String
 
     Public Sub New()
         Dim i As Integer
-        For i = 0 To 6
+        For i = 0 To mBKBoard.BKRowNum - 1
             m_RowDesign(i) = String.Empty
             m_RowItem1ListString(i) = String.Empty
             m_RowItem2ListString(i) = String.Empty
