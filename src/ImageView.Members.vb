@@ -1079,7 +1079,7 @@ Partial Friend Class ImageView
         Dim hLinePen As Integer
         Dim lpPoint As Point
 
-        hLinePen = cAPIFunctions.CreatePen(2, 1, RGB(0, 0, 0))
+        hLinePen = cAPIFunctions.CreatePen(cPenStyle.mm_PS_DOT, 1, RGB(0, 0, 0))
         hPrevPen = cAPIFunctions.SelectObject(pHDC, hLinePen)
 
         cAPIFunctions.MoveToEx(pHDC, CInt(X1), CInt(Y1), lpPoint)
@@ -1495,9 +1495,9 @@ Partial Friend Class ImageView
             tmpWorkDC = CreateCompatibleDC(tmpDC)
             tmpOldBitmap = SelectObject(tmpWorkDC, ThumbViewhBitmap)
             GetBitmapObject(ThumbViewhBitmap, Runtime.InteropServices.Marshal.SizeOf(GetType(cPublicVar.BitmapEx)), tmpBitmapEx)
-            SetStretchBltMode(tmpDC, 4)
+            SetStretchBltMode(tmpDC, cAPIFunctions.HALFTONE)
             SetBrushOrgEx(tmpDC, 0, 0, 0)
-            StretchBlt(tmpDC, PicViewLeft, PicViewTop, PicViewWidth, PicViewHeight, tmpWorkDC, 0, 0, tmpBitmapEx.bmWidth, tmpBitmapEx.bmHeight, &HCC0020)
+            StretchBlt(tmpDC, PicViewLeft, PicViewTop, PicViewWidth, PicViewHeight, tmpWorkDC, 0, 0, tmpBitmapEx.bmWidth, tmpBitmapEx.bmHeight, cAPIFunctions.SRCCOPY)
             SelectObject(tmpWorkDC, tmpOldBitmap)
             DeleteDC(tmpWorkDC)
             e.Graphics.ReleaseHdc(tmpDC)

@@ -440,7 +440,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         If poly.NumPoint < 2 Then Exit Sub
         Using g As Graphics = Pict.CreateGraphics()
             Dim hdc As Integer = CInt(g.GetHdc())
-            Dim newPen As Integer = cAPIFunctions.CreatePen(2, 1, RGB(0, 0, 0))
+            Dim newPen As Integer = cAPIFunctions.CreatePen(cPenStyle.mm_PS_DOT, 1, RGB(0, 0, 0))
             Dim oldPen As Integer = cAPIFunctions.SelectObject(hdc, newPen)
             mPolygonObject.Polyline(hdc, BorderLinelppt(0), poly.NumPoint)
             cAPIFunctions.SelectObject(hdc, oldPen)
@@ -498,8 +498,8 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Dim pDC As Integer = CInt(g.GetHdc())
         Try
             Dim rop2Old As Integer = cAPIFunctions.GetROP2(pDC)
-            cAPIFunctions.SetROP2(pDC, 6)
-            Dim lPen As Integer = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+            cAPIFunctions.SetROP2(pDC, cAPIFunctions.R2_NOT)
+            Dim lPen As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
             Dim lPenOld As Integer = cAPIFunctions.SelectObject(pDC, lPen)
             mPolygonObject.DrawBezier(pDC, cPenStyle.mm_PS_SOLID, pts, Xorg, Yorg, tmpPageScale, False)
             cAPIFunctions.SelectObject(pDC, lPenOld)

@@ -541,7 +541,7 @@ Partial Public Class frmMakePanorama
                 cPictureShow.GetPicRect(x, w, y, h, bW, bH, tH, tW)
                 Dim hSrcDC As Integer = cAPIFunctions.CreateCompatibleDC(hDC)
                 Dim hOldSrc As Integer = cAPIFunctions.SelectObject(hSrcDC, hSrcBitmap)
-                cAPIFunctions.SetStretchBltMode(hDstDC, 4)
+                cAPIFunctions.SetStretchBltMode(hDstDC, cAPIFunctions.HALFTONE)
                 cAPIFunctions.SetBrushOrgEx(hDstDC, 0, 0, 0)
                 cAPIFunctions.StretchBlt(hDstDC, CInt(x), CInt(y), CInt(w), CInt(h), hSrcDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
                 cAPIFunctions.SelectObject(hSrcDC, hOldSrc)

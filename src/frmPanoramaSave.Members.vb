@@ -85,7 +85,7 @@ Partial Public Class frmPanoramaSave
         Try
             Dim hMemDC As Integer = cAPIFunctions.CreateCompatibleDC(CInt(hDC))
             Dim hOld As Integer = cAPIFunctions.SelectObject(hMemDC, hBitmap)
-            cAPIFunctions.SetStretchBltMode(CInt(hDC), 3)
+            cAPIFunctions.SetStretchBltMode(CInt(hDC), cAPIFunctions.COLORONCOLOR)
             cAPIFunctions.SetBrushOrgEx(CInt(hDC), 0, 0, 0)
             If PictW > PicWidth And PictH > PicHeight Then
                 cAPIFunctions.StretchBlt(CInt(hDC), PicLeft, PicTop, PicWidth, PicHeight, hMemDC, _
@@ -226,7 +226,7 @@ Partial Public Class frmPanoramaSave
 
     ''' <summary>矩形を黒の点線（1ピクセル）で描く。</summary>
     Private Sub TrimDrawLine(ByVal pHDC As Integer, ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single)
-        Dim hLinePen As Integer = cAPIFunctions.CreatePen(2, 1, RGB(0, 0, 0))
+        Dim hLinePen As Integer = cAPIFunctions.CreatePen(cPenStyle.mm_PS_DOT, 1, RGB(0, 0, 0))
         Dim hPrevPen As Integer = cAPIFunctions.SelectObject(pHDC, hLinePen)
         Dim lpPoint As Point
         cAPIFunctions.MoveToEx(pHDC, CInt(X1), CInt(Y1), lpPoint)

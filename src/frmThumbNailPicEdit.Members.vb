@@ -307,7 +307,7 @@ Partial Friend Class frmThumbNailPicEdit
 
             Dim brushDC As Integer = cAPIFunctions.CreateCompatibleDC(readDC)
             Dim CmpBmap As Integer = cAPIFunctions.SelectObject(brushDC, hDIBitmap)
-            Dim oldStretchBltMode As Integer = cAPIFunctions.SetStretchBltMode(brushDC, 4)
+            Dim oldStretchBltMode As Integer = cAPIFunctions.SetStretchBltMode(brushDC, cAPIFunctions.HALFTONE)
             cAPIFunctions.SetBrushOrgEx(brushDC, 0, 0, 0)
 
             ' The viewport around the picture shows the editor's background colour.
@@ -320,15 +320,15 @@ Partial Friend Class frmThumbNailPicEdit
             cAPIFunctions.DeleteObject(hBrush)
 
             If SizeIndex > 0 Then
-                cAPIFunctions.StretchBlt(brushDC, pL, pT, pW, pH, capDC, rectLeft, rectTop, rectWidth, rectHeight, &HCC0020)
+                cAPIFunctions.StretchBlt(brushDC, pL, pT, pW, pH, capDC, rectLeft, rectTop, rectWidth, rectHeight, cAPIFunctions.SRCCOPY)
             Else
-                cAPIFunctions.StretchBlt(brushDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, &HCC0020)
+                cAPIFunctions.StretchBlt(brushDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
             End If
             cAPIFunctions.SetStretchBltMode(brushDC, oldStretchBltMode)
             cAPIFunctions.SelectObject(capDC, OldBmap)
             cAPIFunctions.DeleteDC(capDC)
 
-            cAPIFunctions.BitBlt(readDC, 0, 0, MaxPictW, MaxPictH, brushDC, 0, 0, &HCC0020)
+            cAPIFunctions.BitBlt(readDC, 0, 0, MaxPictW, MaxPictH, brushDC, 0, 0, cAPIFunctions.SRCCOPY)
             cAPIFunctions.SelectObject(brushDC, CmpBmap)
             cAPIFunctions.DeleteDC(brushDC)
 
@@ -394,12 +394,12 @@ Partial Friend Class frmThumbNailPicEdit
         Dim readDC As Integer = g.GetHdc().ToInt32
         Dim capDC As Integer = cAPIFunctions.CreateCompatibleDC(readDC)
         Dim OldBmap As Integer = cAPIFunctions.SelectObject(capDC, tmphDIBitmap)
-        Dim oldStretchBltMode As Integer = cAPIFunctions.SetStretchBltMode(readDC, 4)
+        Dim oldStretchBltMode As Integer = cAPIFunctions.SetStretchBltMode(readDC, cAPIFunctions.HALFTONE)
         cAPIFunctions.SetBrushOrgEx(readDC, 0, 0, 0)
         If SizeIndex > 0 Then
-            cAPIFunctions.StretchBlt(readDC, pL, pT, pW, pH, capDC, dstLeft, dstTop, dstWidth, dstHeight, &HCC0020)
+            cAPIFunctions.StretchBlt(readDC, pL, pT, pW, pH, capDC, dstLeft, dstTop, dstWidth, dstHeight, cAPIFunctions.SRCCOPY)
         Else
-            cAPIFunctions.StretchBlt(readDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, &HCC0020)
+            cAPIFunctions.StretchBlt(readDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
         End If
         cAPIFunctions.SetStretchBltMode(readDC, oldStretchBltMode)
         cAPIFunctions.SelectObject(capDC, OldBmap)

@@ -167,7 +167,7 @@ Module mArrowDraw
         If col = -1 Then col = 0
         Select Case Style
             Case mArrowObject.EnumArrowHeadStyle.mm_Triangle
-                Dim hPen As Integer = cAPIFunctions.CreatePen(0, 1, col)
+                Dim hPen As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, col)
                 Dim hOldPen As Integer = cAPIFunctions.SelectObject(pHDC, hPen)
                 Dim hBr As Integer = cAPIFunctions.CreateSolidBrush(col)
                 Dim hOldBr As Integer = cAPIFunctions.SelectObject(pHDC, hBr)
@@ -188,7 +188,7 @@ Module mArrowDraw
                 cAPIFunctions.DeleteObject(hPen)
             Case mArrowObject.EnumArrowHeadStyle.mm_Circle
                 Dim r As Single = L / 2
-                Dim hPen As Integer = cAPIFunctions.CreatePen(0, 1, col)
+                Dim hPen As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, col)
                 Dim hOldPen As Integer = cAPIFunctions.SelectObject(pHDC, hPen)
                 Dim hBr As Integer = cAPIFunctions.CreateSolidBrush(col)
                 Dim hOldBr As Integer = cAPIFunctions.SelectObject(pHDC, hBr)

@@ -143,7 +143,7 @@ Module mEllipseObject
     ''' </summary>
     Public Sub FillAPIRotatedEllipsePath(ByVal pHDC As Integer, ByVal Center As PointF, ByVal RadiusX As Single, ByVal RadiusY As Single, ByVal Angle As Single)
         Dim pts() As Point = GetRotatedEllipsePoints(Center, RadiusX, RadiusY, Angle)
-        Dim hNullPen As Integer = cAPIFunctions.CreatePen(5, 0, 0)
+        Dim hNullPen As Integer = cAPIFunctions.CreatePen(cPenStyle.mm_PS_NULL, 0, 0)
         Dim hOldPen As Integer = cAPIFunctions.SelectObject(pHDC, hNullPen)
         mPolygonObject.Polygon(pHDC, pts(0), pts.Length)
         cAPIFunctions.SelectObject(pHDC, hOldPen)
@@ -176,7 +176,7 @@ Module mEllipseObject
             End If
         End If
         Dim CDC As Integer = SetROP2NOT(hDC)
-        Dim pen1 As Integer = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+        Dim pen1 As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
         Dim pen As Integer = cAPIFunctions.SelectObject(hDC, pen1)
         Dim hNull As LOGBRUSH
         hNull.lbStyle = BS_HOLLOW

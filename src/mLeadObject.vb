@@ -319,7 +319,7 @@ Module mLeadObject
         tmp.PX2 = (ArrowEnX - Xorg) / pg : tmp.PY2 = (ArrowEnY - Yorg) / pg
         Dim corners() As PointF = GetLeadTextCorners(tmp, pg, Xorg, Yorg)
         Dim CDC As Integer = SetROP2NOT(pHDC)
-        Dim pen1 As Integer = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+        Dim pen1 As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
         Dim pen As Integer = cAPIFunctions.SelectObject(pHDC, pen1)
         Dim pp As Point
         cAPIFunctions.MoveToEx(pHDC, CInt(ArrowSnX), CInt(ArrowSnY), pp)

@@ -216,7 +216,7 @@ Module mLineBalloonObject
         If RectLeft = 0 And RectTop = 0 And RectRight = 0 And RectBottom = 0 Then Exit Sub
         If blnFlag And LineBalloonHandlePos = BalloonHandlePos.mm_InRect Then Pict.Cursor = Cursors.SizeAll
         Dim CDC As Integer = SetROP2NOT(pHDC)
-        Dim pen1 As Integer = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+        Dim pen1 As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
         Dim pen As Integer = cAPIFunctions.SelectObject(pHDC, pen1)
         Dim hNull As LOGBRUSH
         hNull.lbStyle = BS_HOLLOW

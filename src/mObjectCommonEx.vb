@@ -75,7 +75,7 @@ Partial Module mObjectCommon
         If w < 1 Then w = 1
         Select Case PenStyle
             Case cPenStyle.mm_PS_NULL
-                Return cAPIFunctions.CreatePen(5, 0, 0)
+                Return cAPIFunctions.CreatePen(cPenStyle.mm_PS_NULL, 0, 0)
             Case cPenStyle.mm_PS_FLATDOT
                 Dim st() As Integer = {w, w}
                 Return ExtCreatePenIntRef(PS_GEOMETRIC Or PS_USERSTYLE Or PS_ENDCAP_FLAT Or PS_JOIN_MITER, w, lb, 2, st(0))

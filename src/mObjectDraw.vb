@@ -118,7 +118,7 @@ Module mObjectDraw
         Using gr As Graphics = Pict.CreateGraphics
             Dim hdc As Integer = gr.GetHdc.ToInt32
             Dim CDC As Integer = SetROP2NOT(hdc)
-            Dim pen1 As Integer = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+            Dim pen1 As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
             Dim pen As Integer = cAPIFunctions.SelectObject(hdc, pen1)
             Dim hNull As LOGBRUSH
             hNull.lbStyle = BS_HOLLOW

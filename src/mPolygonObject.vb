@@ -716,8 +716,8 @@ Module mPolygonObject
         Using g As Graphics = Pict.CreateGraphics
             Dim hDc As Integer = g.GetHdc.ToInt32
             Dim OldDrawMode As Integer = cAPIFunctions.GetROP2(hDc)
-            cAPIFunctions.SetROP2(hDc, 6)
-            Dim NewPen As Integer = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+            cAPIFunctions.SetROP2(hDc, cAPIFunctions.R2_NOT)
+            Dim NewPen As Integer = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
             Dim OldPen As Integer = cAPIFunctions.SelectObject(hDc, NewPen)
             Dim pt As Point
             cAPIFunctions.MoveToEx(hDc, CInt(curX), CInt(curY), pt)

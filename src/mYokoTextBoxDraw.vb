@@ -292,7 +292,7 @@ Module mYokoTextBoxDraw
         Dim col As Integer = retColor(obj.RectFontColorIndex)
         If col = -1 Then col = 0
         cAPIFunctions.SetTextColor(pHDC, col)
-        cAPIFunctions.SetBkMode(pHDC, 1)
+        cAPIFunctions.SetBkMode(pHDC, cAPIFunctions.TRANSPARENT)
         For i As Integer = 0 To lines.Count - 1
             Dim x As Single
             Select Case CType(obj.RectAlignH, mObjectCommon.nAlignH)
