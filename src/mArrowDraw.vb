@@ -248,7 +248,7 @@ Module mArrowDraw
         Dim fontName As String = mFontName.GetFontNameArray(objMeasure.RectFontName)
         Dim elxy As Single = objMeasure.RectFontSize * tmpPageScale * cPublicVar.CPointToPixelY
         If elxy < 3.5F * cPublicVar.CPointToPixelY Then elxy = 3.5F * cPublicVar.CPointToPixelY
-        Dim weight As Integer = If(objMeasure.RectFontBold, 700, 400)
+        Dim weight As Integer = If(objMeasure.RectFontBold, cAPIFunctions.FW_BOLD, cAPIFunctions.FW_NORMAL)
         Dim ts As SizeF = GetMeasureTextSize(0, info.strMeasure, fontName, elxy, weight, EnumTargetText.MM_Album)
         Dim bt As Single = GetMeasureBT(objMeasure.BackColorIndex) * tmpPageScale
         Dim state As GraphicsState = g.Save()

@@ -281,7 +281,7 @@ Module mYokoTextBoxDraw
             Case mObjectCommon.nAlignV.mm_vDown : y = area.Bottom - total
             Case Else : y = area.Top + (area.Height - total) / 2
         End Select
-        Dim weight As Integer = If(obj.RectFontBold, 700, 400)
+        Dim weight As Integer = If(obj.RectFontBold, cAPIFunctions.FW_BOLD, cAPIFunctions.FW_NORMAL)
         Dim uline As Integer = 0
         Try
             If obj.RectULine Then uline = 1
