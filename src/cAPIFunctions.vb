@@ -305,14 +305,14 @@ Namespace FreePhotomasterPro.NET
         Public Function CreateCompatibleDC(ByVal hdc As Integer) As Integer
             Return Gdi32.CreateCompatibleDC(hdc)
         End Function
-        Public Function CreateDIBSection(ByVal hdc As Integer, ByRef pBitmapInfo As cPublicVar.BITMAPINFO, ByVal un As Integer, ByRef lplpVoid As Integer, ByVal handle As Integer, ByVal dw As Integer) As Integer
-            Return Gdi32.CreateDIBSection(0, pBitmapInfo.bmiHeader.biWidth, pBitmapInfo.bmiHeader.biHeight, pBitmapInfo.bmiHeader.biBitCount, pBitmapInfo.bmiHeader.biXPelsPerMeter, pBitmapInfo.bmiHeader.biYPelsPerMeter, un, lplpVoid)
+        Public Function CreateDIBSection(ByVal hdc As Integer, ByRef pBitmapInfo As cPublicVar.BITMAPINFO, ByVal iUsage As Integer, ByRef lplpVoid As Integer, ByVal hSection As Integer, ByVal dwOffset As Integer) As Integer
+            Return Gdi32.CreateDIBSection(0, pBitmapInfo.bmiHeader.biWidth, pBitmapInfo.bmiHeader.biHeight, pBitmapInfo.bmiHeader.biBitCount, pBitmapInfo.bmiHeader.biXPelsPerMeter, pBitmapInfo.bmiHeader.biYPelsPerMeter, iUsage, lplpVoid)
         End Function
-        Public Function CreateDIBSection(ByVal hdc As IntPtr, ByRef pBitmapInfo As cPublicVar.BITMAPINFO, ByVal un As Integer, ByRef lplpVoid As Integer, ByVal handle As Integer, ByVal dw As Integer) As Integer
-            Return Gdi32.CreateDIBSection(0, pBitmapInfo.bmiHeader.biWidth, pBitmapInfo.bmiHeader.biHeight, pBitmapInfo.bmiHeader.biBitCount, pBitmapInfo.bmiHeader.biXPelsPerMeter, pBitmapInfo.bmiHeader.biYPelsPerMeter, un, lplpVoid)
+        Public Function CreateDIBSection(ByVal hdc As IntPtr, ByRef pBitmapInfo As cPublicVar.BITMAPINFO, ByVal iUsage As Integer, ByRef lplpVoid As Integer, ByVal hSection As Integer, ByVal dwOffset As Integer) As Integer
+            Return Gdi32.CreateDIBSection(0, pBitmapInfo.bmiHeader.biWidth, pBitmapInfo.bmiHeader.biHeight, pBitmapInfo.bmiHeader.biBitCount, pBitmapInfo.bmiHeader.biXPelsPerMeter, pBitmapInfo.bmiHeader.biYPelsPerMeter, iUsage, lplpVoid)
         End Function
-        Public Function CreateFont(ByVal H As Integer, ByVal W As Integer, ByVal E As Integer, ByVal O As Integer, ByVal W2 As Integer, ByVal I As Integer, ByVal u As Integer, ByVal S As Integer, ByVal C As Integer, ByVal OP As Integer, ByVal CP As Integer, ByVal Q As Integer, ByVal PAF As Integer, ByVal F As String) As Integer
-            Return Gdi32.CreateFontA(H, W, E, O, W2, I, u, S, C, OP, CP, Q, PAF, F)
+        Public Function CreateFont(ByVal nHeight As Integer, ByVal nWidth As Integer, ByVal nEscapement As Integer, ByVal nOrientation As Integer, ByVal fnWeight As Integer, ByVal fdwItalic As Integer, ByVal fdwUnderline As Integer, ByVal fdwStrikeOut As Integer, ByVal fdwCharSet As Integer, ByVal fdwOutputPrecision As Integer, ByVal fdwClipPrecision As Integer, ByVal fdwQuality As Integer, ByVal fdwPitchAndFamily As Integer, ByVal lpszFace As String) As Integer
+            Return Gdi32.CreateFontA(nHeight, nWidth, nEscapement, nOrientation, fnWeight, fdwItalic, fdwUnderline, fdwStrikeOut, fdwCharSet, fdwOutputPrecision, fdwClipPrecision, fdwQuality, fdwPitchAndFamily, lpszFace)
         End Function
         Public Function CreateHatchBrush(ByVal nIndex As Integer, ByVal crColor As Integer) As Integer
             Return Gdi32.CreateHatchBrush(nIndex, crColor)
@@ -401,8 +401,8 @@ Namespace FreePhotomasterPro.NET
         Public Function SetBrushOrgEx(ByVal hdc As Integer, ByVal nXOrg As Integer, ByVal nYOrg As Integer, ByVal lppt As Integer) As Integer
             Return Gdi32.SetBrushOrgEx(hdc, nXOrg, nYOrg, lppt)
         End Function
-        Public Function SetDIBColorTable(ByVal hdc As Integer, ByVal un1 As Integer, ByVal un2 As Integer, ByRef pcRGBQuad As cPublicVar.RGBQUAD) As Integer
-            Return Gdi32.SetDIBColorTable(hdc, un1, un2, pcRGBQuad)
+        Public Function SetDIBColorTable(ByVal hdc As Integer, ByVal iStart As Integer, ByVal cEntries As Integer, ByRef pcRGBQuad As cPublicVar.RGBQUAD) As Integer
+            Return Gdi32.SetDIBColorTable(hdc, iStart, cEntries, pcRGBQuad)
         End Function
         Public Function SetMapMode(ByVal hdc As Integer, ByVal nMapMode As Integer) As Integer
             Return Gdi32.SetMapMode(hdc, nMapMode)
@@ -452,8 +452,8 @@ Namespace FreePhotomasterPro.NET
         Public Function DrawIconEx(ByVal hdc As Integer, ByVal xLeft As Integer, ByVal yTop As Integer, ByVal hIcon As IntPtr, ByVal cxWidth As Integer, ByVal cyWidth As Integer, ByVal istepIfAniCur As Integer, ByVal hbrFlickerFreeDraw As Integer, ByVal diFlags As Integer) As Integer
             Return User32.DrawIconEx(hdc, xLeft, yTop, New IntPtr(CLng(hIcon)), cxWidth, cyWidth, istepIfAniCur, hbrFlickerFreeDraw, diFlags)
         End Function
-        Public Function DrawTextExLong(ByVal hdc As Integer, ByVal lpsz As String, ByVal n As Integer, ByRef lpRect As RECTEx, ByVal un As Integer, ByVal lpDrawTextParams As Integer) As Integer
-            Return User32.DrawTextExA(hdc, lpsz, n, lpRect.intLeft, lpRect.intTop, lpRect.intRight, lpRect.intBottom, un, lpDrawTextParams)
+        Public Function DrawTextExLong(ByVal hdc As Integer, ByVal lpsz As String, ByVal nCount As Integer, ByRef lpRect As RECTEx, ByVal dwDTFormat As Integer, ByVal lpDrawTextParams As Integer) As Integer
+            Return User32.DrawTextExA(hdc, lpsz, nCount, lpRect.intLeft, lpRect.intTop, lpRect.intRight, lpRect.intBottom, dwDTFormat, lpDrawTextParams)
         End Function
         Public Function EmptyClipboard() As Integer
             Return User32.EmptyClipboard()

@@ -66,23 +66,23 @@ Namespace FreePhotomasterPro.NET
         End Function
 
         ''' <summary>CreateFontA: height (negative: character height) in pixels, escapement, weight, italic, underline, strike-out, face.</summary>
-        Public Shared Function CreateFontA(ByVal H As Integer, ByVal W As Integer, ByVal E As Integer, ByVal O As Integer, ByVal W2 As Integer, ByVal I As Integer, ByVal u As Integer, ByVal S As Integer, ByVal C As Integer, ByVal OP As Integer, ByVal CP As Integer, ByVal Q As Integer, ByVal PAF As Integer, ByVal F As String) As Integer
+        Public Shared Function CreateFontA(ByVal nHeight As Integer, ByVal nWidth As Integer, ByVal nEscapement As Integer, ByVal nOrientation As Integer, ByVal fnWeight As Integer, ByVal fdwItalic As Integer, ByVal fdwUnderline As Integer, ByVal fdwStrikeOut As Integer, ByVal fdwCharSet As Integer, ByVal fdwOutputPrecision As Integer, ByVal fdwClipPrecision As Integer, ByVal fdwQuality As Integer, ByVal fdwPitchAndFamily As Integer, ByVal lpszFace As String) As Integer
             Dim style As FontStyle = FontStyle.Regular
-            If W2 >= 600 Then style = style Or FontStyle.Bold
-            If I <> 0 Then style = style Or FontStyle.Italic
-            If u <> 0 Then style = style Or FontStyle.Underline
-            If S <> 0 Then style = style Or FontStyle.Strikeout
-            Dim px As Single = Math.Abs(H)
+            If fnWeight >= 600 Then style = style Or FontStyle.Bold
+            If fdwItalic <> 0 Then style = style Or FontStyle.Italic
+            If fdwUnderline <> 0 Then style = style Or FontStyle.Underline
+            If fdwStrikeOut <> 0 Then style = style Or FontStyle.Strikeout
+            Dim px As Single = Math.Abs(nHeight)
             If px = 0 Then px = 12
-            If H > 0 Then px *= 0.85F
-            Dim face As String = If(String.IsNullOrEmpty(F), SystemFonts.DefaultFont.FontFamily.Name, F.TrimEnd(ChrW(0)))
+            If nHeight > 0 Then px *= 0.85F
+            Dim face As String = If(String.IsNullOrEmpty(lpszFace), SystemFonts.DefaultFont.FontFamily.Name, lpszFace.TrimEnd(ChrW(0)))
             Dim fnt As Font
             Try
                 fnt = New Font(face, px, style, GraphicsUnit.Pixel)
             Catch
                 fnt = New Font(SystemFonts.DefaultFont.FontFamily, px, style, GraphicsUnit.Pixel)
             End Try
-            Return GdiHandles.Add(New GdiFont With {.Font = fnt, .Escapement = E, .Height = H})
+            Return GdiHandles.Add(New GdiFont With {.Font = fnt, .Escapement = nEscapement, .Height = nHeight})
         End Function
 
         Public Shared Function CreateRectRgn(ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
@@ -159,7 +159,7 @@ Namespace FreePhotomasterPro.NET
         ''' A DIB section of width x height (height negative: top-down) and bitCount bits. ppvBits
         ''' gets a handle standing for its memory (CopyMemory and CopyMemoryUpSideDown write there).
         ''' </summary>
-        Public Shared Function CreateDIBSection(ByVal hdc As Integer, ByVal width As Integer, ByVal height As Integer, ByVal bitCount As Integer, ByVal xPelsPerMeter As Integer, ByVal yPelsPerMeter As Integer, ByVal un As Integer, ByRef ppvBits As Integer) As Integer
+        Public Shared Function CreateDIBSection(ByVal hdc As Integer, ByVal width As Integer, ByVal height As Integer, ByVal bitCount As Integer, ByVal xPelsPerMeter As Integer, ByVal yPelsPerMeter As Integer, ByVal iUsage As Integer, ByRef ppvBits As Integer) As Integer
             If width <= 0 OrElse height = 0 Then
                 ppvBits = 0
                 Return 0
@@ -211,16 +211,16 @@ Namespace FreePhotomasterPro.NET
         End Function
 
         ''' <summary>Sets colours of the palette of the DIB selected into a DC (entries with rgbRed, rgbGreen, rgbBlue).</summary>
-        Public Shared Function SetDIBColorTable(Of T)(ByVal hdc As Integer, ByVal un1 As Integer, ByVal un2 As Integer, ByRef pcRGBQuad As T) As Integer
+        Public Shared Function SetDIBColorTable(Of T)(ByVal hdc As Integer, ByVal iStart As Integer, ByVal cEntries As Integer, ByRef pcRGBQuad As T) As Integer
             Dim d As GdiDC = DC(hdc)
             If d Is Nothing OrElse Not d.IsMemory Then Return 0
             Dim gb As GdiBitmap = d.Bitmap
             If gb Is Nothing OrElse (gb.Image.PixelFormat And PixelFormat.Indexed) = 0 Then Return 0
-            Dim entries() As T = RefArray.Read(pcRGBQuad, un2)
+            Dim entries() As T = RefArray.Read(pcRGBQuad, cEntries)
             Dim pal As ColorPalette = gb.Image.Palette
             Dim n As Integer = 0
             For i As Integer = 0 To entries.Length - 1
-                Dim k As Integer = un1 + i
+                Dim k As Integer = iStart + i
                 If k >= pal.Entries.Length Then Exit For
                 Dim e As Object = entries(i)
                 pal.Entries(k) = Color.FromArgb(CInt(e.rgbRed), CInt(e.rgbGreen), CInt(e.rgbBlue))
@@ -819,10 +819,10 @@ Namespace FreePhotomasterPro.NET
         ''' DrawText(Ex): text in a rectangle by the DT_ flags (centre 1, right 2, vcentre 4, bottom
         ''' 8, word break &amp;H10, single line &amp;H20, calc rect &amp;H400); returns the text height.
         ''' </summary>
-        Public Shared Function DrawText(ByVal hdc As Integer, ByVal lpsz As String, ByVal n As Integer, ByRef left As Integer, ByRef top As Integer, ByRef right As Integer, ByRef bottom As Integer, ByVal format As Integer) As Integer
+        Public Shared Function DrawText(ByVal hdc As Integer, ByVal lpsz As String, ByVal nCount As Integer, ByRef left As Integer, ByRef top As Integer, ByRef right As Integer, ByRef bottom As Integer, ByVal format As Integer) As Integer
             Dim d As GdiDC = DC(hdc)
             If d Is Nothing Then Return 0
-            Dim text As String = AnsiPrefix(lpsz, n)
+            Dim text As String = AnsiPrefix(lpsz, nCount)
             Dim f As Font = FontOf(d).Font
             Dim sf As New StringFormat(TextFormat)
             If (format And 1) <> 0 Then sf.Alignment = StringAlignment.Center

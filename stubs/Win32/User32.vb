@@ -137,8 +137,8 @@ Namespace FreePhotomasterPro.NET
         End Function
 
         ''' <summary>DrawTextExA (the same as DrawText for these callers).</summary>
-        Public Shared Function DrawTextExA(ByVal hdc As Integer, ByVal lpsz As String, ByVal n As Integer, ByRef l As Integer, ByRef t As Integer, ByRef r As Integer, ByRef b As Integer, ByVal un As Integer, ByVal lpDrawTextParams As Integer) As Integer
-            Return Gdi32.DrawText(hdc, lpsz, n, l, t, r, b, un)
+        Public Shared Function DrawTextExA(ByVal hdc As Integer, ByVal lpsz As String, ByVal nCount As Integer, ByRef l As Integer, ByRef t As Integer, ByRef r As Integer, ByRef b As Integer, ByVal dwDTFormat As Integer, ByVal lpDrawTextParams As Integer) As Integer
+            Return Gdi32.DrawText(hdc, lpsz, nCount, l, t, r, b, dwDTFormat)
         End Function
 
         '==================================================================== windows
