@@ -27,11 +27,15 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         ''' <summary>Presses a button that opens a modal dialog; returns once the dialog is shown
-        ''' (its ShowDialog goes on in the task returned).</summary>
+        ''' (its ShowDialog goes on in the task returned). The dialogs set themselves up in their
+        ''' Shown handler, which runs after they become visible, so this waits for Shown.</summary>
         Friend Shared Function ShowModal(ByVal press As Action, ByVal dialog As Func(Of Form)) As Task
+            Dim f = TestSupport.Ui(dialog)
+            Dim shown = False
+            TestSupport.Ui(Sub() AddHandler f.Shown, Sub(s, e) shown = True)
             Dim t = Task.Run(Sub() TestSupport.Ui(press))
             Dim until = Date.Now.AddSeconds(20)
-            Do Until t.IsCompleted OrElse Date.Now > until OrElse TestSupport.Ui(Function() dialog().Visible)
+            Do Until t.IsCompleted OrElse Date.Now > until OrElse shown
                 Threading.Thread.Sleep(200)
             Loop
             Assert.False(t.IsCompleted, "the dialog did not stay open")
