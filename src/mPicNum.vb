@@ -171,7 +171,8 @@ Module mPicNum
                 ' its own last number, so the next tab continues from it. When this tab shows no
                 ' number at all, the counters fall back to the next tab's own starting number
                 ' minus one.
-                If tempAlbumbow < (m_AlbumTabNum - 1) AndAlso IsGroupSeriesNum(i) = False Then
+                If IsGroupSeriesNum(i) = False Then
+                    If tempAlbumbow < (m_AlbumTabNum - 1) Then
                     IntWk9 = GetAlbumIndex(tempAlbumbow + 1)
                     If IntWk9 <> tempAlbumIndex Then
                         If IntWk9 < GetUbound(tempAlbumStartNumKind, 0) Then
@@ -195,6 +196,7 @@ Module mPicNum
                             End If
                             IntWk7 = IntWk6
                         End If
+                    End If
                     End If
 
                 Else
@@ -1065,7 +1067,7 @@ Module mPicNum
             If m_FlagExcludePicNum = False Then
                 PicNumW = PicNumW + (NEnd - NStart + 1)
             End If
-            Call PicNumArrayRefresh(NEnd - nDef + 1, I2, 1, PicNumW)
+            Call PicNumArrayRefresh(NEnd - nDef + 1, I2, 1, PicNumW - (m_PicStartNum - 1))
         End If
     End Sub
 
@@ -1936,12 +1938,12 @@ Module mPicNum
                     If strTmpPicNumFormat <> String.Empty Then
                         If Not blnCP Then
                             TitleArray(i) = Replace(strTxt, strTmpPicNumFormat, String.Empty, , 1)
-                            SetNonStandardText(TitleArray(i), i, True)     'RTFへの書き込み
                             RTFTitleArray(i) = String.Empty
+                            SetNonStandardText(TitleArray(i), i, True)     'RTFへの書き込み
                         Else
                             CommentArray(i) = Replace(strTxt, strTmpPicNumFormat, String.Empty, , 1)
-                            SetNonStandardText(CommentArray(i), i, False)     'RTFへの書き込み
                             RTFCommentArray(i) = String.Empty
+                            SetNonStandardText(CommentArray(i), i, False)     'RTFへの書き込み
                         End If
                     End If
                 End If
