@@ -171,10 +171,11 @@ Partial Friend Class CommentInfo
         ElseIf cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_ExComment Then
 
             emCommentInfoFontSetting = CommentInfoFontSetting.MM_None
+            FlagExTitle = True
             If cPageAttribute.GetLayoutStyle(LPGNum) = 3 Or cPageAttribute.GetLayoutStyle(LPGNum) = 4 Then
                 FlagExTitle = FontSizeCheck(LPGNum, LFontSize, cPublicVar.TextBoxType.CommentType)
             End If
-            If FlagExTitle = False Then
+            If FlagExTitle = True Then
                 CommentInfoCommentFontSize = LFontSize
                 CommentInfoExCommentAlign()
 
