@@ -147,6 +147,7 @@ Partial Friend Class CommentInfo
                     cAlbumLayout.SetLineSpace(RichTextBox1, 1.0!, cPublicVar.TextBoxType.CommentType)
                     strRTFCommentText = cAlbum1.DeleteSecondFont(.Rtf)
                 End With
+                flagRtf = True
             End If
         End If
         Dim tmpText As String
