@@ -346,7 +346,7 @@ Partial Friend Class CommentInfo
                         Arrow1 = CType(mArrowObject.colArrow(PageNum).Item(MeasureObject.ArrowObjNum(i - 1).ToString), cLine)
                     End If
 
-                    If i < MeasureObject.ArrowNum - 1 Then
+                    If i < MeasureObject.LineNum - 1 Then
                         LineX1 = Arrow1.PX1
                         LineY2 = Arrow1.PY1
                     Else
