@@ -861,7 +861,7 @@ Partial Friend Class CommentInfo
     End Sub
 
     Private Sub CommentInfoDoFontULine()
-        emCommentInfoFontSetting = CommentInfoFontSetting.MM_FontBold
+        emCommentInfoFontSetting = CommentInfoFontSetting.MM_FontULine
 
         '// カーソルがタイトルタブ内ならタイトル項目のキャプションテキストに下線を設定
         If FlagCTSelected = cPublicVar.TextBoxType.TitleType Then
