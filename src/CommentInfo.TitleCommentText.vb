@@ -348,10 +348,13 @@ Partial Friend Class CommentInfo
             'Graphics変数に対象ﾊﾝﾄﾞﾙをｾｯﾄする
             myGraphics = .CreateGraphics
             'フォントにあった間隔を指定する
-            result = System.Windows.Forms.TextRenderer.MeasureText( _
-                myGraphics, _
-                "A", _
-                New System.Drawing.Font((.SelectionFont.Name), .SelectionFont.Size))
+            Using tmpMeasureFont As New System.Drawing.Font((.SelectionFont.Name), .SelectionFont.Size)
+                result = System.Windows.Forms.TextRenderer.MeasureText( _
+                    myGraphics, _
+                    "A", _
+                    tmpMeasureFont)
+            End Using
+            myGraphics.Dispose()
             CharHeited = CInt(result.Height)
 
             intPadding = 2
@@ -618,6 +621,7 @@ End Sub
             TextComment.Text = ""
             TextComment.Enabled = False
             strCommentText = String.Empty
+            FlagTextChange = False
             Exit Sub
         End If
 
