@@ -264,8 +264,18 @@ Partial Friend Class CommentInfo
 
                 DeleteObject(MmHdc)
             Else
+                If .Image IsNot Nothing Then
+                    .Image.Dispose()
+                    .Image = Nothing
+                End If
+
                 w = .ClientRectangle.Width
                 h = .ClientRectangle.Height
+
+                If w = 0 Or h = 0 Then
+                    Exit Function
+                End If
+
                 .Image = New Drawing.Bitmap(w, h)
                 SetMamezuImage = Drawing.Graphics.FromImage(.Image)
 
