@@ -304,7 +304,7 @@ Partial Class CommentInfo
                 If Not cAlbumObjectDraw.m_colYokoTextBox(Index) Is Nothing Then
                     ' Hashtable.Add raises an error for a key that is already present. Under On
                     ' Error Resume Next, that shape is then not stored but is still counted.
-                    cAlbumObjectDraw.m_colYokoTextBox(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Change 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colYokoTextBox(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mYokoTextBoxObject.YokoTextBoxNum(Index) - cAlbumObjectArray.YokoTextBoxArray(Index, PicNum)), String), m)    'Change 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                     'Add 2014/04/04 Ver.3.0.0.9 
                 ' Clearing n means a failed Item read on the next pass leaves n as Nothing, which
@@ -323,7 +323,7 @@ Partial Class CommentInfo
                 m = New cLineBalloon
                 cAlbumObjectArray.cLineBalloonCopy(n, m)
                 If Not cAlbumObjectDraw.m_colLineBalloon(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colLineBalloon(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)
+                    cAlbumObjectDraw.m_colLineBalloon(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mLineBalloonObject.LineBalloonNum(Index) - cAlbumObjectArray.LineBalloonArray(Index, PicNum)), String), m)
                 End If
                 m = Nothing
                 n = Nothing
@@ -343,7 +343,7 @@ Partial Class CommentInfo
                 cAlbumObjectArray.cTextBoxCopy(n, m)            'Add 2014/04/04 Ver.3.0.0.9
                 '配列追加時のキーを連番にする 'Add 2014/04/24 Ver.3.0.1.9 
                 If Not cAlbumObjectDraw.m_colTateTextBox(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colTateTextBox(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Change 2014/04/04 Ver.3.0.0.9
+                    cAlbumObjectDraw.m_colTateTextBox(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mTateTextBoxObject.TateTextBoxNum(Index) - cAlbumObjectArray.TateTextBoxArray(Index, PicNum)), String), m)    'Change 2014/04/04 Ver.3.0.0.9
                 End If
                 m = Nothing                                     'Add 2014/04/04 Ver.3.0.0.9
                 n = Nothing
@@ -362,7 +362,7 @@ Partial Class CommentInfo
                 m = New cLine                                       'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cLineCopy(n, m)                   'Add 2014/04/04 Ver.3.0.0.9 
                 If Not cAlbumObjectDraw.m_colArrow(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colArrow(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Change 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colArrow(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mArrowObject.ArrowNum(Index) - cAlbumObjectArray.ArrowArray(Index, PicNum)), String), m)    'Change 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -379,7 +379,7 @@ Partial Class CommentInfo
                 m = New cEllipse                                    'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cEllipseCopy(n, m)                'Add 2014/04/04 Ver.3.0.0.9 
                 If Not cAlbumObjectDraw.m_colEllipse(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colEllipse(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Change 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colEllipse(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mEllipseObject.EllipseNum(Index) - cAlbumObjectArray.EllipseArray(Index, PicNum)), String), m)    'Change 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -396,7 +396,7 @@ Partial Class CommentInfo
                 m = New cRect                                       'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cRectCopy(n, m)                   'Add 2014/04/04 Ver.3.0.0.9 
                 If Not cAlbumObjectDraw.m_colRect(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colRect(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)       'Change 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colRect(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mRectObject.RectNum(Index) - cAlbumObjectArray.RectArray(Index, PicNum)), String), m)       'Change 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -414,7 +414,7 @@ Partial Class CommentInfo
                 cAlbumObjectArray.cLineCopy(n, m)                   'Add 2014/04/04 Ver.3.0.0.9
                 ' There is no Nothing check here, so this Add relies on the Hashtable created
                 ' above.
-                cAlbumObjectDraw.m_colLine(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)        'Change 2014/04/04 Ver.3.0.0.9 
+                cAlbumObjectDraw.m_colLine(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mLineObject.LineNum(Index) - cAlbumObjectArray.LineArray(Index, PicNum)), String), m)        'Change 2014/04/04 Ver.3.0.0.9 
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
             Else
@@ -432,7 +432,7 @@ Partial Class CommentInfo
                 m = New cRect                                       'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cRectCopy(n, m)                   'Add 2014/04/04 Ver.3.0.0.9 
                 If Not cAlbumObjectDraw.m_colBrackets(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colBrackets(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Add 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colBrackets(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mBracketsObject.BracketsNum(Index) - cAlbumObjectArray.BracketsArray(Index, PicNum)), String), m)    'Add 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -449,7 +449,7 @@ Partial Class CommentInfo
                 m = New cRect                                       'Add 2014/04/04 Ver.3.0.0.9
                 cAlbumObjectArray.cRectCopy(n, m)                   'Add 2014/04/04 Ver.3.0.0.9
                 If Not cAlbumObjectDraw.m_colCurlyBrace(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colCurlyBrace(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m) 'Add 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colCurlyBrace(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mCurlyBraceObject.CurlyBraceNum(Index) - cAlbumObjectArray.CurlyBraceArray(Index, PicNum)), String), m) 'Add 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9
                 n = Nothing
@@ -466,7 +466,7 @@ Partial Class CommentInfo
                 m = New cRect                                       'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cRectCopy(n, m)                   'Add 2014/04/04 Ver.3.0.0.9 
                 If Not cAlbumObjectDraw.m_colLeftBracket(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colLeftBracket(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Add 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colLeftBracket(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mLeftBracketObject.LeftBracketNum(Index) - cAlbumObjectArray.LeftBracketArray(Index, PicNum)), String), m)    'Add 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -488,7 +488,7 @@ Partial Class CommentInfo
                 End If                                              'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cClipPicCopy(n, m)                'Add 2014/04/04 Ver.3.0.0.9
                 If Not cAlbumObjectDraw.m_colClipPic(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colClipPic(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Change 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colClipPic(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mClipPicObject.ClipPicNum(Index) - cAlbumObjectArray.ClipPicArray(Index, PicNum)), String), m)    'Change 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9
                 n = Nothing
@@ -505,7 +505,7 @@ Partial Class CommentInfo
                 m = New cPolygon                                    'Add 2014/04/04 Ver.3.0.0.9
                 cAlbumObjectArray.cPolygonCopy(n, m)                'Add 2014/04/04 Ver.3.0.0.9
                 If Not cAlbumObjectDraw.m_colPolygon(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colPolygon(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Add 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colPolygon(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mPolygonObject.PolygonNum(Index) - cAlbumObjectArray.PolygonArray(Index, PicNum)), String), m)    'Add 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -522,7 +522,7 @@ Partial Class CommentInfo
                 m = New cPole                                       'Add 2014/04/04 Ver.3.0.0.9
                 cAlbumObjectArray.cPoleCopy(n, m)                   'Add 2014/04/04 Ver.3.0.0.9
                 If Not cAlbumObjectDraw.m_colPole(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colPole(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)       'Add 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colPole(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mPoleObject.PoleNum(Index) - cAlbumObjectArray.PoleArray(Index, PicNum)), String), m)       'Add 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                         'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -539,7 +539,7 @@ Partial Class CommentInfo
                 m = New cGroup                              'Add 2014/04/04 Ver.3.0.0.9
                 cAlbumObjectArray.cGroupCopy(n, m)          'Add 2014/04/04 Ver.3.0.0.9
                 If Not cAlbumObjectDraw.m_colGroup(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colGroup(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)       'Add 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colGroup(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mGroupObject.GroupNum(Index) - cAlbumObjectArray.GroupArray(Index, PicNum)), String), m)       'Add 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                 'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -556,7 +556,7 @@ Partial Class CommentInfo
                 m = New cMeasure                              'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cMeasureCopy(n, m)          'Add 2014/04/04 Ver.3.0.0.9 
                 If Not cAlbumObjectDraw.m_colMeasure(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colMeasure(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)    'Change 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colMeasure(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mMeasureObject.MeasureNum(Index) - cAlbumObjectArray.MeasureArray(Index, PicNum)), String), m)    'Change 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                   'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -573,7 +573,7 @@ Partial Class CommentInfo
                 m = New cLead                               'Add 2014/04/04 Ver.3.0.0.9 
                 cAlbumObjectArray.cLeadCopy(n, m)           'Add 2014/04/04 Ver.3.0.0.9 
                 If Not cAlbumObjectDraw.m_colLead(Index) Is Nothing Then
-                    cAlbumObjectDraw.m_colLead(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)        'Change 2014/04/04 Ver.3.0.0.9 
+                    cAlbumObjectDraw.m_colLead(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mLeadObject.LeadNum(Index) - cAlbumObjectArray.LeadArray(Index, PicNum)), String), m)        'Change 2014/04/04 Ver.3.0.0.9 
                 End If
                 m = Nothing                                 'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
@@ -591,7 +591,7 @@ Partial Class CommentInfo
                 cAlbumObjectArray.cLineCopy(n, m)           'Add 2014/04/04 Ver.3.0.0.9 
                 ' As with straight lines, this Add relies on the Hashtable created above and has
                 ' no Nothing check.
-                cAlbumObjectDraw.m_colAddLine(Index).Add(CType(((PicNum - 1) * InitSetting) + i, String), m)     'Change 2014/04/04 Ver.3.0.0.9 
+                cAlbumObjectDraw.m_colAddLine(Index).Add(CType(((PicNum - 1) * InitSetting) + i - (mAddLineObject.AddLineNum(Index) - cAlbumObjectArray.AddLineArray(Index, PicNum)), String), m)     'Change 2014/04/04 Ver.3.0.0.9 
                 m = Nothing                                 'Add 2014/04/04 Ver.3.0.0.9 
                 n = Nothing
             Else
