@@ -82,12 +82,12 @@ Partial Friend Class CommentInfo
 
         ' The text is stored under PicNumTmp, the picture being left, and these writes are kept
         ' ahead of RefreshTitleText and RefreshCommentText for emPicNum.
-        If cPageAttribute.GetFlagTitle(emPageNum) = True Then
+        If cPageAttribute.GetFlagTitle(cPageAttribute.GetPicPageNum(PicNumTmp)) = True Then
             cPublicVar.TitleArray(PicNumTmp) = strTitleText
             cPublicVar.RTFTitleArray(PicNumTmp) = strRTFTitleText
         End If
         'コメント
-        If cPageAttribute.GetFlagComment(emPageNum) = True Then
+        If cPageAttribute.GetFlagComment(cPageAttribute.GetPicPageNum(PicNumTmp)) = True Then
             cPublicVar.CommentArray(PicNumTmp) = strCommentText
             cPublicVar.RTFCommentArray(PicNumTmp) = strRTFCommentText
         End If
@@ -282,12 +282,12 @@ Partial Friend Class CommentInfo
 
         StatusBarPicInfoShow()
 
-        If cPageAttribute.GetFlagTitle(emPageNum) = True Then
+        If cPageAttribute.GetFlagTitle(cPageAttribute.GetPicPageNum(PicNumTmp)) = True Then
             cPublicVar.TitleArray(PicNumTmp) = strTitleText
             cPublicVar.RTFTitleArray(PicNumTmp) = strRTFTitleText
         End If
         'コメント
-        If cPageAttribute.GetFlagComment(emPageNum) = True Then
+        If cPageAttribute.GetFlagComment(cPageAttribute.GetPicPageNum(PicNumTmp)) = True Then
             cPublicVar.CommentArray(PicNumTmp) = strCommentText
             cPublicVar.RTFCommentArray(PicNumTmp) = strRTFCommentText
         End If
