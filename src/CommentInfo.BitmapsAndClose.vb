@@ -604,6 +604,7 @@ Partial Friend Class CommentInfo
 
                 '初期背景色をグレーにする
                 pGraph.Clear(ToColor(RGB(192, 192, 192)))
+                pGraph.Dispose()
 
                 '作成したビットマップイメージを識別するため取っておく
                 MamezuImage = .Image.Clone
@@ -650,7 +651,7 @@ Partial Friend Class CommentInfo
             '戻り値＝0：正常終了
             '0以外：エラー
 
-            DrawPicData = DrawPic(strPicFile, tmp_hBitmap, 0, 0, False, 0, Width, Height, False, False)
+            DrawPicData = DrawPic(strPicFile, tmp_hBitmap, 0, 0, False, Width, Height, 0, False, False)
             IsMamezuFileType = cAlbumMamezuArray.MamezuFileType.MM_MamezuBitmap
         End If
 
