@@ -745,7 +745,7 @@ Partial Friend Class CommentInfo
             Me.Label2.Enabled = False
             Me.Frame2.Enabled = False
             Me.OptGyokan(0).Enabled = False
-            Me.OptGyokan(0).Enabled = False
+            Me.OptGyokan(1).Enabled = False
             Me.btnForBeforeComment.Enabled = False
             ' The Mamezu copy button follows the picture number even when comment entry is off for
             ' the page.
