@@ -504,6 +504,7 @@ Partial Friend Class CommentInfo
         TempGraphics = TextComment.CreateGraphics
         Dim tmpSize As SizeF
         tmpSize = TempGraphics.MeasureString("A", TextComment.Font)
+        TempGraphics.Dispose()
         ' The minimum comment height is 4.2 line heights of the comment font. Example: a 15-pixel
         ' line gives 63.
         GetCommentMinHeight = CInt(4.2 * tmpSize.Height)
@@ -725,6 +726,7 @@ Partial Friend Class CommentInfo
             .Image = New Bitmap(.Width, .Height)
             DMamezuGraphics = System.Drawing.Graphics.FromImage(.Image)
             DMamezuGraphics.Clear(cAlbum2.ToColor(RGB(192, 192, 192)))
+            DMamezuGraphics.Dispose()
             ' MamezuImage holds a separate copy of the blank grey bitmap, so later drawing on
             ' ExMamezu does not change it.
             MamezuImage = .Image.Clone
