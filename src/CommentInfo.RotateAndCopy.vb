@@ -529,6 +529,7 @@ SkipCommentLayout:
         ' All GDI drawing must be finished here. The HDC has to be released before bmp is used
         ' through GDI+ again.
         BmpGr.ReleaseHdc(hDC)
+        BmpGr.Dispose()
         ' The source bitmap is selected back out before the DC is deleted, so tmphDIBitmap is not
         ' left selected in a deleted DC.
         SelectObject(hSrcCompatibleDC, hPrevBmp)
