@@ -769,6 +769,10 @@ Partial Friend Class CommentInfo
 				Dim hDIBitmap As Integer
 				hDIBitmap = CreateDIBSection(readDC, hDib, 0, pbits, 0, 0&)
 				If hDIBitmap = 0& Then
+					SelectObject(capDC, OldBmap)
+					DeleteDC(capDC)
+					g.ReleaseHdc(readDC)
+					g.Dispose()
 					Exit Sub
 				End If
 
@@ -830,13 +834,13 @@ Partial Friend Class CommentInfo
 				PicViewhBitmap = hDIBitmap
 				Call DisposePicViewImage()
 
+				g.ReleaseHdc(readDC)
+				g.Dispose()
+
 				If PicView.Image IsNot Nothing Then
 					PicView.Refresh()
 					PicViewImage = CType(PicView.Image.Clone(), Image)
 				End If
-
-				g.ReleaseHdc(readDC)
-				g.Dispose()
 
 				' 描画処理 *************************************************************************************
 				Call DrawPicObject((Me.PicView), 0, -HScrollValue, -VScrollvalue, Nothing)
