@@ -549,7 +549,7 @@ Partial Friend Class CommentInfo
         ACenterX = 100
         ' The tangent is unbounded at a right angle, so the vertical case uses the fixed direction
         ' (0,−100) instead.
-        If Theta <> CDbl(System.Math.PI / 2) Then
+        If Theta <> CSng(System.Math.PI / 2) Then
             ACenterY = CSng(ACenterX * System.Math.Tan(Theta))
         Else
             ACenterX = 0
