@@ -661,7 +661,7 @@ Partial Friend Class CommentInfo
                         If FlagFirstData = True Then
                             '1つめのデータ用
                             StartID = PoleNum(Index)
-                            tmpStartID = StartID
+                            tmpStartID = TmpObject.StartID
                             'フラグを落として、２つめ以降のデータを待つ
                             FlagFirstData = False
                         End If
@@ -776,9 +776,9 @@ Partial Friend Class CommentInfo
                         colAddLine(Index).Add(CStr(AddLineNum(Index)), myCLine)
 
                         'グループ集合体の要素に追加
-                        SetGroupMember(Index, myCLine, ObjTyp, LineNum(Index), SelArray, GroupArray, FirstGroupNum)
+                        SetGroupMember(Index, myCLine, ObjTyp, AddLineNum(Index), SelArray, GroupArray, FirstGroupNum)
                         '測定の要素に追加
-                        SetMeasureMember(Index, myCLine, ObjTyp, LineNum(Index), SelArray2, MeasureArray2, FirstMeasureNum)
+                        SetMeasureMember(Index, myCLine, ObjTyp, AddLineNum(Index), SelArray2, MeasureArray2, FirstMeasureNum)
 
                         myCLine = Nothing
                     End If
@@ -799,6 +799,9 @@ Partial Friend Class CommentInfo
         For i = 0 To cDrawPicture.GetUbound(CopyData, 1)
             SelectedObjectClass(0, i) = CopyData(0, i)
             SelectedObjectClass(1, i) = CopyData(1, i)
+        Next i
+        For i = cDrawPicture.GetUbound(CopyData, 1) + 1 To cDrawPicture.GetUbound(mObjectCommon.SelectedObjectClass, 1)
+            SelectedObjectClass(0, i) = EnumObjectSelect.mm_NonObject
         Next i
 
         'グループの複写したもの以外を選択から外す
