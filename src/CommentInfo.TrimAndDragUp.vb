@@ -182,7 +182,9 @@ Namespace FreePhotomasterPro.NET
                 '追加しようとしているポイントが、前のポイントと同じだったら十字移動カーソルを消さない
                 If NewDrawClass.NumPoint >= 3 Then
                     '最初の点でなかったら
-                    If VecDist(NewDrawClass.Point(0), m_AddPolygonPoint) <= 5 Then
+                    tmpVector2.x = -HScrollValue + NewDrawClass.Point(0).x * PageScale
+                    tmpVector2.y = -VScrollvalue + NewDrawClass.Point(0).y * PageScale
+                    If VecDist(tmpVector2, m_AddPolygonPoint) <= 5 Then
                         ' Once there are three or more points, a click within 5 of the first point
                         ' is not added and nothing is redrawn.
                         Exit Sub
@@ -437,6 +439,7 @@ Namespace FreePhotomasterPro.NET
             Call cAPIFunctions.SelectObject(hDC, lPen)
             Call cAPIFunctions.DeleteObject(s)
             g.ReleaseHdc(hDC)
+            g.Dispose()
 
         End Sub
 
@@ -639,6 +642,7 @@ Namespace FreePhotomasterPro.NET
             Call TrimDrawLine(hDC, lL, lT, lr, LB)
 
             g.ReleaseHdc(hDC)
+            g.Dispose()
 
         End Sub
 
