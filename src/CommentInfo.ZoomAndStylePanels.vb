@@ -264,7 +264,7 @@ Partial Class CommentInfo
     Private Sub 拡大描画()
 
         Dim FlagretIn As Boolean
-        Dim VHscroll As Integer, HHscroll As Integer
+        Dim VHscroll As Integer, HHscroll As Integer, HHbar As Integer
         Dim VScrollMaxValue As Integer
         Dim HScrollMaxValue As Integer
         Dim HValue As Integer
@@ -389,6 +389,7 @@ Partial Class CommentInfo
         End With
 
         ''''  Scroll位置の決定
+        HHbar = HHscroll
         With HScroll1
             .Visible = False
             If VirtualAlbumWidth > (ScaleW - HHscroll) Then
@@ -443,7 +444,7 @@ Partial Class CommentInfo
             SetCursor(pw, ph)
         End If
         ' When both bars show, PanelCorner fills the square where they meet.
-        If VirtualAlbumHeight > (ScaleH - HHscroll) And VirtualAlbumWidth > (ScaleW - HHscroll) Then
+        If VirtualAlbumHeight > (ScaleH - HHbar) And VirtualAlbumWidth > (ScaleW - HHbar) Then
             ''  水平縦スクロール両方出力時の”PanelCorner”出力処理
             With PanelCorner
                 .Parent = Me
@@ -889,6 +890,7 @@ Partial Class CommentInfo
 
         g = PanelBrush.CreateGraphics()
         g.DrawRectangle(Pens.Black, aX, aY, bX - aX, bY - aY)
+        g.Dispose()
 
         PanelBrush.Visible = False
         FlagPanelBrushShow = False
