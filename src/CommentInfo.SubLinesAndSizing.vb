@@ -269,6 +269,7 @@ Partial Friend Class CommentInfo
 
 		'描画中のポイントの水平直線を引く
 		g.DrawLine(MyPen, 0, OldY, Me.PicView.ClientRectangle.Width, OldY)
+		MyPen.Dispose()
 
     End Sub
 
@@ -300,6 +301,7 @@ Partial Friend Class CommentInfo
 
 		'描画中のポイントの垂直直線を描画する
 		g.DrawLine(MyPen, OldX, 0, OldX, Me.PicView.ClientRectangle.Height)
+		MyPen.Dispose()
 
     End Sub
 
@@ -314,7 +316,7 @@ Partial Friend Class CommentInfo
 		Dim I As Integer
 
 		' An upper bound of 0 or less draws nothing, not even the cursor line.
-		If cDrawPicture.GetUbound(MeasurePointF, 0) <= 0 Then Exit Sub
+		If cDrawPicture.GetUbound(MeasurePointF, 0) <= 0 Then MyPen.Dispose() : Exit Sub
 
 		Dim NewX As Single, NewY As Single, Y1 As Single, Y2 As Single
 		Dim NewY1 As Single
@@ -367,6 +369,7 @@ Partial Friend Class CommentInfo
         Catch
 
         End Try
+        MyPen.Dispose()
 
     End Sub
 
@@ -559,6 +562,7 @@ Partial Friend Class CommentInfo
 
 		' The measuring lines are 2 wide in red. The second line uses a dash of 4 drawn and 4
 		' skipped.
+		Pen1.Dispose()
 		Pen1 = New Pen(Color.Red, 2)
 		Pen2 = New Pen(Color.Red, 2)
 
@@ -618,6 +622,8 @@ Partial Friend Class CommentInfo
 			NewY = AnglePointF2(1).Y
 			g.DrawLine(Pen2, X, Y, NewX, NewY)
 		End If
+		Pen1.Dispose()
+		Pen2.Dispose()
 
 	End Sub
 
