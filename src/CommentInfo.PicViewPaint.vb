@@ -22,6 +22,7 @@ Partial Class CommentInfo
         Dim rgbRed As System.Drawing.Color = Color.LightGreen
         Dim LineDraw As Pen = New Pen(rgbRed, 1)
         Dim LineDraw2 As Pen = New Pen(rgbRed, 2)
+        Try
         Dim hDc As Integer
         Dim PictureBox1 As PictureBox
         Dim x1 As Single
@@ -270,6 +271,10 @@ Partial Class CommentInfo
                 End If
             End If
         End If
+        Finally
+            LineDraw.Dispose()
+            LineDraw2.Dispose()
+        End Try
     End Sub
 #End Region
     Private Sub 切り取りToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles 切り取りToolStripMenuItem.Click
