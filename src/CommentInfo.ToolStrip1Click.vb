@@ -210,8 +210,8 @@ Partial Friend Class CommentInfo
                 Call SetPicSizeRateButton()
                 Call CommentInfoPictureShow()
             Case "画像サイズ縮小"
-                If emPicSizeRate = cPicSizeRate.GetMaxEnumPicSizeRate(GetType(mObjectCommon.EnumObjectSelect)) Then Exit Sub
-                If emPicSizeRate < cPicSizeRate.GetMaxEnumPicSizeRate(GetType(mObjectCommon.EnumObjectSelect)) Then
+                If emPicSizeRate = cPicSizeRate.GetMaxEnumPicSizeRate(GetType(cPicSizeRate.EnumPicSizeRate)) Then Exit Sub
+                If emPicSizeRate < cPicSizeRate.GetMaxEnumPicSizeRate(GetType(cPicSizeRate.EnumPicSizeRate)) Then
                     emPicSizeRate = emPicSizeRate + 1
                 End If
                 emFlagPicAlignH = IsPicAlignHValid(cPublicVar.m_PicRect.intLeft)
@@ -245,7 +245,7 @@ Partial Friend Class CommentInfo
         If emPicSizeRate = cPicSizeRate.EnumPicSizeRate.mm_Rate1 Then
             画像サイズ拡大ToolStripButton1.Enabled = False
             画像サイズ縮小ToolStripButton1.Enabled = True
-        ElseIf emPicSizeRate = cPicSizeRate.GetMaxEnumPicSizeRate(GetType(mObjectCommon.EnumObjectSelect)) Then
+        ElseIf emPicSizeRate = cPicSizeRate.GetMaxEnumPicSizeRate(GetType(cPicSizeRate.EnumPicSizeRate)) Then
             画像サイズ拡大ToolStripButton1.Enabled = True
             画像サイズ縮小ToolStripButton1.Enabled = False
         Else
