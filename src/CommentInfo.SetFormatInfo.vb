@@ -16,6 +16,7 @@ Namespace FreePhotomasterPro.NET
 		Private Sub SetFormatInfo(ByVal Index As Integer, ByVal strFormatName As String, ByVal tmpFormatInfo As mCommentInfo.FormatInfo)
 			Dim tmpObj As Object
 			Dim tmpType As mObjectCommon.EnumObjectSelect
+			Dim tmpAddLine As Boolean = False
 			
 			' Holds one flag per measurement number, so a measurement with several selected
 			' members is changed only once per call. It is sized only when MeasureNum(0) is zero
@@ -31,6 +32,7 @@ Namespace FreePhotomasterPro.NET
 			' Dimension 1 walks the selected entries; row 0 of each entry holds its object type.
 			For i = 0 To cDrawPicture.GetUbound(mObjectCommon.SelectedObjectClass, 1)
 				tmpType = mObjectCommon.SelectedObjectClass(0, i)
+				If tmpType = mObjectCommon.EnumObjectSelect.mm_AddLine Then tmpAddLine = True
 				
 				tmpObj = mObjectCommon.GetSelectedObjectClass(Index, i)
 				If tmpObj Is Nothing Then GoTo ProcNext
@@ -261,9 +263,9 @@ ProcNext:
 				tmpObj = Nothing
 			Next 
 			
-			' tmpType still holds the type from the last pass of the loop. The added-line refresh
-			' runs only when that last selected entry was an added line.
-			If tmpType = mObjectCommon.EnumObjectSelect.mm_AddLine Then
+			' tmpAddLine is set when any selected entry was an added line. The added-line refresh
+			' runs only in that case.
+			If tmpAddLine Then
 				SetAllAddLineClass()
 			End If
 			
