@@ -735,16 +735,15 @@ Partial Friend Class CommentInfo
 
 
                 End If
+            End If
 
-                SetTrimEmpty()
+            SetTrimEmpty()
 
-                If m_WhatPicToFit = EnumWhatPicToFit.MM_AllAlbumPic Then
+            If m_WhatPicToFit = EnumWhatPicToFit.MM_AllAlbumPic Then
 
-                    If AllAlbumPicToFit(Me) = True Then
-                        MessageBox.Show("完了しました。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                    End If
+                If AllAlbumPicToFit(Me) = True Then
+                    MessageBox.Show("完了しました。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If
-
             End If
 
         Else
