@@ -324,16 +324,16 @@ Partial Friend Class CommentInfo
             'トリミングされていない場合は空の矩形が返される
             SetRectEmpty(DestTotalR) '空白矩形
         End If
-        ' Here the correction is called only when no clip is selected. The clip branch below draws
-        ' iDDB as it came from CopyDIBSection.
+        ' Here the correction is called both with and without a selected clip. The clip branch
+        ' below draws the corrected iDDB.
+        '自動コントラスト補正の実行
+        If AutoContrastCorrect(iDDB, DestTotalR, dwih, PointArray(0)) = 0 Then
+            If iDDB <> 0 Then DeleteObject((iDDB))
+            Me.Cursor = Windows.Forms.Cursors.Default
+            SetTrimEmpty()
+            Exit Sub
+        End If
         If EnmSlctdCPT = EnumSelectedClipPicType.MM_None Then
-            '自動コントラスト補正の実行
-            If AutoContrastCorrect(iDDB, DestTotalR, dwih, PointArray(0)) = 0 Then
-                If iDDB <> 0 Then DeleteObject((iDDB))
-                Me.Cursor = Windows.Forms.Cursors.Default
-                SetTrimEmpty()
-                Exit Sub
-            End If
 
             If (FlagTrimPolygonShown Or FlagTrimLassoShown) AndAlso (IsRectEmpty(DestTotalR) = 0) Then
                 '切り出し領域がトリミング矩形と交わらないときは切り出し結果が空の矩形になる
@@ -444,8 +444,8 @@ Partial Friend Class CommentInfo
             If iDDB <> 0 Then
                 DeleteObject((iDDB))
                 ' Zeroing hBitmap makes later handlers stop at their "If hBitmap = 0 Then Exit
-                ' Sub" check. This happens only when a copy existed to delete.
-                hBitmap = 0 '2004.08.18 [S_MODE]でビットマップを削除するため 0にする　これ無しで下部がfalseにならないバグが発生
+                ' Sub" check. This happens only when the deleted handle is hBitmap itself.
+                If iDDB = hBitmap Then hBitmap = 0 '2004.08.18 [S_MODE]でビットマップを削除するため 0にする　これ無しで下部がfalseにならないバグが発生
             End If
             Me.Cursor = Windows.Forms.Cursors.Default
             SetTrimEmpty()
