@@ -389,6 +389,7 @@ Partial Class CommentInfo
         Dim PenColor As Color = Color.LightGreen
         Dim objPen1 As System.Drawing.Pen = New System.Drawing.Pen(PenColor, 1)
         Dim objPen2 As System.Drawing.Pen = New System.Drawing.Pen(PenColor, 2)
+        Try
         BasePic = sender
         Index = GetSelectedIndex()
 
@@ -465,6 +466,10 @@ Partial Class CommentInfo
             FlagVerifyPolyLineCurve = False
             VerifyPolyLineCurve(e.Graphics, 0, 0, GetPageScale(ExMamezu))
         End If
+        Finally
+            objPen1.Dispose()
+            objPen2.Dispose()
+        End Try
     End Sub
 
 
