@@ -155,8 +155,6 @@ Partial Friend Class CommentInfo
         SelectedObjectClass(0, 0) = Nmax
         SelectedObjectClass(1, 0) = BKBoardnum
         SelectAllBKMemberAutoShape(objClass)
-        DeleteSelectedObject(parentnum, -HScrollValue, -VScrollvalue, True)
-        EraseSelectedObjectClass()
     End Sub
 
     Private Sub mnuBKBoardSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuBKBoardSetting.Click
@@ -722,6 +720,7 @@ Partial Friend Class CommentInfo
                 TrimPastedPicPoint(2).Y = m_TrimRect.intBottom
                 TrimPastedPicPoint(3).X = m_TrimRect.intLeft
                 TrimPastedPicPoint(3).Y = m_TrimRect.intBottom
+                pic.Dispose()
             End If
         End If
 
