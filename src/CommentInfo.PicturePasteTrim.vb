@@ -44,6 +44,7 @@ Partial Friend Class CommentInfo
 
         ' Indexed 1 and 8 bit images never count as a match.
         If bmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format1bppIndexed Or bmp.PixelFormat = System.Drawing.Imaging.PixelFormat.Format8bppIndexed Then
+            bmp.Dispose()
             Exit Function
         End If
 
@@ -70,6 +71,7 @@ Partial Friend Class CommentInfo
         '後始末
         ReservedClipBoardPic.UnlockBits(srcData)
         bmp.UnlockBits(destData)
+        bmp.Dispose()
 
         IsClipBoardPicTrimPic = Same
 
@@ -222,8 +224,8 @@ Partial Friend Class CommentInfo
         PageScale = GetPageScale(PicView)
         ' The scroll offset is added so the click is measured from the page origin rather than the
         ' visible corner. Dividing by PageScale here and multiplying back below cancels out.
-        PrePoshScrollX = HScrollValue + mObjectCommon.m_MouseDownX
-        PrePoshScrollY = VScrollvalue + mObjectCommon.m_MouseDownY
+        PrePoshScrollX = HScrollValue + X
+        PrePoshScrollY = VScrollvalue + Y
         ScrollX = PrePoshScrollX / PageScale
         ScrollY = PrePoshScrollY / PageScale
 
@@ -349,7 +351,10 @@ Partial Friend Class CommentInfo
 
             hBmp = GetCliphBitmap()
 
-            If hBmp = 0 Then Exit Sub
+            If hBmp = 0 Then
+                cAPIFunctions.DeleteObject(hDIB)
+                Exit Sub
+            End If
 
             GetPicSizeLong(PastePicWidth, PastePicHeight)
             cAPIFunctions.GetBitmapObject(hBmp, System.Runtime.InteropServices.Marshal.SizeOf(GetType(cPublicVar.BitmapEx)), BMPInfo)
@@ -393,9 +398,11 @@ Partial Friend Class CommentInfo
             ' deleted only after it is deselected, so no GDI object is freed while still selected.
             cAPIFunctions.SelectObject(DestDC, hOldDestBMPPtr)
             cAPIFunctions.DeleteDC(DestDC)
+            DestDC = 0
 
             cAPIFunctions.SelectObject(smDC, hOldsmBMPPtr)
             cAPIFunctions.DeleteDC(smDC)
+            smDC = 0
 
             cAPIFunctions.DeleteObject(tmphRgn)
             tmphRgn = 0
@@ -404,6 +411,7 @@ Partial Friend Class CommentInfo
             hBmp = 0
 
             Graphics1.ReleaseHdc(hPreWinDC)
+            hPreWinDC = 0
 
             ' m_TrimRect now equals the pasted rectangle; DrawTrimPastedPic scales the outline
             ' against it on the next resize.
@@ -448,6 +456,22 @@ Partial Friend Class CommentInfo
             PicView.Refresh()
 
         Catch ex As Exception
+            If DestDC <> 0 Then
+                cAPIFunctions.SelectClipRgn(DestDC, 0)
+                cAPIFunctions.SelectObject(DestDC, hOldDestBMPPtr)
+                cAPIFunctions.DeleteDC(DestDC)
+            End If
+            If smDC <> 0 Then
+                cAPIFunctions.SelectObject(smDC, hOldsmBMPPtr)
+                cAPIFunctions.DeleteDC(smDC)
+            End If
+            If tmphRgn <> 0 Then cAPIFunctions.DeleteObject(tmphRgn)
+            If hBmp <> 0 Then cAPIFunctions.DeleteObject(hBmp)
+            If hDIB <> 0 AndAlso hDIB <> hBitmap Then cAPIFunctions.DeleteObject(hDIB)
+            If hPreWinDC <> 0 Then Graphics1.ReleaseHdc(hPreWinDC)
+            System.Windows.Forms.MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
+        Finally
+            Graphics1.Dispose()
         End Try
 
     End Sub
@@ -585,7 +609,9 @@ Partial Friend Class CommentInfo
         ' If the DIB cannot be created, the shown picture and hBitmap stay unchanged.
         If hDIB = 0 Then
 
+            cAPIFunctions.DeleteObject(tmphRgn)
             Graphic1.ReleaseHdc(ddc2)
+            Graphic1.Dispose()
             PicView.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
@@ -630,6 +656,7 @@ Partial Friend Class CommentInfo
 
 
         Graphic1.ReleaseHdc(ddc2)
+        Graphic1.Dispose()
 
         FlagSetFoucus = False
 
@@ -650,6 +677,7 @@ Partial Friend Class CommentInfo
 
 ErrorHandler:
         Dim ex As Exception = Err.GetException()
+        If Graphic1 IsNot Nothing Then Graphic1.Dispose()
         PicView.Cursor = System.Windows.Forms.Cursors.Default
 
         System.Windows.Forms.MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
@@ -804,14 +832,12 @@ ErrorHandler:
 
         Dim orgPicPath As String = cPublicVar.m_AlbumTempDataFolderPath & cPublicVar.PicArray(emPicNum)
         Dim dibNumber As Integer
+        Dim prevhBitmap As Integer
 
         hDIB = cDrawPicture.DrawPic(orgPicPath, dibNumber, 0, 0, False, Width, Height, embitCount, False, False)
 
         If hDIB = 0 Then
-            If hBitmap <> 0 Then
-                cAPIFunctions.DeleteObject(hBitmap)
-                hBitmap = 0
-            End If
+            prevhBitmap = hBitmap
             OldWidth = Width
             OldHeight = Height
             hBitmap = dibNumber
@@ -834,8 +860,8 @@ ErrorHandler:
 
         Call cAlbum1.PictureRenewal()
         Call PicturePaint(hBitmap, Width, Height)
-        ' SetPrePoshBitmap receives hBitmap before it is replaced by dibNumber.
-        Call SetPrePoshBitmap(hBitmap, dibNumber, "自動レベル補正")
+        ' SetPrePoshBitmap receives the picture held before DrawPic and the corrected dibNumber.
+        Call SetPrePoshBitmap(prevhBitmap, dibNumber, "自動レベル補正")
 
         hBitmap = dibNumber
         Call GetPicSizeLong(Width, Height)
