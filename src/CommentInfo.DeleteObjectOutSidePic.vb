@@ -394,6 +394,16 @@ Partial Friend Class CommentInfo
 
                     ' The number is padded to five digits. For example, 42 gives "00042clip.jpg".
                     mfolderPath = String.Format("{0:D5}", SamePicIndex) & "clip" & "." & "jpg"
+
+                    Dim SaveFilePath As String
+                    SaveFilePath = cPublicVar.m_AlbumTempDataFolderPath
+                    ' Adds a separator only when the folder path lacks a trailing one.
+                    If SaveFilePath.Substring(SaveFilePath.Length - 1, 1) <> cPublicVar.m_strPathSeparatorChar Then
+                        SaveFilePath = SaveFilePath & cPublicVar.m_strPathSeparatorChar
+                    End If
+                    SaveFilePath = SaveFilePath & mfolderPath
+                    If cDrawPicture.SaveJpeg(SaveFilePath, hBitmap, 0, 95, cPublicVar.EnumSubSampling.MM_444) = 0 Then Exit Sub
+
                     cPublicVar.PicArray(emPicNum) = mfolderPath
                     If mPicNum.m_TitleShowOneSelect = mPicNum.EnumShowSelect.mm_OnlyFileName Then
                         If mPicNum.m_FileExtention = 1 Then cPublicVar.TitleArray(emPicNum) = "clip" & "." & "jpg" Else cPublicVar.TitleArray(emPicNum) = "clip"
@@ -411,15 +421,6 @@ Partial Friend Class CommentInfo
                     If mPicNum.TitleShowSelectIncludePicNum Or mPicNum.CommentShowSelectIncludePicNum Then
                         Call mPicNum.TCShowSelectChangeFromThumbNail(emPicNum, 1, 0, 0)
                     End If
-
-                    Dim SaveFilePath As String
-                    SaveFilePath = cPublicVar.m_AlbumTempDataFolderPath
-                    ' Adds a separator only when the folder path lacks a trailing one.
-                    If SaveFilePath.Substring(SaveFilePath.Length - 1, 1) <> cPublicVar.m_strPathSeparatorChar Then
-                        SaveFilePath = SaveFilePath & cPublicVar.m_strPathSeparatorChar
-                    End If
-                    SaveFilePath = SaveFilePath & mfolderPath
-                    cDrawPicture.SaveJpeg(SaveFilePath, hBitmap, 0, 95, cPublicVar.EnumSubSampling.MM_444)
                 End If
             End If
         Catch
@@ -467,7 +468,7 @@ Partial Friend Class CommentInfo
         Call CreatWorkFolder(mfolderPath)
         'カレント写真の豆図写真をAlbumTemp下から削除する
         '豆図用写真名が存在する場合
-        If cAlbumMamezuArray.MamezuPicArray(Me.emPicNum) <> "" Then
+        If cAlbumMamezuArray.MamezuPicArray(Me.emPicNum) <> "" AndAlso (Me.emMamezuShowArray OrElse Me.emMamezuPicArray <> cAlbumMamezuArray.MamezuPicArray(Me.emPicNum)) Then
             Dim strPath As String
             strPath = mfolderPath & cPublicVar.m_strPathSeparatorChar & cAlbumMamezuArray.MamezuPicArray(Me.emPicNum)
             If System.IO.File.Exists(strPath) Then
