@@ -193,7 +193,7 @@ Partial Friend Class CommentInfo
     Private Sub cmdMamezuOpenFile_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         MamezuOpenFile(ExMamezu, emPicNum, cAlbumObjectDraw.PictureFrom.MM_FromCommentInfo)
         If FlagMamezuMinimized = True Then
-            btnMinimize.PerformClick()
+            btnMaximize.PerformClick()
         End If
         MakeMamezuPictureBitmap(emMamezuPicArray, False, EnumMamezuKind.MM_MamezuExchange)
     End Sub
@@ -475,7 +475,8 @@ Partial Friend Class CommentInfo
                         src = CreatePictureFromFile(strMamezuFullPath)
                         If src IsNot Nothing Then
                             My.Computer.Clipboard.Clear()
-                            My.Computer.Clipboard.SetImage(src)
+                            My.Computer.Clipboard.SetImage(New Bitmap(src))
+                            src.Dispose()
                         End If
 
                 End Select
@@ -557,6 +558,7 @@ Partial Friend Class CommentInfo
             .Image = New Bitmap(.Width, .Height)
             g = System.Drawing.Graphics.FromImage(.Image)
             g.Clear(cAlbum2.ToColor(RGB(192, 192, 192)))
+            g.Dispose()
 
             ' MamezuImage is a clone, so later changes to the control image do not reach it.
             MamezuImage = CType(.Image.Clone, Image)
