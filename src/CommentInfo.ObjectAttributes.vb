@@ -14,8 +14,8 @@ Partial Friend Class CommentInfo
         ' With text selected, bold and underline come from the selection. Otherwise they come from
         ' the stored title attributes.
         If TextTitle.SelectionLength > 0 Then
-            CommentInfoFontBold = TextTitle.SelectionFont.Bold  '追加 -----
-            CommentInfoFontULine = TextTitle.SelectionFont.Underline  '追加 -----
+            CommentInfoFontBold = TextTitle.SelectionFont IsNot Nothing AndAlso TextTitle.SelectionFont.Bold  '追加 -----
+            CommentInfoFontULine = TextTitle.SelectionFont IsNot Nothing AndAlso TextTitle.SelectionFont.Underline  '追加 -----
         Else
             CommentInfoFontBold = emTitleFontAttri.FontBold  '追加 -----
             CommentInfoFontULine = emTitleFontAttri.FontULine  '追加 -----
@@ -69,10 +69,10 @@ Partial Friend Class CommentInfo
             下線ToolStripButton2.Enabled = True
             文字太さToolStripButton2.Enabled = True
             フォントの色ToolStripSplitButton2.Enabled = True
-            ' SelectionFont is Nothing when the selection spans more than one font. Reading Bold
-            ' then throws, and the Catch skips the remaining button updates.
-            CommentInfoFontBold = Me.TextTitle.SelectionFont.Bold
-            CommentInfoFontULine = Me.TextTitle.SelectionFont.Underline
+            ' SelectionFont is Nothing when the selection spans more than one font. Bold and
+            ' underline then read as off.
+            CommentInfoFontBold = Me.TextTitle.SelectionFont IsNot Nothing AndAlso Me.TextTitle.SelectionFont.Bold
+            CommentInfoFontULine = Me.TextTitle.SelectionFont IsNot Nothing AndAlso Me.TextTitle.SelectionFont.Underline
             TextTitle.SelectionLength = emSelectedEnd
             If CommentInfoFontBold = True Then
                 文字太さToolStripButton2.Checked = True
