@@ -41,6 +41,7 @@ Public Class frmCatalogInfo
         Dim TempIndexes() As Integer = Nothing
         Dim TempFileName() As String = Nothing
         Dim DeleteErr() As Boolean
+        Dim RemovedCount As Integer = 0
 
         If System.IO.File.Exists(CatalogFilePath) = False Then
             Exit Sub
@@ -80,11 +81,11 @@ Public Class frmCatalogInfo
 
             For i = 0 To .SelectedItems.Count - 1
                 If DeleteErr(i) Then
-                    .Items.RemoveAt(TempIndexes(i))
+                    .Items.RemoveAt(TempIndexes(i) - RemovedCount)
                     ' Worked example when every deletion succeeds: selected rows 2, 5 and 7 are
                     ' removed at 2, then 4, then 5, because each earlier removal shifts the later
                     ' rows up by one.
-                    If i + 1 <= CheckCount - 1 Then TempIndexes(i + 1) = TempIndexes(i + 1) - i - 1
+                    RemovedCount = RemovedCount + 1
                 End If
             Next
             lblRegNum.Text = CStr(ListView1.Items.Count)
@@ -147,6 +148,8 @@ Public Class frmCatalogInfo
             lngCount = cDrawPicture.GetCatalogInfo(CatalogFilePath, newProcAddr)
             If lngCount Then
                 lblRegNum.Text = .Items.Count.ToString
+            Else
+                lblRegNum.Text = .Items.Count.ToString
             End If
 
             .Sorting = SortOrder.Ascending
@@ -208,7 +211,7 @@ Public Class frmCatalogInfo
             Dim FInfo As New System.IO.FileInfo(CatalogFilePath) : Bc = CInt(FInfo.Length)
             ' Rounds up to whole KB: 1 byte gives 1KB, 1025 bytes give 2KB, and a 0-byte file
             ' still shows 1KB.
-            Bc = CInt((Bc + 1023) / 1024)
+            Bc = Math.Max(1, (Bc + 1023) \ 1024)
             If Bc < 1024 Then
                 lblFileSize.Text = Bc.ToString & "KB"
             Else
