@@ -987,7 +987,9 @@ Exit1:
             ' as 210.
             Call RegTrimRect(mObjectCommon.m_MouseDownX + HScrollValue, mObjectCommon.m_MouseDownY + VScrollvalue, X + HScrollValue, Y + VScrollvalue)
             Pict.Refresh()
-            Call TrimDrawSelectedLine(Pict.CreateGraphics)
+            Using g As System.Drawing.Graphics = Pict.CreateGraphics
+                Call TrimDrawSelectedLine(g)
+            End Using
             Timer2.Enabled = True
             FlagTrimDraw = False
             FlagTrimShown = True
@@ -995,7 +997,9 @@ Exit1:
             FlagTrimMove = False
             Call RegTrimRect(TrimMoveRect.intLeft, TrimMoveRect.intTop, TrimMoveRect.intRight, TrimMoveRect.intBottom)
             Pict.Refresh()
-            Call TrimDrawSelectedLine(Pict.CreateGraphics)
+            Using g As System.Drawing.Graphics = Pict.CreateGraphics
+                Call TrimDrawSelectedLine(g)
+            End Using
             Timer2.Enabled = True
             FlagTrimMove = False
             FlagTrimMoveReady = False
@@ -1036,7 +1040,9 @@ Exit1:
 
         PicView.Refresh()
         ' Painting directly gives immediate feedback while the thumb is dragged.
-        Call PicturePaint(Pict.CreateGraphics)
+        Using g As System.Drawing.Graphics = Pict.CreateGraphics
+            Call PicturePaint(g)
+        End Using
 
         OldVScrollValue = VScrollvalue
 
@@ -1051,7 +1057,9 @@ Exit1:
 
 
         '通常の表示のための描画
-        Call PicturePaint(Pict.CreateGraphics)
+        Using g As System.Drawing.Graphics = Pict.CreateGraphics
+            Call PicturePaint(g)
+        End Using
 
         OldHScrollValue = HScrollValue
 
