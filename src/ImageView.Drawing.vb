@@ -210,6 +210,7 @@ Partial Friend Class ImageView
                     ExifDataShow(strPath, strFile, ListView1)
                 End If
                 SetEnabledChange()
+                ShowFormTitle()
                 Exit Sub
             End If
         Else
