@@ -18,7 +18,7 @@ Partial Friend Class ImageView
 
         If Not My.Computer.FileSystem.FileExists(emFilePath) Then
 
-            If cPublicVar.m_SelectedTotalNum = 0 Then Me.Close()
+            If cPublicVar.m_SelectedTotalNum = 0 Then Me.Close() : Exit Sub
 
             ' PicNumIndex is zero-based while strMyFile is one-based, so picture 0 reads
             ' strMyFile(1).
@@ -79,8 +79,9 @@ Partial Friend Class ImageView
 
             .InitialDirectory = emSaveFolderPath
             .FileName = KakuChoshiOrg
-            .Filter = "jpgファイル(*.jpg,*jpeg)|*.jpg;*.jpeg|tiffファイル(*.tiff,*.tif)|*.tiff;*tif|bmpファイル(*.bmp)|*.bmp|pngファイル(*.png)|*.png|gifファイル(*.gif)|*.gif|すべての保存可能なファイル(*.bmp,*.jpg,*.jpeg,*.tiff,*.tif,*.png,*.gif)|*.bmp;*.jpg;.jpeg;*.tiff;*.tif;*.png;*.gif"
+            .Filter = "jpgファイル(*.jpg,*jpeg)|*.jpg;*.jpeg|tiffファイル(*.tiff,*.tif)|*.tiff;*tif|bmpファイル(*.bmp)|*.bmp|pngファイル(*.png)|*.png|gifファイル(*.gif)|*.gif|すべての保存可能なファイル(*.bmp,*.jpg,*.jpeg,*.tiff,*.tif,*.png,*.gif)|*.bmp;*.jpg;*.jpeg;*.tiff;*.tif;*.png;*.gif"
             .DefaultExt = KakuChoshi
+            .FilterIndex = 1
 
             ' Filter positions are 1 jpg, 2 tiff, 3 bmp, 4 png, 5 gif, in the order of the Filter
             ' string.
@@ -94,12 +95,11 @@ Partial Friend Class ImageView
                     .FilterIndex = 5
                 Case ".png"
                     .FilterIndex = 4
-                Case ".tif", "tiff"
+                Case ".tif", ".tiff"
                     .FilterIndex = 2
 
             End Select
 
-            .FilterIndex = 1
             .Title = "名前を付けて保存"
 
             .OverwritePrompt = True
@@ -140,7 +140,7 @@ Partial Friend Class ImageView
         End If
 
         SavePic(strFN, False)
-        Return True
+        Return Not emFlagViewChanged
 
     End Function
 
@@ -154,8 +154,6 @@ Partial Friend Class ImageView
         OrgFile = System.IO.Path.GetFileName(OrgFileN)
 
         Try
-
-            emFlagViewChanged = False
 
             ' The trailing separator is needed so the folder can equal cDrawPicture.mstrPath
             ' below, which is joined straight onto file names without a separator.
@@ -171,6 +169,8 @@ Partial Friend Class ImageView
                 System.Windows.Forms.MessageBox.Show("保存に失敗しました。", "フリー版フォトマスターII Pro", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
                 Exit Sub
             End If
+
+            emFlagViewChanged = False
 
             If FlagExifDataShow Then ExifDataShow(strSaveFilePath, Jisho, ListView1)
 
@@ -569,7 +569,7 @@ Partial Friend Class ImageView
     End Sub
 
     ''' <summary>
-    ''' Returns False only when the user cancels, or when Save As is chosen but nothing gets saved;
+    ''' Returns False only when the user cancels, or when Save or Save As is chosen but nothing gets saved;
     ''' callers then abandon navigation or closing.
     ''' </summary>
     Private Function CheckViewChange() As Boolean
@@ -583,7 +583,7 @@ Partial Friend Class ImageView
                     Return SaveAs()
                 Case EnumSaveOption.MM_Save
                     mnuSave.PerformClick()
-                    Return True
+                    Return Not emFlagViewChanged
                 Case EnumSaveOption.MM_NoSave
                     emFlagViewChanged = False
                     Return True
