@@ -257,6 +257,7 @@ Partial Public Class LayoutEdit
                 mypen.Color = System.Drawing.SystemColors.ControlLight
                 mypen.DashStyle = Drawing2D.DashStyle.Dot
                 e.Graphics.DrawLines(mypen, pArray)
+                mypen.Dispose()
             End If
         Else
             myFont = New Font(e.Font, FontStyle.Regular)
@@ -273,6 +274,9 @@ Partial Public Class LayoutEdit
             e.Graphics.DrawString(DirectCast(sender, TabControl).TabPages(e.Index).Text, myFont, bBrush, myRect, stFormat)
         End If
 
+        myBrush.Dispose()
+        myFont.Dispose()
+        stFormat.Dispose()
     End Sub
     Private Sub SSTab1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SSTab1.MouseDown
         If FlagPanelColorShow Then
@@ -329,6 +333,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -342,6 +347,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -356,6 +362,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -370,6 +377,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -383,6 +391,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -396,6 +405,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -409,6 +419,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -422,6 +433,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             ' The ratio box also lets '.' and '/' through, so entries such as 1.5 or 4/3 can be
             ' typed.
             Case "."C
@@ -438,6 +450,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -451,6 +464,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -464,6 +478,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -479,6 +494,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -491,6 +507,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -504,6 +521,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -518,6 +536,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
@@ -531,6 +550,7 @@ Partial Public Class LayoutEdit
             Case ChrW(Keys.Back)
             Case "0"C To "9"C
             Case "`"C To "i"C
+                e.Handled = True
             Case Else
                 e.Handled = True
         End Select
