@@ -619,7 +619,7 @@ Partial Public Class LayoutEdit
         If FlagTab(4) = True Then
             'UPGRADE_WARNING: オブジェクト tmStyle().tmFooterFont.tmFontName をロックできませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"' をクリックしてください。
             tmStyle(POSERR, PosLineDivCount, Pos).tmFooterFont.tmFontName = FFontName.SelectedIndex
-            If HFontBold.SelectedIndex = 0 Then
+            If FFontBold.SelectedIndex = 0 Then
                 'UPGRADE_WARNING: オブジェクト tmStyle().tmFooterFont.tmFontBold をロックできませんでした。 詳細については、'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"' をクリックしてください。
                 tmStyle(POSERR, PosLineDivCount, Pos).tmFooterFont.tmFontBold = False
             Else
