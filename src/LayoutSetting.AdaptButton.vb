@@ -200,10 +200,10 @@ Partial Public Class LayoutSetting
                                     End If
                                 Else
                                     mPicNum.PicNumRemove(1, lTotalKosu, emPicNumFormatLeft, emPicNumFormatRight, True)
+                                    For i = 1 To cDrawPicture.GetUbound(cPublicVar.RTFCommentArray, 0)
+                                        cPublicVar.RTFCommentArray(i) = String.Empty
+                                    Next
                                 End If
-                                For i = 1 To cDrawPicture.GetUbound(cPublicVar.RTFCommentArray, 0)
-                                    cPublicVar.RTFCommentArray(i) = String.Empty
-                                Next
                             End If
                         End If
                     End If
