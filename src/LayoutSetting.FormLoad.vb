@@ -653,9 +653,9 @@ Partial Public Class LayoutSetting
                 With VScroll1
                     .SetBounds(BackSheet1.Left + BackSheet1.Width - .Width, BackSheet1.Top, .Width, BackPanel1.ClientRectangle.Height)
                     ' Adding LargeChange - 1 lets the thumb reach Maximum - LargeChange + 1, the
-                    ' largest value a user can scroll to. Inside this With, .Top and .Height refer
-                    ' to VScroll1, not the label.
-                    .Maximum = (.Top + .Height) - BackPanel1.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
+                    ' largest value a user can scroll to. The label's Top and Height are read
+                    ' through StyleName1, because inside this With they would refer to VScroll1.
+                    .Maximum = (StyleName1(num1 - 1).Top + StyleName1(num1 - 1).Height) - BackPanel1.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
                 End With
             End If
         End With
