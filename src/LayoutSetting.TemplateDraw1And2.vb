@@ -459,13 +459,13 @@ Partial Public Class LayoutSetting
                 lRet = DeleteObject(hBrush)
             End If
 
-            'プレビュー枠再表示
-            PicSheet1(Index).Refresh()
             'ハンドルを解放する
             g.ReleaseHdc()
             'ｵﾌﾞｼﾞｪｸﾄを開放する
             g.Dispose()
             g = Nothing
+            'プレビュー枠再表示
+            PicSheet1(Index).Refresh()
 
         End With
 
@@ -879,13 +879,13 @@ Partial Public Class LayoutSetting
                 lRet = DeleteObject(hBrush)
             End If
 
-            'プレビュー枠再表示
-            PicSheet2(Index).Refresh()
             'ハンドルを解放する
             g.ReleaseHdc()
             'ｵﾌﾞｼﾞｪｸﾄを開放する
             g.Dispose()
             g = Nothing
+            'プレビュー枠再表示
+            PicSheet2(Index).Refresh()
 
         End With
 
