@@ -520,11 +520,11 @@ Partial Public Class LayoutSetting
                 resultCode = DeleteObject(hBrush)
             End If
 
-            PicSheet3(Index).Refresh()
             '描画完了
 
             'デバイスコンテキストのハンドルを解放
             .ReleaseHdc()
+            PicSheet3(Index).Refresh()
             ' Dispose comes only after ReleaseHdc. While the HDC from GetHdc is held, no GDI+
             ' drawing may go through g.
             .Dispose()
@@ -1005,11 +1005,11 @@ Partial Public Class LayoutSetting
             End If
 
 
-            PicSheet4(Index).Refresh()
             '描画完了
 
             'デバイスコンテキストのハンドルを解放
             .ReleaseHdc()
+            PicSheet4(Index).Refresh()
 
             .Dispose()
 
