@@ -15,8 +15,8 @@ Partial Public Class LayoutSetting
     ' フォームから取得されるレイアウト設定情報
 
     ''' <summary>
-    ''' Returns 1 when layout values were loaded, either from the file or from the built-in resource
-    ''' after a read error. Returns 0 only when the file's version string falls in none of the known
+    ''' Returns 1 when layout values were loaded from the file, or 2 when the built-in resource was
+    ''' loaded after a read error. Returns 0 only when the file's version string falls in none of the known
     ''' ranges, and then nothing is loaded.
     ''' </summary>
     Private Function ReadLayoutSettigFile(ByVal strFilePath As String) As Integer
@@ -51,19 +51,19 @@ Partial Public Class LayoutSetting
             ' already-open file number.
             If IsVersionNameOver(strReadFileVersion, "Ver1.01", "Ver1.02") Then
                 If FirstReadLayoutSettingInitialFile(iFileNo, strReadFileVersion, False) Then GoTo SUCCEED_READ
-                GoTo READ_ERROR
+                FileClose(iFileNo) : GoTo READ_ERROR
             ElseIf IsVersionNameOver(strReadFileVersion, "Ver1.10", "Ver1.10") Then
                 If SecondReadLayoutSettingInitialFile(iFileNo, strReadFileVersion, False) Then GoTo SUCCEED_READ
-                GoTo READ_ERROR
+                FileClose(iFileNo) : GoTo READ_ERROR
             ElseIf IsVersionNameOver(strReadFileVersion, "Ver1.20", "ProVer1.07") Then
                 If ThirdReadLayoutSettingInitialFile(iFileNo, strReadFileVersion, False) Then GoTo SUCCEED_READ
-                GoTo READ_ERROR
+                FileClose(iFileNo) : GoTo READ_ERROR
             ElseIf IsVersionNameOver(strReadFileVersion, "ProVer1.10", "ProVer2.03.16") Then
                 If FifthReadLayoutSettingInitialFile(iFileNo, strReadFileVersion, False) Then GoTo SUCCEED_READ
-                GoTo READ_ERROR
+                FileClose(iFileNo) : GoTo READ_ERROR
             ElseIf IsVersionNameOver(strReadFileVersion, "ProVer2.03.17", String.Empty) Then
                 If SixthReadLayoutSettingInitialFile(iFileNo, strReadFileVersion, False) Then GoTo SUCCEED_READ
-                GoTo READ_ERROR
+                FileClose(iFileNo) : GoTo READ_ERROR
             End If
 
             ' No range matched. Close the file and return 0 without loading defaults, so the
@@ -88,8 +88,8 @@ SUCCEED_STREAM_READ:
         End Try
 
 ' Every failure ends here. The embedded resource overwrites RayoutSettingsResource.ini in the
-' settings folder and is loaded from there. Returning 1 lets callers carry on as if the requested
-' file had been read.
+' settings folder and is loaded from there. Returning 2 lets callers carry on and tell that the
+' defaults were loaded.
 READ_ERROR:
         ' 強制的に既定値に変更する。
         MessageBox.Show("ファイルが読み込みできませんので、既定値を設定します。", _
@@ -99,7 +99,7 @@ READ_ERROR:
         Dim ResFileData1 As String = My.Resources.RayoutSettings
         File.WriteAllText(DEFAULT_layoutsettingfile, ResFileData1, GetPhotomasEncoding(DEFAULT_layoutsettingfile, cAlbum1.EnumFileReadOrSave.MM_FileSave))
         ReadResorceLayoutSettingData(DEFAULT_layoutsettingfile, True, False)
-        Return 1
+        Return 2
 
     End Function
 
@@ -120,7 +120,7 @@ READ_ERROR:
                 iDRet = ReadLayoutSettigFile(DEFAULT_layoutsettingfile)
                 ' ReadLayoutSettigFile returns 0 only for an unknown version, and
                 ' DialogResult.None is also 0. So this exits only in that case. After the defaults
-                ' fallback the result is 1 and the steps below still run.
+                ' fallback the result is 2 and the steps below still run.
                 If iDRet = DialogResult.None Then
                     Exit Sub
                 End If
@@ -307,13 +307,18 @@ NORMAL_END:
                 m_LayoutSettingFolderPath = GetParentFolderPath(strFname)
                 m_LayoutSettingFileName = Path.GetFileName(strFname)
 
-                ' Ret is also 1 when the file was unreadable and the defaults were loaded. In that
-                ' case the label below still shows this file's name.
+                ' Ret is 2 when the file was unreadable and the defaults were loaded. In that
+                ' case the label below shows the default layout name.
                 Ret = ReadLayoutSettigFile(strFname)
                 If Ret = 0 Then Exit Sub
                 ' ファイル名をラベルに表示する
-                LabelFileName.Text = m_LayoutSettingFileName
-                LayoutFileName = m_LayoutSettingFileName
+                If Ret = 2 Then
+                    LabelFileName.Text = "既定レイアウト"
+                    LayoutFileName = "既定レイアウト"
+                Else
+                    LabelFileName.Text = m_LayoutSettingFileName
+                    LayoutFileName = m_LayoutSettingFileName
+                End If
 
                 ' レイアウト設定変更イベント用変数設定
                 FlagOption = True
