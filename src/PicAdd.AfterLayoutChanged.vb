@@ -23,7 +23,7 @@ Partial Friend Class PicAdd
 
         '表示するページの画像枚数
         If m_FlagExcludePicNum = False Then
-            selectedPicnum = PicNum
+            selectedPicnum = m_SelectedTotalNum
         Else
             selectedPicnum = 0
         End If
@@ -384,7 +384,7 @@ Partial Friend Class PicAdd
                         For i = TitlecommentDetailChangeEndPageNumL To PicEndNum
 
                             VerticalAlignment(TitleArray(i - TitlecommentDetailChangeEndPageNumL + 1), .ExTitle(i - 1 + TitleCommentDetailChangeStartPageNumL), _
-                            ExtractedPicNum - 1 + TitleCommentDetailChangeStartPageNumL, TextBoxType.TitleType, -1, True)
+                            i - 1 + TitleCommentDetailChangeStartPageNumL, TextBoxType.TitleType, -1, True)
 
                         Next
                     End If
@@ -392,7 +392,7 @@ Partial Friend Class PicAdd
                         For i = TitlecommentDetailChangeEndPageNumL To PicEndNum
 
                             VerticalAlignment(CommentArray(i - TitlecommentDetailChangeEndPageNumL + 1), .ExComment(i - 1 + TitleCommentDetailChangeStartPageNumL), _
-                            ExtractedPicNum - 1 + TitleCommentDetailChangeStartPageNumL, TextBoxType.CommentType, -1, True)
+                            i - 1 + TitleCommentDetailChangeStartPageNumL, TextBoxType.CommentType, -1, True)
 
                         Next
                     End If
