@@ -58,11 +58,11 @@ Partial Friend Class PicAdd
         Dim intSelectedTotalNum As Integer
 
         If m_FlagExcludePicNum = False Then
-            intIncludePicNum = intSelectedTotalNum
+            intIncludePicNum = m_SelectedTotalNum
         Else
             intIncludePicNum = 0
         End If
-        ' Set before any work, so the caller sees OK on every return path, including the early
+        ' Set before any work, so the caller sees OK on every return path except the early
         ' exit when the temp folder cannot be created.
         m_ReturnDialog = DialogResult.OK
         '時間のかかる処理があるので、マウスポインタを砂時計にする
@@ -862,7 +862,9 @@ Partial Friend Class PicAdd
                     If intVisibleKosu > intTotalpageNum Then
                         m_TotalpageNum = intVisibleKosu  '2000.12.02
                         cAlbum1.m_AlbumForm.LabelPageNumShow(intBasePageNo, m_TotalpageNum)
-                        Call AddArraySizeWithPageInfo(m_TotalpageNum, intTotalpageNum, GetTotalKosu(intTotalpageNum))
+                        If blnComplexLayout = False Then
+                            Call AddArraySizeWithPageInfo(m_TotalpageNum, intTotalpageNum, GetTotalKosu(intTotalpageNum))
+                        End If
                     End If
                 End If
                 ' As in case 1, the shift comes after drawing.
@@ -1323,7 +1325,7 @@ Partial Friend Class PicAdd
                     If intSelectedTotalNum <= intBaseNo + intAddVisibleKosu Then
                         intEndIndex = intSelectedTotalNum + intPicAddIndex
                     Else
-                        intTotalKosu = intSelKosu + GetAddKosu(intTotalpageNum)
+                        intTotalKosu = intSelKosu + GetAddKosu(intTotalpageNum + 1)
                         Call cAlbum1.PseudAddAlbumArray(intTotalKosu)
                         If intSelectedTotalNum <= intTotalKosu - (intPicAddIndex + 1) Then
                             ' When the target lies after the last picture, intBaseNo grows by the
@@ -1699,6 +1701,10 @@ Partial Friend Class PicAdd
                 My.Computer.FileSystem.CreateDirectory(strAlbumFullPath)
                 If DirectoryExists(strAlbumFullPath) = False Then
                     MessageBox.Show("一時フォルダの作成に失敗しました。", "一時フォルダの作成", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    m_ReturnDialog = DialogResult.Cancel
+                    Me.Cursor = Cursors.Default
+                    m_FlagDraw = False
+                    Close()
                     Exit Sub
                 End If
             End If
