@@ -438,12 +438,12 @@ Partial Friend Class PicAdd
         If DirectCast(sender, System.Windows.Forms.RadioButton).Checked Then
             SelectedOptionButton = index
 
-            ' Swap (index 5) disables the exclude option; any other choice enables it without the
-            ' caption checks made in Load.
-            If index = 5 Then
+            ' Swap (index 5) and empty-slot placement (index 4) disable the exclude option; any
+            ' other choice enables it under the caption checks made in Load.
+            If index = 5 Or index = 4 Then
                 CheckExcludePicNum.Enabled = False
             Else
-                CheckExcludePicNum.Enabled = True
+                CheckExcludePicNum.Enabled = TitleShowSelectIncludePicNum() Or CommentShowSelectIncludePicNum()
             End If
         End If
     End Sub
