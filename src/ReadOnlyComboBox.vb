@@ -29,8 +29,9 @@ Public Class ReadOnlyComboBox
     ''' the DELETE key when ReadOnly is enabled.
     ''' </summary>
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Forms.KeyEventArgs)
-        ' MyBase.OnKeyDown is never called, so KeyDown handlers on this control receive nothing.
+        ' MyBase.OnKeyDown is called first, so KeyDown handlers on this control receive every key.
         ' When not ReadOnly, keyPressHandled is left as is and OnKeyPress clears it.
+        MyBase.OnKeyDown(e)
         If Not [ReadOnly] Then Return
 
         ' Delete has no KeyPress character, so it is stopped here. Backspace, Ctrl+V and Ctrl+X
@@ -61,7 +62,8 @@ Public Class ReadOnlyComboBox
     ''' no character except Control characters are accepted.
     ''' </summary>
     Protected Overrides Sub OnKeyPress(ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        ' MyBase.OnKeyPress is never called, so KeyPress handlers on this control receive nothing.
+        ' MyBase.OnKeyPress is called first, so KeyPress handlers on this control receive every character.
+        MyBase.OnKeyPress(e)
         If Not [ReadOnly] Then
             keyPressHandled = False
             Return
