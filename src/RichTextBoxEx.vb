@@ -32,8 +32,8 @@ Public Class RichTextBoxEx
 
     <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.LinkDemand, Flags:=System.Security.Permissions.SecurityPermissionFlag.UnmanagedCode)> _
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
-        ' Any exception here, including one thrown by a DrawTextBoxLine handler, is caught and
-        ' dropped.
+        ' Any exception here, including one thrown by a DrawTextBoxLine handler, is passed on to
+        ' the caller.
         Try
             ' IME start and end reach the base class even while painting is suppressed.
             If m.Msg = WM_IME_STARTCOMPOSITION Then
@@ -63,7 +63,7 @@ Public Class RichTextBoxEx
                 MyBase.WndProc(m)
             End If
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 End Class
