@@ -1179,6 +1179,12 @@ Partial Public Class Thumbnail
       If Not (Writer Is Nothing) Then
         Writer.Close()
         Writer = Nothing
+        If My.Computer.FileSystem.FileExists(strOptionFilePath) = True Then
+          Try
+            My.Computer.FileSystem.DeleteFile(strOptionFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+          Catch ex As Exception
+          End Try
+        End If
       End If
       MessageBox.Show(exErr.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Try
