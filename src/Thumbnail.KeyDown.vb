@@ -663,8 +663,11 @@ Partial Public Class Thumbnail
 				If My.Computer.FileSystem.FileExists(MyFileName) Then
 					FlagUpDateInfoFileDownLoaded = True
 				End If
-			Catch
-
+			Catch exDownload As Exception
+				FlagUpDateInfoFileDownLoaded = False
+				If FlagRunningVersionCheck = True Then
+					MessageBox.Show(exDownload.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+				End If
 			End Try
 
 		Catch ex As Exception

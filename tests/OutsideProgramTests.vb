@@ -344,7 +344,9 @@ Namespace FreePhotomasterPro.NET
             TestSupport.Ui(Sub() main.最新バージョンをチェックするToolStripMenuItem.PerformClick())
             TestSupport.Pump(500)
             Assert.Empty(opened)
-            Assert.Equal("", OutsideProgramTest.MessagesSince(seen))
+            ' the failed check says so in one warning, and announces nothing of the old file
+            Assert.Equal(1, TestSupport.Answered.Count - seen)
+            Assert.DoesNotContain("9.99.99", OutsideProgramTest.MessagesSince(seen))
             ' the failed download took the old file with it: nothing is left to announce at a later start
             Assert.False(IO.File.Exists(AppDataFile("UpdateInfoFile.txt")))
         End Sub
