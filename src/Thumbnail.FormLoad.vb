@@ -192,8 +192,8 @@ Partial Public Class Thumbnail
         FlagVBReportDLLExist = True
 
 
-        ' Application.Exit does not leave this method, so every step below still runs after the
-        ' message box closes. Only the image libraries checked further down are warnings; this one
+        ' Application.Exit does not leave this method, so the method returns right after it and no
+        ' step below runs. Only the image libraries checked further down are warnings; this one
         ' is the case that ends the program.
         If cAlbum1.IsVBReportDllExists() = False Then
             FlagVBReportDLLExist = False
@@ -205,6 +205,7 @@ Partial Public Class Thumbnail
 
             MessageBox.Show(strMsgTextPHOTOLIB, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Application.Exit()
+            Exit Sub
         End If
 
         cAlbum1.m_AlbumForm = Me
