@@ -78,7 +78,7 @@ Partial Public Class Thumbnail
 					ListFavorite.Visible = True
 				Else
 					Split4.Panel1Collapsed = True
-					CheckAlbumFavorite.CheckState = CheckState.Unchecked
+					CheckFavorite.CheckState = CheckState.Unchecked
 					ListFavorite.Visible = False
 				End If
 				With Tv1
@@ -237,7 +237,7 @@ Partial Public Class Thumbnail
 					ListFavorite.Visible = True
 				Else
 					Split4.Panel1Collapsed = True
-					CheckAlbumFavorite.CheckState = CheckState.Unchecked
+					CheckFavorite.CheckState = CheckState.Unchecked
 					ListFavorite.Visible = False
 				End If
 				SetThumbViewOnOff()
