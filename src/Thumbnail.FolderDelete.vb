@@ -36,6 +36,11 @@ Partial Public Class Thumbnail
         If Not (i_ret = 0) Then
             Exit Sub
         End If
+        '削除シーケンスが正常に終わってもディレクトリは削除できない場合がある為
+        'ディレクトリ削除ができなかった場合は以降の処理を中止
+        If DirectoryExists(strPath) Then
+            Exit Sub
+        End If
         ' Pending messages are processed while L and the counts still describe the old list.
         System.Windows.Forms.Application.DoEvents()
 
@@ -99,7 +104,10 @@ Partial Public Class Thumbnail
         End If
 
         objNode = Tv1.SelectedNode
-        If objNode Is Nothing Then Exit Sub
+        If objNode Is Nothing Then
+            Me.Cursor = System.Windows.Forms.Cursors.Default
+            Exit Sub
+        End If
 
         RefreshNode(Tv1, objNode)
 
