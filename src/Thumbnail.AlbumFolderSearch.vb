@@ -374,6 +374,9 @@ Partial Public Class Thumbnail
             '#9406
             ItemX.UseItemStyleForSubItems = False
 
+            If ItemX.SubItems.Count = 5 Then
+                ItemX.SubItems.Add(String.Empty)
+            End If
             If ItemX.SubItems.Count = 6 Then
                 ItemX.SubItems(1).Text = LastWriteTime
                 ItemX.SubItems(2).Text = "-"
