@@ -553,7 +553,7 @@ Partial Public Class Thumbnail
         If FlagToolBar3 = True Then
             PicLineButton2.Visible = False
             PicFontButton2.Visible = False
-            PicFontButton2.BringToFront()
+            PicFontButton3.BringToFront()
             PicLineButton3.Visible = True
             PicLineButton3.Refresh()
             PicLineButton3.BringToFront()
