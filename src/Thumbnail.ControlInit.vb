@@ -677,7 +677,7 @@ Partial Public Class Thumbnail
                     Exit For
                 End If
             Next
-            SetDefaultPrinter(pr)
+            If pr.ToLower = PrinterName.ToLower Then SetDefaultPrinter(pr)
 
         Catch ex As System.Exception
             ' Any exception from enumerating or setting the printer shows a warning instead of
