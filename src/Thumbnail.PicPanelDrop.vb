@@ -413,7 +413,7 @@ Partial Public Class Thumbnail
                     SrcPath &= m_strPathSeparatorChar
                 End If
 
-                If SrcPath.EndsWith(":") Then Exit Sub
+                If SrcPath.EndsWith(":" & m_strPathSeparatorChar) Then Exit Sub
 
                 If Not DirectoryExists(SrcPath) Then Exit Sub
                 If Not DirectoryExists(DestPath) Then Exit Sub
@@ -567,12 +567,12 @@ Partial Public Class Thumbnail
         If Not IsDriveReady(TargetDirPath & m_strPathSeparatorChar) Then Exit Sub
 
         emFileFolderOverWrite = EnumFileFolderOverWrite.MM_Folder
-        TargetFolderPath = TargetDirPath & FolderName
+        TargetFolderPath = TargetDirPath & m_strPathSeparatorChar & FolderName
 
-        If DirectoryExists(TargetDirPath) Then
+        If DirectoryExists(TargetFolderPath) Then
 
             emSrcFileFolderPath = SrcFolderPath
-            emDestFileFolderPath = TargetDirPath
+            emDestFileFolderPath = TargetFolderPath
 
             ' The overwrite dialog is shown only when the stored answer is No or OverWrite. Any
             ' other stored answer is reused without asking.
@@ -589,9 +589,9 @@ Partial Public Class Thumbnail
             Try
 
                 If Effect = DragDropEffects.Move Then
-                    My.Computer.FileSystem.MoveDirectory(SrcFolderPath, TargetDirPath, FileIO.UIOption.AllDialogs)
+                    My.Computer.FileSystem.MoveDirectory(SrcFolderPath, TargetFolderPath, FileIO.UIOption.AllDialogs)
                 Else
-                    My.Computer.FileSystem.CopyDirectory(SrcFolderPath, TargetDirPath, FileIO.UIOption.AllDialogs)
+                    My.Computer.FileSystem.CopyDirectory(SrcFolderPath, TargetFolderPath, FileIO.UIOption.AllDialogs)
                 End If
 
             Catch ex As Exception
@@ -607,9 +607,9 @@ Partial Public Class Thumbnail
             ' OperationCanceledException. It is handled like any other failure.
             Try
                 If Effect = DragDropEffects.Move Then
-                    My.Computer.FileSystem.MoveDirectory(SrcFolderPath, TargetDirPath, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
+                    My.Computer.FileSystem.MoveDirectory(SrcFolderPath, TargetFolderPath, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
                 Else
-                    My.Computer.FileSystem.CopyDirectory(SrcFolderPath, TargetDirPath, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
+                    My.Computer.FileSystem.CopyDirectory(SrcFolderPath, TargetFolderPath, FileIO.UIOption.AllDialogs, FileIO.UICancelOption.ThrowException)
                 End If
             Catch ex As Exception
 
@@ -626,9 +626,9 @@ Partial Public Class Thumbnail
 ' even after a failure or a No in the overwrite dialog. The earlier exits skip the refresh.
 Cmd_Copy_ClickExit1:
 
-        ' TargetPath is what the loop left: the prefix up to the first separator, such as C:\ for
-        ' C:\A\B\.
-        If TargetPath.ToLower <> mstrPath.ToLower Then
+        ' The target folder, with its trailing separator added back, is compared with the folder
+        ' shown.
+        If (TargetDirPath & m_strPathSeparatorChar).ToLower <> mstrPath.ToLower Then
             Call DoRefresh1(False, False)
         Else
             btnRefresh1.PerformClick()
