@@ -232,6 +232,7 @@ Partial Public Class Thumbnail
 
     Private Sub SetListLineHeader(ByVal X As Single, ByVal Y As Single)
 
+        X = X + HScrollValue
         If HeaderLineNO = 0 Then
             ' Boundaries 0 to 2 stay at least IconColWidth (20) pixels from their neighbours.
             ' Boundary 3 has no upper limit.
@@ -240,8 +241,9 @@ Partial Public Class Thumbnail
             If X < ListColWidth(0) + IconColWidth Or X > ListColWidth(2) - IconColWidth Then Exit Sub
         ElseIf HeaderLineNO = 2 Then
             If X < ListColWidth(1) + IconColWidth Or X > ListColWidth(3) - IconColWidth Then Exit Sub
+        ElseIf HeaderLineNO = 3 Then
+            If X < ListColWidth(2) + IconColWidth Then Exit Sub
         End If
-        X = X + HScrollValue
         Dim OldT_value As Integer = ListColWidth(HeaderLineNO)
         Dim offset As Integer = CType(X - OldT_value, Integer)
         PicPanel.Cursor = Cursors.VSplit
@@ -414,7 +416,12 @@ Partial Public Class Thumbnail
                 If SelectedIndex <= intFolderKen - 1 Then
                     cPublicVar.m_FlagThumbNailPicDragDrop = False
                     FlagThumbNailFolderDragDrop = True
-                    ReDim dataPaths(0) : dataPaths(0) = GetShellFolderRealPath(Q(ThumbNailArcIndex), True)
+                    ReDim dataPaths(0)
+                    If cPublicVar.m_ThumbNailMode <> cPublicVar.EnumThumbNailMode.MM_ListMode Then
+                        dataPaths(0) = GetShellFolderRealPath(Q(ThumbNailArcIndex), True)
+                    Else
+                        dataPaths(0) = GetShellFolderRealPath(L(ThumbNailArcIndex), True)
+                    End If
                     data = New DataObject(DataFormats.FileDrop, dataPaths)
                     ret = CType(sender, System.Windows.Forms.PictureBox).DoDragDrop(data, DragDropEffects.Copy Or DragDropEffects.Move)
                 Else
