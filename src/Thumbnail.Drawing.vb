@@ -500,7 +500,7 @@ Partial Public Class Thumbnail
         CureentPageTotal = intFolderKen
         ' An entry with an empty name gets only a background fill and no text.
         If ThumbFileName(QIndex) = String.Empty Then
-            Call myFillRectangle(pHDC, Dx, Dy, CatalogModeColWidth1(0), CatalogModeColWidth1(1), cAlbum2.FromColor(SystemColors.Control))
+            Call myFillRectangle(pHDC, Dx, Dy, CatalogModeColWidth1(1), CatalogModeRowHeight, cAlbum2.FromColor(SystemColors.Control))
             Exit Sub
         End If
 
