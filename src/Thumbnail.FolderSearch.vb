@@ -146,7 +146,7 @@ Partial Public Class Thumbnail
             strCatalogTableListPath = GetThumbCatalogTableListFilePath(strAlbumDir)
 
             If Not cPublicVar.m_FlagRecycleBin Then
-                If cPublicVar.m_FlagUseCatalog Then
+                If FlagUseCatalog Then
                     intMyW = MyW
                     intMyH = MyH
                     If cAlbum1.DirectoryExists(strAlbumDir) = False Then
@@ -207,15 +207,18 @@ Partial Public Class Thumbnail
                     ' Step-by-step mode loads only the first intThumbKen file thumbnails, while
                     ' the other modes load all intFileKen files.
                     If Not SetThumbNailhBitmap(FolderKen2, FolderKen2 + intThumbKen - 1, True, False, tmmisMTP, True) Then
+                        CloseCatalogFile()
                         Exit Sub
                     End If
                 Else
                     If Not SetThumbNailhBitmap(FolderKen2, FolderKen2 + intFileKen - 1, True, False, tmmisMTP, True) Then
+                        CloseCatalogFile()
                         Exit Sub
                     End If
                 End If
             Else
                 If Not SetThumbNailhBitmap(FolderKen2, FolderKen2 + intFileKen - 1, True, False, tmmisMTP, True) Then
+                    CloseCatalogFile()
                     Exit Sub
                 End If
 
@@ -440,6 +443,11 @@ Partial Public Class Thumbnail
                                     ' If another pass has marked the show completed while events
                                     ' were pumped, this scan stops and reports False.
                                     If FlagThumbNailShowCompleted Then
+                                        .EndUpdate()
+                                        If Not IsNothing(iEnumIDList) Then Marshal.ReleaseComObject(iEnumIDList)
+                                        If tmpIDesktopFolder IsNot tmpIDesktopFolder2 Then System.Runtime.InteropServices.Marshal.ReleaseComObject(tmpIDesktopFolder)
+                                        InternalG.ReleaseHdc(New IntPtr(GrphDC))
+                                        InternalG.Dispose()
                                         cAlbumLayout.m_FlagDraw = False
                                         Return False
                                     End If
@@ -483,9 +491,11 @@ Partial Public Class Thumbnail
                                         ' cancelled as soon as it starts.
                                         cPublicVar.m_FlagBreak = False
 
+                                        .EndUpdate()
                                         If Not IsNothing(iEnumIDList) Then Marshal.ReleaseComObject(iEnumIDList)
-                                        System.Runtime.InteropServices.Marshal.ReleaseComObject(tmpIDesktopFolder2)
-                                        System.Runtime.InteropServices.Marshal.ReleaseComObject(tmpIDesktopFolder)
+                                        If tmpIDesktopFolder IsNot tmpIDesktopFolder2 Then System.Runtime.InteropServices.Marshal.ReleaseComObject(tmpIDesktopFolder)
+                                        InternalG.ReleaseHdc(New IntPtr(GrphDC))
+                                        InternalG.Dispose()
                                         If mListViewCompare.m_colPidlRels IsNot Nothing Then mListViewCompare.ClearListView(ListView2)
                                         If aq <> IntPtr.Zero Then
                                             Marshal.FreeCoTaskMem(aq)
@@ -721,8 +731,8 @@ Partial Public Class Thumbnail
 
         If Not IsNothing(iEnumIDList) Then Marshal.ReleaseComObject(iEnumIDList)
 
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(tmpIDesktopFolder2)
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(tmpIDesktopFolder)
+        ' tmpIDesktopFolder2 stays held by m_isfParentFolder and is released when that is replaced.
+        If tmpIDesktopFolder IsNot tmpIDesktopFolder2 Then System.Runtime.InteropServices.Marshal.ReleaseComObject(tmpIDesktopFolder)
 
         ' AddAlbumFile uses GrphDC, so it must run before the DC is released.
         AddAlbumFile(tmpintFolderKen, GrphDC, CreationInfo, int2, int3)
