@@ -123,7 +123,7 @@ Partial Public Class Thumbnail
             Call IncrementAndMoveArray(L, tmpintFolderKen, True)    'インデックステーブル
             Call IncrementAndMoveArray(ThumbFileName, tmpintFolderKen)
             Call IncrementAndMoveArray(FolderhIconIndex, tmpintFolderKen, False)    ' ピクチャーボックスの並びでなく実際の並びテーブル
-            Call IncrementAndMoveArray(FolderInitQ, cDrawPicture.GetUbound(Q, 0), True)    '選択テーブル
+            Call IncrementAndMoveArray(FolderInitQ, cDrawPicture.GetUbound(L, 0), True)    '選択テーブル
             L(0) = 0
             FolderInitQ(0) = 0
             ThumbFileName(0) = System.IO.Path.GetFileName(MyFileNm)
@@ -248,7 +248,6 @@ Partial Public Class Thumbnail
             DeleteObject(MyhBrush)
             If hIcon <> IntPtr.Zero Then
                 Call DrawIcon(hMemDC, L, T, hIcon)
-                Call DestroyIcon(hIcon)
             End If
             SelectObject(hMemDC, OldBitmap)
             DeleteDC(hMemDC)
