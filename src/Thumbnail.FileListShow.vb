@@ -273,7 +273,6 @@ NoDateTable:
                         If File.Exists(emCatalogListFilePath) Then
                             Dim intEntryKen As Integer
                             cDrawPicture.GetCatalogListInfo(emCatalogListFilePath, intEntryKen)
-                            intEntryKen = tmpintFileKen
 
                             If tmpintFileKen <= intEntryKen + MaxStep And tmpintFileKen >= intEntryKen - MaxStep Then
 
@@ -673,6 +672,8 @@ SkipReadFile:
             FlagPaint = False
 
             Return False
+        Finally
+            Mygraphics.Dispose()
         End Try
 
 
@@ -885,8 +886,8 @@ SkipReadFile:
             If hBitmap Then
 
 
-                ThumbBitCount(TargetOldPos - tmpintFolderKen) = bits
-                ThumbPicSize(TargetOldPos - tmpintFolderKen) = nWidth.ToString & "×" & nHeight.ToString
+                ThumbBitCount(TargetOldPos) = bits
+                ThumbPicSize(TargetOldPos) = nWidth.ToString & "×" & nHeight.ToString
 
 
                 'After getting picture information, Render to hBimap.
@@ -925,7 +926,6 @@ SkipReadFile:
                     ' The new DIB is now owned by ThumbBitmap and is deleted on the next refresh
                     ' of this slot.
                     ThumbBitmap(TargetOldPos) = hBmp
-                    ThumbPicSize(TargetOldPos) = intDimgW.ToString & "×" & intDimgH.ToString
 
 
                 End If
