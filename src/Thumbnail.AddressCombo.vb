@@ -93,6 +93,7 @@ Partial Public Class Thumbnail
             ' GetHbitmap returns a new GDI handle owned by this method; it is deleted at 154 after
             ' being selected out at 152.
             fhBmp = bmp.GetHbitmap
+            bmp.Dispose()
 
             If fhBmp = 0 Then
                 g.Dispose()
@@ -154,6 +155,7 @@ Partial Public Class Thumbnail
 
             g.ReleaseHdc(DesktophDC)
             DesktophDC = 0
+            g.Dispose()
 
         Catch
             '何もしない
@@ -327,10 +329,12 @@ Partial Public Class Thumbnail
                             endNum = endNum + 1
                         Else
                             .Items.Add("-----")
+                            endNum = endNum + 1
                         End If
 
                     Else
                         .Items.Add("-----")
+                        endNum = endNum + 1
                     End If
 
                 Next
