@@ -458,7 +458,7 @@ endproc:
                 'リスト表示ファイルがなければ先頭に書き
                 If intTableMax <= 0 Then
                     'カタログファイル削除処理
-                    Call DeleteAllCatalogFile(tCatalogFolderPath)
+                    Call DeleteAllCatalogListFile(tCatalogFolderPath)
                 End If
             End If
 
@@ -576,13 +576,13 @@ endproc:
                     ProgressBar1.Value = i + 1
                 End If
                 Application.DoEvents()
-                ' A set FlagThumbNailShowCompleted ends the method here, after
+                ' A set FlagThumbNailShowCompleted ends the loop here, after
                 ' CatalogListFileUnMap and clearing the draw flags.
                 If FlagThumbNailShowCompleted = True Then
                     Call CatalogListFileUnMap()
                     m_FlagDraw = False
                     FlagPaint = False
-                    Exit Sub
+                    GoTo endproc
                 End If
 
                 If (m_FlagBreak = True) Or (Me.FlagFormClosed = True) Then
