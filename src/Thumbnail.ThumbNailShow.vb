@@ -99,7 +99,9 @@ Partial Public Class Thumbnail
             FlagGPSTempMarker = False
 
             Erase ThumbGPS   'Ver1.5.9
-            Erase ThumbAdded  'ver1.5.9
+            If blnThumbAddedReset Then
+                Erase ThumbAdded  'ver1.5.9
+            End If
 
 
             ' Renaming needs a tree path and is never allowed inside an album temp folder.
@@ -695,7 +697,6 @@ Partial Public Class Thumbnail
                         If System.IO.File.Exists(emCatalogFilePath) Then
 
                             Call GetCatalogThumbInfo(emCatalogFilePath, FileTotal, Dwidth, DHeight)
-                            FileTotal = IURAFolderNum
                             'サムネール発行範囲のMode+Or-(MaxStep)%の時もともにキャッシュファイル存在すれば、キャッシュファイル使用
                             If (IURAFolderNum <= FileTotal + MaxStep) And (IURAFolderNum >= FileTotal - MaxStep) Then
 
@@ -817,17 +818,20 @@ Partial Public Class Thumbnail
                     ' File thumbnails occupy indexes X to X + intFileKen - 1. In step-by-step mode
                     ' the upper end uses intThumbKen instead.
                     If Not SetThumbNailhBitmap(X, X + intFileKen - 1, True, blnMoveLine, blnWPD, True) Then   'Ver3.0.5.4
+                        Call CloseCatalogFile()
                         ThumbNailShow = False
                         Exit Try
                     End If
                 Else  'Ver1.6.3.6
                     If Not SetThumbNailhBitmap(X, X + intThumbKen - 1, True, blnMoveLine, blnWPD, True) Then   'Ver3.0.5.4
+                        Call CloseCatalogFile()
                         ThumbNailShow = False
                         Exit Try
                     End If
                 End If
             Else
                 If Not SetThumbNailhBitmap(X, X + intFileKen - 1, True, blnMoveLine, blnWPD, True) Then   'Ver3.0.5.4
+                    cPublicVar.m_FlagUseCatalog = UseCatalogBuf
                     ThumbNailShow = False
                     Exit Try
                 End If
