@@ -358,7 +358,7 @@ Partial Public Class Thumbnail
 
         pr = 0
         intRow = 0
-        FoundLine = 0
+        FoundLine = -1
         Do While stTableRead.Peek > -1
             ReDim Preserve strTableData(pr)
             strTableData(pr) = stTableRead.ReadLine
@@ -393,9 +393,9 @@ Partial Public Class Thumbnail
 
         If CP Then
 
-            ' A path is matched only on odd lines, so 0 means no match and the table is left as it
+            ' A path is matched only on odd lines, so -1 means no match and the table is left as it
             ' was.
-            If FoundLine = 0 Then
+            If FoundLine < 0 Then
                 Exit Sub
             End If
 
@@ -405,6 +405,9 @@ Partial Public Class Thumbnail
             Next i
         Else
             ' Here FoundLine is the key line itself, so the shift starts on it.
+            If FoundLine < 0 Then
+                Exit Sub
+            End If
             For i = FoundLine To intRow - 2 Step 2
                 strTableData(i) = strTableData(i + 2)
                 strTableData(i + 1) = strTableData(i + 3)
@@ -591,7 +594,7 @@ file_lock_handl_Write:
 
 file_lock_handl:
 
-        stTableRead.Close()
+        If Not stTableRead Is Nothing Then stTableRead.Close()
 
     End Function
     ''' <summary>
@@ -702,7 +705,7 @@ file_lock_handl:
 
 file_lock_handl:
 
-        stTableRead.Close()
+        If Not stTableRead Is Nothing Then stTableRead.Close()
 
     End Function
     Public Function GetCatalogFileNum(ByVal tmFilePath As String, ByVal CatalogFileName As String) As Integer
@@ -746,7 +749,7 @@ file_lock_handl:
 
 file_lock_handl:
 
-        stTableRead.Close()
+        If Not stTableRead Is Nothing Then stTableRead.Close()
 
     End Function
     ''' <summary>
@@ -1050,8 +1053,9 @@ file_lock_handl:
 
         If m_FlagMode = AlbumModeSelection.FolderThumbnailUpDownMode Then
             If Split2UpSideDownSplitterMoving Then
-                Dim SplitterMovingBackBrush As New SolidBrush(SystemColors.Control)
-                e.Graphics.FillRectangle(SplitterMovingBackBrush, DirectCast(sender, SplitContainer).SplitterRectangle)
+                Using SplitterMovingBackBrush As New SolidBrush(SystemColors.Control)
+                    e.Graphics.FillRectangle(SplitterMovingBackBrush, DirectCast(sender, SplitContainer).SplitterRectangle)
+                End Using
 
             End If
             If PanelThumbNail.Visible Then
@@ -1062,7 +1066,9 @@ file_lock_handl:
                 XX = PanelThumbNail.Left + PanelThumbNail.Width + 5
                 With e.Graphics
                     ' 左の線を描く
-                    .DrawLine(New Pen(ToColor(RGB(100, 170, 255)), 1), XX, PanelThumbNail.Top + 2 - DirectCast(sender, SplitContainer).Top, XX, PanelThumbNail.Top + PanelThumbNail.Height - 3 - DirectCast(sender, SplitContainer).Top)
+                    Using LinePen As New Pen(ToColor(RGB(100, 170, 255)), 1)
+                        .DrawLine(LinePen, XX, PanelThumbNail.Top + 2 - DirectCast(sender, SplitContainer).Top, XX, PanelThumbNail.Top + PanelThumbNail.Height - 3 - DirectCast(sender, SplitContainer).Top)
+                    End Using
                 End With
             End If
         End If
