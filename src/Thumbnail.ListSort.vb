@@ -66,7 +66,9 @@ Partial Public Class Thumbnail
         ' FlagPaint is True only while ArrangePanel runs and the thumbnails are redrawn.
         FlagPaint = True
         ArrangePanel(False, 0)
-        ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics)
+        Using g As System.Drawing.Graphics = PicPanel.CreateGraphics
+            ThumbNailRefreshFromOffScreen(g)
+        End Using
         FlagPaint = False
     End Sub
 
@@ -242,7 +244,9 @@ Partial Public Class Thumbnail
         FlagFolderLabelNameSelected = False
         m_SelectedTotalNum = 0
 
-        ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics)
+        Using g As System.Drawing.Graphics = PicPanel.CreateGraphics
+            ThumbNailRefreshFromOffScreen(g)
+        End Using
 
         '写真追加ボタンイネーブルチェンジ
         cAlbum1.写真追加EnabledChange(False)
@@ -395,7 +399,9 @@ Partial Public Class Thumbnail
                 ListThumbNailSortByPicDate(State)
         End Select
 
-        ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics)
+        Using g As System.Drawing.Graphics = PicPanel.CreateGraphics
+            ThumbNailRefreshFromOffScreen(g)
+        End Using
     End Sub
 
     Private Sub Catalog2ModeSort(ByVal Index As Integer)
