@@ -137,9 +137,9 @@ DropThumbnailPictureToAlbumEnd:
             ' m_FlagThumbNailPicDragDrop.
             GoTo DropThumbnailPictureToAlbumStrange
         End Try
-        ' The success path leaves here. The labels below are reached only by GoTo, and only the
-        ' error and NoSelected paths clear m_FlagThumbNailPicDragDrop.
-        Exit Sub
+        ' The success path ends at the shared label below. The labels below are reached only by
+        ' GoTo, and every path clears m_FlagThumbNailPicDragDrop.
+        GoTo DropThumbnailPictureToAlbumEndProc
 
         '2007/06/16
 DropThumbnailPictureToAlbumStrange:
