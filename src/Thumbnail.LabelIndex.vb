@@ -121,7 +121,7 @@ Partial Public Class Thumbnail
         tmpIndex = CType(sender, Label).Tag
         Try
             If GetUbound(cAlbumTag.m_D, 0) = -1 Then Exit Sub
-            If GetUbound(cAlbumTag.m_D, 0) < tmpIndex Then Exit Sub
+            If GetUbound(cAlbumTag.m_D, 0) < tmpIndex + cAlbumTag.m_LeftStartIndex Then Exit Sub
             If GetUbound(cPublicVar.m_AlbumPicInfo, 0) < cAlbumTag.m_D(tmpIndex + cAlbumTag.m_LeftStartIndex) Then Exit Sub
 
             pagenum = cPageAttribute.GetPicPageNum(cAlbumTag.m_D(tmpIndex + cAlbumTag.m_LeftStartIndex))
@@ -151,7 +151,9 @@ Partial Public Class Thumbnail
                     e.Graphics.RotateTransform(270)
                     L = New RectangleF(0, 0, High - 1, Wide - 1)
 
-                    e.Graphics.DrawString(tmpIndexString, FontAdjust, New SolidBrush(CType(sender, System.Windows.Forms.Label).ForeColor), L, sf)
+                    Using br As New SolidBrush(CType(sender, System.Windows.Forms.Label).ForeColor)
+                        e.Graphics.DrawString(tmpIndexString, FontAdjust, br, L, sf)
+                    End Using
                     ' The transform is reset so that the hover frame below is drawn unrotated.
                     e.Graphics.ResetTransform()
 
@@ -178,7 +180,9 @@ Partial Public Class Thumbnail
                             sf.LineAlignment = StringAlignment.Near
                         End If
 
-                        e.Graphics.DrawString(tmpIndexString, FontAdjust, New SolidBrush(CType(sender, System.Windows.Forms.Label).ForeColor), L, sf)
+                        Using br As New SolidBrush(CType(sender, System.Windows.Forms.Label).ForeColor)
+                            e.Graphics.DrawString(tmpIndexString, FontAdjust, br, L, sf)
+                        End Using
                         FontAdjust.Dispose()
                     End If
                 End If
@@ -445,9 +449,10 @@ Partial Public Class Thumbnail
         Dim NodeString As String
         Dim x, y As Integer
 
-        G = System.Drawing.Graphics.FromHwnd(Me.Tv1.Handle)
         ' Items reported at x = 0 or y = 0 are skipped.
         If nmc.x1 = 0 Or nmc.y1 = 0 Then Exit Sub
+        G = System.Drawing.Graphics.FromHwnd(Me.Tv1.Handle)
+        Try
 
         objNode = Tv1.GetNodeAt(nmc.x1 + 1, nmc.y1 + 1)
         ' Draws the child count, e.g. "( 3 )", in blue five pixels to the right of the node's
@@ -456,6 +461,9 @@ Partial Public Class Thumbnail
         y = nmc.y1
         NodeString = "( " + objNode.Nodes.Count.ToString + " )"
         G.DrawString(NodeString, Tv1.Font, System.Drawing.Brushes.Blue, x, y, System.Drawing.StringFormat.GenericTypographic)
+        Finally
+            G.Dispose()
+        End Try
     End Sub
 
     Private Sub Tv1_BeforeSelect(ByVal sender As Object, ByVal e As System.Windows.Forms.TreeViewCancelEventArgs) Handles Tv1.BeforeSelect
