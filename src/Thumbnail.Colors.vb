@@ -341,6 +341,7 @@ Partial Public Class Thumbnail
 
             Dim tmpExcelVersion As EnumExcelVersion
             Dim FolderPathStr As String
+            Dim RetryFileName As String = String.Empty
 ' Control returns here when the user declines the .xls warning, so the Excel version is read again
 ' and the dialog reopens with the name they had picked.
 SaveLabel_1:
@@ -412,6 +413,9 @@ SaveLabel_1:
                 Else
                     SaveFileName = m_ExcelSaveFileName
                 End If
+                If RetryFileName <> String.Empty Then
+                    SaveFileName = RetryFileName
+                End If
 
                 ' The filter that matches the current extension is listed first, because
                 ' FilterIndex is always 1. Extensions are compared in upper case.
@@ -473,7 +477,7 @@ SaveLabel_1:
                                 If m_ReturnDialog = System.Windows.Forms.DialogResult.No Then
                                     ' Only the file name is kept, without its folder, so the
                                     ' reopened dialog offers the same name again.
-                                    SaveFileName = System.IO.Path.GetFileName(SaveFileName2)
+                                    RetryFileName = System.IO.Path.GetFileName(SaveFileName2)
                                     GoTo SaveLabel_1
                                 Else
                                     m_ExcelVersion = EnumExcelVersion.mm_Excel97
