@@ -293,6 +293,7 @@ Partial Public Class Thumbnail
 
                 For i = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
                     If BasetabIndex(i) Then
+                        SaveTabSheetName = GetExcelFileName(i)
                         ' Every flag is cleared and then only group i is set, so the save call
                         ' writes that group alone into its own file.
                         For j = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
@@ -301,14 +302,18 @@ Partial Public Class Thumbnail
                         cPublicVar.m_GroupTabOutPut(i) = True
 
                         If cPublicVar.m_ExcelVersion >= cPublicVar.ExcelVersionSelection.mmMSOffice2007 Then
-                            SaveTabSheetName = GetExcelFileName(i) & ".xlsx"
+                            SaveTabSheetName = SaveTabSheetName & ".xlsx"
                             SaveFilePathName = SavePathName & SaveTabSheetName
                             cPrintPreviewEx.Print_Preview_ExcelSavePerOneSheet(cPrinterSetting.vbReportOutPut.MM_ExcelSave, SaveFilePathName, StartPageNum, EndPageNum, 0)
                         Else
-                            SaveTabSheetName = GetExcelFileName(i) & ".xls"
+                            SaveTabSheetName = SaveTabSheetName & ".xls"
                             SaveFilePathName = SavePathName & SaveTabSheetName
                             cPrintPreviewExExcel97.Print_Preview_ExcelSavePerOneSheetExcel97(cPrinterSetting.vbReportOutPut.MM_ExcelSave, SaveFilePathName, StartPageNum, EndPageNum, 0)
                         End If
+
+                        For j = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
+                            cPublicVar.m_GroupTabOutPut(j) = BasetabIndex(j)
+                        Next j
 
                         ' A nonzero ErrorNo after any group file stops the loop and jumps to
                         ' ExitProc. Later groups are then not saved and GroupExcelFileOpen is not
@@ -338,6 +343,7 @@ Partial Public Class Thumbnail
 
                 For i = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
                     If BasetabIndex(i) Then
+                        SaveTabSheetName = GetExcelFileName(i)
                         For j = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
                             cPublicVar.m_GroupTabOutPut(j) = False
                         Next j
@@ -349,18 +355,22 @@ Partial Public Class Thumbnail
                         cAlbum1.SetGroupFolderPaperSize()
 
                         If cPublicVar.m_ExcelVersion >= cPublicVar.ExcelVersionSelection.mmMSOffice2007 Then
-                            SaveTabSheetName = GetExcelFileName(i) & ".xlsx"
+                            SaveTabSheetName = SaveTabSheetName & ".xlsx"
                             SaveFilePathName = SavePathName & SaveTabSheetName
                             ' 3.0.6.00 改造 bPrintForwardFalse 削除
                             cPrintFolderEx.Print_Preview_ExcelSaveFor袋とじPerOneSheet(cPrinterSetting.vbReportOutPut.MM_ExcelSave, SaveFilePathName, StartPageNum, EndPageNum, 0)
                         Else
-                            SaveTabSheetName = GetExcelFileName(i) & ".xls"
+                            SaveTabSheetName = SaveTabSheetName & ".xls"
                             SaveFilePathName = SavePathName & SaveTabSheetName
                             ' 3.0.6.00 改造 bPrintForwardFalse 削除
                             cPrintFolderExExcel97.Print_Preview_ExcelSaveFor袋とじPerOneSheetExcel97(cPrinterSetting.vbReportOutPut.MM_ExcelSave, SaveFilePathName, StartPageNum, EndPageNum, 0)
                         End If
 
                         cAlbum1.ResetGroupFolerPaperSize(GroupPaperSize, GroupPaperSize97)
+
+                        For j = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
+                            cPublicVar.m_GroupTabOutPut(j) = BasetabIndex(j)
+                        Next j
 
                         If cPublicVar.m_ExcelVersion >= cPublicVar.ExcelVersionSelection.mmMSOffice2007 Then
                             If cPrinterSetting.PrintPreviewForm.XlsxReport1.ErrorNo = 0 Then
@@ -386,6 +396,7 @@ Partial Public Class Thumbnail
                 For i = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
                     ' 3.0.2.0 追加
                     If BasetabIndex(i) Then
+                        SaveTabSheetName = GetExcelFileName(i)
                         For j = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
                             cPublicVar.m_GroupTabOutPut(j) = False
                         Next j
@@ -395,18 +406,22 @@ Partial Public Class Thumbnail
                         cAlbum1.SetGroupFolderPaperSize()
 
                         If cPublicVar.m_ExcelVersion >= cPublicVar.ExcelVersionSelection.mmMSOffice2007 Then
-                            SaveTabSheetName = GetExcelFileName(i) & ".xlsx"
+                            SaveTabSheetName = SaveTabSheetName & ".xlsx"
                             SaveFilePathName = SavePathName & SaveTabSheetName
                             ' 3.0.6.00 改造 bPrintForwardFalse 削除
                             cPrintFolderEx.Print_Preview_ExcelSaveFor袋とじPerOneSheet(cPrinterSetting.vbReportOutPut.MM_ExcelSave, SaveFilePathName, StartPageNum, EndPageNum, 0)
                         Else
-                            SaveTabSheetName = GetExcelFileName(i) & ".xls"
+                            SaveTabSheetName = SaveTabSheetName & ".xls"
                             SaveFilePathName = SavePathName & SaveTabSheetName
                             ' 3.0.6.00 改造 bPrintForwardFalse 削除
                             cPrintFolderExExcel97.Print_Preview_ExcelSaveFor袋とじPerOneSheetExcel97(cPrinterSetting.vbReportOutPut.MM_ExcelSave, SaveFilePathName, StartPageNum, EndPageNum, 0)
                         End If
 
                         cAlbum1.ResetGroupFolerPaperSize(GroupPaperSize, GroupPaperSize97)
+
+                        For j = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
+                            cPublicVar.m_GroupTabOutPut(j) = BasetabIndex(j)
+                        Next j
 
                         If cPublicVar.m_ExcelVersion >= cPublicVar.ExcelVersionSelection.mmMSOffice2007 Then
                             If cPrinterSetting.PrintPreviewForm.XlsxReport1.ErrorNo = 0 Then
@@ -470,6 +485,8 @@ Partial Public Class Thumbnail
             End If
         End If
 
+' Runs on every exit, including the jump from a failed group file.
+ExitProc:
         ResetPageStartNum(StartPageNumForEachTab)
 
         If Not cPrinterSetting.PrintPreviewForm Is Nothing Then
@@ -479,8 +496,6 @@ Partial Public Class Thumbnail
                 cPrinterSetting.PrintPreviewForm.XlsReport1.Option.ProgressDialog = True
             End If
         End If
-' Runs on every exit, including the jump from a failed group file.
-ExitProc:
         cAlbum1.AlbumToolStripEnabled(True)
 
         If bIsIPPPrinter = True Then SetDefaultPrinter(sPrinterName)
