@@ -780,15 +780,15 @@ Partial Public Class Thumbnail
 
     End Sub
     ''' <summary>
-    ''' Does nothing unless strFolderName matches a ListView1 item through GetListViewItem.
+    ''' Updates the ListView1 item only when strFolderName matches one through GetListViewItem.
     ''' </summary>
     Public Sub OverWriteSave(ByVal tempFilePath As String, ByVal strFolderPath As String, ByVal strFolderName As String)
         '上書き保存
 
         Dim tmpListView1Index As Integer = GetListViewItem(strFolderName)
-        If tmpListView1Index < 0 Then Exit Sub
 
-        Dim li As ListViewItem = ListView1.Items(tmpListView1Index)
+        Dim li As ListViewItem = Nothing
+        If tmpListView1Index >= 0 Then li = ListView1.Items(tmpListView1Index)
 
         If m_AlbumDataKind = EnumAlbumDataKind.MM_AlbumData Then
             '同じアルバムデータを複数に開くことは出来ない。2007/09/24
@@ -843,7 +843,7 @@ Partial Public Class Thumbnail
             End If
 
             'アルバム名を色見に戻す   2005/05/12
-            ListView1.Items(tmpListView1Index).Selected = True
+            If li Is Nothing = False Then li.Selected = True
 
             '最近使ったアルバムフォルダーパスの保存
             Call StoreRecentAlbumFolderPath(GetAlbumFilePath)
