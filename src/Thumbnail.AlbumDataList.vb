@@ -343,14 +343,19 @@ Partial Public Class Thumbnail
         lvItem = CType(e.Item, ListViewItem)
         strFolderName = lvItem.Text
         DropFilePath = Nothing
-        ' In folder view the dragged path assumes the album file is named after its folder,
-        ' without searching as the double-click does.
+        ' In folder view the album file is searched for as the double-click does; if none is
+        ' found, the dragged path assumes the album file is named after its folder.
         If cDrawPicture.m_FlagFolder Then
             'フォルダ表示
             '                            乾杯
             strFolderPath = strMdlNodePath & strFolderName & cPublicVar.m_strPathSeparatorChar
             '                            乾杯           \ YYYYMMDD_050乾杯.MMJ
-            strAlbumPath = strFolderPath & strFolderName & mFileOpenNew.GetAlbumExt()
+            Dim strAlbumFileName As String = String.Empty
+            If ALMFileSearch(strFolderPath, strAlbumFileName, mFileOpenNew.GetAlbumExt.ToUpper) Then
+                strAlbumPath = strFolderPath & strAlbumFileName
+            Else
+                strAlbumPath = strFolderPath & strFolderName & mFileOpenNew.GetAlbumExt()
+            End If
 
         Else
             'かんたん表示
@@ -487,7 +492,10 @@ Partial Public Class Thumbnail
         ' Graphicsオブジェクトを作成する 
         g = PicPanel.CreateGraphics
 
-        If cPublicVar.m_FlagThumbNailPicDragDrop Then Exit Sub
+        If cPublicVar.m_FlagThumbNailPicDragDrop Then
+            g.Dispose()
+            Exit Sub
+        End If
         Dim i, j, k, lenFile As Integer
 
         Dim OverWriteFile() As Boolean  '同じファイルがあるとき　True
@@ -677,9 +685,11 @@ Partial Public Class Thumbnail
 
             ' New names are placed after the old intFileKen. This must run before intFileKen is
             ' increased further down.
+            k = 0
             For i = 1 To picFileNum
                 If OverWriteFile(i) <> True Then
-                    cDrawPicture.strMyFile(intFileKen + i) = tmpFile(i)
+                    k = k + 1
+                    cDrawPicture.strMyFile(intFileKen + k) = tmpFile(i)
                 End If
             Next i
 
@@ -762,16 +772,16 @@ Partial Public Class Thumbnail
                 '2017/03/01(Wed)Thumbnail.vb新設
                 SubSetPicInfo(FilePathName, tmpWidth, tmpHeight, strPicInfo)
                 If strPicInfo <> String.Empty Then
-                    ListThumbPicDate(i) = strPicInfo
+                    ListThumbPicDate(k - intFolderKen) = strPicInfo
                 Else
-                    ListThumbPicDate(i) = Space(1)
+                    ListThumbPicDate(k - intFolderKen) = Space(1)
                 End If
                 If tmpWidth <> 0 And tmpHeight <> 0 Then
-                    ListThumbPicSize(i) = CStr(tmpWidth) & "×" & CStr(tmpHeight)
+                    ListThumbPicSize(k - intFolderKen) = CStr(tmpWidth) & "×" & CStr(tmpHeight)
                 Else
-                    ListThumbPicSize(i) = Space(1)
+                    ListThumbPicSize(k - intFolderKen) = Space(1)
                 End If
-                ListThumbFileSize(i) = GetFileSizeEx(FilePathName)
+                ListThumbFileSize(k - intFolderKen) = GetFileSizeEx(FilePathName)
                 L(k) = k
 
                 ' Only cells in the visible window are drawn right away. With m_PicRow 20 and
@@ -787,11 +797,12 @@ Partial Public Class Thumbnail
 
             Me.Cursor = System.Windows.Forms.Cursors.Default
         Catch ex As Exception
-            g.ReleaseHdc(0)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro",
                                    MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Call ThumbNailShow(cPublicVar.m_Tree1NodePath, m_Csh1.PIDL, m_Csh1.relPIDL, True)
+        Finally
+            g.Dispose()
         End Try
     End Sub
 
