@@ -92,6 +92,7 @@ Partial Public Class Thumbnail
 		emBitmapInfo.bmiHeader.biCompression = 0 'BI_RGB 
 		'画素数に関係なくリサイズを行なう。速度はリサイズを行なう方が速い。
 		emCreateHDC = emPictureGraphics.GetHdc()
+		Try
 
 		emFolderNo = intFolderKen
 		emShiftKen = 0
@@ -179,8 +180,11 @@ Partial Public Class Thumbnail
 				End If
 			End If
 		Next
+		Finally
 		' Pairs with GetHdc above. Every DC in the loop was created compatible with this HDC.
 		emPictureGraphics.ReleaseHdc(emCreateHDC)
+		emPictureGraphics.Dispose()
+		End Try
 	End Sub
 	Private Sub ListThumbNail_ColumnClick(ByVal sender As Object, ByVal e As System.Windows.Forms.ColumnClickEventArgs)
 		Dim i As Integer
@@ -221,6 +225,8 @@ Partial Public Class Thumbnail
 		End If
 
 		Dim listview1 As ListView = DirectCast(sender, ListView)
+		listview1.ListViewItemSorter = ListThumbNailItemSorter
+		listview1.ListViewItemSorter = Nothing
 		If listview1.Items.Count > 0 Then
 			For i = 0 To listview1.Items.Count - 1
 				' L is rebuilt from each row's Tag in row order; every Tag must hold an integer.
