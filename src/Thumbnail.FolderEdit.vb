@@ -264,6 +264,7 @@ Partial Public Class Thumbnail
             ' Duplicates are found by a case-insensitive comparison over the first tmpIntken
             ' entries, so each array must hold at least that many entries.
             Dim flag As Boolean = False, i As Integer, tmpIndex As Integer
+            Dim lvOff As Integer = If(cPublicVar.m_AlbumDataKind = cPublicVar.EnumAlbumDataKind.MM_AlbumTemplate AndAlso Object.ReferenceEquals(objLV, AlbumFavorite), 1, 0)
             If tmpIntken > 0 Then
                 For i = 0 To tmpIntken - 1
                     If tmpVirtualPath(i).ToLower.Equals(strVirtuPath.ToLower) Then
@@ -274,9 +275,9 @@ Partial Public Class Thumbnail
                 Next
             End If
             If flag Then
-                ' The registered name is read from the list item at the same index as the matching
-                ' array entry.
-                Dim dlgRtn As DialogResult = MessageBox.Show("このフォルダは、既に「お気に入りフォルダ」に登録名""" & objLV.Items(tmpIndex).Text & """で登録されています。再度登録しますか？", "フリー版フォトマスターII Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+                ' The registered name is read from the list item of the matching array entry, one
+                ' row lower where the template entry heads the album favourites.
+                Dim dlgRtn As DialogResult = MessageBox.Show("このフォルダは、既に「お気に入りフォルダ」に登録名""" & objLV.Items(tmpIndex + lvOff).Text & """で登録されています。再度登録しますか？", "フリー版フォトマスターII Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 If dlgRtn = Windows.Forms.DialogResult.No Then
                     Exit Sub
                 End If
@@ -300,14 +301,14 @@ Partial Public Class Thumbnail
                 flag = False
                 If tmpIntken > 0 Then
                     For i = 0 To tmpIntken - 1
-                        If tmpVirtualPath(i).ToLower.Equals(strVirtuPath.ToLower) Then
+                        If tmpVirtualPath(i).ToLower.Equals(FavoriteRegFolderVirtualPath.ToLower) Then
                             tmpIndex = i
                             flag = True
                             Dim dlgRtn As DialogResult
                             If FlagAlreadyReged Then
                                 dlgRtn = MsgBox("このフォルダは、既に「お気に入りフォルダ」に登録名""" & tmpRegName(tmpIndex) & """で登録されています。再度登録しますか？", MsgBoxStyle.YesNo + MsgBoxStyle.Exclamation)
                                 If dlgRtn = Windows.Forms.DialogResult.No Then
-                                    tmpRegName(tmpIndex) = objLV.Items(tmpIndex).Text
+                                    tmpRegName(tmpIndex) = objLV.Items(tmpIndex + lvOff).Text
                                     Exit Sub
                                 End If
                                 Exit For
@@ -338,8 +339,8 @@ Partial Public Class Thumbnail
                     AddFavariteItem(objLV, tmpRegName(0))
                     tmpIntken = tmpIntken + 1
                 Else
-                    .Items.RemoveAt(tmpIndex)
-                    .Items.Insert(tmpIndex, tmpRegName(tmpIndex))
+                    .Items.RemoveAt(tmpIndex + lvOff)
+                    .Items.Insert(tmpIndex + lvOff, tmpRegName(tmpIndex))
                 End If
                 ListFavoriteNoHScrollBar(objLV)
 
@@ -416,6 +417,7 @@ Partial Public Class Thumbnail
 
         Dim flag As Boolean = False
         Dim tmpIndex As Integer
+        Dim lvOff As Integer = If(cPublicVar.m_AlbumDataKind = cPublicVar.EnumAlbumDataKind.MM_AlbumTemplate AndAlso Object.ReferenceEquals(objLV, AlbumFavorite), 1, 0)
         ' An existing entry is searched for only when the dialog reports the folder as already
         ' registered.
         If FlagAlreadyReged Then
@@ -443,9 +445,9 @@ Partial Public Class Thumbnail
         ' Answering No restores the array name from the list.
         If FavoriteRegFolderVirtualPath.ToLower.Equals(strOldVirtual.ToLower) AndAlso FlagAlreadyReged Then
             Dim dlgRtn As DialogResult
-            dlgRtn = MessageBox.Show("このフォルダは、既に「お気に入りフォルダ」に登録名""" & objLV.Items(tmpIndex).Text & """で登録されています。再度登録しますか？", "フリー版フォトマスターII Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+            dlgRtn = MessageBox.Show("このフォルダは、既に「お気に入りフォルダ」に登録名""" & objLV.Items(tmpIndex + lvOff).Text & """で登録されています。再度登録しますか？", "フリー版フォトマスターII Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
             If dlgRtn = Windows.Forms.DialogResult.No Then
-                tmpRegName(tmpIndex) = objLV.Items(tmpIndex).Text
+                tmpRegName(tmpIndex) = objLV.Items(tmpIndex + lvOff).Text
                 Exit Sub
             End If
         End If
@@ -466,8 +468,8 @@ Partial Public Class Thumbnail
                 tmpIntken = tmpIntken + 1
 
             Else
-                .Items.RemoveAt(tmpIndex)
-                .Items.Insert(tmpIndex, tmpRegName(tmpIndex))
+                .Items.RemoveAt(tmpIndex + lvOff)
+                .Items.Insert(tmpIndex + lvOff, tmpRegName(tmpIndex))
             End If
             .Refresh()
             ListFavoriteNoHScrollBar(objLV)
@@ -503,7 +505,7 @@ Partial Public Class Thumbnail
             End If
             ListFavoriteNoHScrollBar(objLV)
 
-            If .SelectedItems.Count > 0 Then
+            If SelectedFolderName <> String.Empty Then
                 If tmpIntken > 0 Then
                     For i = 0 To .Items.Count - 1
                         If SelectedFolderName = .Items(i).Text Then
