@@ -655,6 +655,7 @@ Partial Public Class Thumbnail
             System.Windows.Forms.Application.DoEvents()
             filename = objOpenDialog.FileNames
             If cDrawPicture.GetUbound(filename, 0) = -1 Then
+                objOpenDialog.Dispose()
                 Exit Sub
             End If
             strInitial = cDrawPicture.GetParentFolderPath(filename(0))
@@ -674,6 +675,7 @@ Partial Public Class Thumbnail
                 Cursor = System.Windows.Forms.Cursors.Default
 
             Catch ex As System.Exception
+                cAlbum1.RestoreThumbNailPicFile()
                 ' 2010/06/04
                 Cursor = System.Windows.Forms.Cursors.Default
                 MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -694,6 +696,8 @@ Partial Public Class Thumbnail
 
             End Try
 
+        Else
+            objOpenDialog.Dispose()
         End If
     End Sub
     Public Sub OpenAlbumFile()
