@@ -95,6 +95,7 @@ Partial Public Class Thumbnail
         '印刷に行く路がある、プレビュー画面を直接表示することがアリ
         cPrinterSetting.m_FlagfrmPreviewNoActivate = True
         cPrinterSetting.PrintFromWhere = cPrinterSetting.PrintFrom.MM_PrintFromThumbnail
+        Dim strPrinterName As String = cPrinterSetting.PrinterDeviceName
         frmPrint.ShowDialog()
 
         'ユーザが取り消しにした場合(プリンタダイアログキャンセル)、処理を中止
@@ -107,7 +108,6 @@ Partial Public Class Thumbnail
 
         '###100423
         '印刷キックされた。プレビュー画面を通して、xlsxReportオブジェクトはもう生成済みになっている
-        Dim strPrinterName As String = cPrinterSetting.PrinterDeviceName
 
         Dim OutputType As cPublicVar.EnumOutPutType
         Dim PrintStartNum As Integer
