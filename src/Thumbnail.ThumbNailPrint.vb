@@ -34,6 +34,7 @@ Partial Public Class Thumbnail
         Dim iPagePicStyle1, iPagePicStyle2, iPagePicStyleColor As Integer
 
         Dim iPageTitleH, iPagePPH, iPagePPV As Integer
+        Dim sPagenRatio As Single
 
         Dim iPageLmargin, iPageRmargin, iPageUmargin, iPageDmargin As Integer
 
@@ -206,6 +207,7 @@ Partial Public Class Thumbnail
                 .tmPPV = 1
             End If
             .tmPPH = 1
+            sPagenRatio = .tmnRatio
             .tmnRatio = 1.3333333F
         End With
 
@@ -351,6 +353,7 @@ Partial Public Class Thumbnail
                 .tmTitleH = iPageTitleH
                 .tmPPV = iPagePPV
                 .tmPPH = iPagePPH
+                .tmnRatio = sPagenRatio
             End With
 
             Lmargin(tmPageInfo(0).tmFlagSelectedPaper) = iPageLmargin
@@ -433,6 +436,7 @@ Partial Public Class Thumbnail
             .tmTitleH = iPageTitleH
             .tmPPV = iPagePPV
             .tmPPH = iPagePPH
+            .tmnRatio = sPagenRatio
         End With
 
         Lmargin(tmPageInfo(0).tmFlagSelectedPaper) = iPageLmargin
