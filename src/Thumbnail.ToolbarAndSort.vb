@@ -380,8 +380,12 @@ Partial Public Class Thumbnail
                     End If
             End Select
 
-            ' Every message, handled above or not, still reaches the base window procedure. An
-            ' exception is swallowed, so nothing is thrown out of WndProc.
+        Catch ex As Exception
+        End Try
+
+        ' Every message, handled above or not, still reaches the base window procedure. An
+        ' exception is swallowed, so nothing is thrown out of WndProc.
+        Try
             MyBase.WndProc(m)
         Catch ex As Exception
         End Try
