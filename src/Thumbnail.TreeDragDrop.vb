@@ -182,6 +182,7 @@ Flag0:
 			' change, expansion or scroll resets it. Hovering 1700 ms on one node expands it, and
 			' 300 ms scrolls a hidden neighbour into view; moving to a new node restarts the
 			' count.
+			If Not NewDropItem Is m_nodeHighlight Then av = Date.Now
 			Dim iTime As Integer = Date.Now.Subtract(av).TotalMilliseconds
 			' Expansion waits for the drive to be ready so an empty drive is not opened. A node
 			' without a path expands without this check.
@@ -487,6 +488,7 @@ Flag0:
 			If Effect = DragDropEffects.Move Then
                 ' A source folder that still exists after a move ends the refresh here.
                 If cAlbum1.DirectoryExists(s & cPublicVar.m_strPathSeparatorChar) = True Then
+                    cDrawPicture.LockWindow(0)
                     Me.Cursor = Cursors.Default
                     Exit Sub
                 Else
