@@ -45,7 +45,7 @@ Partial Public Class Thumbnail
             For J = 0 To TempFolderKen - 1
                 TempOriginalData = GetShellFolderRealPath(Q(J), False) '実フォルダのパス名の取得
                 If TempOriginalData <> String.Empty Then
-                    TempName(J) = Directory.GetCreationTime(TempOriginalData)
+                    TempName(J) = Directory.GetCreationTime(TempOriginalData).Ticks.ToString("D19")
                 Else
                     ' Empty marks a folder for which no real path was returned.
                     TempName(J) = String.Empty
@@ -250,7 +250,7 @@ Partial Public Class Thumbnail
             For J = 0 To TempFolderKen - 1
                 TempOriginalData = GetShellFolderRealPath(Q(J), False) '実フォルダのパス名の取得
                 If TempOriginalData <> String.Empty Then
-                    TempName(J) = Directory.GetLastWriteTime(TempOriginalData)
+                    TempName(J) = Directory.GetLastWriteTime(TempOriginalData).Ticks.ToString("D19")
                 Else
                     TempName(J) = String.Empty
                 End If
@@ -326,7 +326,7 @@ Partial Public Class Thumbnail
             ReDim TempName0(TempFileKen)
             ReDim TempName1(TempFileKen)
             For J = 0 To TempFileKen - 1
-                TempName0(J) = (File.GetLastWriteTime(mstrPath & strMyFile(J + 1)))
+                TempName0(J) = (File.GetLastWriteTime(mstrPath & strMyFile(J + 1))).Ticks.ToString("D19")
                 TempName1(J) = strMyFile(J + 1)
             Next
 
