@@ -80,6 +80,7 @@ Partial Class Thumbnail
 
                     mAlbumReDoUnDoDef.m_FlagTextFormatChanged = False
                 Catch
+                    cPublicVar.m_FlagCommentKeisenDraw = FlagCommentKeisenDraw
                 End Try
                 ' Runs even when the edit threw, since the Catch swallows every exception, and
                 ' when neither box type was selected.
@@ -100,6 +101,7 @@ Partial Class Thumbnail
                         cAlbum1.PagePanelRefresh()
                     End If
                 Catch
+                    cPublicVar.m_FlagCommentKeisenDraw = FlagCommentKeisenDraw
                 End Try
                 cAlbum1.SetAlbumDirty()
 
@@ -128,6 +130,7 @@ Partial Class Thumbnail
 
                     cAlbum2.m_SelectedEnd = 0
                 Catch
+                    cPublicVar.m_FlagCommentKeisenDraw = FlagCommentKeisenDraw
                 End Try
                 cAlbum1.SetAlbumDirty()
                 mAlbumReDoUnDoDef.m_FlagTextFormatChanged = False
@@ -412,7 +415,7 @@ Partial Class Thumbnail
         Else
             If cPublicVar.m_PageNumL = 0 Then
                 PicNum = 1
-                StartNum = PicNumWk
+                StartNum = cPageAttribute.GetKosu(cPublicVar.m_PageNumL)
             Else
                 PicNum = cPublicVar.m_PageNumL
                 StartNum = 0
@@ -617,7 +620,8 @@ Partial Class Thumbnail
                     ' its previous contents.
                     If Not PicFrom Is Nothing Then
                         My.Computer.Clipboard.Clear()
-                        My.Computer.Clipboard.SetImage(PicFrom)
+                        My.Computer.Clipboard.SetImage(New Bitmap(PicFrom))
+                        PicFrom.Dispose()
                     End If
                 Else
                     ' A zero handle means the metafile could not be opened; the clipboard is then
