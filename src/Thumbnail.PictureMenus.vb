@@ -648,6 +648,12 @@ Partial Public Class Thumbnail
 			Else
 				pnl = m_PageNumL + 1
 			End If
+		ElseIf FlagPicGetFocus = True Then
+			If m_GetFocusPTCIndex < masterKosu Then
+				pnl = m_PageNumL
+			Else
+				pnl = m_PageNumL + 1
+			End If
 		End If
 
 		If cPublicVar.LayoutType = cPublicVar.LayoutPage.SinglePage Then
