@@ -63,6 +63,12 @@ Partial Public Class Thumbnail
             Else
                 TargetPageNum = m_PageNumL + 1
             End If
+        ElseIf FlagPicGetFocus = True Then
+            If m_GetFocusPTCIndex < htCP Then
+                TargetPageNum = m_PageNumL
+            Else
+                TargetPageNum = m_PageNumL + 1
+            End If
         End If
 
         m_emFontSetting = FontSetting.MM_FontSize 'フォントサイズをセットするように設定
