@@ -235,7 +235,7 @@ Partial Public Class Thumbnail
         Dim intPg As Integer
         ' Every comment control is refreshed so its rules are redrawn with the new flag.
         For intPg = 0 To GetUbound(ExComment, 0)
-            ExComment(intPg).Refresh()
+            If ExComment(intPg) IsNot Nothing Then ExComment(intPg).Refresh()
         Next intPg
         cAlbum1.SetAlbumDirty()
         ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Keisen, 0, 0)    '0502
