@@ -235,9 +235,9 @@ Partial Public Class Thumbnail
                 End If
                 csh1 = CType(dropNode.Tag, cShItem)
                 ThumbSavePIDL = csh1.PIDL
-                ' This is now the new folder's path with a trailing separator, not the drop
-                ' folder's path.
-                cPublicVar.m_Tree1NodePath = TargetDirPath
+                ' This is now the drop folder's path with a trailing separator, matching the
+                ' node and PIDL shown below.
+                cPublicVar.m_Tree1NodePath = LowerCaseAfterPath
                 cPublicVar.m_Tree1LastVirtualPath = cDrawPicture.GetPIDLNames(ThumbSavePIDL)
                 If cPublicVar.m_Tree1LastVirtualPath.Substring(cPublicVar.m_Tree1LastVirtualPath.Length - 1, 1) = cPublicVar.m_strTVPathSeparatorChar Then
                     cPublicVar.m_Tree1LastVirtualPath = cPublicVar.m_Tree1LastVirtualPath.Substring(0, cPublicVar.m_Tree1LastVirtualPath.Length - 1)
@@ -353,7 +353,12 @@ Partial Public Class Thumbnail
                             End If
                             Continue For
                         Else
-                            My.Computer.FileSystem.CopyFile(strFileFullPath, strTgFilePath, True)
+                            Try
+                                My.Computer.FileSystem.CopyFile(strFileFullPath, strTgFilePath, True)
+                            Catch e2 As Exception
+                                System.Windows.Forms.MessageBox.Show(e2.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                Exit For
+                            End Try
                         End If
                     Else
                         System.Windows.Forms.MessageBox.Show(e1.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -377,6 +382,7 @@ Partial Public Class Thumbnail
             If FlagFromOtherApp = True Then
                 If Me.m_Csh1 IsNot Nothing Then
                     strSrcFilePath = cDrawPicture.GetPathFromPIDL(Me.m_Csh1.PIDL)
+                    If strSrcFilePath <> String.Empty AndAlso Not strSrcFilePath.EndsWith(cPublicVar.m_strPathSeparatorChar) Then strSrcFilePath += cPublicVar.m_strPathSeparatorChar
                     ' The thumbnails are redrawn only when the target is the folder being shown;
                     ' case is ignored in the comparison.
                     If TargetDirPath.ToLower = strSrcFilePath.ToLower Then
@@ -396,6 +402,7 @@ Partial Public Class Thumbnail
                 frmPicStatus.Close()
             End If
             Me.Cursor = System.Windows.Forms.Cursors.Default
+            System.Windows.Forms.MessageBox.Show(exError.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
 
@@ -455,7 +462,12 @@ Partial Public Class Thumbnail
                         cAlbum1.UpdateStatus(frmPicStatus.PicStatus, i / SelectedNum)
                         Continue For
                     Else
-                        My.Computer.FileSystem.MoveFile(strFileFullPath, strTgFilePath, True)
+                        Try
+                            My.Computer.FileSystem.MoveFile(strFileFullPath, strTgFilePath, True)
+                        Catch e2 As Exception
+                            System.Windows.Forms.MessageBox.Show(e2.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            Exit For
+                        End Try
                     End If
                 Else
                     System.Windows.Forms.MessageBox.Show(e1.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
