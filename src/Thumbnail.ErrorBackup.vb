@@ -212,11 +212,11 @@ Partial Public Class Thumbnail
 							'指定キー値を持つアイテムを削除
 							Try
 								cAlbumMultiShow.tempAlbumcolClipPic(adr)(0).Remove(CStr((index - 1) * 1000 + tmpClipPicNum))
-								cAlbumObjectArray.ClipPicArray(0, index) -= 1
+								cAlbumMultiShow.tempAlbumClipPicArray(adr)(0)(index) -= 1
 								'削除失敗（キーに対応するアイテムが存在しない場合）
 							Catch
 								'写真数管理配列数をデクリメントする
-								cAlbumObjectArray.ClipPicArray(0, index) -= 1
+								cAlbumMultiShow.tempAlbumClipPicArray(adr)(0)(index) -= 1
 							End Try
 						End If
 					Else
@@ -518,7 +518,8 @@ Partial Public Class Thumbnail
 		If cAlbumLayout.m_FlagPrePrint Then Exit Sub    'Add 080825
 
 		' Paste is allowed only with a cut or copied page, the same test MenuAlbumDropDownOpening
-		' uses to enable this menu; the menu state is updated only when its list opens.
+		' uses to enable this menu; the menu state is refreshed here as well as when its list opens.
+		mnuPagePaste3.Enabled = cAlbumPageEdit.m_HasCutPageInfo Or cAlbumPageEdit.m_HasCopyPageInfo
 		If mnuPagePaste3.Enabled = False Then Exit Sub
 		If cAlbumPageEdit.m_HasCutPageInfo = False And cAlbumPageEdit.m_HasCopyPageInfo = False Then Exit Sub		'Add 081022
 
@@ -530,6 +531,7 @@ Partial Public Class Thumbnail
 		If cAlbumLayout.m_FlagDraw Then Exit Sub        'Add 080825
 		If cAlbumLayout.m_FlagPrePrint Then Exit Sub    'Add 080825
 
+		mnuPagePaste3.Enabled = cAlbumPageEdit.m_HasCutPageInfo Or cAlbumPageEdit.m_HasCopyPageInfo
 		If mnuPagePaste3.Enabled = False Then Exit Sub
 		If cAlbumPageEdit.m_HasCutPageInfo = False And cAlbumPageEdit.m_HasCopyPageInfo = False Then Exit Sub		'Add 081022
 
