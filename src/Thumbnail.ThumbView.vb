@@ -31,9 +31,9 @@ Partial Public Class Thumbnail
             MessageBox.Show(strError, "フリー版フォトマスターII Pro", _
                                 MessageBoxButtons.OK, MessageBoxIcon.Warning)
             ' DoEvents lets pending window messages run after the message box closes and before
-            ' Exit is requested.
+            ' the program ends.
             Application.DoEvents()
-            Application.Exit()
+            End
         End If
         strError = "アプリケーションフォルダ内に""""" & "Interop.PortableDeviceTypesLib.dll" & """""または""""" _
                     & "Interop.PortableDeviceApiLib.dll" & """""が存在しない可能性がありますので、Photomaster II Proを起動できません。" _
@@ -45,7 +45,7 @@ Partial Public Class Thumbnail
             MessageBox.Show(strError, "フリー版フォトマスターII Pro", _
                     MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Application.DoEvents()
-            Application.Exit()
+            End
         End If
         InitializeComponent()
         '初期化中にMenuStrip1を操作しない
@@ -96,6 +96,7 @@ Partial Public Class Thumbnail
                     e.Graphics.DrawString(strViewItem, ItemFont, Brushes.Black, 23, 6)
                 End If
             End If
+            ItemFont.Dispose()
         Catch
         End Try
     End Sub
@@ -123,6 +124,7 @@ Partial Public Class Thumbnail
         Else
             j = CInt(PicThumbView.ClientRectangle.Width * 0.85 / LineLengthv)
         End If
+        If j < 1 Then j = 1
         ' LineCharNum is the line count, and it comes out rounded up. With j = 5 the 17-character
         ' text gives 17/5 + 0.5 = 3.9, stored as 4 lines of 5, 5, 5 and 2 characters.
         dbLineNum = strMaster.Length / j + 0.5
@@ -154,7 +156,7 @@ Partial Public Class Thumbnail
         ' both sides.
         Y = (PanelRect.Height - sizef.Height) / 2
 
-        g.DrawString(strStringShow, fontMain, New SolidBrush(Color.DarkGray), X, Y)
+        g.DrawString(strStringShow, fontMain, Brushes.DarkGray, X, Y)
         fontMain.Dispose()
     End Sub
     Private Sub SetThumbViewOnOff()
@@ -165,6 +167,7 @@ Partial Public Class Thumbnail
         FlagPicThumbViewPaint = True
         If m_FlagThumbViewOnOff = True Then
             With btnThumbView
+                If .Image IsNot Nothing Then .Image.Dispose()
                 .Image = My.Resources.ウインドウの最小化2.ToBitmap
                 .Left = PanelThumbView.ClientRectangle.Width - .Width - 5
                 .Top = 1
@@ -190,6 +193,7 @@ Partial Public Class Thumbnail
             End If
         Else
             With btnThumbView
+                If .Image IsNot Nothing Then .Image.Dispose()
                 .Image = My.Resources.ウインドウを元のサイズに戻す2.ToBitmap
                 .Left = PanelThumbView.ClientRectangle.Width - .Width - 5
                 .Top = 1
@@ -261,6 +265,7 @@ Partial Public Class Thumbnail
 
         PenStartX = btnThumbNailAutoLevel.Left + btnThumbNailAutoLevel.Width + (btnThumbNailPicEdit.Left - btnThumbNailAutoLevel.Left - btnThumbNailAutoLevel.Width) / 2
         g.DrawLine(myPen, PenStartX, 5, PenStartX, PanelThumbNailMode.ClientRectangle.Height - 5)
+        myPen.Dispose()
     End Sub
     Private Sub PanelThumbNail_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim g As Graphics
@@ -274,6 +279,7 @@ Partial Public Class Thumbnail
 
         PenStartX = 一つ上の階層へButton1.Left + 一つ上の階層へButton1.Width + (btnAllSelect.Left - 一つ上の階層へButton1.Left - 一つ上の階層へButton1.Width) / 2
         g.DrawLine(myPen, PenStartX, 3, PenStartX, PanelThumbNail.ClientRectangle.Height - 3)
+        myPen.Dispose()
     End Sub
     Private Sub TabPage1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim PenStartX As Integer, myPen As New Pen(ToColor(RGB(100, 170, 255)), 1)
@@ -284,6 +290,7 @@ Partial Public Class Thumbnail
                 e.Graphics.DrawLine(myPen, PenStartX, PanelThumbNail.Top + 3, PenStartX, PanelThumbNail.Top + PanelThumbNail.Height - 3)
             End If
         End If
+        myPen.Dispose()
     End Sub
 #End Region
 #Region "PanelThumbNailMode"
