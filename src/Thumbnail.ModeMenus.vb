@@ -633,7 +633,9 @@ Partial Public Class Thumbnail
         cPublicVar.m_SelectedTotalNum = cDrawPicture.GetUbound(cPublicVar.PicNumStorage, 0)
         cAlbum1.写真追加EnabledChange(True)
         ThumbnailPicEnsureVisibleEx(cPublicVar.PicNumStorage(1) + intFolderKen)
-        ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics)
+        Using gPicPanel As Graphics = PicPanel.CreateGraphics
+            ThumbNailRefreshFromOffScreen(gPicPanel)
+        End Using
         StatusStripRefresh(StatusStrip1)
         'サムネイル表示域をクリック時の動作を模倣.
         ThumbViewMouseDownIndex = cPublicVar.PicNumStorage(1)
