@@ -632,6 +632,7 @@ Partial Public Class Thumbnail
         ' Nothing can be pasted until a cut or copy has set the flag.
         If m_FlagCopyTagIndexInfo = False Then Exit Sub
         Application.DoEvents() '未完？
+        If GetUbound(m_AlbumPicInfo, 0) < m_SelectedPicNum Then Exit Sub
         '貼り付ける
         m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo = m_CopyTagIndexInfo
         PictureRenewal() '画像検索
@@ -680,7 +681,7 @@ Partial Public Class Thumbnail
         If IsOnlyOnePicSelected(False) = False Then Exit Sub
         Application.DoEvents() '未完？
         Dim tmpPicNum As Integer = GetTagPicNum(m_PicAddIndex)
-        If GetUbound(m_AlbumPicInfo, 0) >= tmpPicNum Then
+        If GetUbound(m_AlbumPicInfo, 0) >= m_SelectedPicNum Then
             DeleteTag(m_SelectedPicNum)
             PictureRenewal()
         End If
