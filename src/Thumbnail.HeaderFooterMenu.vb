@@ -380,9 +380,10 @@ Partial Public Class Thumbnail
         ' Any failure to start the browser is caught and ignored, so the click simply does
         ' nothing.
         Try
-            Dim pc As New System.Diagnostics.Process()
-            pc.StartInfo.FileName = "http://www.photo-guide.example/software/photomaster2/navimenu1.html"
-            pc.Start()
+            Using pc As New System.Diagnostics.Process()
+                pc.StartInfo.FileName = "http://www.photo-guide.example/software/photomaster2/navimenu1.html"
+                pc.Start()
+            End Using
         Catch
         End Try
     End Sub
