@@ -39,7 +39,10 @@ Partial Public Class Thumbnail
         ' changes to the parent after that call.
         strSelectedPicFileName = Tv1.SelectedNode.Text
         ' The desktop folder is the top level, so there is no parent to move to.
-        If strSelectedPicFileName.ToLower = cDrawPicture.m_DeskTopFolderName.ToLower Then Exit Sub
+        If strSelectedPicFileName.ToLower = cDrawPicture.m_DeskTopFolderName.ToLower Then
+            btn.Enabled = True
+            Exit Sub
+        End If
 
         PanelColorVisibleFalse()
         ToolStrip1.Refresh()
