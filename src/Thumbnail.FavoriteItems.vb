@@ -517,7 +517,7 @@ Partial Public Class Thumbnail
                     If FlagAlreadyReged = True Then
                         Dim result As Integer
                         result = MessageBox.Show("このフォルダは、既に「お気に入りフォルダ」に登録名""" & _
-                                ListFavorite.Items.Item(ItemIndex).Text & """で登録されています。再度登録しますか？", _
+                                AlbumFavorite.Items.Item(ItemIndex).Text & """で登録されています。再度登録しますか？", _
                                 "フリー版フォトマスターII Pro", _
                                 MessageBoxButtons.YesNo, _
                                 MessageBoxIcon.Information)
@@ -566,13 +566,14 @@ Partial Public Class Thumbnail
                 Call TV2DoSelect(strMyPicture, True, False)
                 Me.Cursor = Cursors.Default
 
-                ' Cleared only after navigation. The registration paths and the exception path
+                ' Cleared after navigation, or in the catch below. The registration paths
                 ' return with the flag still set.
                 FlagFavoriteButtonPress = False
 
             End If
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Default
+            FlagFavoriteButtonPress = False
         End Try
 
 
@@ -697,7 +698,8 @@ Partial Public Class Thumbnail
 
             End If
         Catch ex As Exception
-
+            Me.Cursor = Cursors.Default
+            FlagFavoriteButtonPress = False
         End Try
 
     End Sub
@@ -733,7 +735,7 @@ Partial Public Class Thumbnail
                                             cPublicVar.m_FavoriteVirtualPath, _
                                             cPublicVar.m_FavoriteRegName, _
                                             FromWhere)
-                    If AlbumFavorite.SelectedItems.Count > 0 Then FavoriteSelectedIndex = lsv.SelectedIndices(0)
+                    If lsv.SelectedItems.Count > 0 Then FavoriteSelectedIndex = lsv.SelectedIndices(0)
                     RegFavoriteFromWhere = FromWhere
                     ' Reselects the edited entry shortly after, through Timer2.
                     Timer2.Interval = 100
