@@ -265,7 +265,9 @@ Partial Public Class Thumbnail
             End If
             ' Only the node's own bounds are filled. The count drawn at Bounds.Right lies outside
             ' this area and is never given a background.
-            e.Graphics.FillRectangle(New SolidBrush(BackColor), e.Node.Bounds)
+            Using bgBrush As New SolidBrush(BackColor)
+                e.Graphics.FillRectangle(bgBrush, e.Node.Bounds)
+            End Using
 
             'ノード上のテキストを白色で描画
             Dim sb As SolidBrush
@@ -280,6 +282,7 @@ Partial Public Class Thumbnail
             End If
 
             e.Graphics.DrawString(e.Node.Text, NodeFont, sb, e.Node.Bounds.Left, e.Node.Bounds.Top + 1)
+            sb.Dispose()
 
             If cPublicVar.m_FlagShowPicNumOnOff Then
                 csi = DirectCast(e.Node.Tag, cShItem)
@@ -303,6 +306,7 @@ Partial Public Class Thumbnail
             'ノード上のテキストを青色で描画
             sb = New SolidBrush(Color.Blue)
             e.Graphics.DrawString(NumText, NodeFont, sb, e.Node.Bounds.Right, e.Node.Bounds.Top + 1)
+            sb.Dispose()
             '--------------------------------------'
 
             If e.Node.IsSelected Then
@@ -322,6 +326,7 @@ Partial Public Class Thumbnail
                     ' A dotted light line is drawn over the solid black one, so the frame shows as
                     ' alternating black and light dots.
                     e.Graphics.DrawLines(p, pts)
+                    p.Dispose()
                 End With
             End If
             DrawTreeViewIcon(e.Graphics, e)
@@ -536,7 +541,9 @@ Partial Public Class Thumbnail
                 BackColor = ToColor(RGBGrayColor)
             End If
 
-            e.Graphics.FillRectangle(New SolidBrush(BackColor), e.Node.Bounds)
+            Using bgBrush As New SolidBrush(BackColor)
+                e.Graphics.FillRectangle(bgBrush, e.Node.Bounds)
+            End Using
 
             'ノード上のテキストを白色で描画
             Dim sb As SolidBrush
@@ -551,6 +558,7 @@ Partial Public Class Thumbnail
             End If
 
             e.Graphics.DrawString(e.Node.Text, NodeFont, sb, e.Node.Bounds.Left, e.Node.Bounds.Top + 1)
+            sb.Dispose()
 
             If m_FlagShowAlbumDataNumOnOff Then
                 csi = DirectCast(e.Node.Tag, cShItem)
@@ -570,9 +578,11 @@ Partial Public Class Thumbnail
 
             'ノード上のテキストを白色で描画
             sb = New SolidBrush(Color.White)
+            sb.Dispose()
             'ノード上のテキストを赤色で描画
             sb = New SolidBrush(Color.Red)
             e.Graphics.DrawString(NumText, NodeFont, sb, e.Node.Bounds.Right, e.Node.Bounds.Top + 1)
+            sb.Dispose()
 
             If e.Node.IsSelected Then
                 Dim p As Pen
@@ -588,6 +598,7 @@ Partial Public Class Thumbnail
                     p.Color = System.Drawing.SystemColors.ControlLight
                     p.DashStyle = Drawing.Drawing2D.DashStyle.Dot
                     e.Graphics.DrawLines(p, pts)
+                    p.Dispose()
                 End With
             End If
             ''-------------------------
