@@ -74,6 +74,8 @@ Partial Public Class Thumbnail
                 If intPageNum = 1 Then Exit Sub
 
                 If GetUbound(HeaderArray, 0) < (intPageNum - 1) Then Exit Sub
+                If GetUbound(HeaderArray, 0) < intPageNum Then ReDim Preserve HeaderArray(intPageNum)
+                If GetUbound(RTFHeaderArray, 0) < intPageNum Then ReDim Preserve RTFHeaderArray(intPageNum)
 
                 ' An empty source page leaves nothing to copy, so the handler exits before any
                 ' undo entry or dirty mark.
@@ -102,6 +104,8 @@ Partial Public Class Thumbnail
                 If intPageNum = 1 Then Exit Sub
 
                 If GetUbound(FooterArray, 0) < (intPageNum - 1) Then Exit Sub
+                If GetUbound(FooterArray, 0) < intPageNum Then ReDim Preserve FooterArray(intPageNum)
+                If GetUbound(RTFFooterArray, 0) < intPageNum Then ReDim Preserve RTFFooterArray(intPageNum)
                 If FooterArray(intPageNum - 1) = vbNullString Then Exit Sub
 
                 SetUnDoToolStripButtonText(EnumPHFTC.mm_TextFooter)
@@ -157,6 +161,9 @@ Partial Public Class Thumbnail
                 If GetUbound(HeaderArray, 0) < intTotalPage Then
                     ReDim Preserve HeaderArray(intTotalPage)
                 End If
+                If GetUbound(RTFHeaderArray, 0) < intTotalPage Then
+                    ReDim Preserve RTFHeaderArray(intTotalPage)
+                End If
                 ' The page is the left page plus the selected box index (0 left, 1 right). For
                 ' example, m_PageNumL = 6 with the right box selected gives page 7.
                 intPageNum = m_PageNumL + m_FlagHeaderSelectedIndex
@@ -198,6 +205,9 @@ Partial Public Class Thumbnail
 
                 If GetUbound(FooterArray, 0) < intTotalPage Then
                     ReDim Preserve FooterArray(intTotalPage)
+                End If
+                If GetUbound(RTFFooterArray, 0) < intTotalPage Then
+                    ReDim Preserve RTFFooterArray(intTotalPage)
                 End If
 
                 intPageNum = m_PageNumL + m_FlagFooterSelectedIndex
@@ -495,7 +505,9 @@ Partial Public Class Thumbnail
 
                 ' The thumbnails are redrawn from the off-screen image so the new name shows at
                 ' once.
-                ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics)
+                Using g As System.Drawing.Graphics = PicPanel.CreateGraphics
+                    ThumbNailRefreshFromOffScreen(g)
+                End Using
 
             ElseIf FlagThumbNailEditFrom = ThumbNailEditFrom.FromListThumbNail Then
                 m_FlagMessagefrm = MessageFrom.mm_ListThumbNailFileRename
@@ -505,7 +517,9 @@ Partial Public Class Thumbnail
 
                 strMySelectedPicFileNameL = strMyFile(PicNumStorage(1) + 1)
                 ThumbFileName(L(PicNumStorage(1) + intFolderKen)) = strMySelectedPicFileNameL
-                ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics)
+                Using g As System.Drawing.Graphics = PicPanel.CreateGraphics
+                    ThumbNailRefreshFromOffScreen(g)
+                End Using
             End If
             PanelThumbView.Refresh()
             ' Clearing both shown flags makes the next display rebuild its thumbnails.
@@ -532,8 +546,12 @@ Partial Public Class Thumbnail
 
             If Not clipImage Is Nothing Then
                 ' If the clipboard cannot be cleared, the copy stops with no message.
-                If ClipClear() = False Then Exit Sub
+                If ClipClear() = False Then
+                    clipImage.Dispose()
+                    Exit Sub
+                End If
                 My.Computer.Clipboard.SetImage(clipImage)
+                clipImage.Dispose()
                 MessageBox.Show("クリップボードにコピーしました。", "フリー版フォトマスターII Pro", _
                                         MessageBoxButtons.OK, _
                                         MessageBoxIcon.Information)
