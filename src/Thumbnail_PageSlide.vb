@@ -536,7 +536,7 @@ Partial Public Class Thumbnail
                 If cPublicVar.m_FlagDragDropPos = True Then
                     ' Dropping right next to the photo's own place would change nothing. Example:
                     ' photo 7 before 8 (target 8), or after 6 (target 7 once incremented).
-                    If cAlbumLayout.m_PicPageViewDropTargetPicNum = (cPublicVar.m_SelectedPicNum + 1) Then
+                    If cAlbumLayout.m_PicPageViewDropTargetPicNum = (cPublicVar.m_SelectedPicNum + 1) OrElse cAlbumLayout.m_PicPageViewDropTargetPicNum = cPublicVar.m_SelectedPicNum Then
                         Call PicPageViewRefresh()
                         Exit Sub
                     End If
