@@ -155,6 +155,9 @@ Partial Module cAlbum1
         For K = 1 To YokoTextBoxArray(0, PicNum)
             cTextBox1 = m_colYokoTextBox(0)(CStr((PicNum - 1) * 1000 + K))
             
+            ' A slot with no box is skipped.
+            If cTextBox1 Is Nothing Then GoTo NextK
+            
             ' Only the first box marked PicInfo is removed. Any later one stays.
             If cTextBox1.PicInfo = True Then
                 m_colYokoTextBox(0).Remove(CStr((PicNum - 1) * 1000 + K))
@@ -165,6 +168,7 @@ Partial Module cAlbum1
             End If
             
             cTextBox1 = Nothing
+NextK:
         Next K
         
         If flagFind Then
