@@ -287,7 +287,7 @@ Partial Module cAlbum1
             Exit Sub
         End If
         Try
-            TmpIndex = (TmpIndex = GetKosu(m_PageNumL))
+            TmpIndex = GetKosu(m_PageNumL)
 
             ' In a two-page layout, comments before the left page's item count belong to the left
             ' page, the rest to the right page.
