@@ -158,9 +158,8 @@ Partial Module cAlbum1
                         End If
                     End If
                 End If
-                ' Underline follows the module-level m_FontULine, while colour and bold are copied
-                ' from the final line feed.
-                If m_FontULine Then
+                ' Underline, colour and bold are all copied from the final line feed.
+                If lo_uline Then
                     If .SelectionFont IsNot Nothing Then
                         .SelectionFont = New Font(.SelectionFont, .SelectionFont.Style Or FontStyle.Underline)
                     End If
