@@ -97,7 +97,7 @@ ERR_Renamed:
                 FooterArray(IntWk) = FooterArray(IntWk - AddPageNum)
             Next
             '追加された挿入部分は空白にする
-            For IntWk = NPageStart + 1 To NPageStart + AddPageNum - 1
+            For IntWk = NPageStart To NPageStart + AddPageNum - 1
                 HeaderArray(IntWk) = String.Empty
                 FooterArray(IntWk) = String.Empty
             Next
