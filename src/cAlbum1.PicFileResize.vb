@@ -63,6 +63,9 @@ Partial Module cAlbum1
         ' separator, both for this test to match and for the source paths built below to be valid.
         strDestFolderPath = strDestFolderPath & m_strPathSeparatorChar
         If strAlbumCopySourceFolderPath = strDestFolderPath Then
+            If FlagStatusForm = True Then
+                frmPicStatus.Close()
+            End If
             Exit Function
         End If
 
@@ -595,9 +598,9 @@ Partial Module cAlbum1
     Public Function SaveJPGByVBNET(ByVal hBitmap As Integer _
             , ByVal strSrcFilePath As String, ByVal strSaveFilePath As String) As Integer
         ' strSaveFilePathをJPEGで保存
+        Dim entbmp As Bitmap = Nothing
+        Dim srcbmp As Bitmap = Nothing
         Try
-            Dim entbmp As Bitmap
-            Dim srcbmp As Bitmap = Nothing
             If My.Computer.FileSystem.FileExists(strSrcFilePath) = True Then
                 srcbmp = New Bitmap(strSrcFilePath)
             End If
@@ -624,6 +627,12 @@ Partial Module cAlbum1
             entbmp.Dispose()
             Return 1
         Catch
+            If srcbmp IsNot Nothing Then
+                srcbmp.Dispose()
+            End If
+            If entbmp IsNot Nothing Then
+                entbmp.Dispose()
+            End If
             Return 0
         End Try
 
