@@ -164,6 +164,10 @@ draw_logo:
                                          FontSize.Width, FontSize.Height))
             ForeBrush = New SolidBrush(Color.White)
             g.DrawString(StrCaption, Font, ForeBrush, rc, StringFromat)
+            ForeBrush.Dispose()
+            BackBrush.Dispose()
+            StringFromat.Dispose()
+            Font.Dispose()
         End If
         Exit Sub
 
@@ -173,7 +177,11 @@ no_file:
         StringFromat = New StringFormat
         StringFromat.Alignment = System.Drawing.StringAlignment.Center
         StringFromat.LineAlignment = System.Drawing.StringAlignment.Center '縦方向
-        g.DrawString(StrCaption, Font, New SolidBrush(Color.Gray), New Rectangle(0, 0, Width, Height), StringFromat)
+        ForeBrush = New SolidBrush(Color.Gray)
+        g.DrawString(StrCaption, Font, ForeBrush, New Rectangle(0, 0, Width, Height), StringFromat)
+        ForeBrush.Dispose()
+        StringFromat.Dispose()
+        Font.Dispose()
     End Sub
 
 
