@@ -107,6 +107,9 @@ Partial Module cAlbum1
 		
 		' Copying runs only when the source folder differs from the destination. When they are
 		' equal nothing is copied and the function reaches its end, returning the default False.
+		If PrevDestFolderPath = strDestFolderPath AndAlso FlagProgressDraw = True Then
+			frmPicStatus.Close()
+		End If
 		If PrevDestFolderPath <> strDestFolderPath Then
 			If strDestFolderPath.Substring(strDestFolderPath.Length - 1) = cPublicVar.m_strPathSeparatorChar Then
 				strCopyFilePath = strDestFolderPath.Substring(0, strDestFolderPath.Length - 1)
@@ -130,7 +133,6 @@ Partial Module cAlbum1
 					If HEICWarning = False Then
 						ShowHEICMessage()
 						HEICWarning = True
-						Continue For
 					End If
 					If GetConvertedHEICToJPEGFile(strSearchFilePath) = False Then
 						Continue For
@@ -332,7 +334,10 @@ Partial Module cAlbum1
             ' The shell result code is ignored. A missing target leads to one more managed copy
             ' that overwrites, and only if that also leaves no file is the slot cleared.
             If File.Exists(strDestFolderPath & strFileName) = False Then
-                My.Computer.FileSystem.CopyFile(strSrcFilePath, strDestFolderPath & strFileName, True)
+                Try
+                    My.Computer.FileSystem.CopyFile(strSrcFilePath, strDestFolderPath & strFileName, True)
+                Catch
+                End Try
                 If File.Exists(strDestFolderPath & strFileName) = False Then GoTo ERR_Renamed
             End If
 
