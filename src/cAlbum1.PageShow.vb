@@ -26,13 +26,16 @@ Partial Module cAlbum1
         wid = pic.Width
         hit = pic.Height
 
-        ' Rounds the fraction to a whole percent, e.g. 0.256 gives 25.6 + 0.5 = 26.1, which
+        ' Rounds the fraction to a whole percent, e.g. 0.256 gives 25.6, which
         ' becomes 26.
-        PercentInt = CInt(100 * sngPercent + 0.5)
+        PercentInt = CInt(100 * sngPercent)
         frmPicStatus.emPercent = PercentInt
 
         s = PercentInt.ToString & "%"
-        Dim SizeF As System.Drawing.SizeF = g.MeasureString(s, New Font("ＭＳ Ｐゴシック", 9))
+        Dim SizeF As System.Drawing.SizeF
+        Using fnt As New Font("ＭＳ Ｐゴシック", 9)
+            SizeF = g.MeasureString(s, fnt)
+        End Using
         ' Centres the label, e.g. width 200 and text width 30 give lPos 85.
         lPos = CInt((wid - SizeF.Width) / 2)
         tPos = CInt((hit - SizeF.Height) / 2)
@@ -91,6 +94,7 @@ Partial Module cAlbum1
         End If
         ' The handle must be released before the Graphics object is used again.
         g.ReleaseHdc(hDC)
+        g.Dispose()
     End Sub
     Public Sub PagePanelControlRefresh(ByVal PagePanel As Panel)
         Dim o As Object
@@ -136,7 +140,9 @@ Partial Module cAlbum1
         End With
 
 
-        DrawPrePage(PageBackPanel.CreateGraphics)
+        Using gBack As Graphics = PageBackPanel.CreateGraphics
+            DrawPrePage(gBack)
+        End Using
     End Sub
     Public Sub EndPageShow()
         Dim PageBackPanel As Panel = Nothing
@@ -176,7 +182,9 @@ Partial Module cAlbum1
                 .LabelPageNum(1).Refresh()
             End If
         End With
-        DrawEndPage(PageBackPanel.CreateGraphics)
+        Dim gBack As Graphics = PageBackPanel.CreateGraphics
+        DrawEndPage(gBack)
+        gBack.Dispose()
     End Sub
     Public Sub LeftPageShow()
         Dim i, HankenKosu As Integer
