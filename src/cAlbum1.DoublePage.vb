@@ -91,7 +91,7 @@ Partial Module cAlbum1
     Public Sub DrawPrePage(ByVal g As Graphics)
 
         '*******************************************************
-        Dim p As Pen = New Pen(Color.White, 1)
+        Using p As Pen = New Pen(Color.White, 1)
         p.DashStyle = DashStyle.Dash
 
         With m_AlbumForm
@@ -107,6 +107,7 @@ Partial Module cAlbum1
                             +.PagePanel(0).Width, .PagePanel(0).Height)
 
         End With
+        End Using
         '******************************************************
 
     End Sub
@@ -114,7 +115,7 @@ Partial Module cAlbum1
     Public Sub DrawEndPage(ByVal g As Graphics)
 
         '******************************************************
-        Dim p As Pen = New Pen(Color.White, 1)
+        Using p As Pen = New Pen(Color.White, 1)
         p.DashStyle = DashStyle.Dash
 
         With m_AlbumForm
@@ -128,6 +129,7 @@ Partial Module cAlbum1
                             +.PagePanel(1).Width, .PagePanel(1).Height)
 
         End With
+        End Using
 
         '******************************************************
 
