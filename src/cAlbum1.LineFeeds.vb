@@ -15,7 +15,7 @@ Partial Module cAlbum1
                 .Font = New System.Drawing.Font(.Font.Name, GetTitleFontSize(GetPicPageNum(PicNum)), .Font.Style)
                 .Visible = False
                 .Rtf = strTitle
-                .SelectionStart = strTitle.Length - 2
+                .SelectionStart = .Text.Length - 1
                 .SelectionLength = 1
                 .SelectedText = String.Empty
                 ' Reapplied after the deletion, at line spacing 1.0, so the stored RTF keeps the
@@ -25,6 +25,7 @@ Partial Module cAlbum1
                 RTFTitleArray(PicNum) = DeleteSecondFont(.Rtf)
             End With
         End If
+        DisposeRichTextBox1(exWork)
 
         strTitle = TitleArray(PicNum)
         If strTitle <> String.Empty Then
@@ -48,7 +49,7 @@ Partial Module cAlbum1
                 .Font = New System.Drawing.Font(.Font.Name, GetHeaderFontSize(PageNum), .Font.Style)
                 .Visible = False
                 .Rtf = strHeader
-                .SelectionStart = strHeader.Length - 1
+                .SelectionStart = .Text.Length - 1
                 .SelectionLength = 1
                 .SelectedText = String.Empty
                 SetRichTextSelFontAttri(exWork, GetFontNameArray(GetHeaderFontName(PageNum)), GetHeaderFontSize(PageNum), GetHeaderAlignH(PageNum), False)
@@ -56,6 +57,7 @@ Partial Module cAlbum1
                 RTFHeaderArray(PageNum) = DeleteSecondFont(.Rtf)
             End With
         End If
+        DisposeRichTextBox1(exWork)
 
         strHeader = HeaderArray(PageNum)
         If strHeader <> String.Empty Then
@@ -77,7 +79,7 @@ Partial Module cAlbum1
                 .Font = New System.Drawing.Font(.Font.Name, GetFooterFontSize(PageNum), .Font.Style)
                 .Visible = False
                 .Rtf = strFooter
-                .SelectionStart = strFooter.Length - 1
+                .SelectionStart = .Text.Length - 1
                 .SelectionLength = 1
                 .SelectedText = String.Empty
                 SetRichTextSelFontAttri(exWork, GetFontNameArray(GetFooterFontName(PageNum)), GetFooterFontSize(PageNum), GetFooterAlignH(PageNum), False)
@@ -85,6 +87,7 @@ Partial Module cAlbum1
                 RTFFooterArray(PageNum) = DeleteSecondFont(.Rtf)
             End With
         End If
+        DisposeRichTextBox1(exWork)
 
         strFooter = FooterArray(PageNum)
         If strFooter <> String.Empty Then
