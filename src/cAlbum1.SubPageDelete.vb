@@ -351,9 +351,13 @@ Partial Module cAlbum1
             'On the following line, the part of 4 is an interval to the edge of a panel and button(outer side) 
             If m_Flag写真追加MouseOn Then
                 ' The frame is drawn within a 2-pixel inset, which is 96x36 for a 100x40 button.
-                g.Clip = New Region(New Rectangle(Saku, Saku, CType(sender, Button).ClientRectangle.Width - 2 * Saku, CType(sender, Button).ClientRectangle.Height - 2 * Saku))
-                g.DrawRectangle(New Pen(Color.Orange, 3), 0, 0, CType(sender, Button).ClientRectangle.Width, CType(sender, Button).ClientRectangle.Height)
-                g.Clip = New Region(New Rectangle(Saku2, Saku2, CType(sender, Button).ClientRectangle.Width - 2 * Saku2, CType(sender, Button).ClientRectangle.Height - 2 * Saku2))
+                Using FrameClip As New Region(New Rectangle(Saku, Saku, CType(sender, Button).ClientRectangle.Width - 2 * Saku, CType(sender, Button).ClientRectangle.Height - 2 * Saku)), FramePen As New Pen(Color.Orange, 3)
+                    g.Clip = FrameClip
+                    g.DrawRectangle(FramePen, 0, 0, CType(sender, Button).ClientRectangle.Width, CType(sender, Button).ClientRectangle.Height)
+                End Using
+                Using ImageClip As New Region(New Rectangle(Saku2, Saku2, CType(sender, Button).ClientRectangle.Width - 2 * Saku2, CType(sender, Button).ClientRectangle.Height - 2 * Saku2))
+                    g.Clip = ImageClip
+                End Using
                 B = My.Resources.mousemove写真追加
                 g.DrawImage(B, 0, 0, CType(sender, Button).ClientRectangle.Width, CType(sender, Button).ClientRectangle.Height)
             Else
