@@ -121,7 +121,7 @@ Partial Module cAlbum1
                 If .TextFooter(0) IsNot Nothing Then .TextFooter(0).Text = String.Empty
             End If
             If Not (LayoutType = LayoutPage.SinglePage) And R2 Then 'ipの右ページ
-                If cPageAttribute.GetFlagHeader(ip + 1) Then
+                If cPageAttribute.GetFlagFooter(ip + 1) Then
                     If .TextFooter(1) IsNot Nothing Then .TextFooter(1).Text = String.Empty
                 End If
             End If
@@ -241,6 +241,7 @@ Partial Module cAlbum1
         For i = 0 To GetUbound(m_AlbumForm.ExPicNum, 0)
             If m_AlbumForm.ExPicNum(i) IsNot Nothing Then
                 m_AlbumForm.ExPicNumRemoveHandler(i)
+                If m_AlbumForm.ExPicNum(i).Image IsNot Nothing Then m_AlbumForm.ExPicNum(i).Image.Dispose()
                 m_AlbumForm.ExPicNum(i).Dispose()
                 m_AlbumForm.ExPicNum(i) = Nothing
             End If
@@ -329,7 +330,10 @@ Partial Module cAlbum1
             ' The scale is floored at 1, so markers are never smaller than the bitmap. For
             ' example, a 16-pixel mark at scale 1.5 is 24 pixels.
             If ScalePrint < 1 Then ScalePrint = 1
-            Dim ExNumWidth As Single = My.Resources.連番対象マーク1.ToBitmap.Width * ScalePrint
+            Dim ExNumWidth As Single
+            Using MarkBitmap As Bitmap = My.Resources.連番対象マーク1.ToBitmap
+                ExNumWidth = MarkBitmap.Width * ScalePrint
+            End Using
 
 
             For i = 0 To KosuRight - 1
