@@ -147,7 +147,7 @@ Partial Module cAlbum1
                 End If
             End If
             If cPublicVar.LayoutType <> cPublicVar.LayoutPage.SinglePage And DualFlag = True Then
-                If GetFlagHeader(IntSelectPage + 1) = True Then
+                If GetFlagFooter(IntSelectPage + 1) = True Then
                     If .TextFooter(1) Is Nothing = False Then
                         .TextFooter(1).Text = String.Empty
                     End If
