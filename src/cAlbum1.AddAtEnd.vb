@@ -31,7 +31,7 @@ Partial Module cAlbum1
             Next i
 
             For i = 0 To GetUbound(m_ReserveHeaderArray, 0)
-                If GetUbound(HeaderArray, 0) >= i And i >= 0 And GetUbound(m_ReserveHeaderArray, 0) >= i + Kosu And i + Kosu >= 0 Then
+                If i >= 0 And GetUbound(m_ReserveHeaderArray, 0) >= i + Kosu And i + Kosu >= 0 Then
                     m_ReserveHeaderArray(i) = m_ReserveHeaderArray(i + Kosu)
                     m_ReserveRTFHeaderArray(i) = m_ReserveRTFHeaderArray(i + Kosu)
                     m_ReserveFooterArray(i) = m_ReserveFooterArray(i + Kosu)
