@@ -323,7 +323,9 @@ Partial Friend Class frmThumbNailPicEdit
             If NewDrawClass.NumPoint >= 3 Then
                 ' With three or more points, a click within 5 units of the first stored point
                 ' counts as closing the polygon, so no point is added and nothing is redrawn.
-                If VecDist(NewDrawClass.Point(0), m_AddPolygonPoint) <= 5 Then
+                Point.x = -HScrollValue + NewDrawClass.Point(0).x * PageScale
+                Point.y = -VScrollvalue + NewDrawClass.Point(0).y * PageScale
+                If VecDist(Point, m_AddPolygonPoint) <= 5 Then
                     Exit Sub
                 End If
             End If
