@@ -27,6 +27,7 @@ Partial Friend Class frmThumbNailPicEdit
         ' late-bound. A shape kind that lacks the member fails at run time, not at compile time.
         Dim tmpObj As Object
         Dim tmpEnumObjectSelect As mObjectCommon.EnumObjectSelect
+        Dim tmpAddLine As Boolean = False
         Dim tmpMeasure As cMeasure
         Dim j2, j As Integer
 
@@ -45,6 +46,7 @@ Partial Friend Class frmThumbNailPicEdit
 
             '１項目
             tmpEnumObjectSelect = SelectedObjectClass(0, j)
+            If tmpEnumObjectSelect = EnumObjectSelect.mm_AddLine Then tmpAddLine = True
 
             ' Index 0 reads the source objects and 1 the selected objects, as the header
             ' describes.
@@ -333,7 +335,7 @@ Partial Friend Class frmThumbNailPicEdit
 
         Next j
         '追加線の場合はリスト全体を再描画する
-        If tmpEnumObjectSelect = EnumObjectSelect.mm_AddLine Then Call SetAllAddLineClass()
+        If tmpAddLine Then Call SetAllAddLineClass()
 
         ' One undo record is saved after the whole selection has been changed. A single undo step
         ' therefore reverts the paste on every shape at once.
