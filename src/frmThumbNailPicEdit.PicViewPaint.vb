@@ -297,6 +297,7 @@ Partial Friend Class frmThumbNailPicEdit
         Next
         ' Full-width guide on the cursor's row, which the perpendiculars above end on.
         g.DrawLine(MyPen, 0, OldY, PicView.ClientRectangle.Width, OldY)
+        MyPen.Dispose()
     End Sub
     Private Sub DrawVertSubLine(ByVal g As Graphics)
         Dim subX0 As Single
@@ -323,6 +324,7 @@ Partial Friend Class frmThumbNailPicEdit
             g.DrawLine(MyPen, subX0, subY0, subX1, subY1)
         Next
         g.DrawLine(MyPen, OldX, 0, OldX, PicView.ClientRectangle.Height)
+        MyPen.Dispose()
     End Sub
     Private Sub DrawDiagonalSubLine(ByVal g As Graphics)
         Dim H0 As Single
@@ -340,7 +342,7 @@ Partial Friend Class frmThumbNailPicEdit
         MyColor = Color.LightGreen
         MyPen = New Pen(MyColor, 1)
         ' An upper bound of 0 or below, meaning one point or none, draws nothing.
-        If GetUbound(MeasurePointF, 0) <= 0 Then Exit Sub
+        If GetUbound(MeasurePointF, 0) <= 0 Then MyPen.Dispose() : Exit Sub
 
 
         Try
@@ -397,6 +399,7 @@ Partial Friend Class frmThumbNailPicEdit
         Catch ex As Exception
 
         End Try
+        MyPen.Dispose()
 
     End Sub
     ''' <summary>
@@ -652,6 +655,9 @@ Partial Friend Class frmThumbNailPicEdit
             g.DrawLine(MyPen2, X, Y, X1, Y1)
 
         End If
+        MyPen.Dispose()
+        MyPen1.Dispose()
+        MyPen2.Dispose()
     End Sub
 End Class
 End Namespace
