@@ -524,6 +524,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Next
 
         g.DrawLine(Pen, 0, OldY, Me.PicView.ClientRectangle.Width, OldY)
+        Pen.Dispose()
 
     End Sub
     ''' <summary>
@@ -550,6 +551,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             g.DrawLine(Pen, StartX, StartY, EndX, TempY)
         Next
         g.DrawLine(Pen, OldX, 0, OldX, Me.PicView.ClientRectangle.Height)
+        Pen.Dispose()
     End Sub
 
     Private Sub DrawDiagonalSubLine(ByVal g As Graphics)
@@ -585,6 +587,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
         ' At least two measured points are needed before anything is drawn.
         If cDrawPicture.GetUbound(MeasurePointF, 0) <= 0 Then
+            Pen.Dispose()
             Exit Sub
         End If
 
@@ -635,6 +638,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             g.DrawLine(Pen, TempX, EndY, EndX2, EndY2)
         Catch ex As Exception
         End Try
+        Pen.Dispose()
 
     End Sub
 End Class
