@@ -324,6 +324,25 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(before, cPublicVar.tmLayoutName(0, sheet, paper))
         End Sub
 
+        ''' <summary>The paper box, while it may be changed, moves to the next paper on an arrow key.</summary>
+        <Fact>
+        Public Sub PaperBoxTakesTheArrowKeys()
+            Dim main = MainWindow()
+            Dim closed = Post(main, Sub() main.レイアウト設定.PerformClick())
+            Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            Try
+                Assert.False(Ui(Function() dlg.ComboPaper.ReadOnly))
+                Dim before = Ui(Function() dlg.ComboPaper.SelectedIndex)
+                Dim down = before < Ui(Function() dlg.ComboPaper.Items.Count) - 1
+                ' the key as the box's window gets it
+                Ui(Sub() GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(dlg.ComboPaper, {New KeyEventArgs(If(down, Keys.Down, Keys.Up))}))
+                Assert.Equal(If(down, before + 1, before - 1), Ui(Function() dlg.ComboPaper.SelectedIndex))
+            Finally
+                Ui(Sub() dlg.btnCancel.PerformClick())
+                WaitUntil(closed, "layout dialog closed")
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>The header text of the current page is copied to every page.</summary>

@@ -374,6 +374,40 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' Zoomed in, a freeform selection keeps its fourth click: only a click near the first
+        ' point on the screen closes the outline.
+        <Fact>
+        Public Sub ZoomedFreeformSelectionKeepsEveryClickedPoint()
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                For i = 1 To 5
+                    Ui(Sub() f.拡大ToolStripButton1.PerformClick())
+                Next
+                Dim r = cPublicVar.m_PicRect
+                Dim k As Double = (r.intRight - r.intLeft) / 120.0
+                Dim ps = Ui(Function() f.PageScale)
+                Assert.True(ps > 1.5)
+                ' (110, 70), (110, 40), (70, 40), then a point far from the first one on the screen:
+                ' where the first one lies divided by the zoom, about (55, 35)
+                Dim pts = {New Point(110, 70), New Point(110, 40), New Point(70, 40)}.Select(Function(q) New Point(CInt(r.intLeft + q.X * k), CInt(r.intTop + q.Y * k))).ToList()
+                pts.Add(New Point(CInt(pts(0).X / ps), CInt(pts(0).Y / ps)))
+                Dim last = New PointF(CSng((pts(3).X - r.intLeft) / k), CSng((pts(3).Y - r.intTop) / k))
+                Ui(Sub() f.任意形範囲設定ToolStripButton1.PerformClick())
+                For Each q In pts
+                    Mouse(f.PicView, "MouseDown", q.X, q.Y)
+                    Mouse(f.PicView, "MouseUp", q.X, q.Y)
+                Next
+                Ui(Sub() GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f.PicView, {EventArgs.Empty}))
+                Ui(Sub() f.トリミングToolStripMenuItem.PerformClick())
+                Using b = Pixels(Ui(Function() f.GethBitmap()))
+                    Assert.InRange(b.Width, 110 - last.X - 2, 110 - last.X + 2)
+                    Assert.InRange(b.Height, 70 - last.Y - 2, 70 - last.Y + 2)
+                End Using
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
         ' A survey pole given by two clicks is drawn and saved into the picture; a lead line
         ' after it is kept too.
         <Fact>
