@@ -44,7 +44,10 @@ Partial Friend Class frmThumbNailPicEdit
 			End If
 			
 			tmpObj = GetCliphBitmap
-			If tmpObj = 0 Then Exit Sub
+			If tmpObj = 0 Then
+				DeleteObject(tmpDrawPic)
+				Exit Sub
+			End If
 			
 			GetPicSizeLong(InfW, InfH)
 			GetBitmapObject(tmpObj, Marshal.SizeOf(GetType(BitmapEx)), sbmp)
@@ -81,13 +84,16 @@ Partial Friend Class frmThumbNailPicEdit
 			SelectClipRgn(tmpDC, 0)
 			SelectObject(tmpDC, outhDC)
 			DeleteDC(tmpDC)
+			tmpDC = 0
 			SelectObject(wkTmpdc, outDrawPicObj)
 			DeleteDC(wkTmpdc)
+			wkTmpdc = 0
 			DeleteObject(part)
 			part = 0
 			DeleteObject(tmpObj)
 			tmpObj = 0
 			aGraphics.ReleaseHdc(aDC)
+			aDC = 0
 			
 			SetRect(m_TrimRect, TrimPastedPicRect.intLeft, TrimPastedPicRect.intTop, TrimPastedPicRect.intRight, TrimPastedPicRect.intBottom)
 			FlagTrimShown = True
@@ -112,6 +118,22 @@ Partial Friend Class frmThumbNailPicEdit
 			hBitmap = tmpDrawPic
 			PicView.Refresh()
 		Catch ex As Exception
+			If tmpDC <> 0 Then
+				SelectClipRgn(tmpDC, 0)
+				SelectObject(tmpDC, outhDC)
+				DeleteDC(tmpDC)
+			End If
+			If wkTmpdc <> 0 Then
+				SelectObject(wkTmpdc, outDrawPicObj)
+				DeleteDC(wkTmpdc)
+			End If
+			If part <> 0 Then DeleteObject(part)
+			If tmpObj <> 0 Then DeleteObject(tmpObj)
+			If tmpDrawPic <> 0 AndAlso tmpDrawPic <> hBitmap Then DeleteObject(tmpDrawPic)
+			If aDC <> 0 Then aGraphics.ReleaseHdc(aDC)
+			MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+		Finally
+			aGraphics.Dispose()
 		End Try
 		
 	End Sub
@@ -228,7 +250,9 @@ Partial Friend Class frmThumbNailPicEdit
 			' A zero width or height makes CreateDIBSection fail, and the picture is left
 			' unchanged.
 			If dib = 0 Then
+				DeleteObject(part)
 				G.ReleaseHdc(uLines)
+				G.Dispose()
 				Me.Cursor = Cursors.Default
 				Exit Sub
 			End If
@@ -266,6 +290,7 @@ Partial Friend Class frmThumbNailPicEdit
 			Call DeleteDC(outtmpDC)
 			
 			G.ReleaseHdc(uLines)
+			G.Dispose()
 			
 			m_FlagGasituChange = True
 			
