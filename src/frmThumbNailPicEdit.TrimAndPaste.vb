@@ -696,6 +696,7 @@ Partial Friend Class frmThumbNailPicEdit
             ' 1-bit and 8-bit indexed clipboard images never match, so they always take the full
             ' paste path.
             If (myClipBoardPic.PixelFormat = PixelFormat.Format1bppIndexed) Or (myClipBoardPic.PixelFormat = PixelFormat.Format8bppIndexed) Then
+                myClipBoardPic.Dispose()
                 Return False
             Else
                 If ReservedClipBoardPic.Width <> myClipBoardPic.Width Or _
@@ -732,6 +733,7 @@ Partial Friend Class frmThumbNailPicEdit
                     ' Both bitmaps must be unlocked before returning.
                     ReservedClipBoardPic.UnlockBits(old_Scan0)
                     myClipBoardPic.UnlockBits(New_Scan0)
+                    myClipBoardPic.Dispose()
 
                     Return retcode
                 End If
