@@ -115,6 +115,7 @@ Partial Friend Class frmThumbNailPicEdit
         End If
         Call TrimDrawLine(PicDC, wX1, wY1, wX2, wY2)
         PicG.ReleaseHdc(PicDC)
+        PicG.Dispose()
     End Sub
 
     Private Sub TrimDrawLine(ByVal pHDC As Integer, ByVal X1 As Single, ByVal Y1 As Single, ByVal X2 As Single, ByVal Y2 As Single)
