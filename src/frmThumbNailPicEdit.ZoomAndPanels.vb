@@ -724,6 +724,7 @@ DrawSelectedObjectNext:
 		' repaints.
 		Dim graphics As System.Drawing.Graphics = PanelBrush.CreateGraphics()
 		graphics.DrawRectangle(System.Drawing.Pens.Black, CInt(X1), CInt(Y1), CInt(X2 - X1), CInt(Y2 - Y1))
+		graphics.Dispose()
 		PanelBrush.Visible = False
 		FlagPanelBrushShow = False
 		
