@@ -19,7 +19,7 @@ Public Class frmPicRatio
             ' These keys pass through unchanged; all others are dropped. Pasting is off
             ' (ShortcutsEnabled), so typed keys are the only input.
             Case ControlChars.Back, "0"C To "9"C,
-                 "`"C To "i"C, "."C
+                 "."C
             Case Else
                 e.Handled = True 'キー入力を無効にする.
         End Select
