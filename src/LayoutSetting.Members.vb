@@ -308,6 +308,7 @@ Partial Public Class LayoutSetting
         End If
         myBrush.Dispose()
         myFont.Dispose()
+        stFormat.Dispose()
     End Sub
 
     ''' <summary>開いたタブの見本を並べる。</summary>
@@ -526,9 +527,9 @@ Partial Public Class LayoutSetting
             If (.Top + .Height) > BackPanel.ClientRectangle.Height Then
                 With VScroll
                     .SetBounds(BackSheet.Left + BackSheet.Width - .Width, BackSheet.Top, .Width, BackPanel.ClientRectangle.Height)
-                    ' Adding LargeChange - 1 lets the thumb reach Maximum - LargeChange + 1. Inside
-                    ' this With, .Top and .Height refer to the scrollbar, not the label.
-                    .Maximum = (.Top + .Height) - BackPanel.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
+                    ' Adding LargeChange - 1 lets the thumb reach Maximum - LargeChange + 1. The label's
+                    ' Top and Height are read through StyleName, because inside this With they would refer to VScroll.
+                    .Maximum = (StyleName(num - 1).Top + StyleName(num - 1).Height) - BackPanel.ClientRectangle.Height + 50 * CMillToPixelY + .LargeChange - 1
                 End With
             End If
         End With
