@@ -574,7 +574,7 @@ Partial Module cDrawPicture
                     If FirstReadLayoutSettingInitialFile(nFile, strVersion, True) = True Then
                         GoTo CloseAndEndRead           'ファイルを読み込み完了
                     Else
-                        GoTo ShowMess
+                        FileClose(nFile) : GoTo ShowMess
                     End If
                 End If
 
@@ -583,7 +583,7 @@ Partial Module cDrawPicture
                     If SecondReadLayoutSettingInitialFile(nFile, strVersion, True) = True Then
                         GoTo CloseAndEndRead           'ファイルを読み込み完了
                     Else
-                        GoTo ShowMess
+                        FileClose(nFile) : GoTo ShowMess
                     End If
                 End If
 
@@ -592,7 +592,7 @@ Partial Module cDrawPicture
                     If ThirdReadLayoutSettingInitialFile(nFile, strVersion, True) = True Then
                         GoTo CloseAndEndRead           'ファイルを読み込み完了
                     Else
-                        GoTo ShowMess
+                        FileClose(nFile) : GoTo ShowMess
                     End If
                 End If
 
@@ -601,7 +601,7 @@ Partial Module cDrawPicture
                     If FifthReadLayoutSettingInitialFile(nFile, strVersion, True) = True Then
                         GoTo CloseAndEndRead           'ファイルを読み込み完了
                     Else
-                        GoTo ShowMess
+                        FileClose(nFile) : GoTo ShowMess
                     End If
                 End If
 
@@ -610,7 +610,7 @@ Partial Module cDrawPicture
                     If SixthReadLayoutSettingInitialFile(nFile, strVersion, True) = True Then
                         GoTo CloseAndEndRead           'ファイルを読み込み完了
                     Else
-                        GoTo ShowMess
+                        FileClose(nFile) : GoTo ShowMess
                     End If
                 End If
 
