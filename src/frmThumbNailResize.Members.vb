@@ -348,7 +348,7 @@ Partial Public Class frmThumbNailResize
 
         lblTargetPicNum.Text = colFiles.Count.ToString
         If colFiles.Count > 0 Then
-            lblMaxMinFileSize.Text = "(" & CInt((emMaxFileSize + 1023) / 1024).ToString & "KB ～" & CInt((emMinFileSize + 1023) / 1024).ToString & "KB)"
+            lblMaxMinFileSize.Text = "(" & CInt(Int((emMaxFileSize + 1023) / 1024)).ToString & "KB ～" & CInt(Int((emMinFileSize + 1023) / 1024)).ToString & "KB)"
         Else
             lblMaxMinFileSize.Text = String.Empty
         End If
