@@ -343,6 +343,30 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ''' <summary>レイアウト編集 stores the footer's 太字 choice for the footer, when the header's differs.</summary>
+        <Fact>
+        Public Sub EditedFooterBoldIsStoredApartFromTheHeader()
+            Dim main = MainWindow()
+            Dim closed = Post(main, Sub() main.レイアウト設定.PerformClick())
+            Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            Dim sheet = dlg.emSelectedPicSheetNum, paper = dlg.emFlagSelectedPaper
+            Dim edited = Post(main, Sub() dlg.レイアウト編集1.PerformClick())
+            Dim edit = CType(WaitForm("LayoutEdit"), LayoutEdit)
+            Ui(Sub()
+                   edit.SSTab1.SelectedIndex = 1
+                   edit.SSTab3.SelectedIndex = 3
+                   edit.HFontBold.SelectedIndex = 1     ' 太字
+                   edit.SSTab3.SelectedIndex = 4
+                   edit.FFontBold.SelectedIndex = 0     ' 標準
+                   edit.btnOK.PerformClick()
+               End Sub)
+            WaitUntil(edited, "layout edit closed")
+            Assert.True(cPublicVar.tmStyle(0, sheet, paper).tmHeaderFont.tmFontBold)
+            Assert.False(cPublicVar.tmStyle(0, sheet, paper).tmFooterFont.tmFontBold)
+            Ui(Sub() dlg.btnCancel.PerformClick())
+            WaitUntil(closed, "layout dialog closed")
+        End Sub
+
     End Class
 
     ''' <summary>The header text of the current page is copied to every page.</summary>

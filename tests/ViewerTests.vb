@@ -64,6 +64,19 @@ Namespace FreePhotomasterPro.NET
             End Using
         End Sub
 
+        ''' <summary>保存 in the prompt while the shown file is gone saves nothing: the viewer stays on the turned picture.</summary>
+        <Fact>
+        Public Sub TurnedPictureStaysWhenItsSaveFails()
+            Dim dir = FolderToolTestHelpers.FolderWith("a.jpg", "b.jpg")
+            Dim v = OpenViewer(dir)
+            Ui(Sub() v.mnuRight90Rotate.PerformClick())
+            File.Delete(Path.Combine(dir, "a.jpg"))
+            FolderToolTestHelpers.Press(Of frmImageViewSaveComfirm)(Function(c) c.btnSave)
+            Ui(Sub() v.btnForward.PerformClick())       ' ファイルが存在しません
+            Assert.Equal("a.jpg", Shown(v))
+            Assert.Equal(0, Ui(Function() cPublicVar.PicNumStorage(1)))
+        End Sub
+
         <Fact>
         Public Sub EditMenuRotationOverwritesTheFile()
             Dim dir = FolderToolTestHelpers.FolderWith("a.jpg")
