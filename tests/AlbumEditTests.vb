@@ -476,4 +476,59 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
+    ''' <summary>Pictures copied into the album: the progress window, a picture that cannot be copied.</summary>
+    Public Class PictureCopyTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub ProgressShowsTheFractionRoundedToAWholePercent()
+            Dim main = AlbumTest.Start()
+            Dim shown = TestSupport.Ui(Function()
+                                           Dim f = My.MyProject.Forms.frmPicStatus
+                                           f.Show(main)
+                                           ' a quarter and a bit: 25.4 % is shown as 25 %
+                                           cAlbum1.UpdateStatus(f.PicStatus, 0.254!)
+                                           Dim r = f.emPercent
+                                           f.Close()
+                                           Return r
+                                       End Function)
+            Assert.Equal(25, shown)
+        End Sub
+
+        <Fact>
+        Public Sub PictureGoneBeforeItsCopyLeavesItsFrameEmptyAndTheOthersAreAdded()
+            Dim main = AlbumTest.Start()
+            Dim folder = TestSupport.NewFolder("gone")
+            Dim files = {TestSupport.MakePicture(IO.Path.Combine(folder, "a.jpg"), 160, 120, Color.Olive),
+                         IO.Path.Combine(folder, "gone.jpg"),
+                         TestSupport.MakePicture(IO.Path.Combine(folder, "c.jpg"), 160, 120, Color.SteelBlue)}
+            AlbumEditTest.AddAsTheyAre(main, files)
+            Assert.Equal({"a.jpg", "", "c.jpg"}, AlbumEditTest.Bare(AlbumTest.Pictures().Concat({"", "", ""}).Take(3)))
+            Assert.Contains(TestSupport.Answered, Function(x) x.Contains("gone.jpg"))
+        End Sub
+
+    End Class
+
+    ''' <summary>写真番号を付けない on a title: the number goes, the rest of the title stays as it was.</summary>
+    Public Class PicNumExcludeTests
+        Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub TitleWithACharacterOutsideShiftJISKeepsItsRichText()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg")
+            TestSupport.Ui(Sub()
+                               cPublicVar.TitleArray(1) = mPicNum.m_strPicNumFormatLeft & "1" & mPicNum.m_strPicNumFormatRight & " 한강교"
+                               cPublicVar.RTFTitleArray(1) = String.Empty
+                               cPublicVar.m_SelectedPicNum = 1
+                               cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_ExTitle
+                           End Sub)
+            AlbumEditTest.ClickItem(main, "mnuExcludePicNum_Click", main.mnuExcludePicNum)
+            Assert.Equal(" 한강교", TestSupport.Ui(Function() cPublicVar.TitleArray(1)))
+            ' the rich text keeps the characters that the plain text of the album file cannot hold
+            Assert.NotEqual("", TestSupport.Ui(Function() cPublicVar.RTFTitleArray(1)))
+        End Sub
+
+    End Class
+
 End Namespace
