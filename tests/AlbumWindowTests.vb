@@ -412,6 +412,54 @@ Namespace FreePhotomasterPro.NET
             Assert.DoesNotContain("書き換え", cPublicVar.HeaderArray)
         End Sub
 
+        ''' <summary>A page put in before page 2 starts blank; page 2's header and footer move behind it.</summary>
+        <Fact>
+        Public Sub PageInsertedBeforeAPageStartsWithoutItsHeaderAndFooter()
+            Dim main = MainWithPages(3)
+            Ui(Sub()
+                   For p = 1 To 3
+                       cPublicVar.HeaderArray(p) = "ヘッダ" & p
+                       cPublicVar.FooterArray(p) = "フッタ" & p
+                   Next
+                   ' as the picture adds do it: while the album is redrawn (the boxes shown take the moved texts)
+                   cAlbumLayout.m_FlagDraw = True
+                   cAlbum1.HeaderFooterArrayMoveAndShow(2, 1)
+                   cAlbumLayout.m_FlagDraw = False
+               End Sub)
+            Assert.Equal({"ヘッダ1", "", "ヘッダ2"}, {cPublicVar.HeaderArray(1), cPublicVar.HeaderArray(2), cPublicVar.HeaderArray(3)})
+            Assert.Equal({"フッタ1", "", "フッタ2"}, {cPublicVar.FooterArray(1), cPublicVar.FooterArray(2), cPublicVar.FooterArray(3)})
+        End Sub
+
+        ''' <summary>A page added back takes the first header and footer kept in reserve; the reserve keeps the others in order.</summary>
+        <Fact>
+        Public Sub PageAddedBackTakesTheFirstReservedHeaderAndTheReserveKeepsTheRest()
+            Dim main = MainWithPages(1)
+            Dim old = Ui(Function() cDrawPicture.GetUbound(cPublicVar.HeaderArray, 0))
+            ' more reserved pages than the album has: pages taken away by a layout with fewer pages
+            Dim kept = Enumerable.Range(0, old + 5).Select(Function(i) "保留" & i).ToArray()
+            Ui(Sub()
+                   cPublicVar.m_ReserveHeaderArray = kept.ToArray()
+                   cPublicVar.m_ReserveRTFHeaderArray = New String(kept.Length - 1) {}
+                   cPublicVar.m_ReserveFooterArray = kept.Select(Function(x) x & "F").ToArray()
+                   cPublicVar.m_ReserveRTFFooterArray = New String(kept.Length - 1) {}
+                   ReDim Preserve cPublicVar.HeaderArray(old + 1)
+                   ReDim Preserve cPublicVar.RTFHeaderArray(old + 1)
+                   ReDim Preserve cPublicVar.FooterArray(old + 1)
+                   ReDim Preserve cPublicVar.RTFFooterArray(old + 1)
+                   cAlbum1.AddHeaderFooterArray(old)
+               End Sub)
+            Assert.Equal("保留0", cPublicVar.HeaderArray(old + 1))
+            Assert.Equal("保留0F", cPublicVar.FooterArray(old + 1))
+            Assert.Equal(kept.Skip(1), cPublicVar.m_ReserveHeaderArray)
+            Assert.Equal(kept.Skip(1).Select(Function(x) x & "F"), cPublicVar.m_ReserveFooterArray)
+            Ui(Sub()
+                   cPublicVar.m_ReserveHeaderArray = Nothing
+                   cPublicVar.m_ReserveRTFHeaderArray = Nothing
+                   cPublicVar.m_ReserveFooterArray = Nothing
+                   cPublicVar.m_ReserveRTFFooterArray = Nothing
+               End Sub)
+        End Sub
+
     End Class
 
     ''' <summary>The picture-number format chosen in the dialog becomes the album's format.</summary>
