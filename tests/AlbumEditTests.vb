@@ -509,9 +509,37 @@ Namespace FreePhotomasterPro.NET
 
     End Class
 
-    ''' <summary>写真番号を付けない on a title: the number goes, the rest of the title stays as it was.</summary>
-    Public Class PicNumExcludeTests
+    ''' <summary>Photo numbers in titles and comments: a picture swapped in, 写真番号を付けない on a title.</summary>
+    Public Class PicNumTests
         Inherits AlbumTestClass
+
+        <Fact>
+        Public Sub PictureSwappedInKeepsTheCommentNumbersBehindItCountingFromTheStartNumber()
+            Dim main = AlbumTest.Start()
+            Dim old = TestSupport.Ui(Function() {mPicNum.m_CommentShowMultiSelect, mPicNum.m_PicStartNum})
+            TestSupport.Ui(Sub()
+                               mPicNum.m_CommentShowMultiSelect = mPicNum.EnumShowSelect.mm_OnlyPicNum
+                               mPicNum.m_PicStartNum = 5
+                           End Sub)
+            Try
+                Dim files = AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg")
+                Dim numbers = Function() TestSupport.Ui(Function() cPublicVar.CommentArray.Skip(1).Take(3).Select(Function(x) x.Trim()).ToArray())
+                Dim before = numbers()
+                Assert.Equal({"5", "6", "7"}, before.Select(Function(x) x.Substring(mPicNum.m_strPicNumFormatLeft.Length, 1)))
+                ' a thumbnail put on picture 2 in its place
+                TestSupport.Ui(Sub()
+                                   cAlbum1.ReplaceWithOtherAppPicFile({files(1)})
+                                   mPicNum.TCShowSelectChangeFromThumbNail(1, 1, -1, 0)
+                                   cAlbum1.RestoreThumbNailPicFile()
+                               End Sub)
+                Assert.Equal(before, numbers())
+            Finally
+                TestSupport.Ui(Sub()
+                                   mPicNum.m_CommentShowMultiSelect = old(0)
+                                   mPicNum.m_PicStartNum = old(1)
+                               End Sub)
+            End Try
+        End Sub
 
         <Fact>
         Public Sub TitleWithACharacterOutsideShiftJISKeepsItsRichText()
