@@ -456,7 +456,7 @@ Partial Module cAlbum2
                     End If
                 End If
                 '表紙があるとき両面レイアウトのときおかしくなる
-                HeaderFooterArrayMoveAndShow(intPageNum - 1, Width)
+                HeaderFooterArrayMoveAndShow(intPageNum, Width)
             Else
                 PseudAddAlbumObjectByPic(intHeadNum + intKosuB - 1, intSelectedTotalNum - intKosuB)
 
