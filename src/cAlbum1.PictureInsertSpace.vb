@@ -120,7 +120,7 @@ Partial Module cAlbum1
                     End If
                 End If
 
-                HeaderFooterArrayMoveAndShow(ToComplexArrayNum - 1, FromArraySizeAdd)
+                HeaderFooterArrayMoveAndShow(ToComplexArrayNum, FromArraySizeAdd)
 
             End If
             ' Normal page: one slot opens at ToPicNum and every later object moves back one.
