@@ -77,20 +77,18 @@ Partial Module cAlbum1
             strSrcFilePath = strAlbumCopySourceFolderPath & FileNameWork
 
             strKakutyosi = GetKAKUTYOSI(strSrcFilePath)
-            ' The first HEIC/HEIF file only shows the notice and is skipped. Later ones are
-            ' converted to JPEG first, and strSrcFilePath then names the converted file. A skipped
+            ' The first HEIC/HEIF file also shows the notice. Each one is converted to JPEG first,
+            ' and strSrcFilePath then names the converted file. A skipped
             ' file uses no number, because tmpMaxPicNum is advanced only after this point.
             If strKakutyosi = ".HEIC" Or strKakutyosi = ".HEIF" Then
                 If FlagHEICMessageShown = False Then
                     mWPD.ShowHEICMessage()
                     FlagHEICMessageShown = True
-                    Continue For
-                Else
-                    If mWPD.GetConvertedHEICToJPEGFile(strSrcFilePath) = False Then
-                        Continue For
-                    End If
-                    FileNameWork = Path.GetFileName(strSrcFilePath)
                 End If
+                If mWPD.GetConvertedHEICToJPEGFile(strSrcFilePath) = False Then
+                    Continue For
+                End If
+                FileNameWork = Path.GetFileName(strSrcFilePath)
             End If
 
             ' D5 pads to at least five digits. For example, 12 and "IMG_1.JPG" give
