@@ -719,10 +719,10 @@ Partial Friend Class frmThumbNailPicEdit
                         colAddLine(Index).Add(CStr(AddLineNum(Index)), tmpobject)
 
                         SetGroupMember(Index, tmpobject, pObjectID, _
-                                       LineNum(Index), m_PastedGroupObject, _
+                                       AddLineNum(Index), m_PastedGroupObject, _
                                        m_PastedGroup, m_PastedGroupID)
                         SetMeasureMember(Index, tmpobject, pObjectID, _
-                                       LineNum(Index), m_PastedMeasureObject, _
+                                       AddLineNum(Index), m_PastedMeasureObject, _
                                        m_PastedMeasure, m_PastedMeasureID)
 
                         tmpobject = Nothing
@@ -751,6 +751,9 @@ Partial Friend Class frmThumbNailPicEdit
         For i = 0 To cDrawPicture.GetUbound(SelectObject, 1)
             SelectedObjectClass(0, i) = SelectObject(0, i)
             SelectedObjectClass(1, i) = SelectObject(1, i)
+        Next
+        For i = cDrawPicture.GetUbound(SelectObject, 1) + 1 To cDrawPicture.GetUbound(SelectedObjectClass, 1)
+            SelectedObjectClass(0, i) = mObjectCommon.EnumObjectSelect.mm_NonObject
         Next
 
         ' The selection flags are resized to the new group count, cleared, and then set only for
