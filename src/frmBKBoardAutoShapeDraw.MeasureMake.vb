@@ -764,7 +764,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         Dim b As Single
         Dim c As Single
 
-        If Theta = Math.PI / 2 Then
+        If Theta = CSng(Math.PI / 2) Then
             c = 0!
             b = -100
         Else
