@@ -520,7 +520,7 @@ Partial Friend Class frmThumbNailPicEdit
     Private Function GetSignature(ByVal Theta As Single, ByVal X1 As Single, ByVal Y1 As Single, ByVal tmpMeasureHeightF As PointF) As Single
         Dim X, Y, Z As Single
         X = 100
-        If Not (Theta = Math.PI / 2) Then
+        If Not (Theta = CSng(Math.PI / 2)) Then
             Y = X * Math.Tan(Theta)
         Else
             X = 0
