@@ -53,11 +53,9 @@ Partial Friend Class frmThumbNailPicEdit
                     SubArrowObject = mArrowObject.colArrow(CntB).Item(CStr(MeasureObject.ArrowObjNum(CntA - 1)))
                 End If
 
-                ' This test uses ArrowNum, not LineNum. Lines from index ArrowNum-1 onward take
-                ' the arrow's end point (PX2, PY2); earlier lines take its start point. In double
-                ' row ArrowNum also counts the second-row arrow, so the split moves by one between
-                ' single and double rows.
-                If CntA < MeasureObject.ArrowNum - 1 Then
+                ' The last line takes the end point (PX2, PY2) of the arrow before it; every
+                ' other line takes the start point of its own arrow.
+                If CntA < MeasureObject.LineNum - 1 Then
                     PX1 = SubArrowObject.PX1
                     PY1 = SubArrowObject.PY1
                 Else
