@@ -274,8 +274,8 @@ Partial Friend Class CommentInfo
             文字太さToolStripButton2.Enabled = True
             フォントの色ToolStripSplitButton2.Enabled = True
             '2004/01/27Mod↓
-            CommentInfoFontBold = TextComment.SelectionFont.Bold
-            CommentInfoFontULine = TextComment.SelectionFont.Underline
+            CommentInfoFontBold = TextComment.SelectionFont IsNot Nothing AndAlso TextComment.SelectionFont.Bold
+            CommentInfoFontULine = TextComment.SelectionFont IsNot Nothing AndAlso TextComment.SelectionFont.Underline
             Me.TextComment.SelectionLength = emSelectedEnd
             If CommentInfoFontBold Then
                 Me.文字太さToolStripButton2.Checked = True
