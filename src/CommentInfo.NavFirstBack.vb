@@ -61,11 +61,11 @@ Partial Friend Class CommentInfo
 
         ' The text held in the fields goes back into the previous picture's slots. This must
         ' happen before RefreshTitleText and RefreshCommentText load the new picture's text.
-        If GetFlagTitle(emPageNum) = True Then
+        If GetFlagTitle(GetPicPageNum(iPageNumOld)) = True Then
             TitleArray(iPageNumOld) = strTitleText
             RTFTitleArray(iPageNumOld) = strRTFTitleText
         End If
-        If GetFlagComment(emPageNum) = True Then
+        If GetFlagComment(GetPicPageNum(iPageNumOld)) = True Then
             CommentArray(iPageNumOld) = strCommentText
             RTFCommentArray(iPageNumOld) = strRTFCommentText
         End If
@@ -177,11 +177,11 @@ Partial Friend Class CommentInfo
         MakeAllPictureBitmap()
         StatusBarPicInfoShow()
 
-        If GetFlagTitle(emPageNum) = True Then
+        If GetFlagTitle(GetPicPageNum(iPageNumOld)) = True Then
             TitleArray(iPageNumOld) = strTitleText
             RTFTitleArray(iPageNumOld) = strRTFTitleText
         End If
-        If GetFlagComment(emPageNum) = True Then
+        If GetFlagComment(GetPicPageNum(iPageNumOld)) = True Then
             CommentArray(iPageNumOld) = strCommentText
             RTFCommentArray(iPageNumOld) = strRTFCommentText
         End If
