@@ -317,6 +317,29 @@ Namespace FreePhotomasterPro.NET
             End Using
         End Sub
 
+        ' A photo whose 豆図 is kept but not shown: the editor opened and closed on it leaves the
+        ' file in the album.
+        <Fact>
+        Public Sub HiddenMamezuFileOutlivesTheEditor()
+            Dim sketch = TestSupport.MakePicture(IO.Path.Combine(TestSupport.NewFolder("mz"), "sketch.bmp"), 80, 60, Color.Yellow)
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                CommentInfoTest.AnswerFileDialog(sketch)
+                TestSupport.Ui(Sub() ci.btnMamezuOpenFile.PerformClick())
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Dim name = TestSupport.Ui(Function() cAlbumMamezuArray.MamezuPicArray(1))
+            Dim kept = TestSupport.Ui(Function() cPublicVar.m_AlbumTempDataFolderPath & cAlbumMamezuArray.MamezuFolder & name)
+            Assert.True(IO.File.Exists(kept), kept)
+            TestSupport.Ui(Sub() cAlbumMamezuArray.MamezuShowArray(1) = False)
+            ci = CommentInfoTest.Open(main, shown)
+            CommentInfoTest.Close(ci, shown)
+            Assert.Equal(name, TestSupport.Ui(Function() cAlbumMamezuArray.MamezuPicArray(1)))
+            Assert.True(IO.File.Exists(kept), kept)
+        End Sub
+
     End Class
 
     ''' <summary>A stamp (撮影日 or a text) written onto photos by frmCommentInfoPicInfoFormat.</summary>
