@@ -198,6 +198,64 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("前の写真の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(2)))
         End Sub
 
+        ' An album filling page 1 and one photo more on page 2, the title shown on one of the two
+        ' pages only (the other laid out by a copy of page 1's layout without title), CommentInfo
+        ' opened on the first photo.
+        Private Shared Function OpenWithTitleOnOnePage(ByVal titleOnPage As Integer, ByRef main As Thumbnail, ByRef shown As Task) As CommentInfo
+            main = AlbumTest.Start()
+            AlbumTest.Responders("CommentInfo") = Sub(f)
+                                                  End Sub
+            Dim dir = TestSupport.NewFolder("ci")
+            Dim n = TestSupport.Ui(Function() cPageAttribute.GetKosu(1)) + 1
+            AlbumTest.AddFiles(main, Enumerable.Range(1, n).Select(Function(i) TestSupport.MakePicture(IO.Path.Combine(dir, i & ".jpg"), 160, 120, Color.Red)).ToArray())
+            TestSupport.Ui(Sub()
+                               Dim pg = cPublicVar.tmPageInfo(1)
+                               Dim other = If(pg.tmLayoutStyle = 1, 2, 1)
+                               cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper) = cPublicVar.tmStyle(pg.tmLayoutStyle, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper)
+                               cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper).tmFlagTitle = False
+                               cPublicVar.tmPageInfo(3 - titleOnPage).tmLayoutStyle = other
+                           End Sub)
+            Assert.Equal(2, TestSupport.Ui(Function() cPageAttribute.GetPicPageNum(n)))
+            Return CommentInfoTest.Open(main, shown)
+        End Function
+
+        ' 最後へ from a page with titles to one without: the title typed keeps to its photo.
+        <Fact>
+        Public Sub TitleTypedIsKeptOnMovingToTheLastPhotoOnAPageWithoutTitles()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = OpenWithTitleOnOnePage(1, main, shown)
+            Try
+                TestSupport.Ui(Sub()
+                                   ci.TextTitle.Text = "一枚目の題"
+                                   ci.btnLast.PerformClick()
+                               End Sub)
+                Assert.Equal(2, TestSupport.Ui(Function() ci.emPageNum))
+                Assert.Equal("一枚目の題", TestSupport.Ui(Function() cPublicVar.TitleArray(1)))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+        ' 最初へ from a page with titles to one without: the title typed keeps to its photo.
+        <Fact>
+        Public Sub TitleTypedIsKeptOnMovingToTheFirstPhotoOnAPageWithoutTitles()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = OpenWithTitleOnOnePage(2, main, shown)
+            Dim last = 0
+            Try
+                TestSupport.Ui(Sub() ci.btnLast.PerformClick())
+                last = TestSupport.Ui(Function() ci.emPicNum)
+                TestSupport.Ui(Sub()
+                                   ci.TextTitle.Text = "最後の題"
+                                   ci.btnFirst.PerformClick()
+                               End Sub)
+                Assert.Equal(1, TestSupport.Ui(Function() ci.emPicNum))
+                Assert.Equal("最後の題", TestSupport.Ui(Function() cPublicVar.TitleArray(last)))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
         ' A right click on the title box gives it the text menu (前タイトルを入力,
         ' 登録単語の編集).
         <Fact>
