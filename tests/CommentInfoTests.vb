@@ -256,6 +256,34 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' On a page of layout 3 (its own comment column) a comment font size that fits the column
+        ' is taken from the size box.
+        <Fact>
+        Public Sub FittingCommentFontSizeIsTakenOnALayout3Page()
+            Dim main = AlbumTest.Start()
+            AlbumTest.Responders("CommentInfo") = Sub(f)
+                                                  End Sub
+            Dim dir = TestSupport.NewFolder("ci")
+            AlbumTest.AddFiles(main, {TestSupport.MakePicture(IO.Path.Combine(dir, "a.jpg"), 160, 120, Color.Red)})
+            TestSupport.Ui(Sub()
+                               Dim pg = cPublicVar.tmPageInfo(1)
+                               cPublicVar.tmStyle(2, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper) = cPublicVar.tmStyle(pg.tmLayoutStyle, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper)
+                               cPublicVar.tmPageInfo(1).tmLayoutStyle = 2
+                           End Sub)
+            Assert.Equal(3, TestSupport.Ui(Function() cPageAttribute.GetLayoutStyle(1)))
+            Dim shown As Task = Nothing
+            Dim ci = CommentInfoTest.Open(main, shown)
+            Try
+                PictureEditorTests.Mouse(ci.TextComment, "MouseDown", 5, 5)
+                PictureEditorTests.Mouse(ci.TextComment, "MouseUp", 5, 5)
+                Dim size = If(TestSupport.Ui(Function() CInt(CommentInfoTest.Field(ci, "CommentInfoCommentFontSize"))) = 7, 8, 7)
+                TestSupport.Ui(Sub() ci.ComboFontSize2.SelectedIndex = size - 6)
+                Assert.Equal(size, TestSupport.Ui(Function() CInt(CommentInfoTest.Field(ci, "CommentInfoCommentFontSize"))))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
         ' A right click on the title box gives it the text menu (前タイトルを入力,
         ' 登録単語の編集).
         <Fact>
