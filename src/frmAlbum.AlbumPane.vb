@@ -2680,7 +2680,7 @@ End Sub
         If FlagToolBar3 = True Then
             PicLineButton2.Visible = False
             PicFontButton2.Visible = False
-            PicFontButton2.BringToFront()
+            PicFontButton3.BringToFront()
             PicLineButton3.Visible = True
             PicLineButton3.Refresh()
             PicLineButton3.BringToFront()
@@ -3431,7 +3431,9 @@ PictureAdd:
         Dim x As Single = btnTurnPage.Left + btnTurnPage.Width + (PanelButton1.Left - (btnTurnPage.Left + btnTurnPage.Width)) / 2
         Dim y1 As Single = btnTurnPage.Top + 4
         Dim y2 As Single = btnTurnPage.Top + btnTurnPage.Height
-        e.Graphics.DrawLine(New Pen(SepaColor), x, y1, x, y2)
+        Using SepaPen As New Pen(SepaColor)
+            e.Graphics.DrawLine(SepaPen, x, y1, x, y2)
+        End Using
     End Sub
 
     ' from Thumbnail.PicTagMenu.vb:429
@@ -3443,22 +3445,30 @@ PictureAdd:
             Dim x As Single = btnPageMove.Left + btnPageMove.Width + (btnSearchAndReplace.Left - (btnPageMove.Left + btnPageMove.Width)) / 2
             Dim y1 As Single = btnPageMove.Top + 2
             Dim y2 As Single = btnPageMove.Top + btnPageMove.Height - 2
-            e.Graphics.DrawLine(New Pen(SepaColor), x, y1, x, y2)
+            Using SepaPen As New Pen(SepaColor)
+                e.Graphics.DrawLine(SepaPen, x, y1, x, y2)
+            End Using
 
             x = btnAlbumResize.Left + btnAlbumResize.Width + (btnAutoLevel.Left - (btnAlbumResize.Left + btnAlbumResize.Width)) / 2
             y1 = btnAlbumResize.Top + 2
             y2 = btnAlbumResize.Top + btnAlbumResize.Height - 2
-            e.Graphics.DrawLine(New Pen(SepaColor), x, y1, x, y2)
+            Using SepaPen As New Pen(SepaColor)
+                e.Graphics.DrawLine(SepaPen, x, y1, x, y2)
+            End Using
 
             x = btnAutoLevel.Left + btnAutoLevel.Width + (btnTagYellow.Left - (btnAutoLevel.Left + btnAutoLevel.Width)) / 2
             y1 = btnAutoLevel.Top + 2
             y2 = btnAutoLevel.Top + btnAutoLevel.Height - 2
-            e.Graphics.DrawLine(New Pen(SepaColor), x, y1, x, y2)
+            Using SepaPen As New Pen(SepaColor)
+                e.Graphics.DrawLine(SepaPen, x, y1, x, y2)
+            End Using
 
             x = btnTagRed.Left + btnTagRed.Width + (btnPageIndicate.Left - (btnTagRed.Left + btnTagRed.Width)) / 2
             y1 = btnTagRed.Top + 2
             y2 = btnTagRed.Top + btnTagRed.Height - 2
-            e.Graphics.DrawLine(New Pen(SepaColor), x, y1, x, y2)
+            Using SepaPen As New Pen(SepaColor)
+                e.Graphics.DrawLine(SepaPen, x, y1, x, y2)
+            End Using
 
         Catch
 
