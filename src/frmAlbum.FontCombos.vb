@@ -58,6 +58,12 @@ Partial Public Class frmAlbum
             Else
                 page = m_PageNumL + 1
             End If
+        ElseIf FlagPicGetFocus = True Then
+            If m_GetFocusPTCIndex < KosuTotal Then
+                page = m_PageNumL
+            Else
+                page = m_PageNumL + 1
+            End If
         End If
 
         m_emFontSetting = FontSetting.MM_FontSize
@@ -259,6 +265,12 @@ Partial Public Class frmAlbum
                 page = m_PageNumL + 1
             End If
         ElseIf FlagCGetFocus = True Then
+            If m_GetFocusPTCIndex < KosuTotal Then
+                page = m_PageNumL
+            Else
+                page = m_PageNumL + 1
+            End If
+        ElseIf FlagPicGetFocus = True Then
             If m_GetFocusPTCIndex < KosuTotal Then
                 page = m_PageNumL
             Else
