@@ -342,6 +342,37 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("sub", names(TestSupport.Ui(Function() parent.Nodes(0))))
         End Sub
 
+        ''' <summary>A folder tile dropped onto another folder's tile and the copy confirmed lands in that folder under its own name.</summary>
+        <Fact>
+        Public Sub FolderDroppedOnAnotherFolderIsCopiedIntoItUnderItsName()
+            Dim main = MainWindow()
+            Dim dir = FolderWithSubfolder()
+            Dim dest = IO.Path.Combine(dir, "dest")
+            IO.Directory.CreateDirectory(dest)
+            ChooseFolder(main, dir)
+            FolderToolTestHelpers.AnswerYes()
+            Dim yes = TestSupport.Answer
+            TestSupport.Answer = Function(f As Form)
+                                     ' the overwrite question (dest holds no "sub" yet) is closed unanswered
+                                     If TypeOf f Is frmPicOverWrite Then
+                                         f.BeginInvoke(New MethodInvoker(AddressOf f.Close))
+                                         Return True
+                                     End If
+                                     Return yes(f)
+                                 End Function
+            Try
+                ' as PicPanel_DragDrop hands on a folder tile dropped onto another: the target tile's folder, the dragged one
+                TestSupport.Ui(Sub() GetType(Thumbnail).GetMethod("ThumbNail_TreeView1FolderCopyMoveToThumbNail", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {dest, IO.Path.Combine(dir, "sub") & IO.Path.DirectorySeparatorChar, DragDropEffects.Copy}))
+                TestSupport.Pump(1000)
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+            Assert.Contains(FolderToolTestHelpers.Messages, Function(m) m.Contains("にコピーします。よろしいですか"))
+            Assert.True(IO.File.Exists(IO.Path.Combine(dest, "sub", "s.jpg")))
+            Assert.False(IO.File.Exists(IO.Path.Combine(dest, "s.jpg")))
+            Assert.True(IO.File.Exists(IO.Path.Combine(dir, "sub", "s.jpg")))
+        End Sub
+
     End Class
 
     ''' <summary>A favourite folder registered from the folder tree, kept over a restart, moved to and deleted.</summary>
