@@ -401,6 +401,24 @@ Namespace FreePhotomasterPro.NET
             Assert.Contains(Messages, Function(m) m.Contains("一時ファイルを削除しました"))
         End Sub
 
+        ''' <summary>In the list view 一時ファイルの作成 makes the folder's list catalog and leaves the window usable again.</summary>
+        <Fact>
+        Public Sub MadeListCatalogIsListedAndTheWindowIsFreedAfterwards()
+            Dim dir = FolderWith("a.jpg", "b.jpg")
+            Dim main = ShowFolder(dir)
+            Ui(Sub() main.CheckThumbNailMode4.Checked = True)    ' リスト
+            WaitFor(Function() cPublicVar.m_ThumbNailMode = cPublicVar.EnumThumbNailMode.MM_ListMode AndAlso Not cAlbumLayout.m_FlagDraw)
+            Pump(500)
+            Dim table = Ui(Function() main.GetListCatalogTableListFilePath(main.GetCatalogListDataFolderPath()))
+            Watch()
+            Ui(Sub() main.mnuMakeCatalogFile.PerformClick())     ' 作成しますか？ → はい
+            WaitFor(Function() Not cAlbumLayout.m_FlagPrePrint)
+            Assert.Contains(Messages, Function(m) m.Contains("リスト形式の一時ファイルを作成します"))
+            Assert.Contains(dir & Path.DirectorySeparatorChar, File.ReadAllLines(table))
+            Assert.False(Ui(Function() cAlbumLayout.m_FlagPrePrint OrElse cPublicVar.m_FlagAlbumSaveOrOpenBusy))
+            Assert.True(Ui(Function() main.PicPanel.Enabled AndAlso main.Tv1.Enabled AndAlso Not main.ProgressBar1.Visible))
+        End Sub
+
     End Class
 
     ''' <summary>Automatic album backup settings: バックアップ設定 opens frmBackUpSetting; the main window's timer follows.</summary>
