@@ -251,6 +251,18 @@ Namespace FreePhotomasterPro.NET
             End Using
         End Sub
 
+        ''' <summary>A picture changed on disk and its tile refreshed (as the viewer does after turning it) shows its new size, in a folder with a subfolder too.</summary>
+        <Fact>
+        Public Sub RefreshedTileShowsThePicturesNewSize()
+            Dim main = MainWindow()
+            Dim dir = FolderWithSubfolder()
+            ChooseFolder(main, dir)
+            TestSupport.MakePicture(IO.Path.Combine(dir, "p0.jpg"), 150, 200, Drawing.Color.Red)
+            TestSupport.Ui(Sub() main.OneThumbNailRefresh(main.intFolderKen, 1))
+            Dim sizes = CType(GetType(Thumbnail).GetField("ThumbPicSize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), String())
+            Assert.Equal("150×200", sizes(TestSupport.Ui(Function() main.Q(main.intFolderKen))))
+        End Sub
+
         ''' <summary>With the mode toolbar docked at the top of the pane, the pictures start below it.</summary>
         <Fact>
         Public Sub PicturesStartBelowTheModeToolbar()
@@ -416,7 +428,28 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(0, TestSupport.Ui(Function() main.ListFavorite.Items.Count))
         End Sub
 
+        ''' <summary>The favourite selected before 登録フォルダの表示移動削除 is still selected after its dialog closes.</summary>
+        <Fact>
+        Public Sub SelectedFavoriteStaysSelectedAfterTheEditDialog()
+            TestSupport.FreshSettings()
+            Dim main = MainWindow()
+            For Each name In {"現場A", "現場B"}
+                ChooseFolder(main, PictureFolder())
+                ClickAndAnswer(Sub() main.お気に入りフォルダに登録ToolStripMenuItem.PerformClick(), "frmRegFavorite",
+                               Sub(f)
+                                   DirectCast(f, frmRegFavorite).txtRegName.Text = name
+                                   DirectCast(f, frmRegFavorite).btnOK.PerformClick()
+                               End Sub)
+            Next
+            TestSupport.Ui(Sub() main.ListFavorite.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "現場A").Selected = True)
+            TestSupport.Pump(1000)
+            ClickAndAnswer(Sub() main.登録フォルダの表示移動削除ToolStripMenuItem.PerformClick(), "frmFavoriteFolderEdit",
+                           Sub(f) DirectCast(f, frmFavoriteFolderEdit).btnClose.PerformClick())
+            Assert.Equal({"現場A"}, TestSupport.Ui(Function() main.ListFavorite.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()))
+        End Sub
+
     End Class
+
 
     ''' <summary>Pictures of the thumbnail pane moved to another folder by the clipboard and by drag and drop.</summary>
     Public Class FileMoveTests
