@@ -438,6 +438,7 @@ Partial Public Class frmAlbum
             ' The "Page-View" caption is skipped when the combo box would cover the icon and
             ' caption.
             If (ComboPicPageViewRow.Left < My.Resources.ビュー.Width + sz.Width) Then
+                sf.Dispose()
                 Return
             End If
             e.Graphics.DrawString("Page-View", sf, System.Drawing.Brushes.Black, 23, 6)
@@ -4348,15 +4349,19 @@ PictureAdd:
         ForeColor = ToColor(RGB(51, 51, 51))
 
         With DirectCast(sender, PictureBox)
-            e.Graphics.FillRectangle(New SolidBrush(ForeColor), New Rectangle(0, 0, .Width, CatalogHeaderRowHeight))
-            e.Graphics.DrawString(mes, smallFont, System.Drawing.Brushes.White, _
-                                    New Rectangle(0, 0, .Width, CatalogHeaderRowHeight), CenterStringFormat)
-            e.Graphics.DrawLine(New Pen(Color.Black, 1), 0, 0, 0, .ClientRectangle.Height)
-            e.Graphics.DrawLine(New Pen(Color.Black, 3), .ClientRectangle.Width - 2, 0, .ClientRectangle.Width - 2, .ClientRectangle.Height)
-            e.Graphics.DrawLine(New Pen(Color.Black, 3), 0, .ClientRectangle.Height - 2, .ClientRectangle.Width, .ClientRectangle.Height - 2)
-            e.Graphics.DrawLine(New Pen(Color.White, 1), .ClientRectangle.Width - 4, CatalogHeaderRowHeight, .ClientRectangle.Width - 4, .ClientRectangle.Height - 4)
-            e.Graphics.DrawLine(New Pen(Color.White, 1), 1, .ClientRectangle.Height - 4, .ClientRectangle.Width - 4, .ClientRectangle.Height - 4)
+            Using headerBrush As New SolidBrush(ForeColor), thinBlackPen As New Pen(Color.Black, 1), thickBlackPen As New Pen(Color.Black, 3), whitePen As New Pen(Color.White, 1)
+                e.Graphics.FillRectangle(headerBrush, New Rectangle(0, 0, .Width, CatalogHeaderRowHeight))
+                e.Graphics.DrawString(mes, smallFont, System.Drawing.Brushes.White, _
+                                        New Rectangle(0, 0, .Width, CatalogHeaderRowHeight), CenterStringFormat)
+                e.Graphics.DrawLine(thinBlackPen, 0, 0, 0, .ClientRectangle.Height)
+                e.Graphics.DrawLine(thickBlackPen, .ClientRectangle.Width - 2, 0, .ClientRectangle.Width - 2, .ClientRectangle.Height)
+                e.Graphics.DrawLine(thickBlackPen, 0, .ClientRectangle.Height - 2, .ClientRectangle.Width, .ClientRectangle.Height - 2)
+                e.Graphics.DrawLine(whitePen, .ClientRectangle.Width - 4, CatalogHeaderRowHeight, .ClientRectangle.Width - 4, .ClientRectangle.Height - 4)
+                e.Graphics.DrawLine(whitePen, 1, .ClientRectangle.Height - 4, .ClientRectangle.Width - 4, .ClientRectangle.Height - 4)
+            End Using
         End With
+        smallFont.Dispose()
+        CenterStringFormat.Dispose()
     End Sub
 
     ' from Thumbnail.SlideBar.vb:176
@@ -4391,6 +4396,7 @@ PictureAdd:
         If m_FlagHatchBrush = False Then
             PanelSlideBar.Refresh()
         End If
+        m_FlagHatchBrush = False
         cAlbum1.ShowIndicatedPage(tmpPageNum, True, True)
         m_SelectedPageNum = tmpPageNum
         AlbumPageVisibleChange(True)
