@@ -147,6 +147,9 @@ Partial Public Class frmAlbum
                         ' write indices 1 to m_TotalpageNum.
                         ReDim Preserve cPublicVar.HeaderArray(i2)
                     End If
+                    If cDrawPicture.GetUbound(cPublicVar.RTFHeaderArray, 0) < i2 Then
+                        ReDim Preserve cPublicVar.RTFHeaderArray(i2)
+                    End If
 
                     ' Style is the source page: the left page plus the selected box, e.g.
                     ' m_PageNumL = 6 with box 1 selected gives page 7.
@@ -190,6 +193,9 @@ Partial Public Class frmAlbum
 
                     If cDrawPicture.GetUbound(cPublicVar.FooterArray, 0) < i2 Then
                         ReDim Preserve cPublicVar.FooterArray(i2)
+                    End If
+                    If cDrawPicture.GetUbound(cPublicVar.RTFFooterArray, 0) < i2 Then
+                        ReDim Preserve cPublicVar.RTFFooterArray(i2)
                     End If
 
                     ' Same source-page rule as for headers.
