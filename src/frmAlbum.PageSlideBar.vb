@@ -415,7 +415,7 @@ Partial Public Class frmAlbum
                 '移動元と移動先が同じならば処理を抜ける
                 If m_FlagDragDropPos = True Then
                     ' In front of the next picture is the spot it already holds, so nothing moves.
-                    If m_PicPageViewDropTargetPicNum = m_SelectedPicNum + 1 Then
+                    If m_PicPageViewDropTargetPicNum = m_SelectedPicNum + 1 OrElse m_PicPageViewDropTargetPicNum = m_SelectedPicNum Then
                         Call PicPageViewRefresh()
                         Exit Sub
                     End If
