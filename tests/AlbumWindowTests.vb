@@ -460,6 +460,54 @@ Namespace FreePhotomasterPro.NET
                End Sub)
         End Sub
 
+        ''' <summary>
+        ''' The header box of page chosen, after the page is shown (in a spread the right box when page is
+        ''' the right-hand page); returns the left page shown.
+        ''' </summary>
+        Private Shared Function ChooseHeaderOf(ByVal main As Thumbnail, ByVal page As Integer) As Integer
+            Ui(Sub() cAlbum1.ShowIndicatedPage(page, True, True))
+            WaitIdle(main)
+            Dim left = cPublicVar.m_PageNumL
+            Ui(Sub() MouseDownOn(main.TextHeader(If(left = page, 0, 1))))
+            TestSupport.Pump(300)
+            Return left
+        End Function
+
+        ''' <summary>The album's header texts held up to page 1 only (they grow as pages get text), page 1 reading text.</summary>
+        Private Shared Sub HeaderTextsEndAtPageOne(ByVal text As String)
+            Ui(Sub()
+                   ReDim Preserve cPublicVar.HeaderArray(1)
+                   ReDim Preserve cPublicVar.RTFHeaderArray(1)
+                   cPublicVar.HeaderArray(1) = text
+                   cPublicVar.RTFHeaderArray(1) = ""
+               End Sub)
+        End Sub
+
+        ''' <summary>現頁のヘッダ情報を全頁に入力 fills every page also when the header texts are held for fewer pages than the album has.</summary>
+        <Fact>
+        Public Sub HeaderFilledIntoEveryPageWhenTheTextsEndShort()
+            Dim main = MainWithPages(3)
+            Assert.Equal(1, ChooseHeaderOf(main, 1))
+            HeaderTextsEndAtPageOne("○○橋梁工事")
+            Dim filled = Post(main, Sub() main.mnuHFContentsEdit1.PerformClick())
+            WaitUntil(filled, "header filled into every page")
+            For p = 1 To cPublicVar.m_TotalpageNum
+                Assert.Equal("○○橋梁工事", cPublicVar.HeaderArray(p))
+            Next
+            Assert.False(cAlbum1.m_FlagBusyHFContentsEdit)
+        End Sub
+
+        ''' <summary>前頁のヘッダ情報を入力 on page 2 takes page 1's header also when the header texts end at page 1.</summary>
+        <Fact>
+        Public Sub PreviousPagesHeaderGoesToAPageWithoutTextYet()
+            Dim main = MainWithPages(3)
+            ChooseHeaderOf(main, 2)
+            HeaderTextsEndAtPageOne("基礎工")
+            Dim copied = Post(main, Sub() main.mnuHFContentsEdit0.PerformClick())
+            WaitUntil(copied, "previous page's header")
+            Assert.Equal("基礎工", cPublicVar.HeaderArray.ElementAtOrDefault(2))
+        End Sub
+
     End Class
 
     ''' <summary>The picture-number format chosen in the dialog becomes the album's format.</summary>

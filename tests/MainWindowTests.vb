@@ -208,6 +208,32 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({"p0.jpg", "p1.jpg", "p2.jpg"}, ShownFiles(main))
         End Sub
 
+        ''' <summary>更新日順 orders by the time of day too: a picture written at 9:00 comes before one written at 10:00 the same day, in the Japanese date format (hour not padded) as well.</summary>
+        <Fact>
+        Public Sub FileDateOrderPutsNineOClockBeforeTen()
+            Dim main = MainWindow()
+            Dim dir = TestSupport.NewFolder("dated")
+            IO.File.SetLastWriteTime(TestSupport.MakePicture(IO.Path.Combine(dir, "a.jpg"), 200, 150, Drawing.Color.Red), New Date(2021, 5, 6, 10, 0, 0))
+            IO.File.SetLastWriteTime(TestSupport.MakePicture(IO.Path.Combine(dir, "b.jpg"), 200, 150, Drawing.Color.Green), New Date(2021, 5, 6, 9, 0, 0))
+            ChooseFolder(main, dir)
+            Dim culture = TestSupport.Ui(Function() Threading.Thread.CurrentThread.CurrentCulture)
+            Try
+                TestSupport.Ui(Sub()
+                                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ja-JP")
+                                   main.mnuByInc.PerformClick()
+                                   main.mnuSortItem2更新日順.PerformClick()
+                               End Sub)
+                TestSupport.Pump(500)
+                Assert.Equal({"b.jpg", "a.jpg"}, ShownFiles(main))
+            Finally
+                TestSupport.Ui(Sub()
+                                   Threading.Thread.CurrentThread.CurrentCulture = culture
+                                   main.mnuSortItem0名前順.PerformClick()
+                               End Sub)
+                TestSupport.Pump(500)
+            End Try
+        End Sub
+
         ''' <summary>With 撮影日の表示 on, a folder opened and the size changed show the date lines as switching it on does.</summary>
         <Fact>
         Public Sub DatesShowInAFolderOpenedAndAfterTheSizeChanges()
