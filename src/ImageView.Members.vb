@@ -1360,6 +1360,7 @@ Partial Friend Class ImageView
         FlagPicThumbViewPaint = True
         If FlagThumbViewOnOff Then
             With btnThumbView
+                If .Image IsNot Nothing Then .Image.Dispose()
                 .Image = My.Resources.ウインドウの最小化2.ToBitmap
                 .Left = PanelThumbView.ClientRectangle.Width - .Width - 5
                 .Top = 1
@@ -1369,6 +1370,7 @@ Partial Friend Class ImageView
             PicView.Visible = True
         Else
             With btnThumbView
+                If .Image IsNot Nothing Then .Image.Dispose()
                 .Image = My.Resources.ウインドウを元のサイズに戻す2.ToBitmap
                 .Left = PanelThumbView.ClientRectangle.Width - .Width - 5
                 .Top = 1
