@@ -524,17 +524,17 @@ Partial Public Class Thumbnail
                 SubSetPicInfo(fileName, lCnt, myNo, strTime)
 
                 If strTime <> String.Empty Then
-                    ListThumbPicDate(i) = strTime
+                    ListThumbPicDate(Destination6 - MySheetIndex) = strTime
                 Else
-                    ListThumbPicDate(i) = Space(1)
+                    ListThumbPicDate(Destination6 - MySheetIndex) = Space(1)
                 End If
                 If lCnt <> 0 And myNo <> 0 Then
-                    ListThumbPicSize(i) = lCnt.ToString & "×" & myNo.ToString
+                    ListThumbPicSize(Destination6 - MySheetIndex) = lCnt.ToString & "×" & myNo.ToString
                 Else
-                    ListThumbPicSize(i) = Space(1)
+                    ListThumbPicSize(Destination6 - MySheetIndex) = Space(1)
                 End If
 
-                ListThumbFileSize(i) = GetFileSizeEx(fileName)
+                ListThumbFileSize(Destination6 - MySheetIndex) = GetFileSizeEx(fileName)
 
                 L(Destination6) = Destination6
 
