@@ -37,7 +37,9 @@ Partial Public Class frmAlbum
             ' fixed 16.
             txtX = r.Left + ImageListOuterLine.ImageSize.Width
             txtY = r.Top
-            e.Graphics.DrawString(ComboOuterLine2.Items(e.Index), e.Font, New SolidBrush(e.ForeColor), txtX, txtY)
+            Using txtBrush As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(ComboOuterLine2.Items(e.Index), e.Font, txtBrush, txtX, txtY)
+            End Using
         Else
             '- Draw the image.
             imgX = r.Left
@@ -51,7 +53,9 @@ Partial Public Class frmAlbum
             txtX = r.Left + ImageListOuterLine.ImageSize.Width
             txtY = r.Top
             ' A disabled list draws the text in the system grey instead of the item's fore colour.
-            e.Graphics.DrawString(ComboOuterLine2.Items(e.Index), e.Font, New SolidBrush(System.Drawing.SystemColors.GrayText), txtX, txtY)
+            Using txtBrush As New SolidBrush(System.Drawing.SystemColors.GrayText)
+                e.Graphics.DrawString(ComboOuterLine2.Items(e.Index), e.Font, txtBrush, txtX, txtY)
+            End Using
         End If
 
     End Sub
@@ -77,7 +81,9 @@ Partial Public Class frmAlbum
             ImageListOuterLine.Draw(e.Graphics, imgX, imgY, indexImg)
             txtX = r.Left + ImageListOuterLine.ImageSize.Width
             txtY = r.Top
-            e.Graphics.DrawString(ComboOuterLine3.Items(e.Index), e.Font, New SolidBrush(e.ForeColor), txtX, txtY)
+            Using txtBrush As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(ComboOuterLine3.Items(e.Index), e.Font, txtBrush, txtX, txtY)
+            End Using
         Else
             '- Draw the image.
             imgX = r.Left
@@ -87,7 +93,9 @@ Partial Public Class frmAlbum
             ImageListOuterLine.Draw(e.Graphics, imgX, imgY, indexImg)
             txtX = r.Left + ImageListOuterLine.ImageSize.Width
             txtY = r.Top
-            e.Graphics.DrawString(ComboOuterLine3.Items(e.Index), e.Font, New SolidBrush(System.Drawing.SystemColors.GrayText), txtX, txtY)
+            Using txtBrush As New SolidBrush(System.Drawing.SystemColors.GrayText)
+                e.Graphics.DrawString(ComboOuterLine3.Items(e.Index), e.Font, txtBrush, txtX, txtY)
+            End Using
         End If
     End Sub
 
@@ -1836,6 +1844,7 @@ End Sub
         ' page before PageEndIndex, plus the box position, plus one, minus the boxes of a left
         ' page that is not filled. Example: a count of 8, box 3 and start 0 give picture 12.
         PicNum = GetTotalKosu(PageEndIndex - 1) + m_PicAddIndex + 1 - PageStartIndex
+        ComboNo = GetPicPageNum(PicNum)
         If m_PHFTCSelect = EnumPHFTC.mm_ExTitle Then
             mPicNum.m_TitleShowOneSelect = mPicNum.EnumShowSelect.mm_UserInput
             '写真タイトル消去時、１枚表示も無効にする
