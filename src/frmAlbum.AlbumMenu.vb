@@ -480,6 +480,7 @@ Partial Public Class frmAlbum
     Private Sub mnuPasteForward3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPasteForward3.Click
 10:     If cAlbumLayout.m_FlagDraw Then Exit Sub
 20:     If cAlbumLayout.m_FlagPrePrint Then Exit Sub
+25:     mnuPagePaste3.Enabled = m_HasCutPageInfo Or m_HasCopyPageInfo
 30:     If mnuPagePaste3.Enabled = False Then Exit Sub
 40:     If m_HasCutPageInfo = False And m_HasCopyPageInfo = False Then Exit Sub
 50:     Application.DoEvents()
@@ -493,6 +494,7 @@ Partial Public Class frmAlbum
     Private Sub mnuPasteBackward3_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuPasteBackward3.Click
 10:     If cAlbumLayout.m_FlagDraw Then Exit Sub
 20:     If cAlbumLayout.m_FlagPrePrint Then Exit Sub
+25:     mnuPagePaste3.Enabled = m_HasCutPageInfo Or m_HasCopyPageInfo
 30:     If mnuPagePaste3.Enabled = False Then Exit Sub
 40:     If m_HasCutPageInfo = False And m_HasCopyPageInfo = False Then Exit Sub
 50:     Application.DoEvents()
