@@ -466,6 +466,32 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub OverwriteSaveButtonWritesTheAlbumWhileTheListShowsAnotherFolder()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")
+            Dim parent = TestSupport.NewFolder("overwrite")
+            AlbumTest.Responders("frmAlbumSave") = Sub(f)
+                                                       CType(f, frmAlbumSave).txtFolderPath.Text = parent
+                                                       CType(f, frmAlbumSave).txtAlbumName.Text = "擁壁"
+                                                       CType(f, frmAlbumSave).btnOK.PerformClick()
+                                                   End Sub
+            TestSupport.Ui(Sub() main.DoSave())
+            AlbumTest.WaitIdle()
+            Dim folder = IO.Path.Combine(parent, "擁壁") & cPublicVar.m_strPathSeparatorChar
+            Dim path = folder & "擁壁.alm"
+            Assert.True(IO.File.Exists(path))
+
+            ' the album-data list shows another folder: the open album is not among its items
+            TestSupport.Ui(Sub() main.ListView1.Items.Clear())
+            TestSupport.Ui(Sub() cPublicVar.TitleArray(2) = "上書き後")
+            AlbumTest.Responders("frmAlbumOverWrite") = Sub(f) CType(f, frmAlbumOverWrite).btnOK.PerformClick()
+            AlbumTest.Click(main, "btnSave_Click")
+            AlbumTest.NewAlbum(main)
+            Assert.Equal(1, AlbumTest.Open(path, folder))
+            Assert.Equal("上書き後", cPublicVar.TitleArray(2))
+        End Sub
+
+        <Fact>
         Public Sub TemplateKeepsTheTextsWithoutPictures()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a1.jpg", "a2.jpg")

@@ -419,6 +419,17 @@ Namespace FreePhotomasterPro.NET
             Assert.True(Ui(Function() main.PicPanel.Enabled AndAlso main.Tv1.Enabled AndAlso Not main.ProgressBar1.Visible))
         End Sub
 
+        ''' <summary>Taking out a key that the catalog table does not hold leaves the table as it was.</summary>
+        <Fact>
+        Public Sub RemovingAKeyTheTableLacksLeavesTheTableAsItWas()
+            Dim main = StartMainWindow()
+            Dim table = Path.Combine(NewFolder("table"), "table.txt")
+            Dim lines = {"1", "a.cat", "2", "b.cat"}
+            File.WriteAllLines(table, lines)
+            Ui(Sub() main.CatalogTableReWrite(table, False, , "9"))
+            Assert.Equal(lines, File.ReadAllLines(table))
+        End Sub
+
     End Class
 
     ''' <summary>Automatic album backup settings: バックアップ設定 opens frmBackUpSetting; the main window's timer follows.</summary>
