@@ -289,6 +289,26 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("150×200", sizes(TestSupport.Ui(Function() main.Q(main.intFolderKen))))
         End Sub
 
+        ''' <summary>A picture dropped on the detail list of a folder with a subfolder gets its own size line; the listed pictures keep theirs.</summary>
+        <Fact>
+        Public Sub PictureDroppedOnTheDetailListGetsItsOwnSizeLine()
+            Dim main = MainWindow()
+            ChooseFolder(main, FolderWithSubfolder())
+            TestSupport.Ui(Sub() main.CheckThumbNailMode4.Checked = True)
+            TestSupport.Pump(1500)
+            Try
+                Dim dropped = TestSupport.MakePicture(IO.Path.Combine(TestSupport.NewFolder("drop"), "new.jpg"), 120, 90, Drawing.Color.Yellow)
+                TestSupport.Ui(Sub() GetType(Thumbnail).GetMethod("AppDragdropListShow", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {New String() {dropped}, DragDropEffects.Copy}))
+                TestSupport.Pump(500)
+                Dim sizes = TestSupport.Ui(Function() CType(GetType(Thumbnail).GetField("ListThumbPicSize", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(main), String()))
+                Assert.Equal({"200×150", "200×150", "200×150", "120×90"}, sizes.Take(4).ToArray())
+            Finally
+                ' the class's other tests work in the thumbnail view
+                TestSupport.Ui(Sub() main.CheckThumbNailMode1.Checked = True)
+                TestSupport.Pump(1500)
+            End Try
+        End Sub
+
         ''' <summary>With the mode toolbar docked at the top of the pane, the pictures start below it.</summary>
         <Fact>
         Public Sub PicturesStartBelowTheModeToolbar()
