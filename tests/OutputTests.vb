@@ -222,6 +222,36 @@ Namespace FreePhotomasterPro.NET
             Assert.Contains("写真2", sheets.Values.Single())
         End Sub
 
+        ''' <summary>A file per group: two chosen groups of the same name get two files, the second one numbered; the choice stays.</summary>
+        <Fact>
+        Public Sub FilePerGroupKeepsTwoGroupsOfTheSameNameApart()
+            Dim main = OutputTest.AlbumOf(OutputTest.Red)
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, "b1.jpg")
+            Dim folder = TestSupport.NewFolder("groups")
+            Dim chosen = TestSupport.Ui(Function() Enumerable.Range(0, cAlbumMultiShow.m_AlbumTabNum).Select(Function(i) i <= 1).ToArray())
+            ' as Excel保存 leaves them after its dialogs: a file per group, the groups chosen, the folder picked
+            Dim name1 = TestSupport.Ui(Function() cAlbumMultiShow.GetAlbumGroupName(1))
+            TestSupport.Ui(Sub()
+                               cAlbumMultiShow.SetAlbumGroupName(1, cAlbumMultiShow.GetAlbumGroupName(0))
+                               cPublicVar.m_GroupTabOutPut = CType(chosen.Clone(), Boolean())
+                               cPublicVar.m_CPSelection = cPublicVar.EnumSheet.mm_GroupEveryFile
+                               cPublicVar.m_ExcelVersion = cPublicVar.EnumExcelVersion.mm_Excel2016Over
+                               cPublicVar.m_FlagExcelOpen = False
+                               Try
+                                   main.DoExcelSave(folder)
+                               Finally
+                                   ' as Excel保存 does after the save; the group keeps its own name for the tests that follow
+                                   cPublicVar.m_CPSelection = cPublicVar.EnumSheet.mm_OneSheet
+                                   cAlbumMultiShow.SetAlbumGroupName(1, name1)
+                               End Try
+                           End Sub)
+            AlbumTest.WaitIdle()
+            Dim name = TestSupport.Ui(Function() cAlbumMultiShow.GetAlbumGroupName(0))
+            Assert.Equal({name & "(1).xlsx", name & ".xlsx"}, Directory.GetFiles(folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal).ToArray())
+            Assert.Equal(chosen, TestSupport.Ui(Function() cPublicVar.m_GroupTabOutPut.Take(chosen.Length).ToArray()))
+        End Sub
+
     End Class
 
     ''' <summary>The album's print preview and printing from the menus, on the printer stand-in (stubs/Printer).</summary>
