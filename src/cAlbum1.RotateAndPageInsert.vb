@@ -218,6 +218,8 @@ Partial Module cAlbum1
 
             Call ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_LRInvert, m_SelectedPicNum, m_SelectedPicNum)
             ' Undo操作をバックアップ用の変数にコピーする
+        Else
+            Call cAPIFunctions.DeleteObject(hSrcBmp)
         End If
     End Sub
 
@@ -283,6 +285,8 @@ Partial Module cAlbum1
 
             Call ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_UDInvert, m_SelectedPicNum, m_SelectedPicNum)
             ' Undo操作をバックアップ用の変数にコピーする
+        Else
+            Call cAPIFunctions.DeleteObject(hSrcBmp)
         End If
     End Sub
 
@@ -870,7 +874,7 @@ Partial Module cAlbum1
             Else
                 ' 見開きページの場合
                 tmpNextPageNum = tmpLastPageNum + 2
-                m_PageNumL = tmpLastPageNum
+                m_PageNumL = tmpNextPageNum
             End If
             ' Set before AddArraySizeWithPageInfo, which is passed the new total, the old total
             ' and the slot count up to the old last page.
