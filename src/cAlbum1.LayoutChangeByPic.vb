@@ -403,11 +403,12 @@ Partial Module cAlbum1
                 If IsPageInfoEqual(tmPageInfo(j), tmPageInfo2) = False Then
                     wEndPageNum = j - 1
                     bolSelected = False
+                    i = m_TotalpageNum
                     Call SubLayoutChangeForSelectedMultiPage(orgPageNum, wEndPageNum)
-                    ' Restart the scan from page 1, because the call above changes page numbers
-                    ' and the page count. The loop condition reads m_TotalpageNum again on every
-                    ' pass.
-                    j = 0
+                    ' Resume the scan after the rebuilt run, shifted by the change in page count,
+                    ' because the call above changes page numbers and the page count. The loop
+                    ' condition reads m_TotalpageNum again on every pass.
+                    j = wEndPageNum + m_TotalpageNum - i
                 End If
             End If
             j = j + 1
@@ -510,6 +511,14 @@ Partial Module cAlbum1
 
         '配列サイズアップ　　
         wIdxStartPicNum = GetTotalKosu(StartPageNum - 1) + 1
+        ' A run that shrinks moves the later header and footer entries up before the call below
+        ' cuts the arrays to the new page count.
+        If wRankPageCount < EndPageNum - StartPageNum + 1 Then
+            For i = StartPageNum + wRankPageCount To GetUbound(HeaderArray, 0) - ((EndPageNum - StartPageNum + 1) - wRankPageCount)
+                HeaderArray(i) = HeaderArray(i - (wRankPageCount - (EndPageNum - StartPageNum + 1)))
+                FooterArray(i) = FooterArray(i - (wRankPageCount - (EndPageNum - StartPageNum + 1)))
+            Next
+        End If
         ' wTotalPageNum gets its value only through this call.
         Call ExchangeSelectedPageInfo(StartPageNum, EndPageNum, wRankPageCount, wTotalPageNum, wOrgTotalPage, GetTotalKosu(wOrgTotalPage))
 
@@ -522,9 +531,10 @@ Partial Module cAlbum1
         'RTFScript
         Call PseudAddRTFArrayByPic(wIdxStartPicNum + wAllOrgLastPac - 1, wTatenum - wAllOrgLastPac)
 
-        If wRankPageCount - 1 > 0 Then
-            ' Walk down from the top so header and footer entries are not overwritten before they
-            ' are copied. The offset is the new page count minus the old page count of the run.
+        If wRankPageCount > EndPageNum - StartPageNum + 1 Then
+            ' Walk down from the top when the run grows, so header and footer entries are not
+            ' overwritten before they are copied. The offset is the new page count minus the old
+            ' page count of the run.
             ' Example: 3 new pages for 2 old pages shifts by 1.
             For i = GetUbound(HeaderArray, 0) To StartPageNum + wRankPageCount Step -1
                 HeaderArray(i) = HeaderArray(i - (wRankPageCount - (EndPageNum - StartPageNum + 1)))
