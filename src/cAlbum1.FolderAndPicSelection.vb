@@ -38,7 +38,7 @@ Partial Module cAlbum1
             ' errors from that delete are ignored.
             If DirectoryExists(DestFolderPath) Then
                 Try
-                    My.Computer.FileSystem.DeleteDirectory(DestFolderPath, CType(5, FileIO.UIOption), FileIO.RecycleOption.DeletePermanently)
+                    My.Computer.FileSystem.DeleteDirectory(DestFolderPath, FileIO.DeleteDirectoryOption.DeleteAllContents)
 
                 Catch except As Exception
 
@@ -421,7 +421,7 @@ Partial Module cAlbum1
                                     ReDim Preserve m_SelectedPicNumArray(GetUbound(m_SelectedPicNumArray, 0) + 1)
                                     m_SelectedPicNumArray(GetUbound(m_SelectedPicNumArray, 0)) = i
                                 Next
-                            ElseIf emNum > m_LastSelectedNum Then
+                            ElseIf emNum >= m_LastSelectedNum Then
                                 For i = m_LastSelectedNum To emNum
                                     ReDim Preserve m_SelectedPicNumArray(GetUbound(m_SelectedPicNumArray, 0) + 1)
                                     m_SelectedPicNumArray(GetUbound(m_SelectedPicNumArray, 0)) = i
