@@ -573,6 +573,7 @@ Partial Module cAlbum1
                 ' Otherwise control jumps to merr, which skips the refresh, the dirty flag and the
                 ' undo record.
                 If Not (tmpGetWidth > tmPictSize.Width Or tmpGetHeight > tmPictSize.Height) Then
+                    cAPIFunctions.DeleteObject(hBitmap)
                     GoTo merr
                 End If
 
@@ -610,6 +611,9 @@ Partial Module cAlbum1
                     tmpCutWidth = tmpBitmapEx.bmWidth
                     tmpCutHeight = tmpBitmapEx.bmHeight
 
+                Else
+                    cAPIFunctions.DeleteObject(hBitmap)
+                    Exit Sub
                 End If
 
                 If hBitmap <> 0 Then
@@ -744,8 +748,12 @@ merr:
                                         Call cAPIFunctions.DeleteObject(tmpHBitmap)
                                     End If
 
+                                Else
+                                    Call cAPIFunctions.DeleteObject(tmpHBitmap)
                                 End If
 
+                            Else
+                                Call cAPIFunctions.DeleteObject(tmpHBitmap)
                             End If
                         End If
 
