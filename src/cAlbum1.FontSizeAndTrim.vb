@@ -322,6 +322,7 @@ Partial Module cAlbum1
             i = strWk.IndexOf(",")
             r = strWk.IndexOf("-")
             If i = -1 And r = -1 Then
+                c = c + 1
                 ReDim Preserve StartPageArray(c)
                 ReDim Preserve EndPageArray(c)
                 'すべての処理の最後
@@ -562,6 +563,7 @@ Partial Module cAlbum1
             m_GraphicsPath.AddPolygon(lppt)
 
             Dim Poly As New Drawing.Region(m_GraphicsPath)
+            m_GraphicsPath.Dispose()
 
             g = Graphics.FromImage(Orgbmp)
             With g
