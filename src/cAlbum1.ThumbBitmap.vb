@@ -156,6 +156,7 @@ Partial Module cAlbum1
         '----- Viewer Ñ¯ÇÃSpan Drag and drop -----
         If m_FlagOtherAppDragDrop = True Then
             cDrawPicture.MakeAlbumThumbNailFromOtherApp(NStart, NKosu)
+            pThumbNail.Dispose()
             Return
         End If
 
@@ -296,9 +297,9 @@ Partial Module cAlbum1
             If flagPreview Then
                 With frmProgressBar
                     .ProgressBar1.Value = .ProgressBar1.Value + 1
-                    .Label1.Text = i.ToString & "/" & NKosu.ToString  '2001/01/13
-                    ' For example, i = 4 and NKosu = 10 shows "(40%)".
-                    .lblPercent.Text = "(" & CInt(i / NKosu * 100).ToString & "%)"
+                    .Label1.Text = (i + 1).ToString & "/" & NKosu.ToString  '2001/01/13
+                    ' For example, i = 3 and NKosu = 10 shows "(40%)".
+                    .lblPercent.Text = "(" & CInt((i + 1) / NKosu * 100).ToString & "%)"
                     ' On abort, slots after the current picture keep whatever they held before.
                     If m_FlagBreak = True Then
                         pThumbNail.ReleaseHdc(hDestDC)
