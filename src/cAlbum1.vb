@@ -96,14 +96,13 @@ Partial Friend Module cAlbum1
         If GetUbound(cPublicVar.m_PicNumUserFormatArray, 0) >= 0 Then
             ' A new format goes to the front and the rest move down one; the last entry falls off
             ' because the array keeps its size. Example: {"A","B","C"} with "X" becomes
-            ' {"X","A","B"}. A format already listed causes no shift, and only slot 0 is
-            ' overwritten.
-            If Not cPublicVar.m_PicNumUserFormatArray.Contains(strNewPicNumForm) Then
-                n = GetUbound(cPublicVar.m_PicNumUserFormatArray, 0)
-                For i As Integer = n - 1 To 0 Step -1
-                    cPublicVar.m_PicNumUserFormatArray(i + 1) = cPublicVar.m_PicNumUserFormatArray(i)
-                Next
-            End If
+            ' {"X","A","B"}. A format already listed moves to the front, and only the entries
+            ' before it move down one.
+            n = Array.IndexOf(cPublicVar.m_PicNumUserFormatArray, strNewPicNumForm)
+            If n < 0 Then n = GetUbound(cPublicVar.m_PicNumUserFormatArray, 0)
+            For i As Integer = n - 1 To 0 Step -1
+                cPublicVar.m_PicNumUserFormatArray(i + 1) = cPublicVar.m_PicNumUserFormatArray(i)
+            Next
         Else
             ' A negative upper bound is treated as empty, and one slot is created.
             ReDim cPublicVar.m_PicNumUserFormatArray(0)
@@ -218,7 +217,7 @@ Partial Friend Module cAlbum1
             apidl(0) = KinilpPIDL
             pKiniFolder.GetAttributesOf(1, apidl, FileObjectAttributes)
             Marshal.FreeCoTaskMem(intTrimPIDLPosition)
-            Marshal.ReleaseComObject(pKiniFolder)
+            If pKiniFolder IsNot pParentFolder Then Marshal.ReleaseComObject(pKiniFolder)
         End If
 
         IUseDir = 0
@@ -304,8 +303,8 @@ Partial Friend Module cAlbum1
             Marshal.ReleaseComObject(pEnumIDList)
         End If
 
-        Marshal.ReleaseComObject(pEnumeratedFolder)
-        Marshal.ReleaseComObject(pParentFolder)
+        If pEnumeratedFolder IsNot mListViewCompare.m_isfParentFolder Then Marshal.ReleaseComObject(pEnumeratedFolder)
+        If pParentFolder IsNot mListViewCompare.m_isfParentFolder Then Marshal.ReleaseComObject(pParentFolder)
 
     End Sub
 
