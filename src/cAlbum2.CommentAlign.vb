@@ -87,6 +87,7 @@ Partial Module cAlbum2
         m_CommentFontBold = GetCommentFontBold(m_PageNum)
         m_CommentULine = GetCommentULine(m_PageNum)
         m_CommentFontColor = GetCommentFontColor(m_PageNum)
+        m_PageNum = m_PageNumL
 
         If m_AlbumForm Is Thumbnail Then
             m_RichTextBoxEx = Thumbnail.ExComment(m_GetFocusPTCIndex)
@@ -103,6 +104,7 @@ Partial Module cAlbum2
                 If m_emFontSetting = FontSetting.mm_FontColor Then
                     .SelectionColor = ToColor(GetAlbumRGBColor(m_FontColorIndex))
                     m_FlagText = False
+                    m_FlagKillEnter = False
                     Exit Sub
                     '太文字の場合
                 ElseIf m_emFontSetting = FontSetting.MM_FontBold Then
@@ -122,6 +124,7 @@ Partial Module cAlbum2
                         End If
                     End If
                     m_FlagText = False
+                    m_FlagKillEnter = False
                     Exit Sub
                     '下線の場合
                 ElseIf m_emFontSetting = FontSetting.MM_FontULine Then
@@ -137,6 +140,7 @@ Partial Module cAlbum2
                         End If
                     End If
                     m_FlagText = False
+                    m_FlagKillEnter = False
                     Exit Sub
                 End If
             End If
