@@ -54,7 +54,7 @@ Partial Module cAlbum2
         emTitleBold = GetTitleFontBold(RightPageNum)
         emTitleULine = GetTitleULine(RightPageNum)
         intFontColorIndex = GetTitleFontColor(RightPageNum)
-        m_SelectedStart = ExTitle.SelectionStart
+        If emFontSettingFrom <> FontSettingFrom.MM_FromAlbum Then m_SelectedStart = ExTitle.SelectionStart
         ' m_SelectedEnd receives the selection length, not an end position, and SetRichText uses
         ' it as a length.
         m_SelectedEnd = ExTitle.SelectionLength
