@@ -45,8 +45,8 @@ Partial Module cAlbum2
         If tmpWidth < 3000 And tmpHeight < 3000 Then
             tmpReturn = StretchBlt(hAlbumDC, 0&, 0&, tmpWidth, tmpHeight, hMemDC, 0&, 0&, m_BMPWidth, m_BMPHeight, SRCCOPY)
         Else
-            tmpReturn = StretchBlt(hAlbumDC, 0&, 0&, tmpWidth, tmpHeight / 2, hMemDC, 0&, 0&, m_BMPWidth, m_BMPHeight, SRCCOPY)
-            tmpReturn = StretchBlt(hAlbumDC, 0&, tmpHeight / 2, tmpWidth, tmpHeight, hMemDC, 0&, 0&, m_BMPWidth, m_BMPHeight, SRCCOPY)
+            tmpReturn = StretchBlt(hAlbumDC, 0&, 0&, tmpWidth, tmpHeight / 2, hMemDC, 0&, 0&, m_BMPWidth, m_BMPHeight / 2, SRCCOPY)
+            tmpReturn = StretchBlt(hAlbumDC, 0&, tmpHeight / 2, tmpWidth, tmpHeight - CInt(tmpHeight / 2), hMemDC, 0&, m_BMPHeight / 2, m_BMPWidth, m_BMPHeight - CInt(m_BMPHeight / 2), SRCCOPY)
         End If
         SetStretchBltMode(hAlbumDC, tmpHalftoneOldMode)
 
