@@ -39,6 +39,7 @@ Namespace FreePhotomasterPro.NET
                             If cPageAttribute.GetFlagComment(tmpPageNum) Then
                                 If .ExComment(Index).Left > .ExPic(Index).Left Then
                                     PicWRate = CType(.ExComment(Index).Left + .ExComment(Index).Width - .ExPic(Index).Left, Single)
+                                    If MinLeft <> 0 Then PicWRate = PicWRate + CType(.ExPic(Index).Left, Single) - MinLeft
                                 Else
                                     PicWRate = CType(.ExPic(Index).Left + .ExPic(Index).Width - .ExComment(Index).Left, Single)
                                     ' This overwrites any MinLeft set from the title. When both
