@@ -188,7 +188,7 @@ Partial Module cAlbum2
         Dim X1, X2, Y1, Y2 As Single
         Dim CondL, CondK As Integer
         '初期化
-        On Error Resume Next
+        On Error GoTo ErrExit
         If SelectedRect(0) Is Nothing Then Exit Sub
         Dim FlagLR As Integer 'フラグ利き腕(写真の見開き時の右左判定)
         '見開きに対応するため、現在表示されているページにより引数を変更する
@@ -282,6 +282,7 @@ Partial Module cAlbum2
         End With
         SetLabelRect(SelectedRect, X1, Y1, X2, Y2, PenWeight, _
             DrawKaku, DrawKaku, DrawKaku, Color.Blue)
+ErrExit:
     End Sub
 
     '正規表現ワードのグループ名の表示制限
