@@ -50,6 +50,7 @@ Partial Module cAlbum2
                         c = New Byte(13) {}
                         Array.Copy(b, c, 14)
                         strMenudata = encShift_JIS.GetString(c)
+                        If Not encShift_JIS.GetString(b).StartsWith(strMenudata, System.StringComparison.Ordinal) Then strMenudata = strMenudata.Substring(0, strMenudata.Length - 1)
 
                         ' Str puts a leading blank before positive numbers, so item 3 reads " 3 "
                         ' followed by the text.
@@ -111,6 +112,7 @@ Partial Module cAlbum2
                         c = New Byte(13) {}
                         Array.Copy(b, c, 14)
                         strMenudata = encShift_JIS.GetString(c)
+                        If Not encShift_JIS.GetString(b).StartsWith(strMenudata, System.StringComparison.Ordinal) Then strMenudata = strMenudata.Substring(0, strMenudata.Length - 1)
 
                         ptr(i - 1).Text = Str(i) & Space(1) & strMenudata & "・・・"
                     Else
@@ -265,6 +267,7 @@ Partial Module cAlbum2
         End If
 
         g.DrawString(strPageNumber, myFont, System.Drawing.Brushes.Black, PageNumX, PageNumY)
+        myFont.Dispose()
     End Sub
 
     '========================================================================================
@@ -390,6 +393,7 @@ Partial Module cAlbum2
         End If
 
         g.DrawString(strPageNumber, myFont, System.Drawing.Brushes.Black, PageNumX, PageNumY)
+        myFont.Dispose()
     End Sub
 
     '========================================================================================
