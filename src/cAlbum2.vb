@@ -113,6 +113,8 @@ Partial Module cAlbum2
         b_FontBold = GetTitleFontBold(nPage)
         b_FontULine = GetTitleULine(nPage)
         iFontColorIndex = GetTitleFontColor(nPage)
+        ' The loops below work from the left page of the spread.
+        nPage = m_PageNumL
 
         ' The title controls come from whichever form is the current album form.
         If m_AlbumForm Is My.Forms.m_Thumbnail Then
