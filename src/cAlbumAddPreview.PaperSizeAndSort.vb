@@ -45,15 +45,15 @@ Partial Module cAlbumAddPreview
 
 
 				' Each of the 5 sections starts with two lines to skip, then one block per row
-				' ending in the 15-character marker. The count is reset per section, not per row,
-				' so a whole section is cut off after 100 lines.
+				' ending in the 15-character marker. The count is reset per row,
+				' so each block is cut off after 100 lines.
 				For tempCount1 = 1 To 5 'SectionCount5
 
 					tempInput = sr.ReadLine()
 					tempInput = sr.ReadLine()
 
-					tempCount2 = 0
 					For i = 1 To tempRowKosu
+						tempCount2 = 0
 						Do
 							tempInput = sr.ReadLine()
 							tempCount2 += 1
@@ -69,8 +69,8 @@ Partial Module cAlbumAddPreview
 					tempInput = sr.ReadLine()
 					tempInput = sr.ReadLine()
 
-					tempCount2 = 0
 					For i = 1 To tempColumnKosu
+						tempCount2 = 0
 						Do
 							tempInput = sr.ReadLine()
 							tempCount2 += 1
@@ -388,6 +388,7 @@ Partial Module cAlbumAddPreview
 			Return String.Empty
 
 		Catch
+			If sr IsNot Nothing Then sr.Close()
 			FileClose(tempFreeFile)
 			Return String.Empty
 
