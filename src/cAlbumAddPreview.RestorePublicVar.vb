@@ -18,7 +18,7 @@ Partial Module cAlbumAddPreview
         tmpTotalBoxNum = tempStyle(tempPageInfo(tmpPageNum).tmLayoutStyle,
                                              tempPageInfo(tmpPageNum).tmSelectedPicSheetNum,
                                              tempPageInfo(tmpPageNum).tmFlagSelectedPaper).tmTatenum *
-                                 tmStyle(tempPageInfo(tmpPageNum).tmLayoutStyle,
+                                 tempStyle(tempPageInfo(tmpPageNum).tmLayoutStyle,
                                              tempPageInfo(tmpPageNum).tmSelectedPicSheetNum,
                                              tempPageInfo(tmpPageNum).tmFlagSelectedPaper).tmYokonum
 
@@ -170,7 +170,7 @@ Partial Module cAlbumAddPreview
         m_FlagPageFolder = tempFlagPageFolder
         m_FlagPageRoll = tempFlagPageRoll
 
-        tempFlagShowCover = m_FlagShowCover
+        m_FlagShowCover = tempFlagShowCover
         LayoutType = tempLayoutType
         CoverTitleIndex = tempCoverTitleIndex
 
