@@ -260,7 +260,7 @@ Partial Module cAlbumAddPreview
         m_FlagPageRoll = tempFlagPageRoll
 
 
-        tempFlagShowCover = m_FlagShowCover
+        m_FlagShowCover = tempFlagShowCover
 
 
         LayoutType = tempLayoutType
