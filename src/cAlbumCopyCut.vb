@@ -1052,10 +1052,10 @@ Module cAlbumCopyCut
 							NumOfPicture = PicNumCount(1, StartPicNum - 1)
 						End If
 						If GetFlagTitle(StartPageNum) Then
-							If StartPicNum + TotalKosu - PageType + 1 > GetUbound(TitleArray, 0) Then MaxPicNum = GetUbound(TitleArray, 0)
+							If StartPicNum + TotalKosu - PageType + 1 > GetUbound(TitleArray, 0) Then MaxPicNum = GetUbound(TitleArray, 0) Else MaxPicNum = StartPicNum + TotalKosu - PageType + 1
 						Else
 							If GetFlagComment(StartPageNum) Then
-								If StartPicNum + TotalKosu - PageType + 1 > GetUbound(CommentArray, 0) Then MaxPicNum = GetUbound(CommentArray, 0)
+								If StartPicNum + TotalKosu - PageType + 1 > GetUbound(CommentArray, 0) Then MaxPicNum = GetUbound(CommentArray, 0) Else MaxPicNum = StartPicNum + TotalKosu - PageType + 1
 							End If
 						End If
 						'写真番号設定
