@@ -431,6 +431,7 @@ Module cAlbumMamezuDraw
                     ' sources only get the deletion above.
                     If EnumPictureFrom = cAlbumObjectDraw.PictureFrom.MM_FromThumbnail Then
                         MamezuFileCopyToTempFolder(strPath, newFilename, EnumPictureFrom)
+                        If IO.File.Exists(m_AlbumTempDataFolderPath & MamezuFolder & newFilename) = False Then Exit Select
                         cAlbumMamezuArray.MamezuShowArray(IntWk) = True
                         cAlbumMamezuArray.MamezuPicArray(IntWk) = newFilename
                         ' The copy now sits in MamezuFolder, so it is shown with MM_FromAlbum to
@@ -439,6 +440,7 @@ Module cAlbumMamezuDraw
 
                     ElseIf EnumPictureFrom = cAlbumObjectDraw.PictureFrom.MM_FromCommentInfo Then
                         MamezuFileCopyToTempFolder(strPath, newFilename, EnumPictureFrom)
+                        If IO.File.Exists(m_AlbumTempDataFolderPath & MamezuWorkFolder & newFilename) = False Then Exit Select
                         With CommentInfo
                             .emMamezuShowArray = True
                             .emMamezuPicArray = newFilename
@@ -478,6 +480,11 @@ Module cAlbumMamezuDraw
         cAlbum1.PagePanelRefresh()
 
         MamezuFileCopyToTempFolder(strFilePath, cAlbumMamezuArray.MamezuPicArray(IntWk), cAlbumObjectDraw.PictureFrom.MM_FromThumbnail)
+        If IO.File.Exists(m_AlbumTempDataFolderPath & MamezuFolder & cAlbumMamezuArray.MamezuPicArray(IntWk)) = False Then
+            cAlbumMamezuArray.MamezuShowArray(IntWk) = False
+            cAlbumMamezuArray.MamezuPicArray(IntWk) = String.Empty
+            Pict.Visible = False
+        End If
 
         cAlbum1.SetAlbumDirty()
         ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Mamezu, 0, 0)
@@ -1011,9 +1018,9 @@ Module cAlbumMamezuDraw
 
             End If
 
-            ' Any non-zero hEMF is deleted here on every path, so the caller must not use it
-            ' afterwards. The function returns True only if SetClipboardData returned non-zero.
-            DeleteEnhMetaFile(hEMF)
+            ' A non-zero hEMF is deleted here unless the clipboard now owns it, so the caller must
+            ' not use it afterwards. The function returns True only if SetClipboardData returned non-zero.
+            If Not fOK Then DeleteEnhMetaFile(hEMF)
 
         End If
 
