@@ -254,7 +254,7 @@ Partial Module cAlbumMultiPicCopyCut
         For i = 0 To GetUbound(MultiMamezuLeadObject(lngCount - 1), 0)
             MultiMamezuLeadObject(lngCount - 1)(i) = Nothing
         Next
-        For i = 0 To GetUbound(MultiAlbumClipPicObject(lngCount - 1), 0)
+        For i = 0 To GetUbound(MultiMamezuClipPicObject(lngCount - 1), 0)
             MultiMamezuClipPicObject(lngCount - 1)(i) = Nothing
         Next
 
