@@ -57,7 +57,8 @@ Partial Module cAlbumMultiPicCopyCut
 
             ' The loop walks down from the highest number because removing a picture shifts only
             ' the higher slots left, so the lower numbers still to be visited stay where they are.
-            For PicNum = Array(cDrawPicture.GetUbound(Array, 0)) To Array(0) Step -1
+            For nIdx As Integer = cDrawPicture.GetUbound(Array, 0) To 0 Step -1
+                PicNum = Array(nIdx)
 
                 SubAlbumAddCutPicInfoObject(PicNum, i)
 
@@ -173,7 +174,7 @@ Partial Module cAlbumMultiPicCopyCut
                         .ProgressBar1.Maximum -= 1
                         .ProgressBar1.Refresh()
                     End If
-                    .Label1.Text = CStr(cDrawPicture.GetUbound(Array, 0) - i + 1) & "/" & CStr(.ProgressBar1.Maximum)
+                    .Label1.Text = CStr(Math.Min(cDrawPicture.GetUbound(Array, 0) - i + 1, .ProgressBar1.Maximum)) & "/" & CStr(.ProgressBar1.Maximum)
                 End With
 
                 ' This keeps the progress window painting between pictures.
@@ -558,7 +559,7 @@ Partial Module cAlbumMultiPicCopyCut
                         .ProgressBar1.Maximum -= 1
                         .ProgressBar1.Refresh()
                     End If
-                    .Label1.Text = CStr(cDrawPicture.GetUbound(MultitmCutPicInfo, 0) - j + 1) & "/" & CStr(.ProgressBar1.Maximum)
+                    .Label1.Text = CStr(Math.Min(cDrawPicture.GetUbound(MultitmCutPicInfo, 0) - j + 1, .ProgressBar1.Maximum)) & "/" & CStr(.ProgressBar1.Maximum)
                 End With
                 '------------------------
 
