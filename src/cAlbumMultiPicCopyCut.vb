@@ -302,12 +302,12 @@ Partial Module cAlbumMultiPicCopyCut
                     cAlbumMultiShow.tempAlbumPicStartNum(Index) = tmCutPageNumPicInfoFormat.tmCutPicStartNum
 
                     With cAlbumMultiShow.tempAlbumStyles(cPublicVar.tmPageInfo(1).tmLayoutStyle, cPublicVar.tmPageInfo(1).tmSelectedPicSheetNum, cPublicVar.tmPageInfo(1).tmFlagSelectedPaper, Index)
-                        .tmstrPicNumFormatLeft = mPicNum.m_strPicNumFormatLeft
-                        .tmstrPicNumFormatRight = mPicNum.m_strPicNumFormatRight
-                        .tmPicStartNum = mPicNum.m_PicStartNum
-                        .tmPicNumFormat = mPicNum.m_PicNumFormat
-                        .tmTitleShowSelect = mPicNum.m_TitleShowOneSelect
-                        .tmCommentShowSelect = mPicNum.m_CommentShowMultiSelect
+                        .tmstrPicNumFormatLeft = tmCutPageNumPicInfoFormat.tmCutstrPicNumFormatLeft
+                        .tmstrPicNumFormatRight = tmCutPageNumPicInfoFormat.tmCutstrPicNumFormatRight
+                        .tmPicStartNum = tmCutPageNumPicInfoFormat.tmCutPicStartNum
+                        .tmPicNumFormat = cAlbumMultiShow.tempAlbumPicNumFormat(Index)
+                        .tmTitleShowSelect = tmCutPageNumPicInfoFormat.tmCutTitleShowOneSelect
+                        .tmCommentShowSelect = tmCutPageNumPicInfoFormat.tmCutCommentShowMultiSelect
                     End With
 
                 End With
@@ -452,7 +452,7 @@ Partial Module cAlbumMultiPicCopyCut
 
                         If cCheckShiftJIF.CheckShiftJIS(tmpstring) = False Then
 
-                            .Text = tmpstring
+                            .Text = strTextArray
 
                             strRTFTextArray = .Rtf
 
