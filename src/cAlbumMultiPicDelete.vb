@@ -200,7 +200,7 @@ Module cAlbumMultiPicDelete
                     frmProgressBar.ProgressBar1.Maximum = frmProgressBar.ProgressBar1.Maximum - 1
                     frmProgressBar.ProgressBar1.Refresh()
                 End If
-                frmProgressBar.Label1.Text = intPicNum(cDrawPicture.GetUbound(intPicNum, 0)) - DeletePicNum + 1 & "/" & frmProgressBar.ProgressBar1.Maximum
+                frmProgressBar.Label1.Text = cDrawPicture.GetUbound(intPicNum, 0) - m + 1 & "/" & frmProgressBar.ProgressBar1.Maximum
             Next
 
             If cAlbum1.IsFormShown("frmProgressBar") Then frmProgressBar.Close()
@@ -249,6 +249,7 @@ Module cAlbumMultiPicDelete
             PageStripeVisible()
         Catch ex As Exception
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            If cAlbum1.IsFormShown("frmProgressBar") Then frmProgressBar.Close()
             cAlbumLayout.m_FlagDraw = False
             If cAlbum1.frmAlbumThumbNailShown Then
                 frmAlbumThumbnail.FlagTextNotRefresh = False
