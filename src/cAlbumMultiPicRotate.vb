@@ -479,6 +479,9 @@ Module cAlbumMultiPicRotate
 
                 '上書き保存
                 rnt = cDrawPicture.FlipHorizontal(hDIB, NewWidth, NewHeight)
+                If rnt = 0 Then
+                    cAPIFunctions.DeleteObject(hDIB)
+                End If
                 ' Unlike DrawPic, a nonzero result here means success; rnt is reused with the
                 ' opposite meaning.
                 If rnt <> 0 Then
@@ -605,6 +608,9 @@ Module cAlbumMultiPicRotate
 
                 '上書き保存
                 rnt = cDrawPicture.FlipVertical(hDIB, NewWidth, NewHeight)
+                If rnt = 0 Then
+                    cAPIFunctions.DeleteObject(hDIB)
+                End If
                 ' A nonzero result means success here, the opposite of DrawPic's 0.
                 If rnt <> 0 Then
                     '再処理成功
