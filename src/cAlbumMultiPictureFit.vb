@@ -149,6 +149,8 @@ Module cAlbumMultiPictureFit
 
                                     System.Windows.Forms.Application.DoEvents()
 
+                                Else
+                                    cAPIFunctions.DeleteObject(lngPicHandle)
                                 End If
 
                             End If
