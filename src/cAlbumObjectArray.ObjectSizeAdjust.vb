@@ -94,9 +94,9 @@ NextLineBalloonTextBox:
                 tCol.pT = .pT * sY
                 tCol.pw = .pw * sX
                 tCol.ph = .ph * sY
-                ' Vertical text boxes scale their font by sY alone, not by ObjectSize. With sX =
-                ' 0.5 and sY = 2 this font doubles, while the horizontal boxes' fonts halve.
-                tCol.RectFontSize = retNearFontsize(.RectFontSize * sY)
+                ' Vertical text boxes scale their font by ObjectSize, like the horizontal boxes.
+                ' With sX = 0.5 and sY = 2 this font halves, as the horizontal boxes' fonts do.
+                tCol.RectFontSize = retNearFontsize(.RectFontSize * ObjectSize)
             End With
             AdjustTextBoxAutoSize(tCol, Index, EnumObjectSelect.mm_TateTextBox)
             m_colTateTextBox(Index).Add(CStr((PicNum - 1) * ObjectNumPerPic + i), tCol)
@@ -287,6 +287,8 @@ NextClipPic:
                     PY = 0
                     ImageW = CInt(szEx.Width)
                     ImageH = CInt(szEx.Height)
+                    w = ImageW
+                    h = ImageH
                 End If
 
                 size = m_PicSizeRates(PicNum)
