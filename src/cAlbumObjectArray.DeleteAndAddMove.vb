@@ -212,6 +212,9 @@ Partial Friend Module cAlbumObjectArray
         ' NKosu + 1 to NEnd are replaced, not kept.
         For IMode = NEnd To NStart + NKosu + 1 Step -1
             If Index = 0 Then
+                If IMode > NEnd - NKosu And m_AlbumThumbBitmap(IMode).hBitmap <> 0 Then
+                    Call DeleteObject(m_AlbumThumbBitmap(IMode).hBitmap)
+                End If
                 m_AlbumThumbBitmap(IMode) = m_AlbumThumbBitmap(IMode - NKosu)
                 ' Copies only while IMode is within the bound GetUbound gives for m_PicSizeRates.
                 ' Both align arrays are copied under that same check.
@@ -235,6 +238,7 @@ Partial Friend Module cAlbumObjectArray
                 p = m_colYokoTextBox(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTYokoTextBox
                 m_colYokoTextBox(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colYokoTextBox(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colYokoTextBox(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 ' This reset matters under On Error Resume Next. If the Item lookup fails, that
                 ' assignment is skipped and p keeps its previous value. Clearing p here makes a
@@ -254,6 +258,7 @@ TagTYokoTextBox:
                 p = m_colLineBalloon(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTLineBalloonArray
                 m_colLineBalloon(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colLineBalloon(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colLineBalloon(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTLineBalloonArray:
@@ -266,6 +271,7 @@ TagTLineBalloonArray:
                 p = m_colTateTextBox(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTTateTextBox
                 m_colTateTextBox(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colTateTextBox(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colTateTextBox(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTTateTextBox:
@@ -278,6 +284,7 @@ TagTTateTextBox:
                 p = m_colArrow(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTArrow
                 m_colArrow(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colArrow(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colArrow(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTArrow:
@@ -290,6 +297,7 @@ TagTArrow:
                 p = m_colEllipse(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTEllipse
                 m_colEllipse(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colEllipse(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colEllipse(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTEllipse:
@@ -302,6 +310,7 @@ TagTEllipse:
                 p = m_colRect(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTRect
                 m_colRect(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colRect(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colRect(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTRect:
@@ -314,6 +323,7 @@ TagTRect:
                 p = m_colLine(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTLine
                 m_colLine(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colLine(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colLine(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTLine:
@@ -326,6 +336,7 @@ TagTLine:
                 p = m_colBrackets(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTBrackets
                 m_colBrackets(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colBrackets(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colBrackets(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTBrackets:
@@ -338,6 +349,7 @@ TagTBrackets:
                 p = m_colCurlyBrace(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTCurlyBrace
                 m_colCurlyBrace(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colCurlyBrace(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colCurlyBrace(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTCurlyBrace:
@@ -350,6 +362,7 @@ TagTCurlyBrace:
                 p = m_colLeftBracket(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTLeftBracket
                 m_colLeftBracket(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colLeftBracket(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colLeftBracket(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTLeftBracket:
@@ -362,6 +375,7 @@ TagTLeftBracket:
                 p = m_colClipPic(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTClipPicArray
                 m_colClipPic(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colClipPic(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colClipPic(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTClipPicArray:
@@ -380,6 +394,7 @@ TagTClipPicArray:
                 p = m_colPolygon(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTPolygon
                 m_colPolygon(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colPolygon(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colPolygon(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTPolygon:
@@ -392,6 +407,7 @@ TagTPolygon:
                 p = m_colPole(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTPole
                 m_colPole(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colPole(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colPole(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTPole:
@@ -404,6 +420,7 @@ TagTPole:
                 p = m_colGroup(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTGroup
                 m_colGroup(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colGroup(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colGroup(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTGroup:
@@ -415,6 +432,7 @@ TagTGroup:
                 p = m_colMeasure(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTMeasure
                 m_colMeasure(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colMeasure(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colMeasure(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTMeasure:
@@ -426,6 +444,7 @@ TagTMeasure:
                 p = m_colLead(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTLead
                 m_colLead(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colLead(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colLead(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTLead:
@@ -438,6 +457,7 @@ TagTLead:
                 p = m_colAddLine(Index).Item(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
                 If p Is Nothing Then GoTo TagTAddLine
                 m_colAddLine(Index).Remove(CStr((IMode - NKosu - 1) * ObjectNumPerPic + i))
+                m_colAddLine(Index).Remove(CStr((IMode - 1) * ObjectNumPerPic + i))
                 m_colAddLine(Index).Add(CStr((IMode - 1) * ObjectNumPerPic + i), p)
                 p = Nothing
 TagTAddLine:
