@@ -327,6 +327,7 @@ Partial Module cAlbumPageEdit
         cAlbumObjectArray.ClipPicArray(1, TPicStartNum) = UB + 1   '0からスタート2010/02/16
         For i = 0 To UB
             C5 = SubPicClipPicObject(k)(i)
+            If C5 Is Nothing Then Continue For
             C5To = New cClipPic
             ' The target gets a board object only when the source has one. A source without a
             ' background board leaves the target's board as Nothing.
