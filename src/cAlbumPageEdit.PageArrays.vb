@@ -284,7 +284,6 @@ Partial Module cAlbumPageEdit
             cPublicVar.RTFHeaderArray(i) = String.Empty
             cPublicVar.RTFFooterArray(i) = String.Empty
 
-            cPublicVar.RTFCommentArray(i) = String.Empty
             ' Inserted pages copy the default page info kept at index 0.
             cPublicVar.tmPageInfo(i) = cPublicVar.tmPageInfo(0)
         Next i
