@@ -127,7 +127,7 @@ Level30:
         ' The loop starts at 1 because each page is compared with the previous one.
         For i = 1 To cDrawPicture.GetUbound(tempAlbumPageInfo(tmpAlbumTabIndex), 0)
             If tempAlbumPageInfo(tmpAlbumTabIndex)(i - 1).tmLayoutStyle <> tempAlbumPageInfo(tmpAlbumTabIndex)(i).tmLayoutStyle Or _
-            tempAlbumPageInfo(tmpAlbumTabIndex)(i - 1).tmFlagSelectedPaper <> tempAlbumPageInfo(tmpAlbumTabIndex)(i).tmFlagSelectedPaper And _
+            tempAlbumPageInfo(tmpAlbumTabIndex)(i - 1).tmFlagSelectedPaper <> tempAlbumPageInfo(tmpAlbumTabIndex)(i).tmFlagSelectedPaper Or _
                 tempAlbumPageInfo(tmpAlbumTabIndex)(i - 1).tmSelectedPicSheetNum <> tempAlbumPageInfo(tmpAlbumTabIndex)(i).tmSelectedPicSheetNum Then
                 If IsLayoutUsedInOtherGroup(tempAlbumPageInfo(tmpAlbumTabIndex)(i), tmpDragOverTabIndex) = False Then
                     tmpLayoutStyle = tempAlbumPageInfo(tmpAlbumTabIndex)(i).tmLayoutStyle
@@ -399,9 +399,10 @@ Level30:
             If cAlbumMultiShow.m_AlbumTabIndex = tmpPageDestGroupIndex AndAlso PageSrcFrom <= tmpPageDestCallBack And tmpPageSrcTo >= tmpPageDestCallBack Then
                 Exit Sub
             End If
-            ' The source range is deleted before the add, so a destination past it shifts down by
-            ' the range length. Moving pages 3 to 5 after page 8 inserts after page 5.
-            If tmpPageDestCallBack > tmpPageSrcTo Then
+            ' Within the same group, the source range is deleted before the add, so a destination
+            ' past it shifts down by the range length. Moving pages 3 to 5 after page 8 inserts
+            ' after page 5.
+            If tmpPageDestGroupIndex = cAlbumMultiShow.m_AlbumTabIndex AndAlso tmpPageDestCallBack > tmpPageSrcTo Then
                 tmpPageDestCallBack = tmpPageDestCallBack - (tmpPageSrcTo - PageSrcFrom + 1)
             End If
 
