@@ -196,6 +196,7 @@ Partial Module cAlbumPicCopyCut
                         End If
 
                         'もし最終ページより先ならば
+                        NextPage_i = lngPicNum + lngPosEnd - lngPosStart_i + 1
                         If GetFlagTitle(lngSelPageNum) = True Then
                             If lngPicNum + lngPosEnd - lngPosStart_i + 1 > GetUbound(TitleArray, 0) Then
                                 NextPage_i = GetUbound(TitleArray, 0)
@@ -217,7 +218,7 @@ Partial Module cAlbumPicCopyCut
                             PictureShow(.ExPic(i - 1 + lngAddPosition), strPicName, PictureFrom.MM_FromAlbum, 0, True)
                         Next
 
-                        PictureShow(.ExPic(lngPosEnd - 1), "", PictureFrom.MM_FromAlbum, 0, True)
+                        PictureShow(.ExPic(lngPosEnd - 1 + lngAddPosition), "", PictureFrom.MM_FromAlbum, 0, True)
 
                         If TitleShowSelectIncludePicNum() = False Then
                             For i = lngPosStart_i To lngPosEnd - 1
