@@ -117,11 +117,13 @@ Partial Module cAlbumPicCopyCut
             fp = cPublicVar.m_AlbumTempDataFolderPath & cAlbumObjectDraw.ClipFolder
             For k = 0 To cnt
                 clsClipPic = cPublicVar.AlbumClipPicObject(k)
-                fn = clsClipPic.FileName
-                ' A file that no longer exists is skipped rather than deleted, so calling this
-                ' twice does not fail on the file step.
-                If System.IO.File.Exists(fp & fn) Then
-                    My.Computer.FileSystem.DeleteFile(fp & fn)
+                If Not clsClipPic Is Nothing Then
+                    fn = clsClipPic.FileName
+                    ' A file that no longer exists is skipped rather than deleted, so calling this
+                    ' twice does not fail on the file step.
+                    If System.IO.File.Exists(fp & fn) Then
+                        My.Computer.FileSystem.DeleteFile(fp & fn)
+                    End If
                 End If
                 clsClipPic = Nothing
                 cPublicVar.AlbumClipPicObject(k) = Nothing
