@@ -176,7 +176,7 @@ Module cAlbumPicResize
             For j = fromNum To toNum
                 'オリジナルファイル
                 strOrgPicFilePath = strOrgFolderPath & cAlbumMultiShow.tempAlbumPicArray(ArrayIndex)(j)
-                If My.Computer.FileSystem.FileExists(strOrgPicFilePath) = True Then
+                If My.Computer.FileSystem.FileExists(strOrgPicFilePath) = True AndAlso (m_AlbumPicResizeTarget <> EnumAlbumPicResizeTarget.MM_SelectedPic OrElse Array.IndexOf(cAlbumMultiPicCopyCut.m_SelectedPicNumArray, j) >= 0) Then
                     'リネームするファイル
                     strOldPicFilePath = strOrgPicFilePath
                     strExt = IO.Path.GetExtension(strOldPicFilePath)
@@ -211,11 +211,15 @@ Module cAlbumPicResize
                             ' the temp file is renamed back, which restores the original.
                             m_AlbumResizeFailNum = m_AlbumResizeFailNum + 1
                             cDrawPicture.SafelyFileDelete(strOldPicFilePath)
-                            cDrawPicture.SafelyFileReName(strNewPicFilePath, cAlbumMultiShow.tempAlbumPicArray(ArrayIndex)(j), False)
+                            bolTmp = cDrawPicture.SafelyFileReName(strNewPicFilePath, cAlbumMultiShow.tempAlbumPicArray(ArrayIndex)(j), False)
+                            If bolTmp = False Then
+                                iResizeExecNum += 1
+                                strReSizedPicFilePath = "photomasterphotomaster" & iResizeExecNum.ToString
+                            End If
                         End If
                         ' After a success this removes the moved-aside original. After a restore,
                         ' the temp name no longer exists.
-                        cDrawPicture.SafelyFileDelete(strNewPicFilePath)
+                        If bolTmp = True Then cDrawPicture.SafelyFileDelete(strNewPicFilePath)
                     End If
                     ' Lets the progress form repaint and run its handlers, which is how
                     ' m_FlagBreak can change during this loop.
@@ -224,9 +228,9 @@ Module cAlbumPicResize
                     'ここから：処理中表示----------------------------------------------------------------------------
                     With frmProgressBar
                         .ProgressBar1.Value = .ProgressBar1.Value + 1
-                        .Label1.Text = j.ToString & "/" & iTmpCountMax.ToString
-                        ' For example, j = 3 with a maximum of 12 gives 25%.
-                        .lblPercent.Text = "(" & CInt((j / iTmpCountMax) * 100).ToString & "%)"
+                        .Label1.Text = .ProgressBar1.Value.ToString & "/" & iTmpCountMax.ToString
+                        ' For example, a value of 3 with a maximum of 12 gives 25%.
+                        .lblPercent.Text = "(" & CInt((.ProgressBar1.Value / iTmpCountMax) * 100).ToString & "%)"
                         If cPublicVar.m_FlagBreak = True Then
                             .Hide()
                             .Close()
