@@ -217,6 +217,7 @@ Module cAlbumSizeChange
 				End If
 			End If
 		Next 
+		TmpNumpie.Dispose()
 		'新しいヘッダーの高さ
 		'ヘッダー文字の垂直方向最大高さ取得
 		tmHeaderCharHeight = GetHeaderCharHeight(tmpPageNum)
@@ -320,6 +321,7 @@ Module cAlbumSizeChange
 				End If
 			End If
 		Next 
+		TmpNumpie.Dispose()
 		'新しいフットーの高さ
 		'フットー文字の垂直方向最大高さ取得
 		tmHeaderCharHeight = GetFooterCharHeight(tmpPageNum)
@@ -435,7 +437,7 @@ Module cAlbumSizeChange
 				FlagPaper = .tmFlagSelectedPaper
 			End With
 			
-			Dim tmCarHeight As Object : tmCarHeight = GetCommentCharHeight(tmpPageNum) ' ヘッダー文字の垂直方向最大高さ取得
+			Dim tmCarHeight As Object : tmCarHeight = GetFooterCharHeight(tmpPageNum) ' フッター文字の垂直方向最大高さ取得
 			Dim TmpFootSingleH As Single : TmpFootSingleH = tmStyle(LayoutStyle, PicNum, FlagPaper).tmFootH + tmCarHeight + emLineSpaceHeaderFooter
 			Dim TmpFootIntH As Integer : TmpFootIntH = GetRoundedUp(TmpFootSingleH)
 			
