@@ -90,6 +90,9 @@ Public Class cAutoShape
                     ReDoUndoSelectedObjectClass0(i) = mObjectCommon.SelectedObjectClass(0, i)
                     ReDoUndoSelectedObjectClass1(i) = mObjectCommon.SelectedObjectClass(1, i)
                 Next
+            Else
+                ReDoUndoSelectedObjectClass0 = Nothing
+                ReDoUndoSelectedObjectClass1 = Nothing
             End If
 
             'グループオブジェクト
@@ -98,6 +101,8 @@ Public Class cAutoShape
                 For i = 0 To cDrawPicture.GetUbound(mGroupObject.m_FlagGroupSelected, 0)
                     ReDoUnDoFlagGroupSelected(i) = mGroupObject.m_FlagGroupSelected(i)
                 Next
+            Else
+                ReDoUnDoFlagGroupSelected = Nothing
             End If
 
             'メジャーオブジェクト
@@ -106,6 +111,8 @@ Public Class cAutoShape
                 For i = 0 To cDrawPicture.GetUbound(mMeasureObject.m_FlagMeasureSelected, 0)
                     ReDoUnDoFlagMeasureSelected(i) = mMeasureObject.m_FlagMeasureSelected(i)
                 Next
+            Else
+                ReDoUnDoFlagMeasureSelected = Nothing
             End If
 
             'コメント入力の場合
