@@ -401,9 +401,10 @@ Partial Module cDrawPicture
                 .Close()
             End With
         Catch
-            ' This closes the file when a write fails. The exception is swallowed, so the file may
-            ' hold only some of the lines.
+            ' This closes the file when a write fails. The exception is passed on to the caller,
+            ' because the file may hold only some of the lines.
             sw.Close()
+            Throw
         End Try
 
     End Sub

@@ -611,8 +611,12 @@ Partial Public Class frmCover
     ''' Saves the current group title format as the stored values used by the reset button.
     ''' </summary>
     Private Sub btnRegGroupTitleFormatSetting_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRegGroupTitleFormatSetting.Click
-        Call cDrawPicture.SaveGroupTitleFormatSetting(emGroupTitleFormatSetting)
-        MessageBox.Show("既定値に登録しました。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Try
+            Call cDrawPicture.SaveGroupTitleFormatSetting(emGroupTitleFormatSetting)
+            MessageBox.Show("既定値に登録しました。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End Try
     End Sub
 End Class
 End Namespace
