@@ -550,11 +550,6 @@ Partial Module cDrawPicture
     End Sub
     Public Sub SetDrawStyleInitialPublicVar()
 
-        m_LineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_None
-        m_LineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
-        m_LineDrawStyle.ArrowHeadStyle.tmEndArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_Triangle
-        m_LineDrawStyle.ArrowHeadStyle.tmEndArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
-
         m_BracketDrawStyle.PanelBrushColorIndex = 39 '輪郭の背景色ハッチブラシIndex
         m_BracketDrawStyle.PicLineColorIndex = 16 '輪郭の線色Index
         m_BracketDrawStyle.PicLineWeightIndex = 3 '輪郭の線幅設定Index
@@ -570,17 +565,16 @@ Partial Module cDrawPicture
         ' The line, rectangle, polygon and text box styles all start from the bracket style, so
         ' the bracket fields above must be filled in before these four assignments.
         m_LineDrawStyle = m_BracketDrawStyle
+        m_LineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_None
+        m_LineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
+        m_LineDrawStyle.ArrowHeadStyle.tmEndArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_Triangle
+        m_LineDrawStyle.ArrowHeadStyle.tmEndArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
         m_RectDrawStyle = m_BracketDrawStyle
         m_PolygonDrawStyle = m_BracketDrawStyle
         m_TextBoxDrawStyle = m_BracketDrawStyle
 
     End Sub
     Private Sub SetThumbNailDrawStyleInitialPublicVar()
-
-        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_None
-        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
-        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmEndArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_Triangle
-        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmEndArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
 
         m_ThumbNailBracketDrawStyle.PanelBrushColorIndex = 39 '輪郭の背景色ハッチブラシIndex
         m_ThumbNailBracketDrawStyle.PicLineColorIndex = 16 '輪郭の線色Index
@@ -599,6 +593,10 @@ Partial Module cDrawPicture
         ' The line, rectangle, polygon and text box thumbnail styles start from the thumbnail
         ' bracket style, so its fields must be set before these four assignments.
         m_ThumbNailLineDrawStyle = m_ThumbNailBracketDrawStyle
+        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_None
+        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmBeginArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
+        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmEndArrowHeadStyle = mArrowObject.EnumArrowHeadStyle.mm_Triangle
+        m_ThumbNailLineDrawStyle.ArrowHeadStyle.tmEndArrowHeadSize = mArrowObject.EnumArrowHeadSize.mm_Medium
         m_ThumbNailRectDrawStyle = m_ThumbNailBracketDrawStyle
         m_ThumbNailPolygonDrawStyle = m_ThumbNailBracketDrawStyle
         m_ThumbNailTextBoxDrawStyle = m_ThumbNailBracketDrawStyle
