@@ -198,6 +198,7 @@ Partial Module cDrawPicture
                         Catch
 
                         End Try
+                        bFlagChangedFileName = False
                     End If
 
                     If lngRetVal <> 0 Then
@@ -247,8 +248,16 @@ Partial Module cDrawPicture
                 .EndUpdate()
             End With
 
-        Catch
+        Catch ex As Exception
+            If bFlagChangedFileName = True Then
+                Try
+                    SafelyFileReName(strFilePath, IO.Path.GetFileName(strOriginalJPEGFilePath), False)
+                Catch
 
+                End Try
+            End If
+            If objListView IsNot Nothing Then objListView.EndUpdate()
+            System.Diagnostics.Debug.WriteLine(ex.ToString())
         End Try
     End Sub
 
@@ -822,8 +831,13 @@ Partial Module cDrawPicture
                     End If
 
 
+                    Dim psfNextFolder As IShellFolder = Nothing
                     hRes = psfCurrentFolder.BindToObject(pidlTempFQ, _
-                       Nothing, IID_IShellFolder, psfCurrentFolder)
+                       Nothing, IID_IShellFolder, psfNextFolder)
+                    If psfCurrentFolder IsNot psfMainNamespace AndAlso Marshal.IsComObject(psfCurrentFolder) Then
+                        Marshal.ReleaseComObject(psfCurrentFolder)
+                    End If
+                    psfCurrentFolder = psfNextFolder
 
                     ' The walk stops at the first level that cannot be bound, so deeper levels add
                     ' nothing to the name.
