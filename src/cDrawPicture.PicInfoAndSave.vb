@@ -70,6 +70,7 @@ Partial Module cDrawPicture
         hDC = g.GetHdc()
         ' 枠を書く
         Call DrawEdge(hDC, tmpRECT, 5, 15)
+        g.ReleaseHdc()
 
     End Sub
 
@@ -160,6 +161,7 @@ DOTNET_ROUTE:
                 tmpSize = imgTemp.Width.ToString + "×" + imgTemp.Height.ToString
                 imgTemp.Dispose()
             Catch
+                If fs IsNot Nothing Then fs.Close()
                 ' Any failure here, including a missing or non-image file, reports "0×0".
                 tmpSize = "0×0"
             End Try
@@ -226,6 +228,7 @@ DOTNET_ROUTE:
                 nHeight = imgTemp.Height
                 imgTemp.Dispose()
             Catch
+                If fs IsNot Nothing Then fs.Close()
                 ' Zero in both arguments is the only failure signal the caller gets.
                 nWidth = 0
                 nHeight = 0
@@ -333,6 +336,7 @@ DOTNET_ROUTE:
             imgTemp.Dispose()
 
         Catch
+            If fs IsNot Nothing Then fs.Close()
             nWidth = 0
             nHeight = 0
             bitCount = 0
