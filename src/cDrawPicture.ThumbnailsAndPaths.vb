@@ -183,8 +183,8 @@ Partial Module cDrawPicture
                 If FlagProgressBar = True Then
                     With frmProgressBar
                         .ProgressBar1.Value = .ProgressBar1.Value + 1
-                        .Label1.Text = Counter.ToString & "/" & NKosu.ToString
-                        .lblPercent.Text = "(" & CInt(Counter / NKosu * 100).ToString & "%)"
+                        .Label1.Text = (Counter - Nstart + 1).ToString & "/" & NKosu.ToString
+                        .lblPercent.Text = "(" & CInt((Counter - Nstart + 1) / NKosu * 100).ToString & "%)"
 
                         ' On abort, slots already processed keep their new bitmaps and the
                         ' remaining slots keep their old ones.
@@ -272,6 +272,7 @@ Partial Module cDrawPicture
             End If
             If tmpAry(PicNum).hBitmap <> 0 Then
                 DeleteObject(tmpAry(PicNum).hBitmap)
+                tmpAry(PicNum).hBitmap = 0
             End If
             bmpInfo.Initialize()
             bmpInfo.bmiHeader.biSize = System.Runtime.InteropServices.Marshal.SizeOf(bmpInfo.bmiHeader)
@@ -496,9 +497,9 @@ Partial Module cDrawPicture
                         End If
 
                         ' The temp file sits beside the target, so folder\IMG1.jpg gets
-                        ' folder\IMG1Thumbnail.jpg. It is deleted whether or not embedding worked,
+                        ' folder\IMG1Thumbnail<guid>.jpg. It is deleted whether or not embedding worked,
                         ' and a delete error is ignored.
-                        Dim ThumbnailFilePath As String = strParentFolderPath & strFileNameWithoutExt & "Thumbnail.jpg"
+                        Dim ThumbnailFilePath As String = strParentFolderPath & strFileNameWithoutExt & "Thumbnail" & System.Guid.NewGuid().ToString("N") & ".jpg"
                         If GetExifThumbnailJPGFile(strFilePath, ThumbnailFilePath) Then
 
                             If AddExifThumbnail(strFilePath, strDummyFilePath, ThumbnailFilePath) Then
