@@ -338,8 +338,8 @@ Partial Module cDrawPicture
             m_VersionNumber = m_VersionNumber.Insert(1, ".")
             Dim m_NewVersionNumber As String
             m_NewVersionNumber = String.Empty
+            Dim WDownload As System.Net.WebClient = Nothing
             Try
-                Dim WDownload As System.Net.WebClient
                 Dim Tramp As String
                 Tramp = "http://downloads.example/freetool/skyeye/skyeye.txt"
                 WDownload = New System.Net.WebClient
@@ -347,12 +347,15 @@ Partial Module cDrawPicture
                 ' Any download failure is shown and ends the launch, so the viewer is not started
                 ' while the version check cannot be reached.
                 m_NewVersionNumber = WDownload.DownloadString(Tramp)
-                WDownload.Dispose()
             Catch ex As Exception
                 System.Windows.Forms.MessageBox.Show(ex.Message, _
                                                       "フリー版フォトマスターII Pro", System.Windows.Forms.MessageBoxButtons.OK, _
                                                     System.Windows.Forms.MessageBoxIcon.Exclamation)
                 Exit Sub
+            Finally
+                If Not WDownload Is Nothing Then
+                    WDownload.Dispose()
+                End If
             End Try
             ' This compares strings character by character, not numbers, so "2.31" is newer than
             ' "2.30" only while both use the same form. Whatever the update dialog returns, the
