@@ -505,8 +505,11 @@ Partial Module cDrawPicture
 
         Dim fsize As Drawing.SizeF
         ' The height of "A" in the selection font serves as the line height for every line.
+        Dim mFnt As New Drawing.Font(myText.SelectionFont.Name, myText.SelectionFont.Size)
         fsize = TextRenderer.MeasureText(dc, _
-        "A", New Drawing.Font(myText.SelectionFont.Name, myText.SelectionFont.Size))
+        "A", mFnt)
+        mFnt.Dispose()
+        dc.Dispose()
         fTextHeight = fsize.Height
         Width = 2
 
@@ -600,7 +603,6 @@ Partial Module cDrawPicture
                 fnt = New Drawing.Font(myText.Font.Name, myText.Font.Size, myText.Font.Style)
                 .Font = fnt
                 .SelectionFont = fnt
-                fnt.Dispose()
                 fnt = Nothing
 
                 ' Title line spacing is applied whatever the caller's box type is.
