@@ -174,6 +174,7 @@ Module cExcelCellWidthAdjust
             End With
             oStreamWriter.Close()
             oStreamWriter = Nothing
+            RegCellWidthAdjust = True
         Catch ex As Exception
             If Not oStreamWriter Is Nothing Then
                 oStreamWriter.Close()
@@ -192,7 +193,7 @@ Module cExcelCellWidthAdjust
     End Function
 
     ''' <summary>
-    ''' Loads every line of InitialInfo.ini from the settings folder into strDataAL.
+    ''' Loads every line of LayoutCellWidthAdjust.dat from the settings folder into strDataAL.
     ''' </summary>
     Public Function ReadCellWidthAdjust(ByRef strDataAL As System.Collections.ArrayList) As Boolean
 
@@ -204,7 +205,7 @@ Module cExcelCellWidthAdjust
         Dim intCount As Integer
 
         strDirPath = GetSettingFileFolderPath()
-        strFilePath = strDirPath & m_strPathSeparatorChar & "InitialInfo.ini"
+        strFilePath = GetCellWidthAdjustFilePath()
 
         intCount = 0
         ReadCellWidthAdjust = False
@@ -228,13 +229,14 @@ Module cExcelCellWidthAdjust
             Loop
             stmFile.Close()
             stmFile = Nothing
+            ReadCellWidthAdjust = True
 
         Catch
             If Not stmFile Is Nothing Then
                 stmFile.Close()
                 stmFile = Nothing
             End If
-            If strDataAL Is Nothing Then
+            If Not strDataAL Is Nothing Then
                 strDataAL.Clear()
             End If
         End Try
