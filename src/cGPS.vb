@@ -496,7 +496,7 @@ Friend Module cGPS
                 Return False
             End Try
 
-            Call DeleteOneFileGPSData(strFilePath, LastModifiedTime)
+            Return DeleteOneFileGPSData(strFilePath, LastModifiedTime)
 
         Else
             Dim strFiles As String()
@@ -572,8 +572,8 @@ Friend Module cGPS
                             ' Skipped files also advance the bar, so it reaches Maximum after the
                             ' last file.
                             .ProgressBar1.Value += 1
-                            .Label1.Text = intKaisu.ToString & "/" & intMaxKaisu.ToString
-                            .lblPercent.Text = "(" & CInt((intKaisu / intMaxKaisu) * 100).ToString & "%)"
+                            .Label1.Text = (intKaisu + 1).ToString & "/" & intMaxKaisu.ToString
+                            .lblPercent.Text = "(" & CInt(((intKaisu + 1) / intMaxKaisu) * 100).ToString & "%)"
                             ' A stop request is checked after each file, so the file in progress
                             ' is always finished first.
                             If m_FlagBreak Then
