@@ -2588,6 +2588,7 @@ Module cPageAttribute
         Else
             tmPicNum = m_PageNumL
         End If
+        Return tmPicNum
 
     End Function
     '--------------------------------------------------------------
@@ -3408,7 +3409,7 @@ Module cPageAttribute
             End If
         Else
             If tmpNewTotalPageNum <> OldTotalPageNum Then
-                For i = tmpNewTotalPageNum To StartPage + AddPageNum Step -1
+                For i = StartPage + AddPageNum To tmpNewTotalPageNum
                     tmPageInfo(i) = tmPageInfo(i - (AddPageNum - 1))
                 Next
             End If
@@ -3462,7 +3463,7 @@ Module cPageAttribute
         Else
 
             If tmpNewTotalPageNum <> OldTotalPageNum Then
-                For i = tmpNewTotalPageNum To StartPage + AddPageNum Step -1
+                For i = StartPage + AddPageNum To tmpNewTotalPageNum
                     tmPageInfo(i) = tmPageInfo(i - (AddPageNum - (EndPage - StartPage + 1)))
                 Next
             End If
