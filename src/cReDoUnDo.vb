@@ -82,7 +82,7 @@ Public Class cReDoUnDoCover
         tempAlbumCoverItemFontNameIndex = cPublicVar.CoverItemFontNameIndex
         tempAlbumCoverItemFontSizeIndex = cPublicVar.CoverItemFontSizeIndex
         tempAlbumCoverItemFontBoldIndex = cPublicVar.CoverItemFontBoldIndex
-        tempAlbumCoverItemAlignIndex = cPublicVar.CoverItemFontBoldIndex
+        tempAlbumCoverItemAlignIndex = cPublicVar.CoverItemAlignIndex
         tempAlbumCoverItemWidthIndex = cPublicVar.CoverItemWidthIndex
         tempAlbumCoverItemUnderLineIndex = cPublicVar.CoverItemUnderLineIndex
         tempAlbumCoverContentsFontNameIndex = cPublicVar.CoverContentsFontNameIndex
@@ -133,7 +133,7 @@ Public Class cReDoUnDoCover
         cPublicVar.CoverItemFontNameIndex = tempAlbumCoverItemFontNameIndex
         cPublicVar.CoverItemFontSizeIndex = tempAlbumCoverItemFontSizeIndex
         cPublicVar.CoverItemFontBoldIndex = tempAlbumCoverItemFontBoldIndex
-        cPublicVar.CoverItemFontBoldIndex = tempAlbumCoverItemAlignIndex
+        cPublicVar.CoverItemAlignIndex = tempAlbumCoverItemAlignIndex
         cPublicVar.CoverItemWidthIndex = tempAlbumCoverItemWidthIndex
         cPublicVar.CoverItemUnderLineIndex = tempAlbumCoverItemUnderLineIndex
         cPublicVar.CoverContentsFontNameIndex = tempAlbumCoverContentsFontNameIndex
