@@ -62,8 +62,11 @@ Module cThumbNailResize
 
         Dim jPic As Bitmap
         Dim fs As New FileStream(strFilePath, FileMode.Open, FileAccess.Read)
-        jPic = New Bitmap(fs)
-        fs.Close()
+        Try
+            jPic = New Bitmap(fs)
+        Finally
+            fs.Close()
+        End Try
         If jPic Is Nothing Then
             Return (EnumPhotoType.MM_NormalPhoto)
         End If
@@ -506,6 +509,9 @@ Module cThumbNailResize
 
         If strExt <> ".JPG" And strExt <> ".JPEG" Then
             If IsResizePermitted(strSrcFilePath, tmpUnitedResizeSetting) = False Then
+                If (hDC <> 0) Then
+                    ReleaseDC(hDeskWnd, hDC)
+                End If
 
                 ' An image that is not resized is copied unchanged, and only when the destination
                 ' is a different path (compared case-insensitively). Any existing destination file
@@ -762,6 +768,7 @@ Module cThumbNailResize
             If sts <> 0 Then
                 Continue For
             ElseIf hBitmapDest = 0 Then
+                TiffClose()
                 Return False
             End If
 
@@ -900,6 +907,10 @@ Module cThumbNailResize
                 hBitmap = 0
                 DeleteObject(hBitmapDest)
                 hBitmapDest = 0
+                If bRc = False Then
+                    TiffClose()
+                    Return False
+                End If
 
             Else
                 DeleteObject(hBitmapDest)
