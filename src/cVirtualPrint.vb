@@ -326,7 +326,7 @@ Module cVirtualPrint
             End If
             If (m_PrintLayoutType = PrintType.PageFolderPrint) Then
 
-                CheckStartPageAndEndPage(tmpSingleEndpageNum_tmp, tmpSinglestartPageNum_tmp)
+                CheckStartPageAndEndPage(sP, nP)
             End If
 
 
@@ -348,7 +348,7 @@ Module cVirtualPrint
 
             '2.20 Mantis No.39
             '台紙縦横と裏表紙または鑑が同じ状態ならば
-            If GetFlagGroupTitleOrientationDifferent(dIndex, 1) = True Then
+            If GetFlagGroupTitleOrientationDifferent(GroupTabIndex, 1) = True Then
                 Return False
             End If
 
@@ -676,10 +676,9 @@ NextGroup:
         Dim tmpGroupPageNum, tmpRollGroupPageNum As Integer
         Dim GroupPageNum As Integer
 
-        ' On Error Resume Next covers the whole routine. A failing DoPrint or helper call is
-        ' skipped and the next statement runs with whatever values were left behind, so later page
-        ' ranges can be built from stale numbers and no error reaches the caller.
-        On Error Resume Next
+        ' A failing DoPrint or helper call stops the routine. The current album is restored and
+        ' the error is shown.
+        On Error GoTo VirtualPrintError
 
         If m_PrintPageSelect <> PageSelect.MM_AllPage Then
             tmpSingleStartPageNum = startPageNum
@@ -1396,6 +1395,13 @@ NextGroup:
 
         ' Restores the current album after the group loop changed it.
         cAlbumMultiShow.AlbumMultiShowSetData(m_AlbumTabIndex)
+        Exit Sub
+
+VirtualPrintError:
+        ' Restores the current album and shows the error; later jobs are not sent.
+        Dim strError As String = Err.Description
+        cAlbumMultiShow.AlbumMultiShowSetData(m_AlbumTabIndex)
+        MessageBox.Show(strError, "印刷", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
     End Sub
 
