@@ -173,7 +173,7 @@ Partial Public Class frmAlbum
                         If KeyCode = Keys.Enter Then
                             If cPublicVar.m_PageNumL = 0 Then
                                 SelectedPageNum = 1
-                                AddIndex = cPageAttribute.GetKosu(1)
+                                AddIndex = cPageAttribute.GetKosu(cPublicVar.m_PageNumL)
                             Else
                                 SelectedPageNum = cPublicVar.m_PageNumL
                                 AddIndex = 0
