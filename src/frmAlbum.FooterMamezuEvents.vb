@@ -505,7 +505,7 @@ Partial Public Class frmAlbum
 
                 ' Page 1 has no previous page to copy from. Otherwise the item is enabled only
                 ' when the previous footer holds text.
-                If PageNum = 1 Then
+                If PageNum <= 1 Then
                     mnuHFContentsEdit(0).Enabled = False
                 Else
                     If FooterArray(PageNum - 1) = "" Then
@@ -1125,6 +1125,7 @@ Partial Public Class frmAlbum
         Dim x As Integer = ss.Items(5).Bounds.Left + 3
         Dim y As Integer = CInt(ss.Items(5).Bounds.Top + (ss.Items(5).Bounds.Height - backupIcon.Height) / 2 - 1)
         e.Graphics.DrawIcon(backupIcon, x, y)
+        backupIcon.Dispose()
 
     End Sub
 
