@@ -381,7 +381,6 @@ Partial Public Class frmAlbum
         ' The menu entry goes through the button's handler, so all of the button's checks run
         ' again.
         btnTagYellow.PerformClick()
-        SetAlbumDirty()
     End Sub
 
     Private Sub mnuAlbumRedTag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAlbumRedTag.Click
@@ -391,7 +390,6 @@ Partial Public Class frmAlbum
         If Not IsOnlyOnePicSelected(False) Then Exit Sub
         Application.DoEvents()
         btnTagRed.PerformClick()
-        SetAlbumDirty()
     End Sub
 
     Private Sub mnuAlbumTagCut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAlbumTagCut.Click
@@ -444,9 +442,9 @@ Partial Public Class frmAlbum
         If IsOnlyOnePicSelected(False) And m_FlagCopyTagIndexInfo AndAlso GetUbound(m_AlbumPicInfo, 0) >= m_SelectedPicNum Then
             m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo = m_CopyTagIndexInfo
             PictureRenewal()
+            SetAlbumDirty()
+            ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
         End If
-        SetAlbumDirty()
-        ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
     End Sub
 
     Private Sub mnuAlbumDeleteThisTag_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAlbumDeleteThisTag.Click
