@@ -549,7 +549,7 @@ Partial Class frmAlbum
         m_PageMoveInfo.PageSrcFrom = 1
         m_PageMoveInfo.PageSrcTo = m_TotalpageNum
 
-        Me.Cursor = Cursors.Default
+        Me.Cursor = Cursors.WaitCursor
 
         PageMoveToOtherAlbumPage(m_GroupCopyDestIndex)
 
