@@ -396,8 +396,12 @@ Partial Public Class frmAlbum
                 If Image Is Nothing = False Then
                     ' When ClipClear returns False, the handler exits before setting the dirty
                     ' flag.
-                    If cAlbum1.ClipClear() = False Then Exit Sub
-                    My.Computer.Clipboard.SetImage(Image)
+                    If cAlbum1.ClipClear() = False Then
+                        Image.Dispose()
+                        Exit Sub
+                    End If
+                    My.Computer.Clipboard.SetImage(New Bitmap(Image))
+                    Image.Dispose()
                 End If
                 cAlbum1.SetAlbumDirty()
             Case 5  'オリジナル写真から読み込む
