@@ -75,9 +75,12 @@ Partial Public Class frmAlbum
                 If cPublicVar.m_PHFTCSelect = cPublicVar.EnumPHFTC.mm_TextHeader Then
                     If cPublicVar.m_FlagHeaderSelectedIndex = -1 Then Exit Sub
                     ' Page 1 has no previous page to copy from. Page Ret - 1 must also exist in
-                    ' the array and hold text, or nothing is copied.
+                    ' the array and hold text, or nothing is copied. Page Ret's slots are added
+                    ' when the texts end before it.
                     If Ret = 1 Then Exit Sub
                     If cDrawPicture.GetUbound(cPublicVar.HeaderArray, 0) < Ret - 1 Then Exit Sub
+                    If cDrawPicture.GetUbound(cPublicVar.HeaderArray, 0) < Ret Then ReDim Preserve cPublicVar.HeaderArray(Ret)
+                    If cDrawPicture.GetUbound(cPublicVar.RTFHeaderArray, 0) < Ret Then ReDim Preserve cPublicVar.RTFHeaderArray(Ret)
                     If cPublicVar.HeaderArray(Ret - 1) = "" Then Exit Sub
 
                     ' The undo button text is set before the arrays change, and the undo entry is
@@ -101,6 +104,8 @@ Partial Public Class frmAlbum
                     If cPublicVar.m_FlagFooterSelectedIndex = -1 Then Exit Sub
                     If Ret = 1 Then Exit Sub
                     If cDrawPicture.GetUbound(cPublicVar.FooterArray, 0) < Ret - 1 Then Exit Sub
+                    If cDrawPicture.GetUbound(cPublicVar.FooterArray, 0) < Ret Then ReDim Preserve cPublicVar.FooterArray(Ret)
+                    If cDrawPicture.GetUbound(cPublicVar.RTFFooterArray, 0) < Ret Then ReDim Preserve cPublicVar.RTFFooterArray(Ret)
                     If cPublicVar.FooterArray(Ret - 1) = "" Then Exit Sub
 
                     Call mAlbumReDoUnDoReserve.SetUnDoToolStripButtonText(cPublicVar.EnumPHFTC.mm_TextFooter)
