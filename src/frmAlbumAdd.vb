@@ -93,7 +93,9 @@ Public Class frmAlbumAdd
                         j = j + 1
                     End If
                 Next i
-                .SelectedIndex = 0
+                If .Items.Count > 0 Then
+                    .SelectedIndex = 0
+                End If
                 .EndUpdate()
             End With
             Label3.Visible = True
