@@ -202,6 +202,7 @@ Namespace FreePhotomasterPro.NET
                     ' Header, footer, title and comment are each copied only when the current page
                     ' has that field, and both the plain and the RTF arrays are copied together.
                     ' PageNum must be at least 1 because the source is PageNum - 1.
+                    If PageNum < 1 Then Exit Sub
                     If cPageAttribute.GetFlagHeader(PageNum) = True Then '見出しがあるか
                         cPublicVar.HeaderArray(PageNum) = cPublicVar.HeaderArray(PageNum - 1)
                         cPublicVar.RTFHeaderArray(PageNum) = cPublicVar.RTFHeaderArray(PageNum - 1)
