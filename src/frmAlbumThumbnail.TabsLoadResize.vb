@@ -362,6 +362,8 @@ Partial Public Class frmAlbumThumbnail
                 If tmp_msoNameLen = c Then Exit Do
                 CutText = fStrCut(tmpText, LenB - c)
             Loop
+            font1.Dispose()
+            G.Dispose()
             TabControl2.TabPages(Index).Text = CutText & stmpText
             CType(TabControl2, Control).Invalidate()
         Catch ex As Exception
