@@ -415,6 +415,8 @@ FUNC_EXIT:
         Else
             HorizontalAlign(4) = 0
         End If
+        ft.Dispose()
+        g.Dispose()
 
     End Sub
 
