@@ -659,7 +659,7 @@ Partial Public Class frmAlbumThumbnail
                                 cAlbum1.PagePanelRefresh()
                                 picThumbNailDetail.Refresh()
                                 If SelectedDetailNum = 1 Then
-                                    SelectPicPage(PicNum)
+                                    SelectPicPage(GetMinPageNum())
                                 End If
                             Else
                                 ' Page toggling does not call CopySelectedDetailArray or
@@ -684,7 +684,7 @@ Partial Public Class frmAlbumThumbnail
                                 End If
                                 picThumbNailDetail.Refresh()
                                 If SelectedPageNum = 1 Then
-                                    SelectPicPage(PicNum)
+                                    SelectPicPage(SelectedPageArray(0))
                                 End If
                             End If
                     End Select
