@@ -196,6 +196,7 @@ Partial Public Class frmAlbumThumbnail
                                 Exit Sub
                             End If
 
+                            FlagAlbumThumbNailDragDrop = True
                             Dim StartNo As Integer
                             Dim EndNo As Integer
                             StartNo = cPageAttribute.GetTotalKosu(GetMinDetailNum() - 1) + 1
@@ -215,6 +216,7 @@ Partial Public Class frmAlbumThumbnail
                             dragBox = System.Drawing.Rectangle.Empty
 
                             picThumbNailDetail.Refresh()
+                            FlagAlbumThumbNailDragDrop = False
 
                         End If
                     End If
@@ -551,15 +553,14 @@ Partial Public Class frmAlbumThumbnail
             ' In page style only this list's own drags are accepted, and dropping onto a selected
             ' page is refused.
             If FlagAlbumThumbNailDragDrop = True Then
-                If SelectedPageNum > 0 Then
-                    If IsPageSelected(cPageAttribute.GetPicPageNum(TargetIndex)) = True Then
+                If SelectedDetailNum > 0 Then
+                    If IsDetailSelected(TargetIndex) = True Then
                         DropOverNum = -1
                         e.Effect = DragDropEffects.None
                     Else
                         DropOverNum = TargetIndex
                         e.Effect = DragDropEffects.Move
                     End If
-                    DropOverNum = TargetIndex
                 Else
                     DropOverNum = -1
                     e.Effect = DragDropEffects.None
@@ -850,8 +851,8 @@ Partial Public Class frmAlbumThumbnail
             If cPublicVar.m_FlagPageSelected = True Then
                 If cPublicVar.m_SelectedPageNum > 0 And cPublicVar.m_SelectedPageNum <= cPublicVar.m_TotalpageNum Then
                     SelectedDetailNum = 1
-                    ReDim SelectedPageArray(0)
-                    SelectedPageArray(0) = cPublicVar.m_SelectedPageNum
+                    ReDim SelectedDetailArray(0)
+                    SelectedDetailArray(0) = cPublicVar.m_SelectedPageNum
                 End If
             End If
         End If
