@@ -50,7 +50,7 @@ Partial Public Class frmAlbumThumbnail
                     ' First picture number on the left page: all pictures up to the page before,
                     ' plus 1. Example: earlier pages holding 4 and 6 pictures give 11.
                     sPosition = cPageAttribute.GetTotalKosu(cPublicVar.m_PageNumL - 1) + 1
-                    If cDrawPicture.GetUbound(PicRowCol, 0) < sPosition Then Exit Sub
+                    If cDrawPicture.GetUbound(PicRowCol, 0) < sPosition Then FlagPaint = False : Exit Sub
                     Row = PicRowCol(sPosition).row
                     Col = PicRowCol(sPosition).col
                     ' Last row the page needs, in 0-based rows; Row - 1 turns the 1-based row into
@@ -62,7 +62,7 @@ Partial Public Class frmAlbumThumbnail
                     End If
                 Else
                     sPosition = cPageAttribute.GetTotalKosu(cPublicVar.m_PageNumL - 1) + 1
-                    If cDrawPicture.GetUbound(PicRowCol, 0) < sPosition Then Exit Sub
+                    If cDrawPicture.GetUbound(PicRowCol, 0) < sPosition Then FlagPaint = False : Exit Sub
                     Row = PicRowCol(sPosition).row
                     Col = PicRowCol(sPosition).col
                     If cPageAttribute.IsLayoutDifferent(cPublicVar.m_PageNumL, cPublicVar.m_PageNumL + 1) = False Then
@@ -394,7 +394,9 @@ Partial Public Class frmAlbumThumbnail
 
 
         'な行から表示するか設定する
-        m_ThumbNailDetailRow = Me.SetValidThumbNailDetailRow(PicRowCol(cPageAttribute.GetTotalKosu(cPublicVar.m_PageNumL - 1) + 1).row - 1)
+        If cDrawPicture.GetUbound(PicRowCol, 0) >= cPageAttribute.GetTotalKosu(cPublicVar.m_PageNumL - 1) + 1 Then
+            m_ThumbNailDetailRow = Me.SetValidThumbNailDetailRow(PicRowCol(cPageAttribute.GetTotalKosu(cPublicVar.m_PageNumL - 1) + 1).row - 1)
+        End If
 
         SetThumbNailDetailColWidth()
 
@@ -832,6 +834,8 @@ Partial Public Class frmAlbumThumbnail
         '既に登録されている時は、Addしない。
         If colLayoutInfo.Item(CType(tmSelectedPicSheetNum * LABEL_EDGE + tmFlagSelectedPaper, String)) Is Nothing Then
             colLayoutInfo.Add(CType(tmSelectedPicSheetNum * LABEL_EDGE + tmFlagSelectedPaper, String), colPicLayoutInfo)
+        Else
+            cAPIFunctions.DeleteObject(hBitmap)
         End If
 
 
