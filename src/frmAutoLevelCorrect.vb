@@ -428,7 +428,11 @@ Public Class frmAutoLevelCorrect
         Next
 
         ComboSortOrder.SelectedIndex = 0
-        ComboSort.SelectedIndex = 3
+        If m_AutoLevelCorrectTargetPic = PicFromWhere.mm_Album Then
+            ComboSort.SelectedIndex = 3
+        Else
+            ComboSort.SelectedIndex = 2
+        End If
 
         ' Bounds are set before WindowState, so the restored size stays the normal-state size.
         Me.SetBounds(frmAutoLevelCorrectLeft, frmAutoLevelCorrectTop, _
@@ -704,29 +708,25 @@ Public Class frmAutoLevelCorrect
             .BeginUpdate()
             If m_AutoLevelCorrectTargetPic = cPublicVar.PicFromWhere.mm_Album Then
                 For PicIndex = 0 To GetUbound(emLevelCorrectInfoArray, 0)
-                    If emLevelCorrectInfoArray(PicIndex).LevelCorrectKind <> EnumLevelCorrectKind.MM_None Then
-                        ' Rows show the shortened album name, but the array keeps the full name.
-                        .Items.Add(emLevelCorrectInfoArray(PicIndex).strFileName.Substring(5))
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).GroupName)
-                        strLevelCorrectKindString = RetCorrectKindString(emLevelCorrectInfoArray(PicIndex).LevelCorrectKind)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(strLevelCorrectKindString)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).WP.ToString)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).SP.ToString)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).rh.ToString)
-                        ListView1ItemsKnaoko = ListView1ItemsKnaoko + 1
-                    End If
+                    ' Rows show the shortened album name, but the array keeps the full name.
+                    .Items.Add(emLevelCorrectInfoArray(PicIndex).strFileName.Substring(5))
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).GroupName)
+                    strLevelCorrectKindString = RetCorrectKindString(emLevelCorrectInfoArray(PicIndex).LevelCorrectKind)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(strLevelCorrectKindString)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).WP.ToString)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).SP.ToString)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).rh.ToString)
+                    ListView1ItemsKnaoko = ListView1ItemsKnaoko + 1
                 Next PicIndex
             Else
                 For PicIndex = 0 To GetUbound(emLevelCorrectInfoArray, 0)
-                    If emLevelCorrectInfoArray(PicIndex).LevelCorrectKind <> EnumLevelCorrectKind.MM_None Then
-                        .Items.Add(emLevelCorrectInfoArray(PicIndex).strFileName)
-                        strLevelCorrectKindString = RetCorrectKindString(emLevelCorrectInfoArray(PicIndex).LevelCorrectKind)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(strLevelCorrectKindString)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).WP.ToString)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).SP.ToString)
-                        .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).rh.ToString)
-                        ListView1ItemsKnaoko = ListView1ItemsKnaoko + 1
-                    End If
+                    .Items.Add(emLevelCorrectInfoArray(PicIndex).strFileName)
+                    strLevelCorrectKindString = RetCorrectKindString(emLevelCorrectInfoArray(PicIndex).LevelCorrectKind)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(strLevelCorrectKindString)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).WP.ToString)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).SP.ToString)
+                    .Items.Item(ListView1ItemsKnaoko).SubItems.Add(emLevelCorrectInfoArray(PicIndex).rh.ToString)
+                    ListView1ItemsKnaoko = ListView1ItemsKnaoko + 1
                 Next PicIndex
             End If
             .EndUpdate()
@@ -786,6 +786,7 @@ Public Class frmAutoLevelCorrect
 
         'Horizontal Line
         e.Graphics.DrawLine(p, x1, y1, x2, y2)
+        p.Dispose()
 
     End Sub
 
@@ -1007,17 +1008,23 @@ Public Class frmAutoLevelCorrect
 
         e.DrawBackground()
         ' 背景を描く
-        e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), _
-                        e.Bounds)
+        Using br As New SolidBrush(SystemColors.Control)
+            e.Graphics.FillRectangle(br, _
+                            e.Bounds)
+        End Using
 
         ' 枠を描く
-        e.Graphics.DrawLine(New Pen(SystemColors.ControlDark), _
-                        e.Bounds.Left, e.Bounds.Bottom - 1, e.Bounds.Right, e.Bounds.Bottom - 1)
+        Using pn As New Pen(SystemColors.ControlDark)
+            e.Graphics.DrawLine(pn, _
+                            e.Bounds.Left, e.Bounds.Bottom - 1, e.Bounds.Right, e.Bounds.Bottom - 1)
+        End Using
 
         ' ヘッダーのテキストを描く
         fnt = New Font("MS UI Gothic", 9)
         rc = e.Bounds
         e.Graphics.DrawString(e.Header.Text, fnt, Brushes.Black, rc, format)
+        fnt.Dispose()
+        format.Dispose()
 
     End Sub
 
@@ -1039,7 +1046,7 @@ Public Class frmAutoLevelCorrect
             Exit Sub
         End If
 
-        Index = e.Item.Index
+        Index = CType(sender, ListView).SelectedIndices(0)
         Call SetSelectedIndexArray()
 
         Call MakehBitmap(Index, False)
