@@ -32,17 +32,17 @@ Partial Public Class frmAutoLevelCorrectCompare
             If FlagMouseDown = True Then
                 PM.BringToFront()
                 ' e.X is relative to the marker, so adding its Left and subtracting the grab
-                ' offset gives the new left edge. Pict.Left is added here and in every bound
-                ' below, so the comparisons stay in one coordinate space.
-                XPos = PM.Left + e.X - MouseDownX + Pict.Left
+                ' offset gives the new left edge. The marker's Left already includes Pict.Left,
+                ' which is added in every bound below, so the comparisons stay in one coordinate space.
+                XPos = PM.Left + e.X - MouseDownX
                 ' Inside the graph the marker centre stays between Xorg and Xorg + XLen; outside
                 ' it the marker is pinned to an edge.
                 If XPos >= (Xorg - (PM.Width / 2)) + Pict.Left And XPos <= (Xorg + XLen - (PM.Width / 2)) + Pict.Left Then
                     ''マウスがグラフ内を移動中
                     PM.Location = New Point(XPos, PM.Top)
-                ElseIf XPos < (Xorg - PM.Width) + Pict.Left Then
+                ElseIf XPos < (Xorg - (PM.Width / 2)) + Pict.Left Then
                     ''マウスがグラフ左端を移動中
-                    PM.Location = New Point((Xorg - PM.Width) + Pict.Left, PM.Top)
+                    PM.Location = New Point((Xorg - (PM.Width / 2)) + Pict.Left, PM.Top)
                 ElseIf XPos > (Xorg + XLen - (PM.Width / 2)) + Pict.Left Then
                     ''マウスがグラフ右端を移動中
                     PM.Location = New Point(Xorg + XLen - (PM.Width / 2) + Pict.Left, PM.Top)
@@ -77,6 +77,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 ' the top of the white-point marker.
                 g.DrawLine(PenMagenta, Xorg + 1, PanelMin.Top + 1, Xorg + XLen + 1, PanelMax.Top + 1)
                 g.Dispose()
+                PenMagenta.Dispose()
             End If
         End If
 	End Sub
@@ -113,7 +114,9 @@ Partial Public Class frmAutoLevelCorrectCompare
 		With CG
 			.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
 			' The white-point marker is drawn as an outline only.
-			.DrawPolygon(New Pen(Color.Black, 1), pp)
+			Using BlackPen As New Pen(Color.Black, 1)
+				.DrawPolygon(BlackPen, pp)
+			End Using
 		End With
 	End Sub
 
@@ -141,16 +144,16 @@ Partial Public Class frmAutoLevelCorrectCompare
 			If FlagMouseDown Then
 				PM.BringToFront()
 
-				XPos = PM.Left + e.X - MouseDownX + Pict.Left
+				XPos = PM.Left + e.X - MouseDownX
 				If XPos >= (Xorg - (PM.Width / 2)) + Pict.Left And XPos <= (Xorg + XLen - (PM.Width / 2)) + Pict.Left Then
 					''マウスがグラフ内を移動中
 					PM.Location = New Point(XPos, PM.Top)
 				ElseIf XPos < (Xorg - (PM.Width / 2)) + Pict.Left Then
 					''マウスがグラフ左端を移動中
 					PM.Location = New Point((Xorg - (PM.Width / 2)) + Pict.Left, PM.Top)
-				ElseIf XPos > (Xorg + XLen - (PM.Width)) + Pict.Left Then
+				ElseIf XPos > (Xorg + XLen - (PM.Width / 2)) + Pict.Left Then
 					''マウスがグラフ右端を移動中
-					PM.Location = New Point(Xorg + XLen - PM.Width + Pict.Left, PM.Top)
+					PM.Location = New Point(Xorg + XLen - (PM.Width / 2) + Pict.Left, PM.Top)
 				End If
 				i = PM.Left + (PM.Width / 2) - Xorg - Pict.Left
 				'***最小値をチェック
@@ -166,6 +169,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 PenMagenta = New Pen(Color.DarkGray, 1)
 				g.DrawLine(PenMagenta, Xorg + 1, PanelMin.Top + 1, Xorg + XLen + 1, PanelMax.Top + 1)
 				g.Dispose()
+				PenMagenta.Dispose()
 			End If
 		End If
 	End Sub
@@ -199,10 +203,14 @@ Partial Public Class frmAutoLevelCorrectCompare
 		End With
 		With CG
 			.SmoothingMode = Drawing2D.SmoothingMode.HighQuality
-			.DrawPolygon(New Pen(Color.Black, 1), pp)
+			Using BlackPen As New Pen(Color.Black, 1)
+				.DrawPolygon(BlackPen, pp)
+			End Using
 			' The black-point marker is filled, which tells it apart from the hollow white-point
 			' marker.
-			.FillPolygon(New SolidBrush(Color.Black), pp, Drawing2D.FillMode.Alternate)
+			Using BlackBrush As New SolidBrush(Color.Black)
+				.FillPolygon(BlackBrush, pp, Drawing2D.FillMode.Alternate)
+			End Using
 		End With
     End Sub
 End Class
