@@ -26,7 +26,7 @@ Partial Public Class frmAutoLevelCorrectCompare
         ' This draws straight onto the screen, so the message below is temporary and is erased by
         ' the next repaint.
         Dim g As Graphics = Pict.CreateGraphics()
-        g.DrawRectangle(New Pen(Color.Black, 1), New Rectangle(CInt(Xorg - 1), CInt(Yorg - YLen), CInt(XLen + 1), CInt(YLen)))
+        g.DrawRectangle(Pens.Black, New Rectangle(CInt(Xorg - 1), CInt(Yorg - YLen), CInt(XLen + 1), CInt(YLen)))
 
         If hBitmapCorrectBefore = 0 Then
             g.Dispose()
@@ -57,6 +57,7 @@ Partial Public Class frmAutoLevelCorrectCompare
             For i = 2 To cDrawPicture.GetUbound(iHistNum, 0) - 2
                 If iHistNum(i) > maxhist Then maxhist = iHistNum(i)
             Next i
+            If maxhist = 0 Then maxhist = 1
 
             ' The screen Graphics is released before drawing moves to a bitmap that stays in
             ' Pict.Image across repaints.
@@ -67,7 +68,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                 g = Graphics.FromImage(.Image)
                 g.Clear(SystemColors.Control)
                 g.FillRectangle(Brushes.White, New Rectangle(CInt(Xorg - 1), CInt(Yorg - YLen), CInt(XLen + 1), CInt(YLen)))
-                g.DrawRectangle(New Pen(Color.Black, 1), New Rectangle(CInt(Xorg - 1), CInt(Yorg - YLen), CInt(XLen + 1), CInt(YLen)))
+                g.DrawRectangle(Pens.Black, New Rectangle(CInt(Xorg - 1), CInt(Yorg - YLen), CInt(XLen + 1), CInt(YLen)))
 
                 g.DrawString("0", fArial12, Brushes.Black, Xorg - 15, Yorg - 7)
                 g.DrawString(strMaxValue, fArial12, Brushes.Black, Xorg + XLen + 3, Yorg - 7)
@@ -76,15 +77,17 @@ Partial Public Class frmAutoLevelCorrectCompare
                 g.DrawString("セル", fArial8, Brushes.Black, Xorg - msize.Width * 2 + 2, Yorg - YLen + 12)
                 g.DrawString("数)", fArial8, Brushes.Black, Xorg - msize.Width * 2 + 2, Yorg - YLen + 24)
 
-                g.DrawLine(New Pen(Color.DarkGray, 1), CInt(PanelMin.Left + PanelMin.Width / 2), PanelMin.Top - Pict.Top + 1, CInt(PanelMax.Left + PanelMax.Width / 2), PanelMax.Top - Pict.Top + 1)
+                g.DrawLine(Pens.DarkGray, CInt(PanelMin.Left + PanelMin.Width / 2), PanelMin.Top - Pict.Top + 1, CInt(PanelMax.Left + PanelMax.Width / 2), PanelMax.Top - Pict.Top + 1)
 
                 Dim rect As New Rectangle(CInt(PanelMin.Left + PanelMin.Width / 2 - Pict.Left), PanelMin.Top + PanelMin.Height + 5 - Pict.Top, PanelMax.Left - PanelMin.Left, 6)
-                Dim lgbh As New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.Black, Color.White, System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
-                ' Blends the black-to-white ramp with gamma correction, so the middle looks like
-                ' mid-grey.
-                lgbh.GammaCorrection = True
-                g.FillRectangle(lgbh, rect)
-                lgbh.Dispose()
+                If rect.Width > 0 Then
+                    Dim lgbh As New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.Black, Color.White, System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
+                    ' Blends the black-to-white ramp with gamma correction, so the middle looks like
+                    ' mid-grey.
+                    lgbh.GammaCorrection = True
+                    g.FillRectangle(lgbh, rect)
+                    lgbh.Dispose()
+                End If
 
                 For i = 0 To cDrawPicture.GetUbound(iHistNum, 0)
                     ' A bar's height is count * YLen * HistScale / maxhist. For example, with YLen
@@ -122,8 +125,8 @@ Partial Public Class frmAutoLevelCorrectCompare
                         ' With x up to 255, x ^ 12 is about 7.6e28, which a Double holds.
                         kP = kP + a(k) * sampleX ^ k
                     Next
-                    sampleX = sampleX + Hsample
                     BeforeX = Xorg + sampleX
+                    sampleX = sampleX + Hsample
                     Ygraph = Yorg - kP * YLen * HistScale / maxhist
                     If Ygraph < Yorg - YLen Then
                         Ygraph = Yorg - YLen
@@ -151,6 +154,9 @@ Partial Public Class frmAutoLevelCorrectCompare
                 g.Dispose()
             End With
             PenKinji.Dispose()
+            fArial12.Dispose()
+            fArial8.Dispose()
+            sf.Dispose()
         Catch ex As Exception
             ' Any drawing or histogram error is shown to the user and not passed on.
             System.Windows.Forms.MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", _
@@ -195,12 +201,14 @@ Partial Public Class frmAutoLevelCorrectCompare
         Dim PictKinjiFinishY As Single = PictKinjiStartY
         e.Graphics.DrawLine(PenKinji, PictKinjiStartX, PictKinjiStartY, PictKinjiFinishX, PictKinjiFinishY)
 
-        e.Graphics.DrawLine(New Pen(Color.DarkGray, 1), Xorg + 1, PanelMin.Top + 1, Xorg + XLen + 1, PanelMax.Top + 1)
+        e.Graphics.DrawLine(Pens.DarkGray, Xorg + 1, PanelMin.Top + 1, Xorg + XLen + 1, PanelMax.Top + 1)
 
         Dim rect As New Rectangle(CInt(Xorg), PanelMin.Top + PanelMin.Height + 5, CInt(XLen), 6)
         Dim lgbh As New System.Drawing.Drawing2D.LinearGradientBrush(rect, Color.Black, Color.White, System.Drawing.Drawing2D.LinearGradientMode.Horizontal)
         lgbh.GammaCorrection = True
         e.Graphics.FillRectangle(lgbh, rect)
+        lgbh.Dispose()
+        PenKinji.Dispose()
 
     End Sub
 
