@@ -352,7 +352,9 @@ Partial Public Class frmAutoLevelCorrectCompare
     Private Sub DrawRedRect(ByVal g As Graphics)
         If PictWBefore = 0 Then Exit Sub
         If RedRect.IsEmpty = True Then Exit Sub
-        g.DrawRectangle(New Pen(Color.Red, 2), RedRect)
+        Using RedPen As New Pen(Color.Red, 2)
+            g.DrawRectangle(RedPen, RedRect)
+        End Using
     End Sub
 
     Private Sub PicturePaintBefore(ByVal g As Graphics)
@@ -557,9 +559,9 @@ Partial Public Class frmAutoLevelCorrectCompare
 
             If Nmin > 1 Then
                 Dim Bai2 As Double
-                ' Uses the width ratio when 0.75 × width is at least the height. For example, 4000
-                ' × 3000 gives 3000 >= 3000, so the width ratio is used.
-                If HalfW >= bHBefore Then
+                ' Uses the width ratio when the width is the tighter fit. Otherwise the height
+                ' ratio is used.
+                If MaxPictWBefore / bWBefore <= MaxPictHBefore / bHBefore Then
                     Bai2 = (MaxPictWBefore / bWBefore)
                 Else
                     Bai2 = (MaxPictHBefore / bHBefore)
@@ -618,6 +620,8 @@ Partial Public Class frmAutoLevelCorrectCompare
         format.Alignment = StringAlignment.Center
         format.LineAlignment = StringAlignment.Center
         g.DrawString(sr, fnt, Brushes.Black, rectF, format)
+        format.Dispose()
+        fnt.Dispose()
     End Sub
 
     '拡大縮小ボタン
