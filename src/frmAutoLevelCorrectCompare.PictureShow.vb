@@ -548,6 +548,7 @@ Partial Public Class frmAutoLevelCorrectCompare
                     nText = CType(sender, TextBox).Text
                     If Val(nText) >= 1 AndAlso Val(nText) <= nMax Then
                         nNo = Val(nText)
+                        SetLevelCorrect()
                         PictureShow(nNo - 1)
                     End If
 
@@ -1047,6 +1048,7 @@ Partial Public Class frmAutoLevelCorrectCompare
         Dim V2y As Single = V1y
         Dim V2x As Single = Label17.Left + Label17.Width
         e.Graphics.DrawLine(pe1, V1x, V1y, V2x, V2y)
+        pe1.Dispose()
 
     End Sub
 
