@@ -739,6 +739,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 .PY1 = (tmpLY1 + LY1) / PageScale
                 .PX2 = (tmpLX1 + LX2) / PageScale
                 .PY2 = (tmpLY1 + LY2) / PageScale
+                .FlagBKBoard = True
                 .Zorder = mObjectCommon.MaxZorder(selectedIndex)
             End With
 
