@@ -639,7 +639,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 Else
                     CurObj1 = colArrow(CurSelObjIndex)(MeasureObject.ArrowObjNum(i - 1).ToString)
                 End If
-                If i < MeasureObject.ArrowNum - 1.0 Then
+                If i < MeasureObject.LineNum - 1.0 Then
                     ArrowX1 = CurObj1.PX1
                     ArrowY1 = CurObj1.PY1
                 Else
