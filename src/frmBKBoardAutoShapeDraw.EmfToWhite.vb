@@ -115,10 +115,10 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                     Or LineBalloonHandlePos <> BalloonHandlePos.mm_None _
                     Or LeadHandlePos <> EnumLeadHandlePos.mm_None _
                     Or RectHandlePos <> EnumRectHandlePos.mm_None _
-                    Or TateTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_None _
-                    Or TateTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_Trim _
-                    Or YokoTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_None _
-                    Or YokoTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_Trim Then
+                    Or (TateTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_None _
+                    And TateTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_Trim) _
+                    Or (YokoTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_None _
+                    And YokoTextHandlePos <> mYokoTextBoxObject.TextBoxHandlePos.mm_Trim) Then
                 Return True
             End If
         End If
@@ -292,6 +292,8 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             Graph2.Dispose()
             cms = Nothing
             MF1.Dispose()
+            ' MF1 owned the handle and deleted it when disposed.
+            tmpHandle = IntPtr.Zero
 
             If tmpHandle <> 0 Then
                 Call cAPIFunctions.DeleteEnhMetaFile(tmpHandle)
@@ -408,6 +410,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             bmphDIB = cAPIFunctions.CreateDIBSection(dcTemp, bi, 0, pBits, 0, 0)
             If bmphDIB = 0 Then
                 Graph.ReleaseHdc(dcTemp)
+                Graph.Dispose()
                 dcTemp = 0
                 Return False
             End If
@@ -415,6 +418,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             memDC = cAPIFunctions.CreateCompatibleDC(dcTemp)
             OldBrush = cAPIFunctions.SelectObject(memDC, bmphDIB)
             Graph.ReleaseHdc(dcTemp)
+            Graph.Dispose()
             dcTemp = 0
 
             'テンポラリDCの背景をクリア
