@@ -21,8 +21,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
         PenColor = Color.LightGreen
 
-        Dim pen1 As New Pen(PenColor, 1.0F)
-        Dim pen2 As New Pen(PenColor, 2.0F)
+        Using pen1 As New Pen(PenColor, 1.0F), pen2 As New Pen(PenColor, 2.0F)
         Dim hDC As Integer
         Dim pb As PictureBox = DirectCast(eventSender, PictureBox)
 
@@ -219,6 +218,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
             FlagVerifyPolyLineCurve = False
             VerifyPolyLineCurve(eventArgs.Graphics, 0, 0, PageScale)
         End If
+        End Using
     End Sub
 End Class
 End Namespace
