@@ -359,6 +359,7 @@ NextNum:
                     My.Computer.Clipboard.Clear()
                     My.Computer.Clipboard.SetText(.SelectedText)
                 Catch ex As Exception
+                    Exit Sub
                 End Try
                 ' The selection end is reset because the selected text is gone.
                 .SelectedText = String.Empty
