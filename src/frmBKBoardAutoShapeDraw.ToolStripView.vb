@@ -380,6 +380,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
                     pHDC = mG.GetHdc
                 End With
+                BackBmp.Dispose()
 
             End If
 
