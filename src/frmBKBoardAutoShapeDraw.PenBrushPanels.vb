@@ -31,6 +31,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
         ' The outline is drawn straight onto the panel surface, and the panel is hidden on the
         ' next line, so the outline is never persisted.
         gWork.DrawRectangle(Pens.Black, x1, y1, x2 - x1, y2 - y1)
+        gWork.Dispose()
         Me.PanelBrush.Visible = False
         Me.FlagPanelBrushShow = False
         Dim formatInfo As FormatInfo
