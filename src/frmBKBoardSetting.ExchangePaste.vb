@@ -240,7 +240,7 @@ Partial Friend Class frmBKBoardSetting
             End With
             mClipPicObject.colClipPic(Index).Add(CType(mClipPicObject.ClipPicNum(Index), String), CType(TempObject, Object))
 
-            Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mClipPicObject.ClipPicNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+            Call CommentInfo.SetGroupMember(Index, TempObject, mObjectCommon.EnumObjectSelect.mm_ClipPic, mClipPicObject.ClipPicNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
             ' The background picture's member list is cleared, then rebuilt from
             ' SaveGroupMemberArray with one entry per pasted object, holding its type and per-type
             ' number. The background picture itself is not listed.
@@ -332,6 +332,10 @@ Partial Friend Class frmBKBoardSetting
                 ReservedObject(TmpZorder) = tmpReservedObject(i)
                 TmpZorder = TmpZorder + 1
             End If
+        Next
+        For i = TmpZorder To cDrawPicture.GetUbound(ReservedObjectType, 0)
+            ReservedObjectType(i) = EnumObjectSelect.mm_NonObject
+            ReservedObject(i) = Nothing
         Next
     End Sub
 
