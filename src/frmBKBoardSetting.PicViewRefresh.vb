@@ -24,8 +24,8 @@ Partial Friend Class frmBKBoardSetting
         Dim DsthDc As Integer
         Dim retValue As Integer
         Dim retLong As Integer
-        Dim ImageGraphics As System.Drawing.Graphics
-        Dim MamezuGraphics As System.Drawing.Graphics
+        Dim ImageGraphics As System.Drawing.Graphics = Nothing
+        Dim MamezuGraphics As System.Drawing.Graphics = Nothing
         Dim ImageDstLeft As Integer
         Dim ImageDstTop As Integer
         Dim ImageDstWidth As Integer
@@ -43,7 +43,7 @@ Partial Friend Class frmBKBoardSetting
         Dim bbrush As Color = cAlbum2.ToColor(RGB(64, 64, 64)) ' 暗いグレー
         ' When minimized, both views are left untouched. This check comes before either image is
         ' cleared.
-        If Me.WindowState = FormWindowState.Minimized Then Exit Sub
+        If Me.WindowState = FormWindowState.Minimized Then fnt.Dispose() : Exit Sub
         ' The focus number is forced to 0 for the photo option and 1 for the marker option. When
         ' the number found above is for the other target, ClipPicNum is reset to 0, so the
         ' placeholder is drawn instead of that target's caption.
@@ -66,6 +66,7 @@ Partial Friend Class frmBKBoardSetting
         Dim dash() As Single = {2.0F, 2.0F}
         PenS.DashPattern = dash
 
+        Try
         Call PicViewImageClear()
         PicView.Image = New Bitmap(PicView.ClientRectangle.Width, PicView.ClientRectangle.Height)
         ImageGraphics = Graphics.FromImage(PicView.Image)
@@ -270,8 +271,10 @@ Partial Friend Class frmBKBoardSetting
                     ' The label is centered in the box. A 100-pixel box at X 120 with text 40 wide
                     ' puts the label at X 150.
                     Dim szRect As New RectangleF(FreeX1 + (FreeX2 - FreeX1 - s2.Width) / 2, FreeY1 + (FreeY2 - FreeY1 - s2.Height) / 2, s2.Width, s2.Height)
-                    ImageGraphics.FillRectangle(New SolidBrush(bbrush), szRect) ' 文字列の背景を描く
-                    ImageGraphics.DrawString(s1, fnt, New SolidBrush(Color.White), szRect.X, szRect.Y)
+                    Using bg As New SolidBrush(bbrush), fg As New SolidBrush(Color.White)
+                        ImageGraphics.FillRectangle(bg, szRect) ' 文字列の背景を描く
+                        ImageGraphics.DrawString(s1, fnt, fg, szRect.X, szRect.Y)
+                    End Using
                 End With
             End If
         Else                            ' 目印がフォーカスされていれば
@@ -302,10 +305,18 @@ Partial Friend Class frmBKBoardSetting
                 PenS.Dispose()
                 Dim s2 As SizeF = MamezuGraphics.MeasureString(s1, fnt)
                 Dim szRect As New RectangleF((MamezuView.ClientRectangle.Width - s2.Width) / 2, (MamezuView.ClientRectangle.Height - s2.Height) / 2, s2.Width, s2.Height)
-                MamezuGraphics.FillRectangle(New SolidBrush(bbrush), szRect) ' 文字列の背景を描く
-                MamezuGraphics.DrawString(s1, fnt, New SolidBrush(Color.White), szRect.X, szRect.Y)
+                Using bg As New SolidBrush(bbrush), fg As New SolidBrush(Color.White)
+                    MamezuGraphics.FillRectangle(bg, szRect) ' 文字列の背景を描く
+                    MamezuGraphics.DrawString(s1, fnt, fg, szRect.X, szRect.Y)
+                End Using
             End If
         End If
+        Finally
+            If ImageGraphics IsNot Nothing Then ImageGraphics.Dispose()
+            If MamezuGraphics IsNot Nothing Then MamezuGraphics.Dispose()
+            PenS.Dispose()
+            fnt.Dispose()
+        End Try
     End Sub
     ''' <summary>
     ''' A bitmap marker counts as present when its handle is nonzero. An EMF marker counts as absent
@@ -544,6 +555,7 @@ Partial Friend Class frmBKBoardSetting
                     End If
                     g.DrawImage(FreeMetaFile, 0, 0, PicPreView.ClientRectangle.Width, PicPreView.ClientRectangle.Height)
                     FreeMetaFile.Dispose()
+                    g.Dispose()
                 End If
             End With
         Catch
