@@ -336,6 +336,7 @@ Partial Friend Class frmBKBoardSetting
             ' example, a height of 15 px gives 17 px, which at 15 twips per pixel is 255 twips.
             CWidth = TextRenderer.MeasureText(pGrh, "A", pFont).Height + 2
             pFont.Dispose()
+            pGrh.Dispose()
 
             ' cbSize must hold the structure's size, otherwise the message ignores the structure.
             pf2.cbSize = Marshal.SizeOf(pf2)
