@@ -65,7 +65,7 @@ Partial Friend Class frmBKStyle
         ' Centres the selected slot vertically in the viewport. Example: slot Top 350 with a 356
         ' px client area gives 350 - 178 = 172. Results at or below 0, or at or above Maximum,
         ' leave the scroll value unchanged.
-        tmpPos = CInt(BKSheetRectF(m_BKBoardStyleIndex).Top - BackPanel.ClientRectangle.Height / 2)
+        tmpPos = CInt(BKSheetRectF(emBKBoardStyleIndex).Top - BackPanel.ClientRectangle.Height / 2)
         If tmpPos > 0 AndAlso tmpPos < VScroll1.Maximum Then
             VScroll1.Value = tmpPos
         End If
@@ -368,6 +368,7 @@ Partial Friend Class frmBKStyle
         If m_ReturnDialog = DialogResult.Cancel Then
             Exit Sub
         End If
+        m_ReturnDialog = DialogResult.Cancel
 
         Application.DoEvents()
         ' This assumes all eight sheets exist, which holds after Load.
@@ -507,6 +508,7 @@ Partial Friend Class frmBKStyle
                 If fret = False Then
                     CopyBKBoardStyleInfo()
                 End If
+                BKSheetRefresh()
 
                 For intDim As Integer = 0 To GetUbound(BKSheet, 0)
                     If BKSheet(intDim) IsNot Nothing Then
@@ -645,6 +647,10 @@ Partial Friend Class frmBKStyle
             RectF1 = New RectangleF(BKSheetLeft + BKSheetWidth + 30, BKSheetRectF(intDim).Top + BKSheetRectF(intDim).Height + extMargin, BKSheetWidth, 30)
             e.Graphics.DrawString(emBKBoardStyleInfo(intDim).tmStyleName, sFont, Brushes.Black, RectF1, StringPoint)
         Next
+
+        sFont.Dispose()
+        Pen1.Dispose()
+        StringPoint.Dispose()
 
     End Sub
 
