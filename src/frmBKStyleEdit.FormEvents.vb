@@ -746,15 +746,42 @@ Partial Public Class frmBKStyleEdit
         Return False
 
     End Function
+
+    ''' <summary>
+    ''' Returns True when rows of more than one free-entry family (B, C or D) are present.
+    ''' </summary>
+    Private Function IsFreeSectionMixed() As Boolean
+        Dim hasB As Boolean = False
+        Dim hasC As Boolean = False
+        Dim hasD As Boolean = False
+        Dim cnt As Integer = 0
+
+        For n As Integer = 0 To 6
+            Select Case emBKBoardStyleInfo.tmRowDesign(n)
+                Case "B1", "B2", "B3"
+                    hasB = True
+                Case "C1", "C2", "C3"
+                    hasC = True
+                Case "D1", "D2", "D3"
+                    hasD = True
+            End Select
+        Next
+
+        If hasB Then cnt = cnt + 1
+        If hasC Then cnt = cnt + 1
+        If hasD Then cnt = cnt + 1
+
+        Return cnt > 1
+    End Function
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         Dim msg As String
-        Dim chk As EnumStyleCheck
+        Dim chk As Boolean
 
         ' Validation comes before anything is written, so a rejected layout leaves frmBKStyle
         ' unchanged.
         chk = CheckStyle()
 
-        If chk = EnumStyleCheck.MM_NotBracketClose Then
+        If chk AndAlso Not IsFreeSectionMixed() Then
             msg = "スタイルの構成に問題があります。自由記入欄が閉じていません。再設定して下さい。"
             MessageBox.Show(msg, _
                             "フリー版フォトマスターII Pro", _
@@ -762,7 +789,7 @@ Partial Public Class frmBKStyleEdit
 
             Exit Sub
 
-        ElseIf chk = EnumStyleCheck.MM_FreeSectionAreaMix Then
+        ElseIf chk Then
             msg = "自由記入欄が混在しています。自由記入欄を一つに再設定して下さい。"
             MessageBox.Show(msg, _
                             "フリー版フォトマスターII Pro", _
