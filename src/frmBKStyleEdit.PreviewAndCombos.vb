@@ -123,7 +123,9 @@ Partial Public Class frmBKStyleEdit
 			MetafileObjectTmp.Dispose()
 			' The row labels depend on the board layout, so they are redrawn after every preview
 			' paint and not only when GroupBox1 paints.
-			DrawGroupBox(GroupBox1.CreateGraphics)
+			Using gGroupBox As Graphics = GroupBox1.CreateGraphics
+				DrawGroupBox(gGroupBox)
+			End Using
 		End If
 	End Sub
 	
@@ -196,6 +198,8 @@ Partial Public Class frmBKStyleEdit
 		g.DrawString("7行目→", fntGroupBox, Brushes.Black, r1, sf)
 		
 		g.Dispose()
+		fntGroupBox.Dispose()
+		sf.Dispose()
 		
 		
 	End Sub
