@@ -170,6 +170,8 @@ Friend Class frmCommentInfoPicInfoFormat
 
             g.DrawString(strWriteObject, lngObjFont, brushObj, DrawRectF, sf)
             brushObj.Dispose()
+            sf.Dispose()
+            lngObjFont.Dispose()
         Catch
         End Try
     End Sub
@@ -485,6 +487,8 @@ Friend Class frmCommentInfoPicInfoFormat
                 Dim sizeObj As SizeF = bGraphicsG.MeasureString(strMessage, fontObj)
                 ' 塗りを行う
                 bGraphicsG.DrawString(strMessage, fontObj, Brushes.Black, .Left + (.Width - sizeObj.Width) / 2, (.Height - sizeObj.Height) / 2)
+                fontObj.Dispose()
+                bGraphicsG.Dispose()
             End If
 
             .BringToFront()
@@ -855,11 +859,13 @@ Friend Class frmCommentInfoPicInfoFormat
         If CAlbumObjectDraw.m_SATUEIBIBackColorIndex = -1 Then
             '透明(白)で塗りつぶす
             DirectCast(sender, Panel).BackColor = Color.White
-            e.Graphics.FillRectangle(New SolidBrush(Color.White), New Rectangle(0, 0, CType(sender, Panel).ClientRectangle.Width, CType(sender, Panel).ClientRectangle.Height))
+            e.Graphics.FillRectangle(Brushes.White, New Rectangle(0, 0, CType(sender, Panel).ClientRectangle.Width, CType(sender, Panel).ClientRectangle.Height))
             '文字を描画
             sfObj.Alignment = StringAlignment.Center
             sfObj.LineAlignment = StringAlignment.Center
-            e.Graphics.DrawString("なし", New Font("MS UI Gothic", 10), Brushes.Black, drawRectF, sfObj)
+            Using fontObj As New Font("MS UI Gothic", 10)
+                e.Graphics.DrawString("なし", fontObj, Brushes.Black, drawRectF, sfObj)
+            End Using
         End If
     End Sub
 
@@ -885,6 +891,8 @@ Friend Class frmCommentInfoPicInfoFormat
                     g.DrawString(message, drawFont, System.Drawing.Brushes.Black _
                       , .Left + (.Width - textSize.Width) / 2 _
                       , (.Height - textSize.Height) / 2)
+                    drawFont.Dispose()
+                    g.Dispose()
                 End With
         End Select
 
@@ -1309,7 +1317,7 @@ Friend Class frmCommentInfoPicInfoFormat
 
 	'指定濃度(NumericUpDown)
 	Private Sub NumericUpDown1_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs) Handles NumericUpDown1.KeyPress
-		' Backspace and the listed codes are allowed. Any other character is dropped by setting
+		' Backspace, '.' and the digits 0 to 9 are allowed. Any other character is dropped by setting
 		' Handled.
 		Dim KeyAscii As Integer = AscW(eventArgs.KeyChar)
 		Select Case KeyAscii
@@ -1318,6 +1326,7 @@ Friend Class frmCommentInfoPicInfoFormat
 			Case 46, 48 To 57
 
 			Case 96 To 105
+				eventArgs.Handled = True
 			Case Else
                 eventArgs.Handled = True
 		End Select
@@ -1332,7 +1341,10 @@ Friend Class frmCommentInfoPicInfoFormat
 			Exit Sub
 		End If
 		FlagText = True
-		CType(sender, NumericUpDown).Value = CType(sender, NumericUpDown).Text
+		Dim decValue As Decimal
+		If Decimal.TryParse(CType(sender, NumericUpDown).Text, decValue) Then
+			CType(sender, NumericUpDown).Value = Math.Max(CType(sender, NumericUpDown).Minimum, Math.Min(CType(sender, NumericUpDown).Maximum, decValue))
+		End If
 		emAlphaBlendPercent = CType(sender, NumericUpDown).Value
 		FlagText = False
 	End Sub
