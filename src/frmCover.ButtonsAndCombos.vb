@@ -422,6 +422,7 @@ Partial Public Class frmCover
                 Exit Sub
             End If
 
+            UB = GetUbound(emCoverItemCandidates, 0)
             iSampleItem = ComboItem(Index).Text
 
             ' Entry 0 matches only blank text. Any other entry matches by exact text, and the
