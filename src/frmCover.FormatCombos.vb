@@ -616,7 +616,7 @@ Partial Public Class frmCover
 					.SelectedIndex = TitleUnderlineIndex
 				Catch
 					TitleUnderlineIndex = 1
-					.SelectedIndex = 0
+					.SelectedIndex = TitleUnderlineIndex
 				End Try
 			End With
 		Catch
