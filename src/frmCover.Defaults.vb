@@ -632,8 +632,8 @@ Partial Public Class frmCover
 
         Catch ex As Exception
             ' Fields parsed before the failure keep their new values and the rest keep their old
-            ' ones; FlagShowCover entries not yet read stay False and CoverContents entries stay
-            ' Nothing, and that mix is still pushed to the controls below.
+            ' ones; the show flags and contents are taken back from the controls before they are
+            ' pushed to the controls below, so the checkboxes and text stay as they were.
             Call cDrawPicture.LockWindow(0)
             Me.Cursor = System.Windows.Forms.Cursors.Default
             ' FreeFileNum is set back to 0 after every FileClose above, so a nonzero value here
@@ -647,6 +647,12 @@ Partial Public Class frmCover
             End If
             System.Windows.Forms.MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
             Call emCheckCoverVar()
+            For cnt = 0 To cDrawPicture.GetUbound(Check, 0)
+                FlagShowCover(cnt) = Check(cnt).Checked
+            Next cnt
+            For cnt = 0 To cDrawPicture.GetUbound(txtContent, 0)
+                CoverContents(cnt) = txtContent(cnt).Text
+            Next cnt
             Call SetControl(FlagShowCover, CoverContents)
         End Try
     End Sub
