@@ -80,14 +80,14 @@ Partial Public Class frmCover
         If TitleFontBoldIndex > 1 Then TitleFontBoldIndex = 1
         If TitleUnderlineIndex > 1 Then TitleUnderlineIndex = 1
 
-        If ItemFontNameIndex >= cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then ItemFontNameIndex = 2
+        If ItemFontNameIndex > cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then ItemFontNameIndex = 2
         If ItemFontSizeIndex > 13 + (mComboSetting.m_MaxFontSize - 20) / 2 + 1 Then ItemFontSizeIndex = 6
         If ItemFontBoldIndex > 1 Then ItemFontBoldIndex = 1
         If ItemAlignIndex > 3 Then ItemAlignIndex = 3
         If ItemWidthIndex > 4 Then ItemWidthIndex = 2
         If ItemUnderlineIndex > 1 Then ItemUnderlineIndex = 1
 
-        If ContentsFontNameIndex >= cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then ContentsFontNameIndex = 2
+        If ContentsFontNameIndex > cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then ContentsFontNameIndex = 2
         If ContentsFontSizeIndex > 13 + (mComboSetting.m_MaxFontSize - 20) / 2 + 1 Then ContentsFontSizeIndex = 6
         If ContentsFontBoldIndex > 1 Then ContentsFontBoldIndex = 1
         If ContentsAlignIndex > 2 Then ContentsAlignIndex = 0
@@ -577,10 +577,10 @@ Partial Public Class frmCover
         ' FlagCombo keeps the handlers from running, so the loaded values are not written again
         ' and the preview is not repainted here.
         FlagCombo = True
-        GroupTitleOuterLine.SelectedIndex = emGroupTitleFormatSetting.GroupTitleOuterLineIndex
-        GroupTitleOuterlineBold.SelectedIndex = emGroupTitleFormatSetting.GroupTitleOuterLineBoldIndex
-        ComboGroupTitleOrientation.SelectedIndex = emGroupTitleFormatSetting.FlagGroupTilePrintOrientation
         Try
+            GroupTitleOuterLine.SelectedIndex = emGroupTitleFormatSetting.GroupTitleOuterLineIndex
+            GroupTitleOuterlineBold.SelectedIndex = emGroupTitleFormatSetting.GroupTitleOuterLineBoldIndex
+            ComboGroupTitleOrientation.SelectedIndex = emGroupTitleFormatSetting.FlagGroupTilePrintOrientation
             GroupTitleFontName.SelectedIndex = emGroupTitleFormatSetting.GroupTitleFontNameIndex
             GroupTitleFontBold.SelectedIndex = emGroupTitleFormatSetting.GroupTitleFontBoldIndex
             GroupTitleFontSize.SelectedIndex = emGroupTitleFormatSetting.GroupTitleFontSizeIndex
