@@ -74,6 +74,7 @@ Partial Public Class frmCover
                 End If
 
                 g.DrawRectangle(printPen, r)
+                printPen.Dispose()
             End If
 
             '用紙外枠罫線
@@ -84,6 +85,7 @@ Partial Public Class frmCover
             DirectCast(sender, PictureBox).ClientRectangle.Width - 1, _
             DirectCast(sender, PictureBox).ClientRectangle.Height - 1)
             g.DrawRectangle(printPen1, r1)
+            printPen1.Dispose()
 
             'テキスト領域作成
             Dim TextHeight As Single = FontS * CPointToPixelX * 1.5
@@ -121,6 +123,9 @@ Partial Public Class frmCover
 
             'Text描画
             g.DrawString(Tmp, prFont, myDrawBrush, r2, printFormat)
+            myDrawBrush.Dispose()
+            printFormat.Dispose()
+            prFont.Dispose()
         Catch
         End Try
     End Sub
@@ -162,9 +167,13 @@ Partial Public Class frmCover
                 W = 210 'A4
         End Select
 
-        ' This is preview pixels per paper pixel. It always uses the paper's 210/297/257/182 mm
-        ' width, whatever the orientation.
-        GetPageScale = PicPreview.Width / (W * CMillToPixelX)
+        ' This is preview pixels per paper pixel. It uses the paper's 210/297/257/182 mm
+        ' short side, which is the preview width in portrait and the preview height in landscape.
+        If emGroupTitleFormatSetting.FlagGroupTilePrintOrientation = 1 Then
+            GetPageScale = PicPreview.Height / (W * CMillToPixelX)
+        Else
+            GetPageScale = PicPreview.Width / (W * CMillToPixelX)
+        End If
     End Function
 
 	Private Sub ListView1_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListView1.DoubleClick
@@ -276,6 +285,7 @@ Partial Public Class frmCover
         Ind = ListView1.SelectedIndices(0)
 
         '印刷編集済みの場合書式を取得する
+        If m_GroupTabOutPut Is Nothing Then ReDim m_GroupTabOutPut(m_AlbumTabNum - 1)
         Dim tmpFlag(GetUbound(m_GroupTabOutPut, 0)) As Boolean
 
         ' Any open preview is hidden before the report is rebuilt.
@@ -338,6 +348,7 @@ Partial Public Class frmCover
         m_FlagGroupTitleShowNum = FlagShowNum
 
         Array.Copy(ArrGroupName, m_AlbumGroupName, GetUbound(ArrGroupName, 0) + 1)
+        Array.Copy(tmpFlag, m_GroupTabOutPut, GetUbound(tmpFlag, 0) + 1)
         '印刷済みグループ情報を現在の変数設定に格納。
         AlbumMultiShowSetData(m_AlbumTabIndex)
 
