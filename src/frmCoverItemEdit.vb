@@ -237,9 +237,9 @@ Public Class frmCoverItemEdit
     End Function
 
     Private Sub frmCoverItemEdit_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
-        Dim p As New Pen(Color.Black, 1)
-
-        e.Graphics.DrawLine(p, ListItem.Left + ListItem.Width + 5, ListItem.Top + 5, GroupBox1.Left - 5, ListItem.Top + 5)
+        Using p As New Pen(Color.Black, 1)
+            e.Graphics.DrawLine(p, ListItem.Left + ListItem.Width + 5, ListItem.Top + 5, GroupBox1.Left - 5, ListItem.Top + 5)
+        End Using
     End Sub
 
     Private Sub frmCoverItemEdit_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
