@@ -759,7 +759,9 @@ Partial Public Class frmFormat
         Else
             newCol = cAlbum2.ToColor(VB.RGB(192, 192, 192))
         End If
-        e.Graphics.FillRectangle(New System.Drawing.SolidBrush(newCol), rf)
+        Using br As New System.Drawing.SolidBrush(newCol)
+            e.Graphics.FillRectangle(br, rf)
+        End Using
 
     End Sub
 End Class
