@@ -16,7 +16,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -29,7 +31,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -42,7 +46,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -55,7 +61,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -68,7 +76,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -81,7 +91,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -94,7 +106,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -107,7 +121,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -120,7 +136,9 @@ Partial Public Class frmFormat
 		Else
 			myColor = cAlbum2.ToColor(RGB(192, 192, 192))
 		End If
-		e.Graphics.FillRectangle(New SolidBrush(myColor), rect)
+		Using swatchBrush As New SolidBrush(myColor)
+			e.Graphics.FillRectangle(swatchBrush, rect)
+		End Using
 
 	End Sub
 
@@ -365,6 +383,7 @@ Partial Public Class frmFormat
                 myPen.Color = SystemColors.ControlLight
                 myPen.DashStyle = System.Drawing.Drawing2D.DashStyle.Dot
                 e.Graphics.DrawLines(myPen, pt)
+                myPen.Dispose()
             End If
         Else
             ' Unselected tabs always use regular text; enabled ones get a white fill, disabled
@@ -380,6 +399,9 @@ Partial Public Class frmFormat
             e.Graphics.FillRectangle(BrushSelect, e.Bounds)
             e.Graphics.DrawString(DirectCast(sender, TabControl).TabPages(e.Index).Text, pFont, defaultBrush, RectDraw1, strF)
         End If
+        BrushSelect.Dispose()
+        pFont.Dispose()
+        strF.Dispose()
     End Sub
 
     Private Sub SSTab1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SSTab3.SelectedIndexChanged
