@@ -289,6 +289,10 @@ Partial Public Class frmFormat
         btnOK.Select()
     End Sub
     Private Sub FULine_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FULine.SelectedIndexChanged
+        If (FlagPanelColorShow) Then
+            PanelColor.Visible = False
+            FlagPanelColorShow = False
+        End If
         If (FlagCombo = True) Then
             Exit Sub
         End If
@@ -597,6 +601,7 @@ Partial Public Class frmFormat
         ' gives a Double and CInt rounds half to even: Top 50 with Height 13 gives 56.5, which
         ' becomes 56. With Height 15 it gives 57.5, which becomes 58.
         e.Graphics.DrawLine(p, chkKeisen.Left + 6, CInt(Label14.Top + Label14.Height / 2), Label14.Left - 3, CInt(Label14.Top + Label14.Height / 2))
+        p.Dispose()
     End Sub
     Private Sub Frame20_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Frame20.Paint
         'GroupBoxの内側に狭額縁を作る
