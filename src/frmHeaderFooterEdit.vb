@@ -943,7 +943,7 @@ Public Class frmHeaderFooterEdit
     End Sub
 
     Private Sub ComboText_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboText.SelectedIndexChanged
-        If GetUbound(ComboItemRTFArray, 0) >= CType(sender, ComboBox).SelectedIndex Then
+        If CType(sender, ComboBox).SelectedIndex >= 0 AndAlso GetUbound(ComboItemRTFArray, 0) >= CType(sender, ComboBox).SelectedIndex Then
             strRTFText = ComboItemRTFArray(CType(sender, ComboBox).SelectedIndex)
         End If
     End Sub
