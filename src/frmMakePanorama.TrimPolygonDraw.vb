@@ -500,7 +500,9 @@ Partial Public Class frmMakePanorama
             ' Once there are three or more points, a click within 5 of the first vertex is not
             ' stored, so clicking the start point adds no near-duplicate of it.
             If m_Class.NumPoint >= 3 Then
-                If VecDist(m_Class.Point(0), m_AddPolygonPoint) <= 5 Then
+                updatePoint.x = GetPicX(m_Class.Point(0).x, PicViewKind)
+                updatePoint.y = GetPicY(m_Class.Point(0).y, PicViewKind)
+                If VecDist(updatePoint, m_AddPolygonPoint) <= 5 Then
                     Exit Sub 'Doesn't draw the point
                 End If
             End If
