@@ -245,6 +245,7 @@ Namespace FreePhotomasterPro.NET
                 Next i
                 ' The dialog is disposed before the copy and thumbnail work that may take a while.
                 dlg.Dispose()
+                If strOpenFileNames Is Nothing Then Exit Sub
 
                 Call CopyFileAndMakeBitmap1(strOpenFileNames)
                 PicPanel.Refresh()
@@ -628,6 +629,9 @@ Namespace FreePhotomasterPro.NET
                     Catch
                     End Try
                     If FlagShow = True Then
+                        If hBitmapArray(SelectedIndexArray(i)) <> 0 Then
+                            Call cAPIFunctions.DeleteObject(hBitmapArray(SelectedIndexArray(i)))
+                        End If
                         hBitmapArray(SelectedIndexArray(i)) = MakeThumbNail(hDC, bmi, strOrgFolderName & myFileName)
                         Call DrawDetailThumbNail(hDC, SelectedIndexArray(i) - emPicCol, SelectedIndexArray(i))
                     End If
