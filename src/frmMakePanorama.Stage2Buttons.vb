@@ -34,13 +34,16 @@ Partial Public Class frmMakePanorama
 					If hBitmap <> 0 Then
 						Dim lRtn As Integer
 						' A nonzero return is a new rotated bitmap. The source handle is freed
-						' only then and zeroed so it is not freed twice. On zero, nothing is
+						' in both cases and zeroed so it is not freed twice. On zero, nothing is
 						' replaced.
 						lRtn = cDrawPicture.Rotate270(hBitmap, w, h)
 						If lRtn <> 0 Then
 							Call cAPIFunctions.DeleteObject(hBitmap)
 							hBitmap = 0
 							RenewalThumbNail(lRtn, SelectedIndexArray(i), "左90度回転")
+						Else
+							Call cAPIFunctions.DeleteObject(hBitmap)
+							hBitmap = 0
 						End If
 					End If
 				End If
@@ -110,6 +113,9 @@ Partial Public Class frmMakePanorama
 							Call cAPIFunctions.DeleteObject(hBitmap)
 							hBitmap = 0
 							RenewalThumbNail(lRtn, SelectedIndexArray(i), "右90度回転")
+						Else
+							Call cAPIFunctions.DeleteObject(hBitmap)
+							hBitmap = 0
 						End If
 					End If
 				End If
@@ -192,6 +198,9 @@ Partial Public Class frmMakePanorama
 							Call cAPIFunctions.DeleteObject(hBitmap)
 							hBitmap = 0
 							RenewalThumbNail(lRtn, SelectedIndexArray(i), "角度を指定して回転")
+						Else
+							Call cAPIFunctions.DeleteObject(hBitmap)
+							hBitmap = 0
 						End If
 					End If
 				End If
@@ -507,6 +516,8 @@ Partial Public Class frmMakePanorama
 		'パノラマ写真作成
 		strFileName = emstrParentFolderPath & ThisShowFolderName & PanoramaThisShowFileName
 		If MakePanorama(EnumPanoramaSize.MM_RealSize, 0, strFileName, False) = False Then
+			cAlbumLayout.m_FlagDraw = False
+			Me.MenuStrip1.Enabled = True
 			Exit Sub
 		End If
 		
@@ -532,7 +543,9 @@ Partial Public Class frmMakePanorama
 			Stage2DoneIndexArray(1) = Stage2SelectedIndexArray(1)
 			
 			Stage2SelectedIndexArray(0) = -1
-			Stage2SelectedIndexArray(1) = 2
+			If 2 <= cDrawPicture.GetUbound(emstrFileNameArray, 0) Then
+				Stage2SelectedIndexArray(1) = 2
+			End If
 		Else
 			ReDim Preserve Stage2DoneIndexArray(cDrawPicture.GetUbound(Stage2DoneIndexArray, 0) + 1)
 			Stage2DoneIndexArray(cDrawPicture.GetUbound(Stage2DoneIndexArray, 0)) = Stage2SelectedIndexArray(1)
@@ -556,7 +569,7 @@ Partial Public Class frmMakePanorama
         If CreateFolder(OrgFolderName) Then
             Try
                 strDst = emstrParentFolderPath & OrgFolderName & PanoramaThisShowFileName
-                My.Computer.FileSystem.CopyFile(strFileName, strDst, True)
+                My.Computer.FileSystem.CopyFile(strSrc, strDst, True)
 
                 strDst = emstrParentFolderPath & OrgFolderName & emstrFileNameArray(Stage2SelectedIndexArray(1))
                 My.Computer.FileSystem.CopyFile(strFileName, strDst, True)
