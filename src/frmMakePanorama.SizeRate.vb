@@ -69,7 +69,7 @@ Partial Public Class frmMakePanorama
         maxH = MaxPictH2
 
         If embW2 < maxW And embH2 < maxH Then
-            Nmin2 = Int((Math.Log(1)) / (Math.Log(1 - ChangeSizeRate1))) + 1
+            Nmin2 = Int((Math.Log(1)) / (Math.Log(1 - ChangeSizeRate2))) + 1
         Else
             n1 = Int((Math.Log(maxW / embW2)) / Math.Log(1 - ChangeSizeRate2)) + 1
             n2 = Int((Math.Log(maxH / embH2)) / Math.Log(1 - ChangeSizeRate2)) + 1
