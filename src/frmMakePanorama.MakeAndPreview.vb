@@ -523,8 +523,10 @@ Partial Public Class frmMakePanorama
             ' Both DCs are deleted before the bitmaps are freed, so no bitmap is still selected
             ' into a DC when it is deleted.
             Call cAPIFunctions.DeleteDC(hMemDC2)
+            hMemDC2 = 0
 
             Call cAPIFunctions.DeleteDC(hMemDC)
+            hMemDC = 0
 
             Call cAPIFunctions.DeleteObject(hBitmapRel)
             hBitmapRel = 0
@@ -549,6 +551,17 @@ Partial Public Class frmMakePanorama
 
         Catch ex As Exception
             Me.Cursor = System.Windows.Forms.Cursors.Default
+            If hMemDC2 <> 0 Then
+                Call cAPIFunctions.SelectClipRgn(hMemDC2, 0)
+                Call cAPIFunctions.SelectObject(hMemDC2, hLPTMemDC)
+                Call cAPIFunctions.DeleteDC(hMemDC2)
+                hMemDC2 = 0
+            End If
+            If hMemDC <> 0 Then
+                Call cAPIFunctions.SelectObject(hMemDC, hPTMemDC)
+                Call cAPIFunctions.DeleteDC(hMemDC)
+                hMemDC = 0
+            End If
             If hBitmapRel <> 0 Then
                 Call cAPIFunctions.DeleteObject(hBitmapRel)
                 hBitmapRel = 0
