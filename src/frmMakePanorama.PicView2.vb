@@ -56,6 +56,9 @@ Partial Public Class frmMakePanorama
 
         '---------------------------------------------------------------------------------
 
+        tmpFont.Dispose()
+        sf.Dispose()
+
         Dim PenObj As New Pen(Color.Red, 2)
         PenObj.DashStyle = System.Drawing.Drawing2D.DashStyle.Custom
         With PenObj
@@ -79,6 +82,7 @@ Partial Public Class frmMakePanorama
             g.DrawLine(PenObj, P1StartX, P1StartY, EndX, EndY)
         ElseIf GetUbound(tmpPointFArray, 0) = 1 Then
             g.DrawLine(PenObj, P1StartX, P1StartY, P2StartX, P2StartY)
+            PenObj.Dispose()
             Exit Sub
         End If
         PenObj.Dispose()
@@ -98,11 +102,12 @@ Partial Public Class frmMakePanorama
         End If
         '----------------------------------------------------------------------------
 
-        MarkerWidth = PicView1.ClientRectangle.Width
-        MarkerHeight = PicView1.ClientRectangle.Height
+        MarkerWidth = If(tmpPicViewKind = EnumPicViewKind.MM_One, PicView1, PicView2).ClientRectangle.Width
+        MarkerHeight = If(tmpPicViewKind = EnumPicViewKind.MM_One, PicView1, PicView2).ClientRectangle.Height
         PenObj = New Pen(ToColor(RGB(255, 192, 0)))
         g.DrawLine(PenObj, OldX, 0, OldX, MarkerHeight)
         g.DrawLine(PenObj, 0, OldY, MarkerWidth, OldY)
+        PenObj.Dispose()
 
     End Sub
 
@@ -705,9 +710,10 @@ Partial Public Class frmMakePanorama
             ' DCs, and it is released before the view is renewed.
             g = PicPanel.CreateGraphics()
             hdc = g.GetHdc
+            Try
             NewBmp = CreateDIBSection(hdc, BitInfo, DIB_RGB_COLORS, 0, 0, 0)
             If NewBmp = 0 Then
-                g.ReleaseHdc(hdc)
+                RetParam = DeleteObject(ClipParam)
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 Exit Sub
             End If
@@ -747,7 +753,10 @@ Partial Public Class frmMakePanorama
             RetParam = SelectObject(hMemDC1, hOldBMP1)
             RetParam = DeleteDC(hMemDC1)
 
-            g.ReleaseHdc(hdc)
+            Finally
+                g.ReleaseHdc(hdc)
+                g.Dispose()
+            End Try
 
             ' The old bitmap is freed only after the new one is complete. From here on,
             ' RenewalPicView holds NewBmp as the view's bitmap.
