@@ -349,7 +349,11 @@ Partial Public Class frmMakePanorama
                 End If
 
                 If GetUbound(OrgPicView1PointF, 0) = 1 Then
-                    If Not ShowPanoramaPreview(0) Then Exit Sub
+                    If Not ShowPanoramaPreview(0) Then
+                        FlagPanoramaPoint1Move = False
+                        FlagPanoramaPoint2Move = False
+                        GoTo 1000
+                    End If
                 End If
 
             End If
@@ -970,6 +974,8 @@ Partial Public Class frmMakePanorama
         tmphBitmap2 = CopyDIBSection(tmphBitmap)
 
         If tmphBitmap2 = 0 Then
+            SetAfterColorCorrection()
+            Me.Cursor = Cursors.Default
             MessageBox.Show("メモリ不足により、ビットマップのコピーができないため、" & _
                  "操作を続行できません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK)
             Exit Sub
@@ -988,6 +994,7 @@ Partial Public Class frmMakePanorama
                 tmphBitmap2 = 0
             End If
 
+            SetAfterColorCorrection()
             Me.Cursor = Cursors.Default
             Exit Sub
         End If
@@ -1050,6 +1057,8 @@ Partial Public Class frmMakePanorama
         tmphBitmap2 = CopyDIBSection(tmphBitmap)
 
         If tmphBitmap2 = 0 Then
+            SetAfterColorCorrection()
+            Me.Cursor = Cursors.Default
             MessageBox.Show("メモリ不足により、ビットマップのコピーができないため、" & _
                  "操作を続行できません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK)
             Exit Sub
@@ -1066,6 +1075,7 @@ Partial Public Class frmMakePanorama
                 tmphBitmap2 = 0
             End If
 
+            SetAfterColorCorrection()
             Me.Cursor = Cursors.Default
             Exit Sub
         End If
