@@ -89,6 +89,7 @@ Partial Public Class frmMakePanorama
         ' When the copy fails, nothing has been changed yet, so the routine can stop here.
         If CopyhBitmap = 0 Then
             MessageBox.Show("メモリ不足により、ビットマップのコピーができないため、操作を続行できません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK)
+            Me.Cursor = Cursors.Default
             Exit Sub
         End If
 
