@@ -148,7 +148,7 @@ Partial Public Class frmMakePanorama
 			If (KeyValues And Keys.Shift) = Keys.Shift Then
 				If Xe <> Xo Then
 					' マウスの移動距離を計算
-					If RectHandlePos = EnumRectHandlePos.mm_No1Handle Then
+					If TrimPolygonHandlePos = EnumRectHandlePos.mm_No1Handle Then
 						setX = Xo + samX
 						setY = Yo + samY
 						If setY < Ye Then
@@ -156,7 +156,9 @@ Partial Public Class frmMakePanorama
 						Else
 							setY = Ye + (Math.Abs(setX - Xe) * (Ye - Yo)) / Math.Abs(Xe - Xo)
 						End If
-					ElseIf RectHandlePos = EnumRectHandlePos.mm_No3Handle Then
+						samX = setX - Xo
+						samY = setY - Yo
+					ElseIf TrimPolygonHandlePos = EnumRectHandlePos.mm_No3Handle Then
 						setX = Xe + samX
 						setY = Yo + samY
 						If setY < Ye Then
@@ -164,7 +166,9 @@ Partial Public Class frmMakePanorama
 						Else
 							setY = Ye + (Math.Abs(setX - Xo) * (Ye - Yo)) / Math.Abs(Xe - Xo)
 						End If
-					ElseIf RectHandlePos = EnumRectHandlePos.mm_No5Handle Then
+						samX = setX - Xe
+						samY = setY - Yo
+					ElseIf TrimPolygonHandlePos = EnumRectHandlePos.mm_No5Handle Then
 						setX = Xe + samX
 						setY = Ye + samY
 						If setY < Yo Then
@@ -172,7 +176,9 @@ Partial Public Class frmMakePanorama
 						Else
 							setY = Yo + (Math.Abs(setX - Xo) * (Ye - Yo)) / Math.Abs(Xe - Xo)
 						End If
-					ElseIf RectHandlePos = EnumRectHandlePos.mm_No7Handle Then
+						samX = setX - Xe
+						samY = setY - Ye
+					ElseIf TrimPolygonHandlePos = EnumRectHandlePos.mm_No7Handle Then
 						setX = Xo + samX
 						setY = Ye + samY
 						If setY < Yo Then
@@ -180,6 +186,8 @@ Partial Public Class frmMakePanorama
 						Else
 							setY = Yo + (Math.Abs(setX - Xe) * (Ye - Yo)) / Math.Abs(Xe - Xo)
 						End If
+						samX = setX - Xo
+						samY = setY - Ye
 					End If
 				End If
 			End If
