@@ -338,7 +338,6 @@ Public Class frmManualOverExposure
                 Select Case e.KeyChar
                     '----＠小数情報を入力する際に利用するものを列挙。
                     Case "0"c To "9"c
-                    Case ChrW(96) To ChrW(105)
 
                     Case Else
                         '-----文字列入力処理中断
@@ -368,7 +367,6 @@ Public Class frmManualOverExposure
                 Select Case e.KeyChar
                     '----＠小数情報を入力する際に利用するものを列挙。
                     Case "0"c To "9"c
-                    Case ChrW(96) To ChrW(105)
 
                     Case Else
                         '-----文字列入力処理中断
@@ -397,7 +395,6 @@ Public Class frmManualOverExposure
                 Select Case e.KeyChar
                     '----＠小数情報を入力する際に利用するものを列挙。
                     Case "0"c To "9"c
-                    Case ChrW(96) To ChrW(105)
 
                     Case Else
                         '-----文字列入力処理中断
@@ -427,7 +424,6 @@ Public Class frmManualOverExposure
                 Select Case e.KeyChar
                     '----＠小数情報を入力する際に利用するものを列挙。
                     Case "0"c To "9"c
-                    Case ChrW(96) To ChrW(105)
 
                     Case Else
                         '-----文字列入力処理中断
@@ -457,7 +453,6 @@ Public Class frmManualOverExposure
                 Select Case e.KeyChar
                     '----＠小数情報を入力する際に利用するものを列挙。
                     Case "0"c To "9"c
-                    Case ChrW(96) To ChrW(105)
                     ' Only P2 accepts a decimal point. P1 can be typed as whole numbers only.
                     Case "."c
                     Case Else
