@@ -1095,7 +1095,9 @@ NextiFor9:
 
         ' The undo step is recorded only after every tab's settings have reached the objects, so
         ' one undo reverts the whole dialog. The form closes right after.
-        frmEl.ReserveReDoUnDoCommentInfoAutoShape()
+        If Not frmEl Is Nothing Then
+            frmEl.ReserveReDoUnDoCommentInfoAutoShape()
+        End If
 
         Me.Close()
 
