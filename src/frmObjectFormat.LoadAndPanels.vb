@@ -267,10 +267,11 @@ Partial Public Class frmObjectFormat
                 FlagSstabHaichi = True
 
             ElseIf ObjSelect = EnumObjectSelect.mm_Lead Then
-                _tabPageManager.ChangeTabPageVisible(0, False)
+                If Not FlagSstabYoko Then
+                    _tabPageManager.ChangeTabPageVisible(0, False)
+                End If
                 _tabPageManager.ChangeTabPageVisible(1, True)
                 _tabPageManager.ChangeTabPageVisible(2, True)
-                FlagSstabYoko = False
                 FlagSstabKaku = True
                 FlagSstabCaption = True
                 If Not FlagSstabHaichi Then
@@ -454,24 +455,27 @@ Partial Public Class frmObjectFormat
 
             If emPoleLineColorIndex = InValidSetting Then
                 '該当なし
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), rct)
+                FillSwatch(e.Graphics, System.Drawing.Color.White, rct)
             ElseIf emPoleLineColorIndex = InitSetting Then
                 '初期色
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+                FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
             ElseIf emPoleLineColorIndex <> -1 Then
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(mObjectDraw.retColor(emPoleLineColorIndex))), rct)
+                FillSwatch(e.Graphics, ToColor(mObjectDraw.retColor(emPoleLineColorIndex)), rct)
             Else
                 '白地に「線なし」の文字
                 DirectCast(sender, Panel).BackColor = System.Drawing.Color.White
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
+                FillSwatch(e.Graphics, System.Drawing.Color.White, New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
                 sf.Alignment = StringAlignment.Center
                 sf.LineAlignment = StringAlignment.Center
-                e.Graphics.DrawString("線なし", New Font("MS UI Gothic", 10.0F), Brushes.Black, rct, sf)
+                Using fnt As New Font("MS UI Gothic", 10.0F)
+                    e.Graphics.DrawString("線なし", fnt, Brushes.Black, rct, sf)
+                End Using
             End If
         Else
             ' A disabled colour list makes the swatch grey whatever index is stored.
-            e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+            FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
         End If
+        sf.Dispose()
     End Sub
 
     Private Sub PanelPoleForeColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelPoleForeColor.Paint
@@ -488,16 +492,17 @@ Partial Public Class frmObjectFormat
             ' index is never set to -1 by that handler.
             If emPoleForeColorIndex = InValidSetting Then
                 '該当なし
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), rct)
+                FillSwatch(e.Graphics, System.Drawing.Color.White, rct)
             ElseIf emPoleForeColorIndex = InitSetting Then
                 '初期色
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+                FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
             Else
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(mObjectDraw.retColor(emPoleForeColorIndex))), rct)
+                FillSwatch(e.Graphics, ToColor(mObjectDraw.retColor(emPoleForeColorIndex)), rct)
             End If
         Else
-            e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+            FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
         End If
+        sf.Dispose()
     End Sub
 
     Private Sub PanelPoleBackColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelPoleBackColor.Paint
@@ -512,23 +517,26 @@ Partial Public Class frmObjectFormat
         If ObjPoleBackColor.Enabled Then
             If emPoleBackColorIndex = InValidSetting Then
                 '該当なし
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), rct)
+                FillSwatch(e.Graphics, System.Drawing.Color.White, rct)
             ElseIf emPoleBackColorIndex = InitSetting Then
                 '初期色
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+                FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
             ElseIf emPoleBackColorIndex <> -1 Then
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(mObjectDraw.retColor(emPoleBackColorIndex))), rct)
+                FillSwatch(e.Graphics, ToColor(mObjectDraw.retColor(emPoleBackColorIndex)), rct)
             Else
                 '白地に「塗りつぶしなし」の文字
                 DirectCast(sender, Panel).BackColor = System.Drawing.Color.White
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
+                FillSwatch(e.Graphics, System.Drawing.Color.White, New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
                 sf.Alignment = StringAlignment.Center
                 sf.LineAlignment = StringAlignment.Center
-                e.Graphics.DrawString("塗りつぶしなし", New Font("MS UI Gothic", 10.0F), Brushes.Black, rct, sf)
+                Using fnt As New Font("MS UI Gothic", 10.0F)
+                    e.Graphics.DrawString("塗りつぶしなし", fnt, Brushes.Black, rct, sf)
+                End Using
             End If
         Else
-            e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+            FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
         End If
+        sf.Dispose()
     End Sub
 
     Private Sub PanelLineColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelLineColor.Paint
@@ -543,23 +551,26 @@ Partial Public Class frmObjectFormat
         If ObjLineColor.Enabled Then
             If emLineColorIndex = InValidSetting Then
                 '該当なし
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), rct)
+                FillSwatch(e.Graphics, System.Drawing.Color.White, rct)
             ElseIf emLineColorIndex = InitSetting Then
                 '初期色
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+                FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
             ElseIf emLineColorIndex <> -1 Then
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(mObjectDraw.retColor(emLineColorIndex))), rct)
+                FillSwatch(e.Graphics, ToColor(mObjectDraw.retColor(emLineColorIndex)), rct)
             Else
                 '白地に「線なし」の文字
                 DirectCast(sender, Panel).BackColor = System.Drawing.Color.White
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
+                FillSwatch(e.Graphics, System.Drawing.Color.White, New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
                 sf.Alignment = StringAlignment.Center
                 sf.LineAlignment = StringAlignment.Center
-                e.Graphics.DrawString("線なし", New Font("MS UI Gothic", 10.0F), Brushes.Black, rct, sf)
+                Using fnt As New Font("MS UI Gothic", 10.0F)
+                    e.Graphics.DrawString("線なし", fnt, Brushes.Black, rct, sf)
+                End Using
             End If
         Else
-            e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+            FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
         End If
+        sf.Dispose()
     End Sub
 
     Private Sub PanelBackColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelBackColor.Paint
@@ -574,22 +585,31 @@ Partial Public Class frmObjectFormat
         If ObjBackColor.Enabled Then
             If emBackColorIndex = InValidSetting Then
                 '該当なし
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), rct)
+                FillSwatch(e.Graphics, System.Drawing.Color.White, rct)
             ElseIf emBackColorIndex = InitSetting Then
                 '初期色
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+                FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
             ElseIf emBackColorIndex <> -1 Then
-                e.Graphics.FillRectangle(New SolidBrush(ToColor(mObjectDraw.retColor(emBackColorIndex))), rct)
+                FillSwatch(e.Graphics, ToColor(mObjectDraw.retColor(emBackColorIndex)), rct)
             Else
                 DirectCast(sender, Panel).BackColor = System.Drawing.Color.White
-                e.Graphics.FillRectangle(New SolidBrush(System.Drawing.Color.White), New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
+                FillSwatch(e.Graphics, System.Drawing.Color.White, New Rectangle(0, 0, DirectCast(sender, Panel).ClientRectangle.Width, DirectCast(sender, Panel).ClientRectangle.Height))
                 sf.Alignment = StringAlignment.Center
                 sf.LineAlignment = StringAlignment.Center
-                e.Graphics.DrawString("塗りつぶしなし", New Font("MS UI Gothic", 10.0F), Brushes.Black, rct, sf)
+                Using fnt As New Font("MS UI Gothic", 10.0F)
+                    e.Graphics.DrawString("塗りつぶしなし", fnt, Brushes.Black, rct, sf)
+                End Using
             End If
         Else
-            e.Graphics.FillRectangle(New SolidBrush(ToColor(RGB(192, 192, 192))), rct)
+            FillSwatch(e.Graphics, ToColor(RGB(192, 192, 192)), rct)
         End If
+        sf.Dispose()
+    End Sub
+
+    Private Sub FillSwatch(ByVal g As System.Drawing.Graphics, ByVal clr As System.Drawing.Color, ByVal rct As RectangleF)
+        Using br As New SolidBrush(clr)
+            g.FillRectangle(br, rct)
+        End Using
     End Sub
 
     Private Sub SSTab1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SSTab1.SelectedIndexChanged
