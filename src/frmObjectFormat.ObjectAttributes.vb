@@ -205,6 +205,10 @@ Partial Public Class frmObjectFormat
 		Dim flagBKBoardAutoShapeDrawShown As Boolean
 		Dim objBKBoard As cClipPic
 		Dim objMeasure As cMeasure
+		Dim tmpULineIndex As Integer
+		Dim tmpAlignHIndex As Integer
+		Dim tmpAlignVIndex As Integer
+		Dim tmpAutoSizeIndex As Integer
 		
 		Dim SelectedObjectClass As Object
 		
@@ -253,18 +257,22 @@ Partial Public Class frmObjectFormat
 						End If
 						
 					Case EnumObjectSelect.mm_Lead
+						tmpULineIndex = emULineIndex
+						tmpAlignHIndex = emAlignHIndex
+						tmpAlignVIndex = emAlignVIndex
+						tmpAutoSizeIndex = emAutoSizeIndex
 						Call SetRectAttri(SelectedObjectClass)
 						Call SetFontAttri(SelectedObjectClass)
 						Call SetArrowAttri(SelectedObjectClass)
 						
-						' Resetting to InitSetting drops what earlier objects agreed on, so the
-						' next object that reports these attributes seeds them afresh.
-						emULineIndex = InitSetting
-						emAlignHIndex = InitSetting
-						emAlignVIndex = InitSetting
-						emAutoSizeIndex = InitSetting
+						' The values held before this leader are put back, so the leader does
+						' not take part in these attributes.
+						emULineIndex = tmpULineIndex
+						emAlignHIndex = tmpAlignHIndex
+						emAlignVIndex = tmpAlignVIndex
+						emAutoSizeIndex = tmpAutoSizeIndex
 						
-						' With the leader line hidden, the arrow heads are reset the same way.
+						' With the leader line hidden, the arrow heads are reset to InitSetting.
 						If SelectedObjectClass.FlagLineShow = False Then
 							emBeginArrowHeadStyle = InitSetting
 							emBeginArrowHeadSize = InitSetting
