@@ -328,17 +328,19 @@ Partial Public Class frmObjectFormat
         ' Items 0-2 share image 0, items 3-4 share image 1, and items 5-9 use images 2-6; for
         ' example item 7 uses image 4. Items past 9 draw nothing, so the image list needs at least
         ' 7 images.
+        Using ForeBrush As New SolidBrush(e.ForeColor)
         Select Case e.Index
             Case 0, 1, 2
                 ImageListLineWeight.Draw(e.Graphics, ThisRect.Left, ThisRect.Top, 0)
-                e.Graphics.DrawString(CStr(ObjPoleLineWeight.Items(e.Index)), e.Font, New SolidBrush(e.ForeColor), CSng(ThisRect.Left + 7 + ImageListLineWeight.Images(0).Width), ThisRect.Top)
+                e.Graphics.DrawString(CStr(ObjPoleLineWeight.Items(e.Index)), e.Font, ForeBrush, CSng(ThisRect.Left + 7 + ImageListLineWeight.Images(0).Width), ThisRect.Top)
             Case 3, 4
                 ImageListLineWeight.Draw(e.Graphics, ThisRect.Left, ThisRect.Top, 1)
-                e.Graphics.DrawString(CStr(ObjPoleLineWeight.Items(e.Index)), e.Font, New SolidBrush(e.ForeColor), CSng(ThisRect.Left + 7 + ImageListLineWeight.Images(1).Width), ThisRect.Top)
+                e.Graphics.DrawString(CStr(ObjPoleLineWeight.Items(e.Index)), e.Font, ForeBrush, CSng(ThisRect.Left + 7 + ImageListLineWeight.Images(1).Width), ThisRect.Top)
             Case 5, 6, 7, 8, 9
                 ImageListLineWeight.Draw(e.Graphics, ThisRect.Left, ThisRect.Top, e.Index - 3)
-                e.Graphics.DrawString(CStr(ObjPoleLineWeight.Items(e.Index)), e.Font, New SolidBrush(e.ForeColor), CSng(ThisRect.Left + 7 + ImageListLineWeight.Images(e.Index - 3).Width), ThisRect.Top)
+                e.Graphics.DrawString(CStr(ObjPoleLineWeight.Items(e.Index)), e.Font, ForeBrush, CSng(ThisRect.Left + 7 + ImageListLineWeight.Images(e.Index - 3).Width), ThisRect.Top)
         End Select
+        End Using
     End Sub
 
     Private Sub ObjPoleLineWeight_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ObjPoleLineWeight.SelectedIndexChanged
@@ -364,7 +366,9 @@ Partial Public Class frmObjectFormat
         ' Here each item uses the image with its own index, so ImageListPoleWidth needs one image
         ' per combo item.
         ImageListPoleWidth.Draw(e.Graphics, ThisRect.Left, ThisRect.Top, e.Index)
-        e.Graphics.DrawString(CStr(ObjPoleWidth.Items(e.Index)), e.Font, New SolidBrush(e.ForeColor), CSng(ThisRect.Left + 7 + ImageListPoleWidth.Images(e.Index).Width), ThisRect.Top)
+        Using ForeBrush As New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString(CStr(ObjPoleWidth.Items(e.Index)), e.Font, ForeBrush, CSng(ThisRect.Left + 7 + ImageListPoleWidth.Images(e.Index).Width), ThisRect.Top)
+        End Using
     End Sub
 
     Private Sub ObjPoleWidth_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ObjPoleWidth.SelectedIndexChanged
