@@ -371,11 +371,12 @@ Partial Public Class frmPanoramaSave
 
         btnThisFolderSave.BackColor = ToColor(RGB(255, 192, 255))
 
-        ' These controls start disabled, matching the None option.
+        ' These controls start disabled, then follow the checked option.
         ComboSaveQuality0.Enabled = False
         Label17.Enabled = False
         txtSaveFileSize0.Enabled = False
         Label16.Enabled = False
+        Call ControlEnabledChange()
 
         CheckCopyOrgPics.Checked = True
 
@@ -459,8 +460,10 @@ Partial Public Class frmPanoramaSave
 
         ' This draws a separator from the checkbox's right edge to btnSaveAs, 3 pixels above the
         ' checkbox's middle.
-        e.Graphics.DrawLine(New Pen(Color.Black), CheckOpenFolder.Left + CheckOpenFolder.Width - 3, CheckOpenFolder.Top + CInt(CheckOpenFolder.Height / 2) - 3 _
-                            , btnSaveAs.Left - 3, CheckOpenFolder.Top + CInt(CheckOpenFolder.Height / 2) - 3)
+        Using linePen As New Pen(Color.Black)
+            e.Graphics.DrawLine(linePen, CheckOpenFolder.Left + CheckOpenFolder.Width - 3, CheckOpenFolder.Top + CInt(CheckOpenFolder.Height / 2) - 3 _
+                                , btnSaveAs.Left - 3, CheckOpenFolder.Top + CInt(CheckOpenFolder.Height / 2) - 3)
+        End Using
 
     End Sub
 
@@ -534,7 +537,10 @@ Partial Public Class frmPanoramaSave
         If My.Computer.FileSystem.FileExists(CopyFileName) Then
             Try
                 My.Computer.FileSystem.CopyFile(CopyFileName, CopyFileName2, True)
-            Catch
+            Catch ex As Exception
+                Cursor = Cursors.Default
+                MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", _
+                                         MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Sub
             End Try
         End If
