@@ -295,6 +295,7 @@ Partial Public Class frmPanoramaSave
 		cAPIFunctions.DeleteObject(NewPen)
 		cAPIFunctions.SetROP2(hDc, OldDrawMode)
 		g.ReleaseHdc(hDc)
+		g.Dispose()
 
 		DrawPolygonBorderLine = True
 	End Function
