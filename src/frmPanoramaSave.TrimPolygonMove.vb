@@ -188,34 +188,38 @@ Partial Public Class frmPanoramaSave
             MovedY = Y - m_MouseDownY
             If (KeyValues And Keys.Shift) = Keys.Shift Then
                 If PX2 <> PX1 Then
-                    If RectHandlePos = mRectObject.EnumRectHandlePos.mm_No1Handle Then
+                    If TrimPolygonHandlePos = mRectObject.EnumRectHandlePos.mm_No1Handle Then
                         PX3 = PX1 + MovedX : Py5 = PY1 + MovedY
                         If Py5 < PY2 Then
                             Py5 = PY2 - Math.Abs(PX3 - PX2) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         Else
                             Py5 = PY2 + Math.Abs(PX3 - PX2) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         End If
-                    ElseIf RectHandlePos = mRectObject.EnumRectHandlePos.mm_No3Handle Then
+                        MovedY = Py5 - PY1
+                    ElseIf TrimPolygonHandlePos = mRectObject.EnumRectHandlePos.mm_No3Handle Then
                         PX3 = PX2 + MovedX : Py5 = PY1 + MovedY
                         If Py5 < PY2 Then
                             Py5 = PY2 - Math.Abs(PX3 - PX1) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         Else
                             Py5 = PY2 + Math.Abs(PX3 - PX1) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         End If
-                    ElseIf RectHandlePos = mRectObject.EnumRectHandlePos.mm_No5Handle Then
+                        MovedY = Py5 - PY1
+                    ElseIf TrimPolygonHandlePos = mRectObject.EnumRectHandlePos.mm_No5Handle Then
                         PX3 = PX2 + MovedX : Py5 = PY2 + MovedY
                         If Py5 < PY1 Then
                             Py5 = PY1 - Math.Abs(PX3 - PX1) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         Else
                             Py5 = PY1 + Math.Abs(PX3 - PX1) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         End If
-                    ElseIf RectHandlePos = mRectObject.EnumRectHandlePos.mm_No7Handle Then
+                        MovedY = Py5 - PY2
+                    ElseIf TrimPolygonHandlePos = mRectObject.EnumRectHandlePos.mm_No7Handle Then
                         PX3 = PX1 + MovedX : Py5 = PY2 + MovedY
                         If Py5 < PY1 Then
                             Py5 = PY1 - Math.Abs(PX3 - PX2) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         Else
                             Py5 = PY1 + Math.Abs(PX3 - PX2) * (PY2 - PY1) / Math.Abs(PX2 - PX1)
                         End If
+                        MovedY = Py5 - PY2
                     End If
                 End If
             End If
