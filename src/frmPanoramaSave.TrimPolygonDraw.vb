@@ -524,7 +524,9 @@ Partial Public Class frmPanoramaSave
 				co = .NumPoint - 1
 				If .NumPoint >= 3 Then
 					' With three or more points, a click within 5 of the first point adds nothing.
-					If VecDist(.Point(0), m_AddPolygonPoint) <= 5 Then Exit Sub
+					tmpPoint.x = GetX(.PX(0))
+					tmpPoint.y = GetY(.PY(0))
+					If VecDist(tmpPoint, m_AddPolygonPoint) <= 5 Then Exit Sub
 				End If
 				
 				co = co + 1
