@@ -147,8 +147,8 @@ Partial Public Class frmPanoramaSave
     End Sub
 
     ''' <summary>
-    ''' Enter is swallowed so it inserts nothing. Backspace, digits, '.' and the range "`" to "i"
-    ''' pass, and every other key is dropped.
+    ''' Enter is swallowed so it inserts nothing. Backspace, digits and '.' pass, and every other
+    ''' key is dropped.
     ''' </summary>
     Private Sub txtSaveFileSize0_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtSaveFileSize0.KeyPress
         Select Case e.KeyChar
@@ -157,7 +157,6 @@ Partial Public Class frmPanoramaSave
                 Exit Sub
             Case ControlChars.Back
             Case CChar("0") To CChar("9")
-            Case CChar("`") To CChar("i")
             Case "."c
             Case Else
                 e.Handled = True
