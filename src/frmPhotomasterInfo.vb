@@ -72,9 +72,9 @@ Public Class frmPhotomasterInfo
 
         '' アプリケーションデータフォルダ存在確認、無ければ作成
         strPhotomasterProFolder = strPhotomasterAppDataFolder & "PhotomasterPro"
-        If My.Computer.FileSystem.DirectoryExists(strPhotomasterAppDataFolder) = False Then
+        If My.Computer.FileSystem.DirectoryExists(strPhotomasterProFolder) = False Then
             Try
-                My.Computer.FileSystem.CreateDirectory(strPhotomasterAppDataFolder)
+                My.Computer.FileSystem.CreateDirectory(strPhotomasterProFolder)
             Catch
                 ' On failure, nothing is written and the form stays open.
                 Exit Sub
