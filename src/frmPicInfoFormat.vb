@@ -237,6 +237,7 @@ Public Class frmPicInfoFormat
                 ' This changes only the working array; the combo items were filled earlier in this
                 ' method.
                 PushDefaultstrFormatToPicNumUserFormatArray(mPicNum.m_strPicNumFormatLeft & "#" & mPicNum.m_strPicNumFormatRight)
+                ComboPicNumUserFormat.Text = mPicNum.m_strPicNumFormatLeft & "#" & mPicNum.m_strPicNumFormatRight
                 ComboPicNumUserFormat.Enabled = True
             Else
                 ComboPicNumUserFormat.Enabled = False
@@ -267,6 +268,7 @@ Public Class frmPicInfoFormat
                 ComboPicNumUserFormat.SelectedIndex = emPicNumUserFormatArrayIndex
                 If (tmStyle(.TabNum, .SheetNum, .emFlagSelectedPaper).tmPicNumFormat = 3) Then
                     PushDefaultstrFormatToPicNumUserFormatArray(tmStyle(.TabNum, .SheetNum, .emFlagSelectedPaper).tmstrPicNumFormatLeft & "#" & tmStyle(.TabNum, .SheetNum, .emFlagSelectedPaper).tmstrPicNumFormatRight)
+                    ComboPicNumUserFormat.Text = tmStyle(.TabNum, .SheetNum, .emFlagSelectedPaper).tmstrPicNumFormatLeft & "#" & tmStyle(.TabNum, .SheetNum, .emFlagSelectedPaper).tmstrPicNumFormatRight
                     ComboPicNumUserFormat.Enabled = True
                 Else
                     ComboPicNumUserFormat.Enabled = False
@@ -284,6 +286,7 @@ Public Class frmPicInfoFormat
             ComboPicNumUserFormat.SelectedIndex = emPicNumUserFormatArrayIndex
             If (mPicNum.m_PicNumFormat = 3) Then
                 PushDefaultstrFormatToPicNumUserFormatArray(mPicNum.m_strPicNumFormatLeft & "#" & mPicNum.m_strPicNumFormatRight)
+                ComboPicNumUserFormat.Text = mPicNum.m_strPicNumFormatLeft & "#" & mPicNum.m_strPicNumFormatRight
                 ComboPicNumUserFormat.Enabled = True
             Else
                 ComboPicNumUserFormat.Enabled = False
@@ -592,7 +595,7 @@ Public Class frmPicInfoFormat
                 Return (False)
             End If
             ' A non-empty left part is required. A '#' in first position is rejected here.
-            strLeft = Trim(ComboPicNumUserFormat.Text).Substring(0, Pos)
+            strLeft = Trim(ComboPicNumUserFormat.Text.Substring(0, Pos))
             If (strLeft = "") Then
                 MessageBox.Show("#の左側に文字記号がありません。#の左側に何かの文字記号を入力して下さい。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 ComboPicNumUserFormat.Select()
@@ -668,7 +671,7 @@ Public Class frmPicInfoFormat
                 Case Keys.Back
                     Exit Sub
                 Case 48 To 57
-                Case Keys.NumPad0 To Keys.NumPad9
+                Case Keys.D0 To Keys.D9
                 Case Else
                     e.Handled = True
             End Select
@@ -701,6 +704,7 @@ Public Class frmPicInfoFormat
             Pen = New System.Drawing.Pen(cLine, 1)
             e.Graphics.DrawLine(Pen, ComboPicNumUserFormat.Left - 3, CInt(ComboPicNumUserFormat.Top + ComboPicNumUserFormat.Height / 2), ComboPicNumUserFormat.Left - X - 3, CInt(ComboPicNumUserFormat.Top + ComboPicNumUserFormat.Height / 2))
             e.Graphics.DrawLine(Pen, ComboPicNumUserFormat.Left - X - 3, CInt(ComboPicNumUserFormat.Top + ComboPicNumUserFormat.Height / 2) - X + 3, ComboPicNumUserFormat.Left - X - 3, CInt(ComboPicNumUserFormat.Top + ComboPicNumUserFormat.Height / 2))
+            Pen.Dispose()
         End With
     End Sub
 
