@@ -260,10 +260,14 @@ Partial Public Class frmRegWord
         Next
 
        
-        ' Only the visible tab's boxes are cleared here. Other built tabs reload their boxes from
-        ' the cleared buffer when they are selected.
-        For i = 0 To UBound(EditBox, 1)
-            EditBox(i, tabIndex).Text = ""             'リスト表示をセット
+        ' The boxes of every built tab are cleared here. Tabs not yet built read the cleared
+        ' buffer when they are first selected.
+        For j = 0 To UBound(EditBox, 2)
+            If FlagTab(j) = True Then
+                For i = 0 To UBound(EditBox, 1)
+                    EditBox(i, j).Text = ""             'リスト表示をセット
+                Next
+            End If
         Next
 
         EditBox(0, tabIndex).Select()
@@ -1354,11 +1358,11 @@ Partial Public Class frmRegWord
         'グループを特定 (カレントタブを選択 comboP は　フォーカス持ってない場合がある)
         tabIndex = SSTab1.SelectedIndex
 
-        EditBox(UBound(EditBox, 1), tabIndex).Text = String.Empty
-
         For i = IndexNum To UBound(EditBox, 1) - 1
             EditBox(i, tabIndex).Text = EditBox(i + 1, tabIndex).Text
         Next
+
+        EditBox(UBound(EditBox, 1), tabIndex).Text = String.Empty
 
     End Sub
     Private Sub mnuTextCut_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuTextCut.Click
@@ -1515,7 +1519,7 @@ Partial Public Class frmRegWord
 
         '貼り付け場所以降を下に下げる
         For i = UBound(EditBox, 1) To IndexNum + 1 Step -1
-            If i + Num <= UBound(EditBox, 1) Then
+            If i + Num - 1 <= UBound(EditBox, 1) Then
                 EditBox(i + Num - 1, tabIndex).Text = EditBox(i, tabIndex).Text
             End If
         Next i
