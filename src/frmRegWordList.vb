@@ -404,6 +404,7 @@ Public Class frmRegWordList
         Else    'コメント情報が表示されている
             CommentInfoRegWordInput(strText)
         End If
+        cAlbum1.SetAlbumDirty()
     End Sub
 
     Private Sub AlbumRegWordInput(ByVal strText As String)
@@ -450,7 +451,7 @@ Public Class frmRegWordList
 
             Case cPublicVar.EnumPHFTC.mm_ExComment
                 If Not (cPublicVar.m_GetFocusPTCIndex >= 0 And cPublicVar.m_GetFocusPTCIndex <= cDrawPicture.GetUbound(cAlbum1.m_AlbumForm.ExComment, 0)) Then
-                    Exit Select
+                    GoTo NoPHFTCSelected
                 End If
                 SetUnDoToolStripButtonText(cPublicVar.EnumPHFTC.mm_ExComment)
                 With cAlbum1.m_AlbumForm.ExComment(cPublicVar.m_GetFocusPTCIndex)
@@ -612,6 +613,7 @@ NoPHFTCSelected:
         Dim MyIcon As Icon = My.Resources.SizeGrip
         ' The size-grip icon is drawn in the panel's bottom-right corner.
         e.Graphics.DrawIcon(MyIcon, CInt((CType(sender, Panel).ClientRectangle.Width - MyIcon.Width)), CInt((CType(sender, Panel).ClientRectangle.Height - MyIcon.Height)))
+        MyIcon.Dispose()
     End Sub
 
     Private Sub btnGroupListShow_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnGroupListShow.Click
