@@ -251,7 +251,7 @@ Public Class frmRename
 
             '旧ファイル名
             strFileNamePath = mstrPath & strMyFile(PicNum + 1)
-            If strNewFileName <> String.Empty Then
+            If FolderNameText.Text <> String.Empty Then
                 strFileExt = System.IO.Path.GetExtension(strFileNamePath)
                 '新ファイル名
                 strNewFileNamePath = mstrPath & strNewFileName
