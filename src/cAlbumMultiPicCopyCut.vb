@@ -151,7 +151,8 @@ Partial Module cAlbumMultiPicCopyCut
         ' The loop walks from the highest selected number down to the lowest while j counts down
         ' from the last slot, so the highest picture number fills the last slot of the jagged
         ' arrays.
-        For tmpI = tmpsortPicArray(cDrawPicture.GetUbound(tmpsortPicArray, 0)) To tmpsortPicArray(0) Step -1
+        For nIdx As Integer = cDrawPicture.GetUbound(tmpsortPicArray, 0) To 0 Step -1
+            tmpI = tmpsortPicArray(nIdx)
 
             SubAlbumCopyPicInfo(tmpI, j)
             SubMamezuCopyPicInfo(tmpI, j)
@@ -173,7 +174,7 @@ Partial Module cAlbumMultiPicCopyCut
                     .ProgressBar1.Refresh()
 
                 End If
-                .Label1.Text = (cDrawPicture.GetUbound(tmpsortPicArray, 0) - j + 1) & "/" & .ProgressBar1.Maximum
+                .Label1.Text = Math.Min(cDrawPicture.GetUbound(tmpsortPicArray, 0) - j + 1, .ProgressBar1.Maximum) & "/" & .ProgressBar1.Maximum
             End With
 
             ' Lets the progress form repaint between pictures; without it the bar and label stay
