@@ -191,6 +191,32 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        ' Pictures 1 and 3 chosen in the album's thumbnail list and cut: 2 and 4 stay.
+        <Fact>
+        Public Sub PicturesWithAGapBetweenThemAreCutAlone()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg", "d.jpg")
+            Dim names = AlbumTest.Pictures()
+            AlbumEditTest.SelectPictures(1, 3)
+            TestSupport.Ui(Sub() cAlbumMultiPicCopyCut.MultiPicCut())
+            AlbumTest.WaitIdle()
+            Assert.Equal({names(1), names(3)}, AlbumTest.Pictures())
+            Assert.Empty(TestSupport.Answered)
+        End Sub
+
+        ' Pictures 1 and 3 chosen in the album's thumbnail list, copied and pasted at the end: copies of those two only.
+        <Fact>
+        Public Sub PicturesWithAGapBetweenThemAreCopiedAlone()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg", "d.jpg")
+            Dim bare = AlbumEditTest.Bare(AlbumTest.Pictures())
+            AlbumEditTest.SelectPictures(1, 3)
+            TestSupport.Ui(Sub() cAlbumMultiPicCopyCut.MultiPicCopy())
+            AlbumEditTest.SelectPictures(5)
+            AlbumEditTest.ClickItem(main, "mnuPictureEdit_Click", main.mnuPictureEdit5)
+            Assert.Equal(bare.Concat({bare(0), bare(2)}), AlbumEditTest.Bare(AlbumTest.Pictures()))
+        End Sub
+
         <Fact>
         Public Sub RightPressOnSeveralPicturesOpensTheirMenuWhichMovesNoSelectionWithGaps()
             Dim main = AlbumTest.Start()
