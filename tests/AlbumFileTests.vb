@@ -866,6 +866,40 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        ' The open album shows its cover page; the stored one (saved without) is merged: the cover setting stays the open album's.
+        <Fact>
+        Public Sub MergedAlbumLeavesTheOpenAlbumsCoverSetting()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            AlbumTest.AddPictures(main, "c1.jpg")
+            TestSupport.Ui(Sub() cPrinterSetting.m_FlagShowCover = True)
+            AlbumTest.Responders("frmAlbumAdd") = Sub(f)
+                                                       CType(f, frmAlbumAdd).OptBackward.Checked = True
+                                                       CType(f, frmAlbumAdd).btnOK.PerformClick()
+                                                   End Sub
+            AlbumTest.Click(main, "btnAlbumAdd_Click")
+            Assert.Equal(3, AlbumTest.Pictures().Count(Function(x) x <> ""))
+            Assert.True(TestSupport.Ui(Function() cPrinterSetting.m_FlagShowCover))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        ' Merged into a blank album, the stored album's pictures become the album's.
+        <Fact>
+        Public Sub AlbumMergedIntoABlankAlbumBecomesItsPictures()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            AlbumTest.Responders("frmAlbumAdd") = Sub(f)
+                                                       CType(f, frmAlbumAdd).OptBackward.Checked = True
+                                                       CType(f, frmAlbumAdd).btnOK.PerformClick()
+                                                   End Sub
+            AlbumTest.Click(main, "btnAlbumAdd_Click")
+            Assert.Equal({"a1.jpg", "a2.jpg"}, AlbumTest.Pictures().Where(Function(x) x <> "").Select(Function(x) x.Substring(5)).ToArray())
+            Assert.True(IO.File.Exists(cPublicVar.m_AlbumTempDataFolderPath & AlbumTest.Pictures()(0)))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
         <Fact>
         Public Sub PreviewShowsTheStoredAlbumWithoutOpeningIt()
             Dim main = AlbumTest.Start()
@@ -889,6 +923,26 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("現場A|True|True", shown)
             Assert.Equal({"00001c1.jpg"}, AlbumTest.Pictures())
             Assert.Equal(String.Empty, mFileSave.m_AlbumPath)
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        ' The open album shows its cover page; the stored one previewed (saved without) leaves that setting as it was.
+        <Fact>
+        Public Sub PreviewLeavesTheOpenAlbumsCoverSetting()
+            Dim main = AlbumTest.Start()
+            Dim parent As String = Nothing
+            StoreAndList(main, parent)
+            AlbumTest.AddPictures(main, "c1.jpg")
+            TestSupport.Ui(Sub() cPrinterSetting.m_FlagShowCover = True)
+            Dim shown = False
+            AlbumTest.Responders("frmAlbumPreview") = Sub(f)
+                                                           If Not CBool(f.GetType().GetField("FlagShown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)) Then Exit Sub
+                                                           shown = True
+                                                           CType(f, frmAlbumPreview).btnClose.PerformClick()
+                                                       End Sub
+            AlbumTest.Click(main, "btnPreview_Click")
+            Assert.True(shown)
+            Assert.True(TestSupport.Ui(Function() cPrinterSetting.m_FlagShowCover))
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
