@@ -467,7 +467,7 @@ Partial Module cAlbumPicCopyCut
             For i = 0 To j
 
                 ClipPicinfo = MamezuClipPicObject(i)
-                FileName = ClipPicinfo.FileName
+                If Not ClipPicinfo Is Nothing Then FileName = ClipPicinfo.FileName
                 filespec = ClipPicFolder + FileName
 
 
