@@ -437,6 +437,30 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        <Fact>
+        Public Sub OnlyTheChosenPicturesAreShrunkWhenTheChoiceHasAGap()
+            Dim main = AlbumTest.Start()
+            Dim folder = TestSupport.NewFolder("gap")
+            Dim files = {TestSupport.MakePicture(IO.Path.Combine(folder, "a.jpg"), 2400, 1800, Color.SteelBlue),
+                         TestSupport.MakePicture(IO.Path.Combine(folder, "b.jpg"), 2400, 1800, Color.Olive),
+                         TestSupport.MakePicture(IO.Path.Combine(folder, "c.jpg"), 2400, 1800, Color.Maroon)}
+            AlbumEditTest.AddAsTheyAre(main, files)
+            AlbumEditTest.SelectPictures(1, 3)
+            AlbumTest.Responders("frmResizeSetting") = Sub(f)
+                                                           Dim d = CType(f, frmResizeSetting)
+                                                           d.OptStandard.Checked = True
+                                                           d.ComboStandardSize.SelectedIndex = 0
+                                                           d.OptTarget0.Checked = True
+                                                           d.btnOK.PerformClick()
+                                                       End Sub
+            AlbumTest.Responders("frmResizeResult") = Sub(f) CType(f, frmResizeResult).btnOK.PerformClick()
+            AlbumTest.Click(main, "mnuAlbumResize_Click")
+            Assert.True(AlbumEditTest.PictureSize(1).Width < 2400, AlbumEditTest.PictureSize(1).ToString())
+            Assert.Equal(New Size(2400, 1800), AlbumEditTest.PictureSize(2))
+            Assert.True(AlbumEditTest.PictureSize(3).Width < 2400, AlbumEditTest.PictureSize(3).ToString())
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
     End Class
 
     ''' <summary>The album pane's picture frames (ExPic, joined by name): a press selects the picture, a double click opens the photo detail editor on it.</summary>
