@@ -155,6 +155,32 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(bare.Skip(per).Take(per).Concat(bare.Take(per)), AlbumEditTest.Bare(AlbumTest.Pictures()).Take(2 * per))
         End Sub
 
+        ' Page 1 moved behind page 3 of another group: that group loses no page, so it lands behind page 3.
+        <Fact>
+        Public Sub PageMovedBehindAPageOfAnotherGroupLandsBehindThatPage()
+            Dim main = AlbumTest.Start()
+            Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.AddPictures(main, Enumerable.Range(1, 2 * per + 1).Select(Function(i) "b" & i & ".jpg").ToArray())
+            Dim b = AlbumEditTest.Bare(AlbumTest.Pictures())
+            AlbumTest.SelectGroup(main, 0)
+            AlbumTest.AddPictures(main, Enumerable.Range(1, per + 1).Select(Function(i) "a" & i & ".jpg").ToArray())
+            Dim a = AlbumEditTest.Bare(AlbumTest.Pictures())
+            AlbumTest.Responders("frmPageMoveSetting") = Sub(f)
+                                                             Dim d = CType(f, frmPageMoveSetting)
+                                                             d.numSrcFrom.Value = 1
+                                                             d.numSrcTo.Value = 1
+                                                             d.ComboDestGroup.SelectedIndex = 1
+                                                             d.numDest.Value = 3
+                                                             d.OptBackward.Checked = True
+                                                             d.btnOK.PerformClick()
+                                                         End Sub
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPageMove_Click")
+            Dim moved = AlbumEditTest.Bare(AlbumGroupTest.GroupPictures(main, 1)).Where(Function(n) n <> "")
+            Assert.Equal(b.Where(Function(n) n <> "").Concat(a.Take(per)), moved)
+        End Sub
+
     End Class
 
     ''' <summary>Several album pictures at once: copy, cut, move, delete, rotate, flip, fit.</summary>
