@@ -106,6 +106,23 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub PagePastedBehindPageOneKeepsTheRichCommentsOfPageOne()
+            Dim main = AlbumTest.Start()
+            Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
+            AlbumTest.AddPictures(main, Enumerable.Range(1, per + 1).Select(Function(i) "p" & i & ".jpg").ToArray())
+            Dim rtf = "{\rtf1\ansi\deff0 cover\par}"
+            TestSupport.Ui(Sub()
+                               cPublicVar.CommentArray(2) = "cover"
+                               cPublicVar.RTFCommentArray(2) = rtf
+                           End Sub)
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPageCopy_Click")
+            AlbumTest.Click(main, "mnuPasteBackward_Click")
+            Assert.Equal(rtf, TestSupport.Ui(Function() cPublicVar.RTFCommentArray(2)))
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
+
+        <Fact>
         Public Sub CutPagePastedBehindAndPageMovedBackChangeThePageOrder()
             Dim main = AlbumTest.Start()
             Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
