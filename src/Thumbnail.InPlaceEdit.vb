@@ -178,7 +178,7 @@ Partial Public Class Thumbnail
                         If KeyCode = Keys.Enter Then
                             If cPublicVar.m_PageNumL = 0 Then
                                 SelectedPageNum = 1
-                                AddIndex = cPageAttribute.GetKosu(1)
+                                AddIndex = cPageAttribute.GetKosu(cPublicVar.m_PageNumL)
                             Else
                                 SelectedPageNum = cPublicVar.m_PageNumL
                                 AddIndex = 0
@@ -1642,7 +1642,7 @@ Partial Public Class Thumbnail
 
                 ' Page 1 has no previous page to copy from. Otherwise the item is enabled only
                 ' when the previous footer holds text.
-                If PageNum = 1 Then
+                If PageNum <= 1 Then
                     mnuHFContentsEdit(0).Enabled = False
                 Else
                     If FooterArray(PageNum - 1) = "" Then
