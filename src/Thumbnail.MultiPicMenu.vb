@@ -368,7 +368,6 @@ Partial Public Class Thumbnail
         ' save/open busy flag and the visibility of the focused picture. PerformClick raises Click
         ' only when the button can be selected.
         btnTagYellow.PerformClick()
-        SetAlbumDirty()
     End Sub
 
     Private Sub mnuAlbumRedTag_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAlbumRedTag.Click
@@ -384,7 +383,6 @@ Partial Public Class Thumbnail
         ' Runs btnTagRed_Click, which repeats the busy, selection and visibility checks with
         ' IsOnlyOnePicSelected(True).
         btnTagRed.PerformClick()
-        SetAlbumDirty()
     End Sub
 
 
@@ -464,9 +462,9 @@ Partial Public Class Thumbnail
             '貼り付ける
             m_AlbumPicInfo(m_SelectedPicNum).tmpTagIndexInfo = m_CopyTagIndexInfo
             PictureRenewal() '画像検索
+            SetAlbumDirty()
+            ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
         End If
-        SetAlbumDirty()
-        ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_Tag, 0, 0)
     End Sub
 
     '----------------------------------------------
