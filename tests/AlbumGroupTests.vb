@@ -363,6 +363,21 @@ Namespace FreePhotomasterPro.NET
             Assert.False(TestSupport.Ui(Function() cPublicVar.m_AlbumPicInfo(1).tmpTagIndexInfo.tmpFlagIndexShow))
         End Sub
 
+        ''' <summary>A tag paste with no tag cut or copied before pastes nothing and leaves the album unchanged.</summary>
+        <Fact>
+        Public Sub TagPasteWithNothingCopiedLeavesTheAlbumUnchanged()
+            Dim main = StartAlbumOnly()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            AlbumGroupTest.SelectAlbumPicture(1)
+            TestSupport.Ui(Sub()
+                               cAlbumTag.m_FlagCopyTagIndexInfo = False
+                               cAlbum1.ResetAlbumDirty()
+                           End Sub)
+            AlbumTest.Click(main, "mnuAlbumTagPaste_Click")
+            Assert.False(TestSupport.Ui(Function() cPublicVar.m_AlbumPicInfo(1).tmpTagIndexInfo.tmpFlagIndexShow))
+            Assert.False(TestSupport.Ui(Function() cAlbum1.IsAlbumDirty()))
+        End Sub
+
         <Fact>
         Public Sub RightClickOnATagOpensTheTagMenuOnItsPicture()
             Dim main = StartAlbumOnly()

@@ -549,6 +549,22 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("-A#", mPicNum.m_strPicNumFormatRight)
         End Sub
 
+        ''' <summary>A user format typed with leading spaces is taken as typed, split at its '#'.</summary>
+        <Fact>
+        Public Sub UserFormatWithLeadingSpacesIsTakenAsTyped()
+            Dim main = MainWindow()
+            Dim closed = Post(main, Sub() main.mnuPicInfoFormat.PerformClick())
+            Dim dlg = CType(WaitForm("frmPicInfoFormat"), frmPicInfoFormat)
+            Ui(Sub()
+                   dlg.OptPicNumFormat3.Checked = True
+                   dlg.ComboPicNumUserFormat.Text = "  A#"
+                   dlg.btnOK.PerformClick()
+               End Sub)
+            WaitUntil(closed, "format dialog closed")
+            Assert.Equal("  A", mPicNum.m_strPicNumFormatLeft)
+            Assert.Equal("", mPicNum.m_strPicNumFormatRight)
+        End Sub
+
     End Class
 
     ''' <summary>写真番号を付ける/付けない are offered where they act, in the menu of a title or comment box.</summary>
