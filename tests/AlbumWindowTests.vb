@@ -784,6 +784,34 @@ Namespace FreePhotomasterPro.NET
             Assert.True(Ui(Function() main.新規作成ToolStripButton1.Enabled AndAlso main.mnuNewAlbum7アルバムをExcel保存.Enabled))
         End Sub
 
+        ''' <summary>There 前頁のヘッダ情報を入力 on page 2 takes page 1's header also when the header texts end at page 1.</summary>
+        <Fact>
+        Public Sub PreviousPagesHeaderGoesThereToAPageWithoutTextYet()
+            Dim main = MainWithPages(3)
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Ui(Sub() cAlbum1.ShowIndicatedPage(2, True, True))
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Dim left = cPublicVar.m_PageNumL
+            Ui(Sub() MouseDownOn(album.TextHeader(If(left = 2, 0, 1))))
+            TestSupport.Pump(300)
+            Ui(Sub()
+                   ReDim Preserve cPublicVar.HeaderArray(1)
+                   ReDim Preserve cPublicVar.RTFHeaderArray(1)
+                   cPublicVar.HeaderArray(1) = "基礎工"
+                   cPublicVar.RTFHeaderArray(1) = ""
+               End Sub)
+            Dim copied = Post(album, Sub() album.mnuHFContentsEdit0.PerformClick())
+            Try
+                WaitUntil(copied, "previous page's header")
+            Finally
+                Ui(Sub() main.btnWindow.PerformClick())
+                WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            End Try
+            Assert.Equal("基礎工", cPublicVar.HeaderArray.ElementAtOrDefault(2))
+        End Sub
+
         ''' <summary>With the main window's folder pane hidden meanwhile, 右寄せ there right-aligns the
         ''' header of the split window.</summary>
         <Fact>
