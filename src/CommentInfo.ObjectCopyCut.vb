@@ -254,8 +254,8 @@ Partial Friend Class CommentInfo
                 My.Computer.Clipboard.Clear()
                 My.Computer.Clipboard.SetText(YokoTextBase.SelectedText)
             Catch
+                Exit Sub
             End Try
-            ' The selected text is removed whether or not the clipboard write succeeded.
             YokoTextBase.SelectedText = String.Empty
             emSelectedEnd = 0
         End If
