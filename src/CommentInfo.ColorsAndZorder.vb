@@ -338,6 +338,10 @@ Partial Friend Class CommentInfo
                 n = n + 1
             End If
         Next i
+        For i = n To cDrawPicture.GetUbound(PastedObjectType, 0)
+            PastedObjectType(i) = EnumObjectSelect.mm_NonObject
+            PastedObject(i) = Nothing
+        Next i
 
     End Sub
 
