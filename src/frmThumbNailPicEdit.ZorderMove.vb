@@ -50,7 +50,7 @@ Partial Friend Class frmThumbNailPicEdit
         Next
 
         ' Copies back in ascending Zorder from index 0, skipping empty slots. Entries at index k
-        ' and above are not touched.
+        ' and above are cleared.
         k = 0
         For i = 0 To cDrawPicture.GetUbound(ObjectType, 0)
             If ObjectType(i) <> mObjectCommon.EnumObjectSelect.mm_NonObject Then
@@ -58,6 +58,10 @@ Partial Friend Class frmThumbNailPicEdit
                 cAlbumObjectArray.PastedObject(k) = Obj(i)
                 k = k + 1
             End If
+        Next
+        For i = k To cDrawPicture.GetUbound(cAlbumObjectArray.PastedObjectType, 0)
+            cAlbumObjectArray.PastedObjectType(i) = mObjectCommon.EnumObjectSelect.mm_NonObject
+            cAlbumObjectArray.PastedObject(i) = Nothing
         Next
     End Sub
 
