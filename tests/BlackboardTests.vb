@@ -99,6 +99,96 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' A style whose free-entry section is left open (style 3, 略図（下）, with its closing row B3 made
+        ' a B2) is refused by the style editor's OK with a warning; the style is kept once closed again.
+        <Fact>
+        Public Sub StyleWithAnOpenFreeSectionIsRefusedByOk()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim album = TestSupport.Answer
+            AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
+                                                        End Sub
+            AlbumTest.Responders("frmBKStyle") = Sub(d)
+                                                 End Sub
+            Dim board As frmBKBoardSetting = Nothing, f As frmBKStyle = Nothing
+            Dim boardShown As Task = Nothing, styleShown As Task = Nothing
+            Dim presses = 0
+            Try
+                boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
+                board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
+                styleShown = ShowModal(Sub() board.btnBKStyleChange.PerformClick(), Function() My.MyProject.Forms.frmBKStyle)
+                f = Ui(Function() My.MyProject.Forms.frmBKStyle)
+                Ui(Sub() f.emBKBoardStyleIndex = 3)
+                Dim warnings = TestSupport.Answered.Count
+                ' first OK with the section open, the next one with it closed again
+                PictureEditorTests.Press(Of frmBKStyleEdit)("OK", Sub(d)
+                                                                     Dim info = d.GetType().GetField("emBKBoardStyleInfo", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(d)
+                                                                     Dim rows() As String = DirectCast(info, mBKBoard.BKBoardStyleInfo).tmRowDesign
+                                                                     presses += 1
+                                                                     rows(5) = If(presses = 1, "B2", "B3")
+                                                                 End Sub)
+                Ui(Sub() f.btnStyleEdit.PerformClick())
+                TestSupport.Answer = album
+                Assert.Contains(TestSupport.Answered.Skip(warnings), Function(m) m.Contains("自由記入欄が閉じていません"))
+                Assert.Equal(2, presses)
+                Assert.Equal("B3", Ui(Function() f.emBKBoardStyleInfo(3).tmRowDesign(5)))
+            Finally
+                TestSupport.Answer = album
+                If styleShown IsNot Nothing Then
+                    Ui(Sub() f.btnCancel.PerformClick())
+                    Assert.True(styleShown.Wait(20000), "frmBKStyle did not close")
+                End If
+                If boardShown IsNot Nothing Then
+                    Ui(Sub() board.Close())
+                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
+                End If
+                AlbumTest.Responders.Remove("frmBKBoardSetting")
+                AlbumTest.Responders.Remove("frmBKStyle")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
+        ' The style editor left by OK, then 黒板スタイル closed by its title bar button: the board is
+        ' told Cancel, as nothing was applied.
+        <Fact>
+        Public Sub StyleWindowClosedAfterAnEditReportsCancel()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Dim album = TestSupport.Answer
+            AlbumTest.Responders("frmBKBoardSetting") = Sub(d)
+                                                        End Sub
+            AlbumTest.Responders("frmBKStyle") = Sub(d)
+                                                 End Sub
+            Dim board As frmBKBoardSetting = Nothing, f As frmBKStyle = Nothing
+            Dim boardShown As Task = Nothing, styleShown As Task = Nothing
+            Try
+                boardShown = ShowModal(Sub() ci.電子黒板ToolStripButton1.PerformClick(), Function() My.MyProject.Forms.frmBKBoardSetting)
+                board = Ui(Function() My.MyProject.Forms.frmBKBoardSetting)
+                styleShown = ShowModal(Sub() board.btnBKStyleChange.PerformClick(), Function() My.MyProject.Forms.frmBKStyle)
+                f = Ui(Function() My.MyProject.Forms.frmBKStyle)
+                PictureEditorTests.Press(Of frmBKStyleEdit)("OK")
+                Ui(Sub() f.btnStyleEdit.PerformClick())
+                TestSupport.Answer = album
+                Ui(Sub() f.Close())
+                Assert.True(styleShown.Wait(20000), "frmBKStyle did not close")
+                styleShown = Nothing
+                Assert.Equal(DialogResult.Cancel, Ui(Function() cDrawPicture.m_ReturnDialog))
+            Finally
+                TestSupport.Answer = album
+                If styleShown IsNot Nothing Then
+                    Ui(Sub() f.btnCancel.PerformClick())
+                    Assert.True(styleShown.Wait(20000), "frmBKStyle did not close")
+                End If
+                If boardShown IsNot Nothing Then
+                    Ui(Sub() board.Close())
+                    Assert.True(boardShown.Wait(20000), "frmBKBoardSetting did not close")
+                End If
+                AlbumTest.Responders.Remove("frmBKBoardSetting")
+                AlbumTest.Responders.Remove("frmBKStyle")
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
         Private Declare Function XOpenDisplay Lib "libX11" (ByVal name As IntPtr) As IntPtr
         Private Declare Function XSetInputFocus Lib "libX11" (ByVal display As IntPtr, ByVal window As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
         Private Declare Function XCloseDisplay Lib "libX11" (ByVal display As IntPtr) As Integer
