@@ -507,6 +507,32 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' A photo marked as no correction (選択写真を補正なしにする) keeps its row when the list is
+        ' shown again, so the rows still match the photos behind them.
+        <Fact>
+        Public Sub PhotoMarkedAsNoCorrectionKeepsItsRow()
+            Dim file = LowContrastPicture(".jpg")
+            Dim main = PictureEditorTests.ShowFolder(IO.Path.GetDirectoryName(file))
+            PictureEditorTests.ClickThumbnail(main, 0)
+            Dim rows = -1
+            PictureEditorTests.Press(Of frmAutoLevelCorrectThumbNailSaveFolderSetting)("OK")
+            PictureEditorTests.Press(Of frmAutoLevelCorrectWizard)("解析開始")
+            PictureEditorTests.Press(Of frmAutoLevelCorrect)("閉じる", Sub(d)
+                                                                       Dim f = DirectCast(d, frmAutoLevelCorrect)
+                                                                       f.ListView1.Items(0).Selected = True
+                                                                       f.btnNoCorrect.PerformClick()
+                                                                       f.btnListViewlRefresh.PerformClick()
+                                                                       rows = f.ListView1.Items.Count
+                                                                   End Sub)
+            Try
+                Ui(Sub() main.btnThumbNailAutoLevel.PerformClick())
+                Pump(500)
+                Assert.Equal(1, rows)
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
