@@ -81,7 +81,6 @@ Public Class frmPicRatio
     Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
         'モデレスコンテキストメニュー考慮
         DoOpacity(Me)
-        m_ReturnDialog = System.Windows.Forms.DialogResult.OK
         ' Only the typed value needs checking; the other two options supply a fixed or current
         ' ratio.
         If OptRatio(2).Checked AndAlso (Val(txtRatio.Text) < 0.2 Or Val(txtRatio.Text) > 6.0) Then
@@ -93,6 +92,7 @@ Public Class frmPicRatio
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
         End If
+        m_ReturnDialog = System.Windows.Forms.DialogResult.OK
         '新しい縦横比をセットする
         If OptRatio(0).Checked Then
         ElseIf OptRatio(1).Checked Then
@@ -192,6 +192,7 @@ Public Class frmPicRatio
             Dim PosY2 As Single = .Top + 15 + ((.Height - 30 - sizF2.Height) / 2)
             g.DrawString(Str2, Fnt2, Brushes.Black, PosX2, PosY2)
             Fnt2.Dispose()
+            PenAxis.Dispose()
         End With
     End Sub
 
