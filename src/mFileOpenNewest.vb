@@ -142,14 +142,14 @@ Namespace FreePhotomasterPro.NET
             If cPublicVar.CoverTitleFontBoldIndex > 1 Then cPublicVar.CoverTitleFontBoldIndex = 1
             If cPublicVar.CoverTitleUnderLineIndex > 1 Then cPublicVar.CoverTitleUnderLineIndex = 1
 
-            If cPublicVar.CoverItemFontNameIndex >= cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then cPublicVar.CoverItemFontNameIndex = 2
+            If cPublicVar.CoverItemFontNameIndex > cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then cPublicVar.CoverItemFontNameIndex = 2
             If cPublicVar.CoverItemFontSizeIndex > 13 + (mComboSetting.m_MaxFontSize - 20) / 2 + 1 Then cPublicVar.CoverItemFontSizeIndex = 6
             If cPublicVar.CoverItemFontBoldIndex > 1 Then cPublicVar.CoverItemFontBoldIndex = 1
             If cPublicVar.CoverItemAlignIndex > 3 Then cPublicVar.CoverItemAlignIndex = 3
             If cPublicVar.CoverItemWidthIndex > 4 Then cPublicVar.CoverItemWidthIndex = 2
             If cPublicVar.CoverItemUnderLineIndex > 1 Then cPublicVar.CoverItemUnderLineIndex = 1
 
-            If cPublicVar.CoverContentsFontNameIndex >= cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then cPublicVar.CoverContentsFontNameIndex = 2
+            If cPublicVar.CoverContentsFontNameIndex > cDrawPicture.GetUbound(mFontName.FontNameArray, 0) Then cPublicVar.CoverContentsFontNameIndex = 2
             If cPublicVar.CoverContentsFontSizeIndex > 13 + (mComboSetting.m_MaxFontSize - 20) / 2 + 1 Then cPublicVar.CoverContentsFontSizeIndex = 6
             If cPublicVar.CoverContentsFontBoldIndex > 1 Then cPublicVar.CoverContentsFontBoldIndex = 1
             If cPublicVar.CoverContentsAlignIndex > 2 Then cPublicVar.CoverContentsAlignIndex = 0
