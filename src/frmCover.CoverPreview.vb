@@ -203,9 +203,10 @@ Partial Public Class frmCover
         cPublicVar.CoverContentsUnderLineIndex = ContentsUnderlineIndex
         cPrinterSetting.m_FlagCoverPreview = True
         cPrintPreviewEx.ColPoint = 1.97
-        ' The group output flags are cleared here and are not put back with the other values
-        ' below. They are made by the print settings dialog, which may not have been opened yet.
+        ' The group output flags are cleared here and put back with the other values below. They
+        ' are made by the print settings dialog, which may not have been opened yet.
         If cPublicVar.m_GroupTabOutPut Is Nothing Then ReDim cPublicVar.m_GroupTabOutPut(cAlbumMultiShow.m_AlbumTabNum - 1)
+        Dim tmpGroupTabOutPut() As Boolean = CType(cPublicVar.m_GroupTabOutPut.Clone(), Boolean())
         For i = 0 To cAlbumMultiShow.m_AlbumTabNum - 1
             cPublicVar.m_GroupTabOutPut(i) = False
         Next
@@ -262,6 +263,7 @@ Partial Public Class frmCover
         cPublicVar.CoverContentsAlignIndex = emOldCoverContentsAlignIndex
         cPublicVar.CoverContentsWidthIndex = emOldCoverContentsWidthIndex
         cPublicVar.CoverContentsUnderLineIndex = emOldCoverContentsUnderLineIndex
+        cPublicVar.m_GroupTabOutPut = tmpGroupTabOutPut
     End Sub
 
     ''' <summary>
