@@ -443,6 +443,29 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        <Fact>
+        Public Sub RatioRefusedAndTheDialogClosedKeepsTheFrameRatio()
+            Dim main = AlbumTest.Start()
+            Dim dir = TestSupport.NewFolder("pics")
+            AlbumTest.AddFiles(main, {TestSupport.MakePicture(IO.Path.Combine(dir, "a.jpg"), 60, 120, Color.Green)})
+            AlbumEditTest.SelectPictures(1)
+            Dim ratio = Function() TestSupport.Ui(Function()
+                                                      Dim p = cPublicVar.tmPageInfo(1)
+                                                      Return cPublicVar.tmStyle(p.tmLayoutStyle, p.tmSelectedPicSheetNum, p.tmFlagSelectedPaper).tmnRatio
+                                                  End Function)
+            Dim before = ratio()
+            ' 9 is past 6.0: OK is refused, then the window is closed by its close box
+            AlbumTest.Responders("frmPicRatio") = Sub(f)
+                                                      CType(f, frmPicRatio).OptRatio2.Checked = True
+                                                      CType(f, frmPicRatio).txtRatio.Text = "9"
+                                                      CType(f, frmPicRatio).btnOK.PerformClick()
+                                                      f.Close()
+                                                  End Sub
+            AlbumTest.Click(main, "アルバム写真欄の形状縦横比変更ToolStripMenuItem_Click")
+            Assert.Contains(TestSupport.Answered, Function(x) x.Contains("0.2～6.0"))
+            Assert.Equal(before, ratio())
+        End Sub
+
     End Class
 
     ''' <summary>Shrinking the album's pictures.</summary>
