@@ -250,6 +250,41 @@ Namespace FreePhotomasterPro.NET
             WaitUntil(closed, "cover closed")
         End Sub
 
+        ' The groups chosen for printing are the same after the group name and cover previews.
+        <Fact>
+        Public Sub GroupsChosenForPrintingOutliveThePreviews()
+            Dim main = MainWindow()
+            Dim chosen = Ui(Function()
+                                ReDim cPublicVar.m_GroupTabOutPut(cAlbumMultiShow.m_AlbumTabNum - 1)
+                                cPublicVar.m_GroupTabOutPut(0) = True
+                                cPublicVar.m_GroupTabOutPut(2) = True
+                                Return CType(cPublicVar.m_GroupTabOutPut.Clone(), Boolean())
+                            End Function)
+            Dim closed = Post(main, Sub() main.表紙設定.PerformClick())
+            Dim cover = CType(WaitForm("frmCover"), frmCover)
+            Ui(Sub()
+                   cover.TabControl1.SelectedIndex = 1
+                   cover.ListView1.Items(0).Selected = True
+               End Sub)
+            ' before the print settings dialog has made the flags
+            Ui(Sub() cPublicVar.m_GroupTabOutPut = Nothing)
+            Ui(Sub() cover.btnGroupNamePreview.PerformClick())
+            Assert.True(Ui(Function() cPrinterSetting.PrintPreviewForm.Visible))
+            Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
+            Ui(Sub() cPublicVar.m_GroupTabOutPut = CType(chosen.Clone(), Boolean()))
+            Ui(Sub() cover.btnGroupNamePreview.PerformClick())
+            Assert.True(Ui(Function() cPrinterSetting.PrintPreviewForm.Visible))
+            Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
+            Assert.Equal(chosen, Ui(Function() cPublicVar.m_GroupTabOutPut))
+            Ui(Sub() cover.TabControl1.SelectedIndex = 0)
+            Ui(Sub() cover.表紙プレビュー.PerformClick())
+            Assert.True(Ui(Function() cPrinterSetting.PrintPreviewForm.Visible))
+            Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
+            Assert.Equal(chosen, Ui(Function() cPublicVar.m_GroupTabOutPut))
+            Ui(Sub() cover.btnCancel.PerformClick())
+            WaitUntil(closed, "cover closed")
+        End Sub
+
     End Class
 
     ''' <summary>A layout chosen in レイアウト設定 becomes the album's page layout.</summary>
