@@ -86,10 +86,11 @@ Partial Public Class frmMakePanorama
 
         ' 元に戻すバッファとして使用する
         CopyhBitmap = cDrawPicture.CopyDIBSection(PresentDIBSectionMove)
-        ' When the copy fails, nothing has been changed yet, so the routine can stop here.
+        ' When the copy fails, the frozen view is restored and the routine stops here.
         If CopyhBitmap = 0 Then
             MessageBox.Show("メモリ不足により、ビットマップのコピーができないため、操作を続行できません。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK)
             Me.Cursor = Cursors.Default
+            Call SetAfterColorCorrection()
             Exit Sub
         End If
 
@@ -113,6 +114,7 @@ Partial Public Class frmMakePanorama
                 cAPIFunctions.DeleteObject(CopyhBitmap)
                 PresentDIBSectionMove = 0
             End If
+            Call SetAfterColorCorrection()
             Me.Cursor = System.Windows.Forms.Cursors.Default
             Call SetTrimEmpty() ' 切り取り線を消す
             Exit Sub
