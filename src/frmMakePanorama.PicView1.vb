@@ -461,7 +461,9 @@ DoNotMiddleButtonCursor:
                 End If
                 If GetUbound(OrgPicView2PointF, 0) = 1 Then
                     If Not ShowPanoramaPreview(0) Then
-                        Exit Sub
+                        FlagPanoramaPoint1Move = False
+                        FlagPanoramaPoint2Move = False
+                        GoTo ResetPicMove
                     End If
                 End If
             End If
