@@ -438,6 +438,7 @@ DoNotMiddleButtonCursor:
         DeleteObject(NewPen)
         SetROP2(hdc, oldDrawMode)
         Gr.ReleaseHdc(hdc)
+        Gr.Dispose()
         DrawPolygonBorderLine = True
     End Function
     Private Sub PicView1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PicView1.MouseUp
