@@ -85,6 +85,27 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' The file-size box of the save dialog takes digits and '.', and drops letters, those from
+        ' "a" to "i" too.
+        <Fact>
+        Public Sub TheFileSizeBoxTakesDigitsAndDropsLetters()
+            Dim d = Ui(Function() New frmPanoramaSave())
+            Try
+                Dim dropped = Function(c As Char) Ui(Function()
+                                                         Dim e As New KeyPressEventArgs(c)
+                                                         GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(d.txtSaveFileSize0, New Object() {e})
+                                                         Return e.Handled
+                                                     End Function)
+                Assert.False(dropped("5"c))
+                Assert.False(dropped("."c))
+                Assert.True(dropped("a"c))
+                Assert.True(dropped("i"c))
+                Assert.True(dropped("z"c))
+            Finally
+                Ui(Sub() d.Dispose())
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
