@@ -98,11 +98,12 @@ Partial	Module cAlbum2
 
 			' With nothing selected, the style only applies to text typed next. The method then
 			' exits early, so it does not save the RTF, reset the alignment or mark the album
-			' dirty, and m_FlagKillEnter stays True.
+			' dirty.
 			If .SelectionLength = 0 Then
 				If m_emFontSetting = FontSetting.mm_FontColor Then
 					.SelectionColor = ToColor(GetAlbumRGBColor(m_FontColorIndex))
 					m_FlagText = False
+					m_FlagKillEnter = False
 					Exit Sub
 				ElseIf m_emFontSetting = FontSetting.MM_FontBold Then
 					If m_FontBold Then
@@ -119,6 +120,7 @@ Partial	Module cAlbum2
 						End If
 					End If
 					m_FlagText = False
+					m_FlagKillEnter = False
 					Exit Sub
 				ElseIf m_emFontSetting = FontSetting.MM_FontULine Then
 					If m_FontULine Then
@@ -133,6 +135,7 @@ Partial	Module cAlbum2
 						End If
 					End If
 					m_FlagText = False
+					m_FlagKillEnter = False
 					Exit Sub
 				End If
 			End If
