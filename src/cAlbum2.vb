@@ -130,6 +130,7 @@ Partial Module cAlbum2
                 If m_emFontSetting = FontSetting.mm_FontColor Then
                     .SelectionColor = ToColor(GetAlbumRGBColor(m_FontColorIndex))
                     m_FlagText = False
+                    m_FlagKillEnter = False
                     Exit Sub
                 ElseIf m_emFontSetting = FontSetting.MM_FontBold Then
                     '太字
@@ -147,6 +148,7 @@ Partial Module cAlbum2
                         End If
                     End If
                     m_FlagText = False
+                    m_FlagKillEnter = False
                     Exit Sub
                 ElseIf m_emFontSetting = FontSetting.MM_FontULine Then
                     If m_FontULine Then
@@ -163,6 +165,7 @@ Partial Module cAlbum2
                         End If
                     End If
                     m_FlagText = False
+                    m_FlagKillEnter = False
                     Exit Sub
                 End If
             End If
