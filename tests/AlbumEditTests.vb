@@ -538,18 +538,18 @@ Namespace FreePhotomasterPro.NET
             TestSupport.Ui(Sub() main.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {main.ExPic(frame), e}))
         End Sub
 
-        ''' <summary>A press and release on frame ExPic(frame) with Ctrl held: Mono's X11 keyboard state, which Control.ModifierKeys reads, says Ctrl meanwhile.</summary>
-        Private Shared Sub CtrlClick(ByVal main As Thumbnail, ByVal frame As Integer)
+        ''' <summary>A press and release on frame ExPic(frame) with Ctrl (or the key of virtual-key code vk) held: Mono's X11 keyboard state, which Control.ModifierKeys reads, says Ctrl meanwhile.</summary>
+        Private Shared Sub CtrlClick(ByVal main As Thumbnail, ByVal frame As Integer, Optional ByVal vk As Integer = &H11)
             Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.Instance
             Dim kb = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUIX11").GetField("Keyboard", flags).GetValue(Nothing)
             Dim state() As Byte = kb.GetType().GetField("key_state_table", flags).GetValue(kb)
             Dim e As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
-            TestSupport.Ui(Sub() state(&H11) = &H80)
+            TestSupport.Ui(Sub() state(vk) = &H80)
             Try
                 OnFrame(main, "ExPic_MouseDown", e, frame)
                 OnFrame(main, "ExPic_MouseUp", e, frame)
             Finally
-                TestSupport.Ui(Sub() state(&H11) = 0)
+                TestSupport.Ui(Sub() state(vk) = 0)
             End Try
         End Sub
 
@@ -566,6 +566,19 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({2}, TestSupport.Ui(Function() cAlbumMultiPicCopyCut.m_SelectedPicNumArray))
             CtrlClick(main, 0)
             Assert.Equal({2, 1}, TestSupport.Ui(Function() cAlbumMultiPicCopyCut.m_SelectedPicNumArray))
+        End Sub
+
+        <Fact>
+        Public Sub ShiftClickOnTheAnchorKeepsItSelectedAndShiftClickFurtherOnSelectsTheRange()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg")
+            Dim e As New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0)
+            OnFrame(main, "ExPic_MouseDown", e)
+            OnFrame(main, "ExPic_MouseUp", e)
+            CtrlClick(main, 1, &H10)
+            Assert.Equal({2}, TestSupport.Ui(Function() cAlbumMultiPicCopyCut.m_SelectedPicNumArray))
+            CtrlClick(main, 2, &H10)
+            Assert.Equal({2, 3}, TestSupport.Ui(Function() cAlbumMultiPicCopyCut.m_SelectedPicNumArray))
         End Sub
 
         <Fact>
