@@ -338,6 +338,45 @@ Namespace FreePhotomasterPro.NET
             Next
         End Sub
 
+        ''' <summary>Starts change on the UI thread, chooses style sheet of the first tab in the layout dialog that it opens, and waits for the change to end.</summary>
+        Private Shared Sub ChooseLayout(ByVal main As Thumbnail, ByVal change As Action, ByVal sheet As Integer)
+            Dim closed = Post(main, change)
+            Dim dlg = CType(WaitForm("LayoutSetting"), LayoutSetting)
+            Ui(Sub()
+                   dlg.SSTab1.SelectedIndex = 0
+                   MouseDownOn(CType(CallByName(dlg, "PicSheet1" & sheet, CallType.Get), Control))
+                   dlg.btnAdapt.PerformClick()
+               End Sub)
+            WaitUntil(closed, "layout change ended")
+        End Sub
+
+        ''' <summary>An album of at least n pages, all in style sheet 2 of the first tab but the last page, which is in sheet 1 (it may take more pages then).</summary>
+        Private Shared Function MainWithLastPageApart(ByVal n As Integer) As Thumbnail
+            Dim main = MainWindow()
+            ChooseLayout(main, Sub() main.レイアウト設定.PerformClick(), 2)
+            MainWithPages(n)
+            Ui(Sub() main.btnLastPage.PerformClick())
+            AlbumEditTest.SelectPage(cPublicVar.m_TotalpageNum)
+            ChooseLayout(main, AddressOf cAlbum1.LayoutChangeForSelectedPage, 1)
+            Ui(Sub() main.btnFirstPage.PerformClick())
+            AlbumEditTest.SelectPage(1)
+            Return main
+        End Function
+
+        ''' <summary>選択ページのレイアウト変更 to the layout the pages already have, on pages followed by a page of another layout, ends and leaves the pages as they were.</summary>
+        <Fact>
+        Public Sub SelectedPagesChangedToTheirOwnLayoutBeforeAnotherLayoutEnds()
+            Dim main = MainWithLastPageApart(3)
+            Dim total = cPublicVar.m_TotalpageNum
+            Dim sheets = Function() Enumerable.Range(1, cPublicVar.m_TotalpageNum).Select(Function(p) cPublicVar.tmPageInfo(p).tmSelectedPicSheetNum).ToArray()
+            Dim changed = sheets()
+            Assert.Equal({2, 2}, changed.Take(2).ToArray())
+            Assert.Equal(1, changed.Last())
+            ChooseLayout(main, Sub() main.mnuSelectedLayout.PerformClick(), 2)
+            Assert.Equal(total, cPublicVar.m_TotalpageNum)
+            Assert.Equal(changed, sheets())
+        End Sub
+
         ''' <summary>レイアウト編集 stores the edited style; キャンセル of the layout dialog puts the styles back.</summary>
         <Fact>
         Public Sub EditedStyleIsStoredAndCancelPutsItBack()
