@@ -639,6 +639,27 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("", mPicNum.m_strPicNumFormatRight)
         End Sub
 
+        ''' <summary>Saving with a format already in the recent list moves it to the front; the list keeps every other entry once.</summary>
+        <Fact>
+        Public Sub AFormatAlreadyInTheRecentListMovesToTheFront()
+            Dim old = Ui(Function() New Object() {cPublicVar.m_PicNumUserFormatArray, mPicNum.m_strPicNumFormatLeft, mPicNum.m_strPicNumFormatRight})
+            Try
+                Ui(Sub()
+                       cPublicVar.m_PicNumUserFormatArray = {"A#", "B#", "C#", "D#"}
+                       mPicNum.m_strPicNumFormatLeft = "C"
+                       mPicNum.m_strPicNumFormatRight = ""
+                       cAlbum1.CheckPicNumUserFormatArray()
+                   End Sub)
+                Assert.Equal({"C#", "A#", "B#", "D#"}, Ui(Function() cPublicVar.m_PicNumUserFormatArray))
+            Finally
+                Ui(Sub()
+                       cPublicVar.m_PicNumUserFormatArray = CType(old(0), String())
+                       mPicNum.m_strPicNumFormatLeft = CStr(old(1))
+                       mPicNum.m_strPicNumFormatRight = CStr(old(2))
+                   End Sub)
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>写真番号を付ける/付けない are offered where they act, in the menu of a title or comment box.</summary>
