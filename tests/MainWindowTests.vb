@@ -738,6 +738,28 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("基礎工 配筋", cPublicVar.TitleArray(1))
         End Sub
 
+        ''' <summary>太字 on a title or comment with nothing selected leaves the other boxes of its kind enterable.</summary>
+        <Fact>
+        Public Sub BoldWithNothingSelectedLeavesTheOtherBoxesEnterable()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
+            Dim flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+            Dim enter = Sub(handler As String, box As Control) TestSupport.Ui(Sub() main.GetType().GetMethod(handler, flags).Invoke(main, New Object() {box, EventArgs.Empty}))
+            Dim bold = Sub(box As RichTextBoxEx) TestSupport.Ui(Sub()
+                                                                    box.SelectionLength = 0
+                                                                    main.GetType().GetMethod("DoFontBold", flags).Invoke(main, Nothing)
+                                                                End Sub)
+            enter("ExComment_Enter", main.ExComment(0))
+            bold(main.ExComment(0))
+            enter("ExComment_Enter", main.ExComment(1))
+            Assert.Equal(1, TestSupport.Ui(Function() cPublicVar.m_GetFocusPTCIndex))
+            enter("ExTitle_Enter", main.ExTitle(0))
+            Assert.Equal(0, TestSupport.Ui(Function() cPublicVar.m_GetFocusPTCIndex))
+            bold(main.ExTitle(0))
+            enter("ExTitle_Enter", main.ExTitle(1))
+            Assert.Equal(1, TestSupport.Ui(Function() cPublicVar.m_GetFocusPTCIndex))
+        End Sub
+
     End Class
 
 End Namespace
