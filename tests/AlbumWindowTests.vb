@@ -377,6 +377,31 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(changed, sheets())
         End Sub
 
+        ''' <summary>選択ページのレイアウト変更 to a layout of more pictures a page, on pages followed by a page of another layout, moves the headers and footers of the pages after them up with their pages.</summary>
+        <Fact>
+        Public Sub SelectedPagesChangedToFewerPagesKeepTheHeadersOfThePagesAfterThem()
+            Dim main = MainWithLastPageApart(4)
+            Dim paper = cPublicVar.tmPageInfo(1).tmFlagSelectedPaper
+            Dim slots = Function(sheet As Integer) cPublicVar.tmStyle(0, sheet, paper).tmTatenum * cPublicVar.tmStyle(0, sheet, paper).tmYokonum
+            Dim more = Enumerable.Range(0, 6).OrderBy(Function(sheet) -slots(sheet)).First()
+            Dim total = cPublicVar.m_TotalpageNum
+            Dim runEnd = Enumerable.Range(1, total).First(Function(p) cPublicVar.tmPageInfo(p).tmSelectedPicSheetNum <> 2) - 1
+            ' the pages before the last need fewer pages in the layout of more pictures
+            Dim runPages = -Int(-runEnd * slots(2) / slots(more))
+            Assert.True(runPages < runEnd)
+            Ui(Sub()
+                   For p = 1 To total
+                       cPublicVar.HeaderArray(p) = "H" & p
+                       cPublicVar.FooterArray(p) = "F" & p
+                   Next
+               End Sub)
+            ChooseLayout(main, Sub() main.mnuSelectedLayout.PerformClick(), more)
+            Assert.Equal(total - runEnd + runPages, cPublicVar.m_TotalpageNum)
+            Dim after = Enumerable.Range(runPages + 1, total - runEnd)
+            Assert.Equal(Enumerable.Range(runEnd + 1, total - runEnd).Select(Function(p) "H" & p), after.Select(Function(p) cPublicVar.HeaderArray(p)))
+            Assert.Equal(Enumerable.Range(runEnd + 1, total - runEnd).Select(Function(p) "F" & p), after.Select(Function(p) cPublicVar.FooterArray(p)))
+        End Sub
+
         ''' <summary>レイアウト編集 stores the edited style; キャンセル of the layout dialog puts the styles back.</summary>
         <Fact>
         Public Sub EditedStyleIsStoredAndCancelPutsItBack()
