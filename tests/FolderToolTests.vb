@@ -301,6 +301,20 @@ Namespace FreePhotomasterPro.NET
         End Sub
 
         <Fact>
+        Public Sub EmptyNameIsAskedForNotGivenToTheFile()
+            Dim dir = FolderWith("a.jpg", "b.jpg")
+            Dim main = ShowFolder(dir, 1)
+            Watch()
+            Dim f = FolderToolTestHelpers.Open(Sub() main.名前の変更ToolStripMenuItem.PerformClick(), Function() My.MyProject.Forms.frmRename)
+            Ui(Sub()
+                   f.FolderNameText.Text = ""
+                   f.btnBackWard.PerformClick()
+               End Sub)
+            Assert.Contains(Messages, Function(m) m.Contains("ファイル名を入力して下さい"))
+            Assert.Equal({"a.jpg", "b.jpg"}, FileNames(dir))
+        End Sub
+
+        <Fact>
         Public Sub DeletedPictureGoesToTheTrash()
             Dim dir = FolderWith("a.jpg", "b.jpg")
             Dim main = ShowFolder(dir, 1)
