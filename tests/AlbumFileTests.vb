@@ -603,6 +603,22 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("site2", TestSupport.Ui(Function() cPublicVar.TitleArray(1)))
         End Sub
 
+        ' A header or footer left on page 2 is recorded for undo as page 2, not page 0.
+        <Fact>
+        Public Sub HeaderUndoIsRecordedForThePageShown()
+            AlbumTest.Start()
+            Dim page = TestSupport.Ui(Function()
+                                          Dim old = cPublicVar.m_PageNumL
+                                          Try
+                                              cPublicVar.m_PageNumL = 2
+                                              Return cPageAttribute.GetHeaderFooterPageNum(0)
+                                          Finally
+                                              cPublicVar.m_PageNumL = old
+                                          End Try
+                                      End Function)
+            Assert.Equal(2, page)
+        End Sub
+
         <Fact>
         Public Sub UndoOfAGroupMoveBringsBackThePicturesWithTheirFiles()
             Dim main = AlbumTest.Start()
