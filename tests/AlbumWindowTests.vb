@@ -226,6 +226,29 @@ Namespace FreePhotomasterPro.NET
             WaitUntil(closed, "cover closed")
         End Sub
 
+        ' Undo of a cover change puts back the item alignment and leaves the item bold as it was kept.
+        <Fact>
+        Public Sub CoverUndoBringsBackTheItemAlignmentAndTheBold()
+            MainWindow()
+            Dim back = Ui(Function()
+                              Dim align = cPublicVar.CoverItemAlignIndex, bold = cPublicVar.CoverItemFontBoldIndex
+                              Try
+                                  cPublicVar.CoverItemAlignIndex = 2
+                                  cPublicVar.CoverItemFontBoldIndex = 0
+                                  Dim kept As New cReDoUnDoCover
+                                  kept.ReserveCover()
+                                  cPublicVar.CoverItemAlignIndex = 0
+                                  cPublicVar.CoverItemFontBoldIndex = 1
+                                  kept.SetCover()
+                                  Return {cPublicVar.CoverItemAlignIndex, cPublicVar.CoverItemFontBoldIndex}
+                              Finally
+                                  cPublicVar.CoverItemAlignIndex = align
+                                  cPublicVar.CoverItemFontBoldIndex = bold
+                              End Try
+                          End Function)
+            Assert.Equal({2, 0}, back)
+        End Sub
+
     End Class
 
     ''' <summary>A cover row switched on is drawn in the window colour; the cover preview opens.</summary>
