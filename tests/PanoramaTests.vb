@@ -85,6 +85,46 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' Three photos, all selected in the thumbnail pane: the first pair is joined with 次へ (btnNext2) as above, then the third comes
+        ' into view 2. The backup of the merged panorama in the form's OrgFolder is the 300 x 100
+        ' panorama (red | lime | blue), not the third photo (white | black) that is loaded next.
+        <Fact>
+        Public Sub WhenThreePhotosAreJoinedTheBackupIsTheMergedPanorama()
+            Dim dir = TestSupport.NewFolder("pano")
+            Photo(IO.Path.Combine(dir, "1.jpg"), Color.Red, Color.Lime)
+            Photo(IO.Path.Combine(dir, "2.jpg"), Color.Lime, Color.Blue)
+            Photo(IO.Path.Combine(dir, "3.jpg"), Color.White, Color.Black)
+            Dim main = PictureEditorTests.ShowFolder(dir)
+            Ui(Sub() main.btnAllSelect.PerformClick())
+            Ui(Sub() main.btnMakePanorama.PerformClick())
+            Pump(800)
+            Dim f = Ui(Function() My.MyProject.Forms.frmMakePanorama)
+            Try
+                Ui(Sub() f.btnNext1.PerformClick())
+                Pump(300)
+                ClickPoint(f, 1, 150, 20)
+                ClickPoint(f, 1, 150, 80)
+                ClickPoint(f, 2, 50, 20)
+                ClickPoint(f, 2, 50, 80)
+                Assert.True(Ui(Function() f.btnNext2.Enabled))
+                Ui(Sub() f.btnNext2.PerformClick())
+                Pump(300)
+                Dim org = CStr(GetType(frmMakePanorama).GetField("OrgFolderName", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f))
+                Dim backup = f.emstrParentFolderPath & org & frmMakePanorama.PanoramaThisShowFileName
+                Assert.True(IO.File.Exists(backup), String.Join(" ", IO.Directory.GetFiles(f.emstrParentFolderPath, "*", IO.SearchOption.AllDirectories)) & " | " & String.Join(",", TestSupport.Answered))
+                Using b As New Bitmap(backup)
+                    Assert.Equal(New Size(300, 100), b.Size)
+                    Assert.True(Near(b.GetPixel(20, 50), 255, 0, 0))
+                    Assert.True(Near(b.GetPixel(280, 50), 0, 0, 255))
+                End Using
+            Finally
+                TestSupport.Answer = Nothing
+                Ui(Sub() f.Close())
+                Ui(Sub() main.btnAllReset.PerformClick())
+                Pump(2000)
+            End Try
+        End Sub
+
         ' The file-size box of the save dialog takes digits and '.', and drops letters, those from
         ' "a" to "i" too.
         <Fact>
