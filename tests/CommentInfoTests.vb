@@ -85,9 +85,14 @@ Namespace FreePhotomasterPro.NET
         ''' the other answers left as they are.</summary>
         Public Sub AnswerFileDialog(ByVal path As String)
             Dim earlier = TestSupport.Answer
-            Dim done = False
+            Dim done = False, seen As Date = Nothing
             TestSupport.Answer = Function(d)
                                      If Not done AndAlso d.GetType().FullName.Contains("CommonDialog") Then
+                                         ' Mono's file dialog makes the thumbnails of the folder's pictures on a thread
+                                         ' of its own, and Open clicked before they are made waits for that thread for
+                                         ' ever: the answer comes a second after the dialog is seen
+                                         If seen = Nothing Then seen = Now
+                                         If (Now - seen).TotalMilliseconds < 1000 Then Return False
                                          done = True
                                          d.Controls.OfType(Of ComboBox)().First(Function(c) Not c.Text.Contains("*")).Text = path
                                          d.Controls.OfType(Of Button)().First(Function(b) b.Text = "Save" OrElse b.Text = "Open").PerformClick()
