@@ -146,7 +146,7 @@ Public Class frmSearchResult
         ListViewItemSorter.ColumnModes = New ListViewItemComparer.ComparerMode(5) {ListViewItemComparer.ComparerMode.String, _
                                                                                    ListViewItemComparer.ComparerMode.DateTime, _
                                                                                    ListViewItemComparer.ComparerMode.Val, _
-                                                                                   ListViewItemComparer.ComparerMode.String, _
+                                                                                   ListViewItemComparer.ComparerMode.Val, _
                                                                                    ListViewItemComparer.ComparerMode.String, _
                                                                                    ListViewItemComparer.ComparerMode.String}
         ListViewItemSorter.Column = 0
