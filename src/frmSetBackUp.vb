@@ -26,6 +26,8 @@ Public Class frmSetBackUp
         Else
             OptNotDoBackUp.Checked = True
         End If
+        ComboInterval.Enabled = m_FlagDoAlbumBackUp
+        Label1.Enabled = m_FlagDoAlbumBackUp
 
         With Me.ComboInterval
             .Items.Clear()
