@@ -60,6 +60,7 @@ Public Class frmSettingFileReadWrite
             Dim W2 As Integer = 370
             .DrawLine(objPen, Label2.Left + Label2.Width + 5, Label2.Top + CType(Label2.Height / 2, Integer), W2, Label2.Top + CType(Label2.Height / 2, Integer))
             .DrawLine(objPen, Label3.Left + Label3.Width + 5, Label3.Top + CType(Label3.Height / 2, Integer), W2, Label3.Top + CType(Label3.Height / 2, Integer))
+            objPen.Dispose()
         End With
     End Sub
 
@@ -583,9 +584,8 @@ exitsub:
         End Try
     End Function
     ''' <summary>
-    ''' Applies an OptionInfo to the globals. It does not assign emJPEGProgressive or
-    ''' emFlagExcelLineDuplicate, so m_JPEGProgression and m_FlagExcelLineDuplicate are never
-    ''' changed through it.
+    ''' Applies an OptionInfo to the globals, including emJPEGProgressive and
+    ''' emFlagExcelLineDuplicate, which set m_JPEGProgression and m_FlagExcelLineDuplicate.
     ''' </summary>
     Private Sub SetOption(ByVal tmpOptionInfo As OptionInfo)
         m_FlagBMP = tmpOptionInfo.emFlagBMP
@@ -638,6 +638,8 @@ exitsub:
         m_FlagDeviceChange = tmpOptionInfo.FlagDeviceChange
         m_FlagExcelSaveAsJPEG = tmpOptionInfo.FlagExcelSaveAsJPEG
         m_ExcelManualCorrect = tmpOptionInfo.ExcelManualCorrect
+        m_JPEGProgression = tmpOptionInfo.emJPEGProgressive
+        m_FlagExcelLineDuplicate = tmpOptionInfo.emFlagExcelLineDuplicate
     End Sub
     ''' <summary>
     ''' Copies the current global option values into tmpOptionInfo. It serves both to take a
