@@ -240,6 +240,9 @@ Public Class frmTempFolder
             TempParentFolderPath = cDrawPicture.GetParentFolderPath(cPublicVar.m_AlbumTempDataParentFolderPath)
             Dim myDi As New IO.DirectoryInfo(cPublicVar.m_AlbumTempDataParentFolderPath)
             TempFolderName = myDi.Name
+            If TempParentFolderPath.Substring(TempParentFolderPath.Length - 1, 1) <> cPublicVar.m_strPathSeparatorChar Then
+                TempParentFolderPath = TempParentFolderPath & cPublicVar.m_strPathSeparatorChar
+            End If
         End If
         sRootPath = TempParentFolderPath 'ダイアログの初期表示のパス
     End Sub
