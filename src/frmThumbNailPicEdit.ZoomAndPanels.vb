@@ -722,9 +722,9 @@ DrawSelectedObjectNext:
 		End With
 		' Outline drawn straight on the panel surface; it is not kept and is gone once the panel
 		' repaints.
-		Dim graphics As System.Drawing.Graphics = PanelBrush.CreateGraphics()
-		graphics.DrawRectangle(System.Drawing.Pens.Black, CInt(X1), CInt(Y1), CInt(X2 - X1), CInt(Y2 - Y1))
-		graphics.Dispose()
+		Using graphics As System.Drawing.Graphics = PanelBrush.CreateGraphics()
+			graphics.DrawRectangle(System.Drawing.Pens.Black, CInt(X1), CInt(Y1), CInt(X2 - X1), CInt(Y2 - Y1))
+		End Using
 		PanelBrush.Visible = False
 		FlagPanelBrushShow = False
 		
