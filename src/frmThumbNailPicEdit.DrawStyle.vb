@@ -61,9 +61,9 @@ Partial Friend Class frmThumbNailPicEdit
 		tmpPenStyleIndex = GetSelectedPenStyleIndex(tmpPenStyle)
 		
 		'スペースでペンの太さを変更後、再び太さを選択できるようにする
-		For ButtonNo = 0 To 5
+		For ButtonNo = 0 To 3
 			If ButtonNo <> tmpPenStyleIndex Then
-				LineWeight(ButtonNo).BackColor = System.Drawing.SystemColors.Control
+				PenStyle(ButtonNo).BackColor = System.Drawing.SystemColors.Control
 			End If
 		Next 
 		
