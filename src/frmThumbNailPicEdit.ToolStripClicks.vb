@@ -543,6 +543,8 @@ Partial Friend Class frmThumbNailPicEdit
                 FlagObjectDraw = True
                 m_FreeFormType = EnumFreeFormType.mm_PolyLine
             Case "フリーハンド"
+                m_PolygonIndex = -1
+                m_DrawingPolygonNum = 0
                 m_FlagPolyLineType = EnumPolyLineType.mm_LineTypeFreeHand
 
                 Call PanelPenBrushVisibleFalse()
