@@ -757,7 +757,7 @@ Partial Friend Class frmThumbNailPicEdit
         End If
 
         emBrushColor = GetDrawStyle(EnumDrawStyle.MM_LineColor)
-        If TextBoxDrawStyle.PicLineColorIndex <> -1 Then
+        If emBrushColor <> -1 Then
             Me.PicLineButton2.BackColor = ToColor(retColor(emBrushColor))
             Me.PicLineButton2.BorderStyle = BorderStyle.None
         Else
