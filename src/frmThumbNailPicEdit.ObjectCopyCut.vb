@@ -42,7 +42,7 @@ Partial Friend Class frmThumbNailPicEdit
 		' Focus is given first so the selection belongs to the active text box.
 		objText.Focus()
 		
-        If objText.SelectedText IsNot Nothing Then
+        If objText.SelectedText <> "" Then
             ' Clipboard.SetText throws on an empty string, so an empty selection is silently
             ' skipped here.
             Try
@@ -60,15 +60,15 @@ Partial Friend Class frmThumbNailPicEdit
 		Dim objText As System.Windows.Forms.TextBox
 		objText = YokoText
 		objText.Focus()
-		If objText.SelectedText IsNot Nothing Then
+		If objText.SelectedText <> "" Then
 		    Try
 		        My.Computer.Clipboard.Clear()
 		        My.Computer.Clipboard.SetText(objText.SelectedText)
-		    Catch
-		    End Try
-			' The selection is removed even when writing to the clipboard failed.
+			' The selection is removed only after writing to the clipboard succeeded.
 			objText.SelectedText = ""
 			emSelectedEnd = 0
+		    Catch
+		    End Try
 		End If
 		objText = Nothing
 	End Sub
@@ -279,10 +279,10 @@ Partial Friend Class frmThumbNailPicEdit
 			  LineBalloonHandlePos <> BalloonHandlePos.mm_None Or _
 			  LeadHandlePos <> EnumLeadHandlePos.mm_None Or _
 			  RectHandlePos <> EnumRectHandlePos.mm_None Or _
-			  TateTextHandlePos <> TextBoxHandlePos.mm_None Or _
-			  TateTextHandlePos <> TextBoxHandlePos.mm_Trim Or _
-			  YokoTextHandlePos <> TextBoxHandlePos.mm_None Or _
-			  YokoTextHandlePos <> TextBoxHandlePos.mm_Trim Then
+			  (TateTextHandlePos <> TextBoxHandlePos.mm_None And _
+			  TateTextHandlePos <> TextBoxHandlePos.mm_Trim) Or _
+			  (YokoTextHandlePos <> TextBoxHandlePos.mm_None And _
+			  YokoTextHandlePos <> TextBoxHandlePos.mm_Trim) Then
 				IsCursorOnHandlePos = True
 				Exit Function
 			End If
