@@ -116,6 +116,7 @@ Partial Friend Class frmThumbNailPicEdit
                             ' width of any particular measurement text.
                             RetSize = g.MeasureString("あ", font)
                             g.Dispose()
+                            font.Dispose()
                         End If
                         TempL = Nothing
                         Exit For
@@ -232,6 +233,7 @@ NextgropNum:
                 End If
             Else
                 g2.Dispose()
+                mf.Dispose()
                 MessageBox.Show("寸法オブジェクトの描画に失敗しました。", "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
 		End With
