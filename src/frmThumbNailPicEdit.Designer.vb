@@ -629,7 +629,7 @@ Partial Class frmThumbNailPicEdit
         Me.mnuAutoLevelCorrect.Image = CType(resources.GetObject("mnuAutoLevelCorrect.Image"), System.Drawing.Image)
         Me.mnuAutoLevelCorrect.Name = "mnuAutoLevelCorrect"
         Me.mnuAutoLevelCorrect.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) _
-            Or System.Windows.Forms.Keys.L), System.Windows.Forms.Keys)
+            Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
         Me.mnuAutoLevelCorrect.Size = New System.Drawing.Size(283, 22)
         Me.mnuAutoLevelCorrect.Text = "自動レベル補正(&P)"
         '
