@@ -428,6 +428,9 @@ Partial Public Class frmThumbNailRename
         CheckPNGExt.Checked = emReNameInfo.FlagSamePNGExt
         ComboPNGExt.SelectedIndex = emReNameInfo.SamePNGExtIndex
 
+        CheckGIFExt.Checked = emReNameInfo.FlagSameGIFExt
+        ComboGIFExt.SelectedIndex = emReNameInfo.SameGIFExtIndex
+
         'その他の変更
         Select Case emReNameInfo.OtherOperation
             Case EnumOtherOperation.mm_Replace
@@ -524,11 +527,11 @@ Partial Public Class frmThumbNailRename
     End Sub
 
     ''' <summary>
-    ''' Enables the combo and its label whatever CheckAddConnectingString holds.
+    ''' Enables the combo and its label only while CheckAddConnectingString is checked.
     ''' </summary>
     Private Sub AddConnectingStringEnabledChange()
-        ComboAddConnectingString.Enabled = True
-        Label8.Enabled = True
+        ComboAddConnectingString.Enabled = CheckAddConnectingString.Checked
+        Label8.Enabled = CheckAddConnectingString.Checked
     End Sub
 
     Private Sub SameExtEnabledChange()
