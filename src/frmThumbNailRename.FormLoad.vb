@@ -621,6 +621,8 @@ Partial Public Class frmThumbNailRename
                                                 If Not emReturnHandle.Equals(IntPtr.Zero) Then
                                                     Icon = System.Drawing.Icon.FromHandle(emInfoData.hIcon)
                                                     ImageList1.Images.Add(emFileInfo.Extension, Icon.ToBitmap)
+                                                    Icon.Dispose()
+                                                    cAPIFunctions.DestroyIcon(emInfoData.hIcon)
                                                 End If
                                             End If
                                             '    ファイル名とアイコンのインデックス番号を追加する
@@ -637,6 +639,8 @@ Partial Public Class frmThumbNailRename
                                             If Not emReturnHandle2.Equals(IntPtr.Zero) Then
                                                 Icon = System.Drawing.Icon.FromHandle(emInfoData.hIcon)
                                                 ImageList1.Images.Add(FileName, Icon.ToBitmap)
+                                                Icon.Dispose()
+                                                cAPIFunctions.DestroyIcon(emInfoData.hIcon)
                                             End If
                                             .Items.Add(FileName, FileName)
                                         End If
