@@ -453,7 +453,10 @@ Partial Public Class frmThumbNailRename
         If ListView1.Items.Count = 0 Then Exit Sub
         'SelectedIndexes asCollection objectの数値を(int[]) emSelectedIndexArrayに変換
         emSelectedIndexArray = Nothing
-        If ListView1.SelectedItems.Count = 0 Then Exit Sub
+        If ListView1.SelectedItems.Count = 0 Then
+            StatusStripRefresh()
+            Exit Sub
+        End If
         Dim i As Integer
         For i = 0 To ListView1.SelectedItems.Count - 1
             ReDim Preserve emSelectedIndexArray(i)
@@ -569,6 +572,7 @@ Partial Public Class frmThumbNailRename
                             .Items(5).Text = "撮影日時：" & Space(1) & String.Empty
                         End If
                     Else
+                        .Items(1).Text = "選択画像数：" & Space(1) & "1"
                         '容量
                         .Items(2).Text = "画像容量：" & Space(1) & String.Empty
                         .Items(3).Text = "画像サイズ：" & Space(1) & String.Empty
@@ -866,15 +870,19 @@ Partial Public Class frmThumbNailRename
                                 ByVal e As System.Windows.Forms.PaintEventArgs) _
                             Handles GroupBox2.Paint
         cAlbum1.GroupBoxDraw3DStyle(GroupBox2, e.Graphics)
-        e.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray, CType(1, Single)), ComboSeriesNumFormat.Left + 15, ComboSeriesNumFormat.Top + ComboSeriesNumFormat.Height + 3, ComboSeriesNumFormat.Left + 15, CInt(Label2.Top + Label2.Height / 2))
-        e.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray, CType(1, Single)), ComboSeriesNumFormat.Left + 15, CInt(Label2.Top + Label2.Height / 2), Label2.Left - 3, CInt(Label2.Top + Label2.Height / 2))
+        Using grayPen As New System.Drawing.Pen(System.Drawing.Color.Gray, CType(1, Single))
+            e.Graphics.DrawLine(grayPen, ComboSeriesNumFormat.Left + 15, ComboSeriesNumFormat.Top + ComboSeriesNumFormat.Height + 3, ComboSeriesNumFormat.Left + 15, CInt(Label2.Top + Label2.Height / 2))
+            e.Graphics.DrawLine(grayPen, ComboSeriesNumFormat.Left + 15, CInt(Label2.Top + Label2.Height / 2), Label2.Left - 3, CInt(Label2.Top + Label2.Height / 2))
+        End Using
     End Sub
 
     Private Sub frmThumbNailRename_Paint(ByVal sender As Object, _
                                          ByVal e As System.Windows.Forms.PaintEventArgs) _
                                      Handles Me.Paint
-        e.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray, CType(1, Single)), CheckFileNameResetEnable.Left + 25, CheckFileNameResetEnable.Top + CheckFileNameResetEnable.Height + 3, CheckFileNameResetEnable.Left + 25, CInt(btnAllFileNameReset.Top + btnAllFileNameReset.Height / 2))
-        e.Graphics.DrawLine(New System.Drawing.Pen(System.Drawing.Color.Gray, CType(1, Single)), CheckFileNameResetEnable.Left + 25, CInt(btnAllFileNameReset.Top + btnAllFileNameReset.Height / 2), btnAllFileNameReset.Left - 3, CInt(btnAllFileNameReset.Top + btnAllFileNameReset.Height / 2))
+        Using grayPen As New System.Drawing.Pen(System.Drawing.Color.Gray, CType(1, Single))
+            e.Graphics.DrawLine(grayPen, CheckFileNameResetEnable.Left + 25, CheckFileNameResetEnable.Top + CheckFileNameResetEnable.Height + 3, CheckFileNameResetEnable.Left + 25, CInt(btnAllFileNameReset.Top + btnAllFileNameReset.Height / 2))
+            e.Graphics.DrawLine(grayPen, CheckFileNameResetEnable.Left + 25, CInt(btnAllFileNameReset.Top + btnAllFileNameReset.Height / 2), btnAllFileNameReset.Left - 3, CInt(btnAllFileNameReset.Top + btnAllFileNameReset.Height / 2))
+        End Using
     End Sub
 
     Private Sub GroupBox3_Paint(ByVal sender As Object, _
