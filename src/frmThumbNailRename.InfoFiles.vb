@@ -43,9 +43,10 @@ Partial Public Class frmThumbNailRename
                 Try
                     ''***'そんなフォルダはないよ！　と言われた場合の、フォルダ生成処理
                     My.Computer.FileSystem.CreateDirectory(SettingFolderPath)
-                Catch
-                    ' If the settings folder cannot be created, this returns with no message and
-                    ' nothing is saved.
+                Catch exFolder As Exception
+                    ' If the settings folder cannot be created, the reason is shown and nothing is
+                    ' saved.
+                    System.Windows.Forms.MessageBox.Show(exFolder.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     Exit Sub
                 End Try
             End If
@@ -448,7 +449,7 @@ Partial Public Class frmThumbNailRename
                 NumData = Val(FileArray(Point))
                 Point = Point + 1
 
-                If Point > GetUbound(FileArray, 0) Then
+                If NumData > 0 AndAlso Point > GetUbound(FileArray, 0) Then
                     BrokenFormat = True
                     Exit Function
                 End If
