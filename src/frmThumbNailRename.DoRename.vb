@@ -464,6 +464,7 @@ Partial Public Class frmThumbNailRename
                         nTimeConflictCounter = nTimeConflictCounter + 1
                     End If
                 Catch
+                    nTimeConflictCounter = nTimeConflictCounter + 1
                 End Try
             End If
         Next
