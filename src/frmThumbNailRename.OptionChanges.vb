@@ -464,7 +464,7 @@ ExitTag:
 				
 				'選択されていないファイルとの比較
 				If FlagToBeRenamed = False Then
-					If strFileName = .Items(i).Text Then Return False
+					If String.Equals(strFileName, .Items(i).Text, System.StringComparison.OrdinalIgnoreCase) Then Return False
 				Else
 					'選択されているファイルとの比較
 					If k <> ToBeRenamedIndex Then
@@ -478,7 +478,7 @@ ExitTag:
 							SameFileName = .Items(ToBeRenamedIndex).Text
 						End If
 						
-						If strFileName = SameFileName Then Return False
+						If String.Equals(strFileName, SameFileName, System.StringComparison.OrdinalIgnoreCase) Then Return False
 					End If
 				End If
 			Next i
