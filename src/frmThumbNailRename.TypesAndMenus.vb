@@ -504,7 +504,7 @@ Partial Public Class frmThumbNailRename
     End Sub
 
     Private Sub フィルターリセットFToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles フィルターリセットFToolStripMenuItem.Click
-        btnFilter.PerformClick()
+        btnFilterReset.PerformClick()
     End Sub
 
 
