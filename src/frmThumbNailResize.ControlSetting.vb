@@ -51,6 +51,7 @@ Partial Public Class frmThumbNailResize
             If strSavePath.Substring(strSavePath.Length - 1, 1) = cPublicVar.m_strTVPathSeparatorChar Then
                 strSavePath = strSavePath.Substring(0, strSavePath.Length - 1)
             End If
+            cPublicVar.m_ThumbNailResizeSetting.VirtualSavePath = strSavePath
             cPublicVar.m_ThumbNailResizeSetting.OptionSaveIndex = cPublicVar.EnumSaveFolder.MM_SameFolder
 
         Else
