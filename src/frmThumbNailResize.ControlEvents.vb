@@ -279,6 +279,7 @@ Partial Public Class frmThumbNailResize
             Case ControlChars.Back
             Case "0"c To "9"c
             Case "`"c To "i"c
+                e.Handled = True  '入力された文字を無効にする
             Case Else
                 e.Handled = True  '入力された文字を無効にする
         End Select
@@ -336,14 +337,13 @@ Partial Public Class frmThumbNailResize
         Dim tmpSavePath As String = String.Empty
         If FlagBusy Then Exit Sub
 
-        ' The destination comes from the stored setting as it stands before SetPublicVar runs
-        ' below. If OptionSaveIndex matches no case, tmpSavePath stays empty.
-        Select Case cPublicVar.m_ThumbNailResizeSetting.OptionSaveIndex
-            Case cPublicVar.EnumSaveFolder.MM_SameNewFolder, cPublicVar.EnumSaveFolder.MM_SameFolder
+        ' The destination comes from the options as they stand in the form, before SetPublicVar
+        ' runs below. If no option is checked, tmpSavePath stays empty.
+        Select Case True
+            Case OptSaveFolder0.Checked, OptSaveFolder1.Checked
                 tmpSavePath = cDrawPicture.mstrPath
-            Case cPublicVar.EnumSaveFolder.MM_AnotherFolder
-                ' Checking this option raises OptSaveFolder2_CheckedChanged, which refreshes the
-                ' status warnings for the other folder.
+            Case OptSaveFolder2.Checked
+                ' This option is already checked here, so the assignment leaves it as it is.
                 OptSaveFolder2.Checked = True
                 tmpSavePath = cPublicVar.m_ThumbNailResizeSetting.AnotherFolderPath
         End Select
@@ -375,7 +375,7 @@ Partial Public Class frmThumbNailResize
     Private Sub OptSaveName1_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OptSaveName1.CheckedChanged
         ' There is no FlagFormShown guard here, so this also runs while the form is loading.
         If CType(eventSender, System.Windows.Forms.RadioButton).Checked Then
-            If OptSaveFolder1.Checked Or OptSaveFolder2.Checked Then
+            If OptSaveFolder1.Checked OrElse (OptSaveFolder2.Checked AndAlso lblSavePath.Text.ToLower.Equals(cDrawPicture.mstrPath.ToLower)) Then
                 StatusStrip1.Items(1).Text = "注意! 現在、元画像がリサイズ画像で上書きされる設定になっていますがよろしいですか。問題なければ続けて下さい。"
             Else
                 StatusStrip1.Items(1).Text = String.Empty
@@ -659,7 +659,9 @@ Partial Public Class frmThumbNailResize
     Private Sub Label20_Paint(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.PaintEventArgs) Handles Label20.Paint
         With CType(eventSender, System.Windows.Forms.Label)
             ' A 2-pixel white frame, inset by 1 so the whole stroke stays inside the label.
-            eventArgs.Graphics.DrawRectangle(New Pen(Color.White, 2), 1, 1, .Width - 2, .Height - 2)
+            Using framePen As New Pen(Color.White, 2)
+                eventArgs.Graphics.DrawRectangle(framePen, 1, 1, .Width - 2, .Height - 2)
+            End Using
         End With
     End Sub
 
@@ -694,6 +696,7 @@ Partial Public Class frmThumbNailResize
         OffsetY = CInt((b.Height - 16) / 2)
 
         e.Graphics.DrawImage(h, OffsetX, OffsetY)
+        h.Dispose()
 
 
     End Sub
