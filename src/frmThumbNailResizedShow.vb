@@ -147,6 +147,7 @@ Public Class frmThumbNailResizedShow
         End If
         ' Left and Top are always saved. Width and Height are saved only outside the maximised
         ' state, so a restore after reopening uses the last normal size.
+        If Me.WindowState = FormWindowState.Minimized Then Me.WindowState = FormWindowState.Normal
         ThumbNailResizedShowWindowState = Me.WindowState
         ThumbNailResizedShowLeft = Me.Left
         ThumbNailResizedShowTop = Me.Top
@@ -597,6 +598,8 @@ Public Class frmThumbNailResizedShow
             Me.PictAll.Refresh()
 
         Catch ex As Exception
+            FlagPaint = False
+            Me.PanelWaiting.Visible = False
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
@@ -751,12 +754,15 @@ Public Class frmThumbNailResizedShow
                      Brushes.Black, _
                      drawStringLayoutRectF, _
                      sft)
+        drawStringFont.Dispose()
     End Sub
 
     Private Sub DrawRedRect(ByVal g As Graphics)
         If PictWBefore = 0 Then Exit Sub
         If RedRect.IsEmpty = True Then Exit Sub
-        g.DrawRectangle(New Pen(Color.Red, 2), RedRect)
+        Using redPen As New Pen(Color.Red, 2)
+            g.DrawRectangle(redPen, RedRect)
+        End Using
     End Sub
 
     ''' <summary>
@@ -1981,8 +1987,7 @@ Public Class frmThumbNailResizedShow
                 btnClose.Select()
                 e.Handled = True
             Case Chr(8), _
-                 Chr(48) To Chr(57), _
-                 Chr(96) To Chr(105)
+                 Chr(48) To Chr(57)
             Case Else
                 e.Handled = True
         End Select
