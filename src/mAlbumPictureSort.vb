@@ -502,9 +502,8 @@ START1: 'ソートデータの作成
 
             For intForNum = 0 To TotalKosu - 1
                 If PicArray(intForNum + 1) <> String.Empty Then
-                    ' The DateTime is stored as text in the current culture's format and compared
-                    ' as text.
-                    strTmpTime = Directory.GetLastWriteTime(m_AlbumTempDataFolderPath & PicArray(intForNum + 1))
+                    ' The DateTime is stored as fixed-width invariant text and compared as text.
+                    strTmpTime = Directory.GetLastWriteTime(m_AlbumTempDataFolderPath & PicArray(intForNum + 1)).ToString("yyyy/MM/dd HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
                     setPicTimeInfo(intForNum) = strTmpTime
                 Else
                     setPicTimeInfo(intForNum) = SortMinTime '写真がない場合はソートの最後にもってゆきたい
