@@ -815,8 +815,8 @@ Module mArrowObject
         If objClass Is Nothing Then
             Exit Sub
         End If
-        ' Any key code or modifier bit in KeyValues turns on angle snapping here, not only Shift.
-        If (KeyValues And (Keys.KeyCode Or Keys.Modifiers)) <> 0 Then
+        ' Shift in KeyValues turns on angle snapping here.
+        If (KeyValues And Keys.Shift) <> 0 Then
             FlagShiftKey = True
         Else
             FlagShiftKey = False
@@ -1787,6 +1787,7 @@ Module mArrowObject
         DeleteObject(pen1)
         SetROP2(hDC, nPen)
         baseGraphics.ReleaseHdc(hDC)
+        baseGraphics.Dispose()
     End Sub
 End Module
 End Namespace
