@@ -252,6 +252,12 @@ DoLevelCorrectCondition:
 						End If
 						Exit Sub
 					Else
+						If m_AutoLevelCorrectTargetPic = cPublicVar.PicFromWhere.mm_CommentInfo Or m_AutoLevelCorrectTargetPic = cPublicVar.PicFromWhere.mm_frmThumbNailPicEdit Then
+							If emhBitmap Then
+								cAPIFunctions.DeleteObject(emhBitmap)
+								emhBitmap = 0
+							End If
+						End If
 						GoTo End_Renamed
 					End If
 				Else
@@ -298,7 +304,7 @@ End_Renamed:
 	
 	''' <summary>
 	''' Copies each picture marked for correction into original_photo under mstrPath. An existing
-	''' copy is kept, so repeated runs keep the first saved original. Copy failures are ignored, and
+	''' copy is kept, so repeated runs keep the first saved original. A picture whose copy fails is left uncorrected, and
 	''' progress counts every entry, including skipped ones.
 	''' </summary>
 	Private Sub CopyThumbNailPic()
@@ -325,6 +331,7 @@ End_Renamed:
 					Try
 						My.Computer.FileSystem.CopyFile(SrcFilePath, DstFilePath, True)
 					Catch
+						m_LevelCorrectInfoArray(i).LevelCorrectKind = EnumLevelCorrectKind.MM_None
 					End Try
 				End If
 			End If
@@ -467,7 +474,13 @@ End_Renamed:
 						cDrawPicture.DummyFileCopy(SrcFilePath, DstFilePath)
 						FileNameExt = ThumbNailMoveFolderPath & m_LevelCorrectInfoArray(i).strFileName
 						tmpTabIndex = cDrawPicture.DrawPic(DstFilePath, hBitmap2, 0, 0, False, Height, Width, BitCount, False, False)
-						If hBitmap2 = 0 Then Continue For
+						If hBitmap2 = 0 Then
+							Try
+								My.Computer.FileSystem.DeleteFile(DstFilePath)
+							Catch
+							End Try
+							Continue For
+						End If
 						tmpTabIndex = 1
 						If (m_LevelCorrectCondition.FlagDoAutoLevelCorrect = True AndAlso (m_LevelCorrectInfoArray(i).SP > m_LevelCorrectCondition.MinBrightLevel Or m_LevelCorrectInfoArray(i).WP < m_LevelCorrectCondition.MaxBrightLevel)) Then
 							tmpTabIndex = cDrawPicture.AdjustLinearContrast(hBitmap2, m_LevelCorrectInfoArray(i).SP, m_LevelCorrectInfoArray(i).WP, RgnRect, FromTabIndex, PointArray(0), FromPos)
@@ -616,7 +629,10 @@ End_Renamed:
 		Select Case m_TargetPicForAutoLevelCorrect
 			Case EnumTargetPic.MM_SelectedPic
 				If m_AutoLevelCorrectTargetPic = cPublicVar.PicFromWhere.mm_Album Then
-					If cDrawPicture.GetUbound(cAlbumMultiPicCopyCut.m_SelectedPicNumArray, 0) = -1 Then Return False
+					If cDrawPicture.GetUbound(cAlbumMultiPicCopyCut.m_SelectedPicNumArray, 0) = -1 Then
+						frmProgressBar.Close()
+						Return False
+					End If
 					SrcFolderPath = cPublicVar.m_AlbumTempDataFolderPath
 					' A sorted copy visits pictures in picture-number order without reordering the
 					' selection array.
@@ -641,7 +657,10 @@ End_Renamed:
 						End If
 					Next 
 				ElseIf m_AutoLevelCorrectTargetPic = cPublicVar.PicFromWhere.mm_Thumbnail Then 
-					If cPublicVar.m_SelectedTotalNum = 0 Then Return False
+					If cPublicVar.m_SelectedTotalNum = 0 Then
+						frmProgressBar.Close()
+						Return False
+					End If
 					SrcFolderPath = cDrawPicture.mstrPath
 					For i = 1 To cPublicVar.m_SelectedTotalNum
 						' PicNumStorage is zero-based and strMyFile is one-based, hence the + 1.
@@ -1213,9 +1232,9 @@ NextPic3:
 		
 		minx = kmin
 		maxx = kmax
-		Xmin = yj(kmin)
+		Xmin = yj(1)
 		Dim tmpMax As Double
-		tmpMax = yj(kmin)
+		tmpMax = yj(1)
 		For j = 1 To DataKosu
 			If Xmin > yj(j) Then Xmin = yj(j)
 			If tmpMax < yj(j) Then tmpMax = yj(j)
