@@ -91,6 +91,7 @@ Module mBlur
 		Call cAPIFunctions.DeleteDC(hMemDC2)
 		g.ReleaseHdc(lDC)
 		lDC = 0
+		g.Dispose()
 		GethBitmap = rBitmap
 		Exit Function
 
