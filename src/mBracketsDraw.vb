@@ -71,7 +71,9 @@ Module mBracketsDraw
                             If cObject.RectFontBold Then tmpFontStyle = tmpFontStyle Or FontStyle.Bold
                             If cObject.RectULine Then tmpFontStyle = tmpFontStyle Or FontStyle.Underline
                             ' フォント
+                            Dim tmpOldFont As Drawing.Font = .Font
                             .Font = New Drawing.Font(mFontName.GetFontNameArray(cObject.RectFontName), tmpFontSize, tmpFontStyle)
+                            If tmpOldFont IsNot .Font AndAlso .Parent IsNot Nothing AndAlso tmpOldFont IsNot .Parent.Font Then tmpOldFont.Dispose()
                             .Left = PicForm.YokoTextParentLeft + left
                             .Top = PicForm.YokoTextParentTop + top + tmpAngle
                             .Width = Right - left
