@@ -123,13 +123,13 @@ Module mCommentInfo
                         If cObject.FlagBKBoard = False Then
                             If cObject.PicType = EnumPicType.MM_Bitmap Then
                                 tmpHandle = cObject.Handle
-                                objNum = SelectedObjectClass(1, 0)
+                                objNum = SelectedObjectClass(1, i)
                                 Return EnumSelectedClipPicType.MM_Bitmap
                             Else
                                 ' A metafile yields no handle, so callers get 0 together with the
                                 ' MM_EnhanceMetaFile type.
                                 tmpHandle = 0
-                                objNum = SelectedObjectClass(1, 0)
+                                objNum = SelectedObjectClass(1, i)
                                 Return EnumSelectedClipPicType.MM_EnhanceMetaFile
                             End If
                         End If
@@ -169,6 +169,7 @@ NextJ:
         g = Pict.CreateGraphics
         Dpix = CInt(g.DpiX)
         Dpiy = CInt(g.DpiY)
+        g.Dispose()
 
         ' Extensions are compared in upper case. Any other extension skips straight to the density
         ' defaults.
@@ -216,11 +217,11 @@ NextJ:
             Case ".BMP", ".GIF", ".PNG"
 GetStandardInfo:
 
-                Dim fsSource As System.IO.FileStream
+                Dim fsSource As System.IO.FileStream = Nothing
                 Dim bmp As System.Drawing.Bitmap
-                fsSource = New System.IO.FileStream(strFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
                 Try
+                    fsSource = New System.IO.FileStream(strFilePath, System.IO.FileMode.Open, System.IO.FileAccess.Read)
                     bmp = New System.Drawing.Bitmap(fsSource)
                     fsSource.Close()
                     tmpPicInfo.width = bmp.Width
@@ -235,7 +236,7 @@ GetStandardInfo:
                     End If
                     bmp.Dispose()
                 Catch ex As Exception
-                    fsSource.Close()
+                    If fsSource IsNot Nothing Then fsSource.Close()
                     ' Read errors are only shown to the user. tmpPicInfo keeps whatever it already
                     ' held.
                     MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
