@@ -78,7 +78,9 @@ Module mEllipseDraw
 					MyForm.FlagText = True
 					If cObject.RectFontBold Then FontStyle = FontStyle Or FontStyle.Bold
 					If cObject.RectULine Then FontStyle = FontStyle Or FontStyle.Underline
+					Dim oldFont As System.Drawing.Font = .Font
 					.Font = New System.Drawing.Font(mFontName.GetFontNameArray(cObject.RectFontName), objFontSize, FontStyle)
+					If oldFont IsNot Nothing AndAlso Not Object.ReferenceEquals(oldFont, .Font) AndAlso .Parent IsNot Nothing AndAlso Not Object.ReferenceEquals(oldFont, .Parent.Font) Then oldFont.Dispose()
 					.Left = MyForm.YokoTextParentLeft + tmpX1
 					.Top = MyForm.YokoTextParentTop + tmpY1
 					.Width = X2
