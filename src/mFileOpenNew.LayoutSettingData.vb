@@ -31,7 +31,7 @@ Partial Module mFileOpenNew
         ' This is a text comparison of lower-cased names, character by character, not a numeric
         ' one. For example, "prover2.10.19" sorts after "prover2.03.18" because "1" > "0" in the
         ' first differing position.
-        If VerName.ToLower >= "ProVer2.03.18".ToLower Then
+        If VerName.ToLower.StartsWith("prover") AndAlso VerName.ToLower >= "ProVer2.03.18".ToLower Then
             UbackNo = 9
         Else
             UbackNo = 3
