@@ -428,7 +428,7 @@ Partial Friend Module mFileOpenNew
                         If FileExists(SubFolderPath, PicFileName) = True Then
                             emFlagFound = True
                             emstrSubFolderPath = SubFolderPath
-                            Exit Sub
+                            Exit Do
                         End If
                     End If
                     ' Hidden and system folders still have their own contents checked above, but
@@ -440,7 +440,7 @@ Partial Friend Module mFileOpenNew
                         ' The first match anywhere ends the whole search; later siblings are not
                         ' visited.
                         If emFlagFound = True Then
-                            Exit Sub
+                            Exit Do
                         End If
                     End If
                 End If
@@ -547,6 +547,7 @@ Partial Friend Module mFileOpenNew
             k = k + i + 1
             Return tmpstrData
         Catch
+            k = k + i + 1
             Return String.Empty
         End Try
     End Function
