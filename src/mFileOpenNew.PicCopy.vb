@@ -91,6 +91,7 @@ Partial Module mFileOpenNew
             Else
                 ' With no pictures the old handles are already freed, but the array keeps its old
                 ' length with zeroed entries.
+                hGraphics.Dispose()
                 Exit Sub
             End If
             '個々の画像をサムネイルイメージ化する
@@ -380,13 +381,14 @@ Partial Module mFileOpenNew
                 For next_PicNo = boardNo + 1 To OrgTotalKosu
                     mm_colClipPic = cAlbumObjectDraw.m_colClipPic(0)(CStr((next_PageNo - 1) * 1000 + next_PicNo))
                     If mm_colClipPic IsNot Nothing Then
-                        mClipPicObject.colClipPic(0).Remove(CStr((next_PageNo - 1) * 1000 + next_PicNo))
-                        mClipPicObject.colClipPic(0).Add(CStr((next_PageNo - 1) * 1000 + next_PicNo - 1), mm_colClipPic)
+                        cAlbumObjectDraw.m_colClipPic(0).Remove(CStr((next_PageNo - 1) * 1000 + next_PicNo))
+                        cAlbumObjectDraw.m_colClipPic(0).Add(CStr((next_PageNo - 1) * 1000 + next_PicNo - 1), mm_colClipPic)
                         mm_colClipPic = Nothing
                     End If
                 Next next_PicNo
                 PicConut = PicConut - 1
                 cAlbumObjectArray.ClipPicArray(0, next_PageNo) = PicConut
+                boardNo = boardNo - 1
 NextPIC:
                 mm_colClipPic = Nothing
             Next boardNo
@@ -469,13 +471,14 @@ NextPIC:
                 For next_PicNo = boardNo + 1 To OrgTotalKosu
                     mm_colClipPic = cAlbumObjectDraw.m_colClipPic(1)(CStr((next_PageNo - 1) * 1000 + next_PicNo))
                     If mm_colClipPic IsNot Nothing Then
-                        mClipPicObject.colClipPic(1).Remove(CStr((next_PageNo - 1) * 1000 + next_PicNo))
-                        mClipPicObject.colClipPic(1).Add(CStr((next_PageNo - 1) * 1000 + next_PicNo - 1), mm_colClipPic)
+                        cAlbumObjectDraw.m_colClipPic(1).Remove(CStr((next_PageNo - 1) * 1000 + next_PicNo))
+                        cAlbumObjectDraw.m_colClipPic(1).Add(CStr((next_PageNo - 1) * 1000 + next_PicNo - 1), mm_colClipPic)
                         mm_colClipPic = Nothing
                     End If
                 Next next_PicNo
                 PicConut = PicConut - 1
                 cAlbumObjectArray.ClipPicArray(1, next_PageNo) = PicConut
+                boardNo = boardNo - 1
 NextPIC1:
                 mm_colClipPic = Nothing
             Next boardNo
@@ -528,10 +531,10 @@ NextPIC1:
                 Else
                     If FlagAlbumAdd Then
                         maxMamezuNum = maxMamezuNum + 1
-                        ' The first five characters are replaced. With maxMamezuNum at 13 the name
-                        ' starts "d00013", followed by the old name from its sixth character.
-                        ' Names shorter than five characters throw.
-                        newPicName = "d" & maxMamezuNum.ToString("00000") & cAlbumMamezuArray.MamezuPicArray(next_PageNo).Substring(5)
+                        ' The first six characters are replaced. With maxMamezuNum at 13 the name
+                        ' starts "d00013", followed by the old name from its seventh character.
+                        ' Names shorter than six characters throw.
+                        newPicName = "d" & maxMamezuNum.ToString("00000") & cAlbumMamezuArray.MamezuPicArray(next_PageNo).Substring(6)
                         cAlbumMamezuArray.MamezuPicArray(next_PageNo) = newPicName
                     End If
                     'コピーファイルがすでにあるならコピーは行わない（同じアルバムのコピーの場合）
@@ -566,6 +569,7 @@ NextPIC1:
                             cAlbumMamezuArray.MamezuPicArray(next_PageNo2) = String.Empty
                             cAlbumMamezuArray.MamezuSizeArray(next_PageNo2) = cAlbumMamezuArray.EnumMamezuSize.MM_Large
                         Next next_PageNo2
+                        cAlbumMamezuArray.m_MaxMamezuNum = maxMamezuNum
                         Return True
                     End If
                 End If
