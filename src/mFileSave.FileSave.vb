@@ -970,11 +970,10 @@ Partial Module mFileSave
                         '20090903
                         .WriteLine("写真番号除外設定")
                         For k = 1 To intKosu
-                            ' The bound check does not depend on k. If m_AlbumPicInfo has fewer
-                            ' entries than intKosu, every line in this section is False. For
-                            ' example, with an upper bound of 10 and intKosu 12, twelve False
-                            ' lines are written.
-                            If intKosu <= GetUbound(m_AlbumPicInfo, 0) Then
+                            ' Entries beyond the upper bound of m_AlbumPicInfo are written as
+                            ' False. For example, with an upper bound of 10 and intKosu 12,
+                            ' entries 11 and 12 are written as False.
+                            If k <= GetUbound(m_AlbumPicInfo, 0) Then
                                 .WriteLine(m_AlbumPicInfo(k).FlagExcludePicNum.ToString())
                             Else
                                 .WriteLine(False)
@@ -985,7 +984,7 @@ Partial Module mFileSave
                         .WriteLine(65535.ToString)
                         .WriteLine("写真枠伸縮設定")
                         For k = 1 To intKosu
-                            If intKosu <= GetUbound(m_AlbumPicInfo, 0) Then
+                            If k <= GetUbound(m_AlbumPicInfo, 0) Then
                                 .WriteLine(m_AlbumPicInfo(k).FlagPicStretch.ToString())
                             Else
                                 .WriteLine(False)
@@ -1334,9 +1333,9 @@ NextTab:
 
                 If FlagAlbumTemplate = False Then
                     If m_AlbumForm Is My.Forms.m_frmAlbum Then
-                        ' At this point tmpAlbumPath holds the data file of the last group
-                        ' written.
-                        m_AlbumForm.Text = "アルバム編集" & Space(2) & System.IO.Path.GetFileNameWithoutExtension(tmpAlbumPath)
+                        ' strAlbumInfoBackUpPath still holds the album path passed in; tmpAlbumPath
+                        ' now holds the data file of the last group written.
+                        m_AlbumForm.Text = "アルバム編集" & Space(2) & System.IO.Path.GetFileNameWithoutExtension(strAlbumInfoBackUpPath)
                     End If
                 End If
                 '2012.06.17
@@ -1376,30 +1375,10 @@ NextTab:
                     End If
                 End If
             End If
-            ' This list is what FinishNG replays to copy moved files back. Clearing it after a
-            ' successful save means a later FinishNG jump from the checks below has nothing to
-            ' replay. The renamed old folder can still be restored at that point.
-            If Not emMoveFilePathArrayList Is Nothing Then
-                emMoveFilePathArrayList.Clear()
-            End If
-
-            If FlagBackground = False Then
-                If FlagCompress = False Then
-                    If FlagFullBackUp = False Then
-                        ResetAlbumDirty()
-                        If FlagOverWrite = True Then
-                            'スナップショット画面の更新
-                            Thumbnail.SetVerNameOverFalse(strAlbumInfoBackUpPath)
-                        End If
-                    End If
-                End If
-            End If
-
-
             If FlagBackground = False Then
                 If FlagAlbumTemplate = False Then
-                    ' These checks run after the dirty flag has been reset, but a failure still
-                    ' goes through FinishNG and the overwrite rollback.
+                    ' A failure in these checks goes through FinishNG and the overwrite
+                    ' rollback.
                     If FinalALBFileCheck(strAlbumTmpDataFolderForMultiTabs, strAlbumTmpPathArray) = False Then
                         FlagSaveNG = True
                         intErrorNum = 8
@@ -1424,6 +1403,24 @@ NextTab:
                 End If
             End If
 
+            ' This list is what FinishNG replays to copy moved files back. It is cleared only
+            ' after the final checks have passed.
+            If Not emMoveFilePathArrayList Is Nothing Then
+                emMoveFilePathArrayList.Clear()
+            End If
+
+            If FlagBackground = False Then
+                If FlagCompress = False Then
+                    If FlagFullBackUp = False Then
+                        ResetAlbumDirty()
+                        If FlagOverWrite = True Then
+                            'スナップショット画面の更新
+                            Thumbnail.SetVerNameOverFalse(strAlbumInfoBackUpPath)
+                        End If
+                    End If
+                End If
+            End If
+
             'Email 2011.10.21
             If FlagBackground = False Then
                 If FlagFullBackUp = False Then
@@ -1438,10 +1435,6 @@ NextTab:
             Return 1
 
         Catch ex As Exception
-            '2011.12.30
-            If Not emMoveFilePathArrayList Is Nothing Then
-                emMoveFilePathArrayList.Clear()
-            End If
             If Not objAlbumInfoFile Is Nothing Then
                 objAlbumInfoFile.Close()
                 objAlbumInfoFile = Nothing
@@ -1490,6 +1483,10 @@ NextTab:
 
             End If
 
+            '2011.12.30
+            If Not emMoveFilePathArrayList Is Nothing Then
+                emMoveFilePathArrayList.Clear()
+            End If
             m_FlagDraw = False
             If FlagBackground = False Then
                 m_FlagAlbumSaveOrOpenBusy = False
@@ -1604,12 +1601,6 @@ FinishNG:
                     If FlagBackground = False Then
                         m_FlagAlbumSaveOrOpenBusy = False
                     End If
-                    Try
-                        My.Computer.FileSystem.DeleteDirectory(strAlbumTmpL, Microsoft.VisualBasic.FileIO.DeleteDirectoryOption.DeleteAllContents)
-                    Catch
-
-                    End Try
-
                     '2018.04.11
                     ResetExcludeSaveFlag()
                     Return 0
