@@ -309,12 +309,13 @@ Partial Module mFileSave
     'シフトJIS以外の文字が含まれているかどうかしらべる
     Public Function CheckstrText(ByVal strText As String) As String
         'RichText形式に変更する
-        Dim RichTextBoxEx1 As RichTextBoxEx = New RichTextBoxEx
+        Dim RichTextBoxEx1 As RichTextBoxEx
 
         'CheckShiftJISAndChangeでもCheckShiftJISでもよい
         If cCheckShiftJIF.CheckShiftJIS(strText) = False Then
             ' Text containing any character outside Shift-JIS is converted to RTF, and the prefix
             ' word is put in front so ChangeRichTextFormat can tell it apart.
+            RichTextBoxEx1 = New RichTextBoxEx
             RichTextBoxEx1.Text = strText
             CheckstrText = strRichTextFormat & RichTextBoxEx1.Rtf
             RichTextBoxEx1.Dispose()
