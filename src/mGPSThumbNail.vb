@@ -152,9 +152,12 @@ Module mGPSThumbNail
                 MySw.Close()
                 MySw = Nothing
             End If
-            Call My.Computer.FileSystem.DeleteFile(tmpFilePath, _
-                          Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
-                          Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+            Try
+                Call My.Computer.FileSystem.DeleteFile(tmpFilePath, _
+                              Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, _
+                              Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+            Catch
+            End Try
         End Try
     End Sub
 
