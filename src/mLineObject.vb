@@ -97,6 +97,7 @@ Module mLineObject
 					' The HDC from GetHdc must be released on every exit before the control
 					' repaints.
 					pGraphics.ReleaseHdc(pMemDC)
+					pGraphics.Dispose()
 					Pict.Refresh()
 					tmpclsLine = Nothing
 					cNum = i
@@ -120,6 +121,7 @@ Module mLineObject
 					ArrowHandlePos = mArrowObject.EnumArrowHandlePos.mm_No2Handle
 					Call DrawArrowHandle(Pict, pMemDC, tmpclsLine, Xorg, Yorg, False)
 					pGraphics.ReleaseHdc(pMemDC)
+					pGraphics.Dispose()
 					Pict.Refresh()
 					tmpclsLine = Nothing
 					cNum = i
@@ -153,6 +155,7 @@ Module mLineObject
 SkipNext: 
 		Next 
 		pGraphics.ReleaseHdc(pMemDC)
+		pGraphics.Dispose()
 		Return False
 		
 	End Function
