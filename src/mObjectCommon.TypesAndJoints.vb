@@ -489,10 +489,6 @@ Partial Module mObjectCommon
                     If GrobjLeft = GrobjRight Then
                         Exit Sub
                     End If
-                    ' A vertical joint pair is left unchanged for the top-right handle.
-                    If JointSX = JointMX Then
-                        Exit Sub
-                    End If
 
                     ' 表示比率を求める
                     baiX = (GrobjRight + pX - GrobjLeft) / (GrobjRight - GrobjLeft)
