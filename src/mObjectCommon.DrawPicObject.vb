@@ -42,8 +42,6 @@ Partial Module mObjectCommon
 		' property read never stops the drawing; the step is simply lost.
 		On Error Resume Next
 
-		'UPGRADE_WARNING: オブジェクト textRimMargin の既定プロパティの設定方法をビューアーで調査してください。 詳細については 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"' をクリックしてください。
-		mTateTextBoxDraw.textRimMargin = 2 * Pagscale
 		' There are three modes. With the background-board editor open, only board-flagged shapes
 		' not yet registered in the board object are drawn. Otherwise, in the comment or
 		' thumbnail-edit editor, all board-flagged shapes are left out.
@@ -91,6 +89,9 @@ Partial Module mObjectCommon
 			gdrImage = frmBKBoardAutoShapeDraw.SetPicViewImage(ogdiImage)
 			IsValueAssigned = True
 		End If
+
+		'UPGRADE_WARNING: オブジェクト textRimMargin の既定プロパティの設定方法をビューアーで調査してください。 詳細については 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6BA9B8D2-2A32-4B6E-8D36-44949974A5B4"' をクリックしてください。
+		mTateTextBoxDraw.textRimMargin = 2 * Pagscale
 
 		' If no editor form is shown and no board editor is open, nothing has been drawn and
 		' nothing needs releasing.
