@@ -279,6 +279,7 @@ Partial Module mObjectCommon
                 If ObjType = EnumObjectSelect.mm_Polygon Then
 
                     ObjClass = GetSelectedObjectClass(Index, i)
+                    If ObjClass Is Nothing Then Continue For
 
                     With ObjClass
                         ' Freeform polygons and polylines keep the current RectRotation. Other
@@ -316,8 +317,10 @@ Partial Module mObjectCommon
             End If
 
 
-        Catch
-
+        Catch ex As Exception
+            System.Diagnostics.Debug.WriteLine(ex.ToString())
+            Erase m_PolygonPoint
+            Call DrawPicObject(Pict, Index, -Xorg, -Yorg, Nothing) '描画
         End Try
 
     End Sub
