@@ -333,17 +333,17 @@ Partial Module mObjectCommon
                         ' fields as pixels. With Xorg 20, ArrowSnX 50 and UnitRatio 2, fX1 becomes
                         ' 80, and (20+80)/2 gives 50 again if the check leaves it alone.
                         fX1 = -Xorg + mArrowObject.ArrowSnX * UnitRatio
-                        fY1 = -Xorg + mArrowObject.ArrowSnY * UnitRatio
+                        fY1 = -Yorg + mArrowObject.ArrowSnY * UnitRatio
                         fX2 = -Xorg + mArrowObject.ArrowEnX * UnitRatio
-                        fY2 = -Xorg + mArrowObject.ArrowEnY * UnitRatio
+                        fY2 = -Yorg + mArrowObject.ArrowEnY * UnitRatio
                         ' Pole and lead pass False here, while the rectangle shapes, arrows and
                         ' lines pass Insideflag, which is always True.
                         CheckObjectSize(fX1, fY1, fX2, fY2, False)
 
                         fX1 = (Xorg + fX1) / UnitRatio
-                        fY1 = (Xorg + fY1) / UnitRatio
+                        fY1 = (Yorg + fY1) / UnitRatio
                         fX2 = (Xorg + fX2) / UnitRatio
-                        fY2 = (Xorg + fY2) / UnitRatio
+                        fY2 = (Yorg + fY2) / UnitRatio
 
                         .PX1 = fX1
                         .PY1 = fY1
@@ -369,15 +369,15 @@ Partial Module mObjectCommon
                         ' with no scaling.
                         If .FlagLineShow = True Then
                             fX1 = -Xorg + mArrowObject.ArrowSnX * UnitRatio
-                            fY1 = -Xorg + mArrowObject.ArrowSnY * UnitRatio
+                            fY1 = -Yorg + mArrowObject.ArrowSnY * UnitRatio
                             fX2 = -Xorg + mArrowObject.ArrowEnX * UnitRatio
-                            fY2 = -Xorg + mArrowObject.ArrowEnY * UnitRatio
+                            fY2 = -Yorg + mArrowObject.ArrowEnY * UnitRatio
                             CheckObjectSize(fX1, fY1, fX2, fY2, False)
 
                             fX1 = (Xorg + fX1) / UnitRatio
-                            fY1 = (Xorg + fY1) / UnitRatio
+                            fY1 = (Yorg + fY1) / UnitRatio
                             fX2 = (Xorg + fX2) / UnitRatio
-                            fY2 = (Xorg + fY2) / UnitRatio
+                            fY2 = (Yorg + fY2) / UnitRatio
 
                         Else
                             fX1 = mArrowObject.ArrowSnX
