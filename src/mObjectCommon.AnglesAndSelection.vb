@@ -516,6 +516,7 @@ Partial Module mObjectCommon
         For i = 0 To cDrawPicture.GetUbound(m_FlagMeasureSelected, 0)
             If m_FlagMeasureSelected(i) Then
                 j = j + 1
+                objControl = i + 1
             End If
         Next
 
