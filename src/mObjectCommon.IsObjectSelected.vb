@@ -120,14 +120,14 @@ Partial Module mObjectCommon
             Call SetFlagGroup_MeasureSelected(Index)
             Return ObjectSel
         End If
-        If SelectedObjectNumCandidate(InitFontSize) <> -1 Then
-            ObjC = colLineBalloon(Index).Item(CStr(SelectedObjectNumCandidate(InitFontSize)))
+        If SelectedObjectNumCandidate(CInt(EnumObjectSelect.mm_LineBalloon)) <> -1 Then
+            ObjC = colLineBalloon(Index).Item(CStr(SelectedObjectNumCandidate(CInt(EnumObjectSelect.mm_LineBalloon))))
             If ObjC IsNot Nothing Then
                 If ObjC.Zorder > minZorder Then
                     minZorder = ObjC.Zorder
                     ObjectSel2 = EnumObjectSelect.mm_LineBalloon
                     ObjC2 = ObjC
-                    ObjNum = SelectedObjectNumCandidate(InitFontSize)
+                    ObjNum = SelectedObjectNumCandidate(CInt(EnumObjectSelect.mm_LineBalloon))
                 End If
                 ObjC = Nothing
             End If
