@@ -65,7 +65,7 @@ Partial Module mObjectCommon
             If o Is Nothing Then Continue For
             Select Case mType
                 Case EnumObjectSelect.mm_ClipPic
-                    If o.FlagBKBoard = False Then Return o
+                    If o.FlagBKBoard = False AndAlso o.m_cBKBoard IsNot Nothing Then Return o
                 Case Else
             End Select
             o = Nothing
