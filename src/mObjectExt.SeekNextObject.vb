@@ -291,6 +291,7 @@ Partial Module mObjectExt
 		Dim ObjectNum As Integer
 		ObjectNum = 0
         ObjectNum = mYokoTextBoxObject.YokoTextBoxNum(Index) + mArrowObject.ArrowNum(Index) + mEllipseObject.EllipseNum(Index) + mTateTextBoxObject.TateTextBoxNum(Index) + mRectObject.RectNum(Index) + mLineObject.LineNum(Index) + mBracketsObject.BracketsNum(Index) + mCurlyBraceObject.CurlyBraceNum(Index) + mLeftBracketObject.LeftBracketNum(Index) + mPolygonObject.PolygonNum(Index)
+        ObjectNum = ObjectNum + colLineBalloon(Index).Count + colClipPic(Index).Count + colPole(Index).Count + colLead(Index).Count
         ' With a single object on the page there is nothing else to move to.
         If ObjectNum = 1 Then Exit Sub
 		
@@ -360,8 +361,8 @@ Partial Module mObjectExt
                     Exit Sub
                 End If
             Else
-                ' The nearest lower row is chosen in group mode; its result is not checked.
-                Call SetTargetClass(Index, MinMinusY, Y1, ObjectMidCandidateNum, ObjectMidCandidateKind, True, SelectedObjNum)
+                ' The nearest lower row is chosen by lowest Zorder; its result is not checked.
+                Call SetTargetClass(Index, MinMinusY, Y1, ObjectMidCandidateNum, ObjectMidCandidateKind, False, SelectedObjNum)
                 Exit Sub
             End If
 		
