@@ -140,7 +140,7 @@ Partial Module mObjectExt
                     Call SetDynamicArray(k, Num, objType, ObjectCandidateNum, ObjectCandidateKind)
                 End If
                 CPellipse = Nothing
-            ElseIf objType = EnumObjectSelect.mm_Line Or objType = EnumObjectSelect.mm_Arrow Then
+            ElseIf objType = EnumObjectSelect.mm_Line Or objType = EnumObjectSelect.mm_Arrow Or objType = EnumObjectSelect.mm_Pole Then
                 With cObject
                     px1 = .PX1 : py1 = .PY1 : Px2 = .PX2 : py2 = .PY2
                 End With
