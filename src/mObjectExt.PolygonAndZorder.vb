@@ -138,11 +138,11 @@ Partial Module mObjectExt
         ' A positive product puts both on the same side, so the segments cannot cross. A zero
         ' counts as touching and falls through to True. Example: p1=(0,0), p2=(4,4), p3=(0,4),
         ' p4=(4,0) gives -16 and 16, a negative product, so the test goes on.
-        If ((p1.X - p2.X) * (p3.Y - p1.Y) + (p1.Y - p2.Y) * (p1.X - p3.X)) * ((p1.X - p2.X) * (p4.Y - p1.Y) + (p1.Y - p2.Y) * (p1.X - p4.X)) > 0 Then Return False
+        If (CDbl(p1.X - p2.X) * (p3.Y - p1.Y) + CDbl(p1.Y - p2.Y) * (p1.X - p3.X)) * (CDbl(p1.X - p2.X) * (p4.Y - p1.Y) + CDbl(p1.Y - p2.Y) * (p1.X - p4.X)) > 0 Then Return False
         ' Runs the same side test the other way round, checking p1 and p2 against segment p3-p4.
-        ' Both tests must pass for a crossing. The products are Integer arithmetic, so coordinates
-        ' must stay small enough for them to fit.
-        If ((p3.X - p4.X) * (p1.Y - p3.Y) + (p3.Y - p4.Y) * (p3.X - p1.X)) * ((p3.X - p4.X) * (p2.Y - p3.Y) + (p3.Y - p4.Y) * (p3.X - p2.X)) > 0 Then Return False
+        ' Both tests must pass for a crossing. The products are Double arithmetic, so they do not
+        ' overflow for pixel coordinates.
+        If (CDbl(p3.X - p4.X) * (p1.Y - p3.Y) + CDbl(p3.Y - p4.Y) * (p3.X - p1.X)) * (CDbl(p3.X - p4.X) * (p2.Y - p3.Y) + CDbl(p3.Y - p4.Y) * (p3.X - p2.X)) > 0 Then Return False
         Return True
     End Function
 
