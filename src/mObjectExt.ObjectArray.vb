@@ -36,6 +36,7 @@ Partial Module mObjectExt
         ' Shapes are keyed by their 1-based number as a string, up to the page's count for that
         ' kind.
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colRect(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Rect Then
                 If i = tmpInt Then
@@ -64,6 +65,7 @@ Partial Module mObjectExt
         'Brackets
         MaxNum = BracketsNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colBrackets(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Brackets Then
                 If i = tmpInt Then
@@ -85,6 +87,7 @@ Partial Module mObjectExt
         'CurlyBrace
         MaxNum = CurlyBraceNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colCurlyBrace(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_CurlyBrace Then
                 If i = tmpInt Then
@@ -106,6 +109,7 @@ Partial Module mObjectExt
         'LeftBracket
         MaxNum = LeftBracketNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colLeftBracket(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_LeftBracket Then
                 If i = tmpInt Then
@@ -127,6 +131,7 @@ Partial Module mObjectExt
         'Line
         MaxNum = LineNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colLine(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Line Then
                 If i = tmpInt Then
@@ -148,6 +153,7 @@ Partial Module mObjectExt
         'Arrow
         MaxNum = ArrowNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colArrow(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Arrow Then
                 If i = tmpInt Then
@@ -169,6 +175,7 @@ Partial Module mObjectExt
         'Ellipse
         MaxNum = EllipseNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colEllipse(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Ellipse Then
                 If i = tmpInt Then
@@ -190,6 +197,7 @@ Partial Module mObjectExt
         'TateTextBox
         MaxNum = TateTextBoxNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colTateTextBox(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_TateTextBox Then
                 If i = tmpInt Then
@@ -212,6 +220,7 @@ Partial Module mObjectExt
         'YokoTextBox
         MaxNum = YokoTextBoxNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colYokoTextBox(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_YokoTextBox Then
                 If i = tmpInt Then
@@ -233,6 +242,7 @@ Partial Module mObjectExt
         'ClipPic
         MaxNum = ClipPicNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colClipPic(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_ClipPic Then
                 If i = tmpInt Then
@@ -254,6 +264,7 @@ Partial Module mObjectExt
         'LineBalloon
         MaxNum = LineBalloonNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colLineBalloon(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_LineBalloon Then
                 If i = tmpInt Then
@@ -275,6 +286,7 @@ Partial Module mObjectExt
         'Polygon
         MaxNum = PolygonNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colPolygon(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Polygon Then
                 If i = tmpInt Then
@@ -297,6 +309,7 @@ Partial Module mObjectExt
         'Pole
         MaxNum = PoleNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colPole(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Pole Then
                 If i = tmpInt Then
@@ -318,6 +331,7 @@ Partial Module mObjectExt
         'Lead
         MaxNum = LeadNum(Index)
         For i = 1 To MaxNum
+            tmpSingle = Single.NaN
             tmpObj = colLead(Index)(CStr(i))
             If tmpKind = EnumObjectSelect.mm_Lead Then
                 If i = tmpInt Then
