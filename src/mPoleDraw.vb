@@ -116,7 +116,7 @@ Module mPoleDraw
         If lExcludedDistance < lPoleInterval Then
             FirstInterval = lPoleInterval - lExcludedDistance '初期位置の間隔を求める。
         Else
-            FirstInterval = Int(lExcludedDistance / lPoleInterval + 0.5) * lPoleInterval - lExcludedDistance
+            FirstInterval = Math.Ceiling(lExcludedDistance / lPoleInterval) * lPoleInterval - lExcludedDistance
         End If
 
         Dim n As Integer
@@ -221,10 +221,14 @@ Module mPoleDraw
         Else
             ' No outline when the pen style is mm_PS_NULL. The outline joins only the start and
             ' end corners, so inner stripe edges are not stroked.
-            g.DrawPolygon(New Pen(lLineColor, lLineWeight), PC)
+            Using pp As New Pen(lLineColor, lLineWeight)
+                g.DrawPolygon(pp, PC)
+            End Using
         End If
 
         g.SmoothingMode = SaveSmoothingMode
+        If Not aa Is Nothing Then aa.Dispose()
+        If Not bb Is Nothing Then bb.Dispose()
 
     End Sub
 End Module
