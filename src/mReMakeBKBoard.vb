@@ -49,11 +49,12 @@ Module mReMakeBKBoard
         tmpFilePath = tmpFolderPath & m_strPathSeparatorChar & objClass.FileName
 
         hENH_MF = objClass.Handle
-        ' Only the file is kept. The handle returned by CopyEnhMetaFile is deleted at once, and
-        ' Handle is zeroed so a later call writes nothing.
+        ' Only the file is kept. The original handle and the one returned by CopyEnhMetaFile are
+        ' deleted at once, and Handle is zeroed so a later call writes nothing.
         If hENH_MF Then
             rVal = cAPIFunctions.CopyEnhMetaFile(hENH_MF, tmpFilePath)
             cAPIFunctions.DeleteEnhMetaFile(rVal)
+            cAPIFunctions.DeleteEnhMetaFile(hENH_MF)
             objClass.Handle = 0
         End If
 
