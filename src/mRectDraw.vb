@@ -80,7 +80,11 @@ Module mRectDraw
                         TextBoxFontStyle = TextBoxFontStyle Or Drawing.FontStyle.Underline
                     End If
 
+                    TBoxFont = .Font
                     .Font = New System.Drawing.Font(mFontName.GetFontNameArray(cObject.RectFontName), FontSize, TextBoxFontStyle)
+                    If Not (TBoxFont Is Nothing) AndAlso Not (TBoxFont Is .Font) AndAlso Not (.Parent Is Nothing) AndAlso Not (TBoxFont Is .Parent.Font) AndAlso Not (TBoxFont Is System.Windows.Forms.Control.DefaultFont) Then
+                        TBoxFont.Dispose()
+                    End If
 
                     If cObject.rotation = 0 Then
                         ' Page units are scaled and then offset by the box parent and origin; a
