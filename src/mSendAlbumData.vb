@@ -591,7 +591,7 @@ Partial Module mSendAlbumData
             iHeight = srcbm.bmHeight
             ' Both sides must be below the target. At original size the target is 0x0, so this
             ' never returns early.
-            If iWidth < pWidth And iHeight < pHeight Then
+            If iWidth < pWidth And iHeight < pHeight And m_FlagAlbumPicMozaic = False Then
                 cAPIFunctions.DeleteObject(hSourceBmp)
                 cPictureShow.ReleaseDC(hDeskTopWnd, hDeskTopDC)
                 Return True
@@ -604,7 +604,12 @@ Partial Module mSendAlbumData
                     off_h = pHeight7b
                     off_w = pWidth7b
                 Case Else
-                    GetPicRect(off_xZ, off_w, off_x, off_h, iWidth, iHeight, pHeight, pWidth)
+                    If iWidth < pWidth And iHeight < pHeight Then
+                        off_w = iWidth
+                        off_h = iHeight
+                    Else
+                        GetPicRect(off_xZ, off_w, off_x, off_h, iWidth, iHeight, pHeight, pWidth)
+                    End If
             End Select
 
             ' A low-depth JPEG other than 8 bits is drawn at 24 bits. dwBits is updated here, so
