@@ -1653,7 +1653,7 @@ NewPathName:
                 ' the same treatment just below.
                 CoverTitleIndex = 0
             End If
-            For i = 0 To cDrawPicture.GetUbound(CoverItemCandidates, 0)
+            For i = 0 To cDrawPicture.GetUbound(CoverItemIndex, 0)
                 If CoverItemIndex(i) > cDrawPicture.GetUbound(CoverItemCandidates, 0) Then
                     CoverItemIndex(i) = 0
                 End If
