@@ -102,7 +102,9 @@ Module mShortCutKey
         Dim i As Integer
 
         For i = 0 To cDrawPicture.GetUbound(TempResetSubMenu, 0)
-            ChangeSubMenuShortCutKeys(TempResetSubMenu(i), False)
+            If TempResetSubMenu(i).DropDownMenuKeys <> Keys.None Then
+                ChangeSubMenuShortCutKeys(TempResetSubMenu(i), False)
+            End If
         Next i
         EraseTempResetSubMenu()
     End Sub
@@ -188,8 +190,8 @@ Module mShortCutKey
         Call SetArray(IndexMain, IndexSub, intMaxUB, "アルバムを名前をつけて保存")
         ' Print preview (slot 4) has no default key; Ctrl+P goes to print at slot 5.
         Call SetArray(IndexMain, IndexSub, intMaxUB, "アルバムを印刷プレビュー")
-        tmpShortCutKeysArray(IndexMain, IndexSub) = Keys.Control Or Keys.P
         Call SetArray(IndexMain, IndexSub, intMaxUB, "アルバムを印刷")
+        tmpShortCutKeysArray(IndexMain, IndexSub) = Keys.Control Or Keys.P
         Call SetArray(IndexMain, IndexSub, intMaxUB, "アルバムをExcel保存")
         Call SetArray(IndexMain, IndexSub, intMaxUB, "アルバム欄の写真のみ別途保存")
         'Display
