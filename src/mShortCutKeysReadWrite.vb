@@ -68,6 +68,7 @@ Friend Module mShortCutKeysReadWrite
                     '!!!Ver2.07.11で再構成　すでにユーザーショートカットキーに設定されていれば
                     '設定されていなければ　スライドショーへ環栄
                     ReDim Preserve emShortCutKeysArray(tmpUboundRow, 100)
+                    tmpUboundColumn = Math.Min(cDrawPicture.GetUbound(tmpShortCutKeysArray, 1), 100)
                     'デフォルトを追加で設定
                     SetAddedDefaultShortCutKeys1(emShortCutKeysArray)
                 ElseIf tmpLineKeys.ToLower() <= "ProVer2.07.11".ToLower Then
@@ -96,8 +97,8 @@ Friend Module mShortCutKeysReadWrite
                 sr = Nothing
             End If
         End Try
-        ' Reached only when every step succeeded. Columns past tmpUboundColumn are not copied, so
-        ' for files up to ProVer2.07.01 the caller's array must reach at least column 50.
+        ' Reached only when every step succeeded. Columns past tmpUboundColumn are not copied; for
+        ' files up to ProVer2.07.01 it is the caller's last column, at most 100.
         For r = 0 To tmpUboundRow
             For c = 0 To tmpUboundColumn
                 tmpShortCutKeysArray(r, c) = emShortCutKeysArray(r, c)
@@ -205,10 +206,12 @@ Friend Module mShortCutKeysReadWrite
         Dim sw As System.IO.StreamWriter = Nothing
         sw = New System.IO.StreamWriter(tmpShortCutKeysFilePath, False, _
                 cAlbum1.GetPhotomasEncoding(tmpShortCutKeysFilePath, cAlbum1.EnumFileReadOrSave.MM_FileSave))
-        sw.WriteLine(mFileSave.NewVersion)
-        mSettingFileReadAndWrite.WriteShortCutKeys(sw, tmpShortCutKeysArray)
-
-        sw.Close()
+        Try
+            sw.WriteLine(mFileSave.NewVersion)
+            mSettingFileReadAndWrite.WriteShortCutKeys(sw, tmpShortCutKeysArray)
+        Finally
+            sw.Close()
+        End Try
 
 
     End Sub
