@@ -5,7 +5,7 @@ Friend Module mUtility
     ''' string order. An empty name passes, and Nothing throws.
     ''' </summary>
     Public Function IsGroupNameValid(ByVal strFileName As String, ByRef inValidString As String) As Boolean
-        Dim InvalidChars() As Char = New Char() {":"c, "\"c, "?"c, "["c, "]"c, "/"c, "*"c, "："c, "￥"c, "？"c, "["c, "]"c, "／"c, "＊"c, "<"c, ">"c, "|"c, "'"c}
+        Dim InvalidChars() As Char = New Char() {":"c, "\"c, "?"c, "["c, "]"c, "/"c, "*"c, "："c, "￥"c, "？"c, "［"c, "］"c, "／"c, "＊"c, "<"c, ">"c, "|"c, "'"c}
 
         For Each InvalidChar As Char In InvalidChars
             If strFileName.IndexOf(InvalidChar) > -1 Then
