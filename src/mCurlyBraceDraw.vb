@@ -86,7 +86,9 @@ Module mCurlyBraceDraw
                 If cObject.RectFontBold = True Then fs = fs Or System.Drawing.FontStyle.Bold                    '太字
                 If cObject.RectULine = True Then fs = fs Or System.Drawing.FontStyle.Underline                  '下線
 
+                Dim tmpOldFont As System.Drawing.Font = df.YokoText.Font
                 df.YokoText.Font = New System.Drawing.Font(mFontName.GetFontNameArray(cObject.RectFontName), a, fs) '書き込みテキストを書き込む準備
+                If tmpOldFont IsNot df.YokoText.Font AndAlso df.YokoText.Parent IsNot Nothing AndAlso tmpOldFont IsNot df.YokoText.Parent.Font Then tmpOldFont.Dispose()
                 ' Parent offset plus the scaled frame position plus the margin keeps the text
                 ' field inside the brace.
                 df.YokoText.Left = df.YokoTextParentLeft + YokoTextRelLeft + YokoTextRelRadism
