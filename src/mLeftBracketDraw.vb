@@ -47,7 +47,9 @@ Module mLeftBracketDraw
                             drawForm.FlagText = True
                             If cObject.RectFontBold Then Style = Style Or FontStyle.Bold
                             If cObject.RectULine Then Style = Style Or FontStyle.Underline
+                            Dim tmpOldFont As Drawing.Font = .Font
                             .Font = New Drawing.Font(GetFontNameArray(cObject.RectFontName), FontSize, Style)
+                            If tmpOldFont IsNot .Font AndAlso .Parent IsNot Nothing AndAlso tmpOldFont IsNot .Parent.Font Then tmpOldFont.Dispose()
                             .Left = drawForm.YokoTextParentLeft + X1
                             .Top = drawForm.YokoTextParentTop + Y1 + LeftR
                             .Width = X2 - X1
