@@ -56,7 +56,9 @@ Module mLineBalloonDraw
                     If cObject.RectULine = True Then
                         lngFontStyle = lngFontStyle Or FontStyle.Underline
                     End If
+                    Dim tmpOldFont As Font = .Font
                     .Font = New Font(mFontName.GetFontNameArray(cObject.RectFontName), FontSize, lngFontStyle)
+                    If tmpOldFont IsNot .Font AndAlso .Parent IsNot Nothing AndAlso tmpOldFont IsNot .Parent.Font Then tmpOldFont.Dispose()
                     ' Text box position is the parent offset plus the scaled balloon position.
                     .Left = frm.YokoTextParentLeft + x1
                     .Top = frm.YokoTextParentTop + y1
