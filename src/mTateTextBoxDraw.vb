@@ -80,7 +80,9 @@ Module mTateTextBoxDraw
                     '----------------------------------------------------
                     If cObject.RectFontBold Then FontStyle = FontStyle Or FontStyle.Bold
                     If cObject.RectULine Then FontStyle = FontStyle Or FontStyle.Underline
+                    Dim tmpOldFont As System.Drawing.Font = .Font
                     .Font = New System.Drawing.Font(getFontNameArray(cObject.RectFontName), tmpFontSize, FontStyle)
+                    If tmpOldFont IsNot .Font AndAlso .Parent IsNot Nothing AndAlso tmpOldFont IsNot .Parent.Font Then tmpOldFont.Dispose()
                     .Left = DrawForm.YokoTextParentLeft + x1
                     .Top = DrawForm.YokoTextParentTop + y1
                     .Width = X2
