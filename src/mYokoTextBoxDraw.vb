@@ -383,7 +383,9 @@ Module mYokoTextBoxDraw
                     Dim fsty As FontStyle = FontStyle.Regular
                     If cObject.RectFontBold Then fsty = fsty Or FontStyle.Bold
                     If cObject.RectULine Then fsty = fsty Or FontStyle.Underline
+                    Dim tmpOldFont As Font = .Font
                     .Font = New Font(mFontName.GetFontNameArray(cObject.RectFontName), tmpFontSize, fsty)
+                    If tmpOldFont IsNot .Font AndAlso .Parent IsNot Nothing AndAlso tmpOldFont IsNot .Parent.Font Then tmpOldFont.Dispose()
                     .Left = DrawForm.YokoTextParentLeft + x1
                     .Top = DrawForm.YokoTextParentTop + y1
                     .Width = w
