@@ -615,6 +615,7 @@ Continue1:
         RectBottom = OY2
 
         gr.ReleaseHdc(hdc)
+        gr.Dispose()
 
     End Sub
 
