@@ -822,6 +822,7 @@ Module mYokoTextBoxObject
 		Call DeleteObject(inNewPen)
 		
 		g.ReleaseHdc(pHDC)
+		g.Dispose()
 	End Sub
 	
 	''' <summary>
