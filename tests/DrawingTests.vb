@@ -457,6 +457,25 @@ Namespace FreePhotomasterPro.NET
                End Sub)
         End Sub
 
+        ' A pole of 10 drawn 200 pixels long, stripes every 1 after an excluded distance of 2.25:
+        ' the first stripe is the rest of that interval, 0.75 (15 pixels), and nothing is drawn
+        ' before the pole's start.
+        <Fact>
+        Public Sub PoleStripesStartAtThePoleAfterAnExcludedDistance()
+            Ui(Sub()
+                   ResetObjects()
+                   Dim p As New cPole With {.PX1 = 10, .PY1 = 30, .PX2 = 210, .PY2 = 30, .Distance = 10, .PoleInterval = 1, .ExcludedDistance = 2.25F,
+                                            .PoleWidth = 5, .PoleForeColorIndex = 26, .PoleBackColorIndex = 16, .FlagEndRightAngle = True, .PenStyle = mObjectCommon.cPenStyle.mm_PS_NULL}
+                   Using b As New Bitmap(220, 60), g = Graphics.FromImage(b)
+                       g.Clear(Color.White)
+                       DrawPole(g, 1, p)
+                       Assert.Equal(Color.White.ToArgb, b.GetPixel(7, 30).ToArgb)
+                       Assert.Equal(Color.FromArgb(255, 255, 0).ToArgb, b.GetPixel(18, 30).ToArgb)
+                       Assert.Equal(Color.Red.ToArgb, b.GetPixel(35, 30).ToArgb)
+                   End Using
+               End Sub)
+        End Sub
+
     End Class
 
 End Namespace
