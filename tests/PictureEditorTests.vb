@@ -533,6 +533,23 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' A valid brightness range of 150-250 (its lower bound above half its upper one): the
+        ' curve is fitted to the histogram of a bright picture over that range.
+        <Fact>
+        Public Sub CurveIsFittedOverARangeStartingAboveTheMiddle()
+            Dim hist(255) As UInteger
+            For i = 150 To 250
+                hist(i) = 100
+            Next
+            Dim sd(mAutoLevel.m_Dimension) As Double
+            mAutoLevel.CalcKinji(hist, sd, 150, 250)
+            Dim y As Double = 0
+            For i = 0 To mAutoLevel.m_Dimension
+                y += sd(i) * 200.0 ^ i
+            Next
+            Assert.InRange(y, 90.0, 110.0)
+        End Sub
+
     End Class
 
 End Namespace
