@@ -550,6 +550,27 @@ Namespace FreePhotomasterPro.NET
             Assert.InRange(y, 90.0, 110.0)
         End Sub
 
+        ' When the original cannot be copied into original_photo (here a folder already takes its
+        ' name there), the picture is left as it was instead of being overwritten with no copy.
+        <Fact>
+        Public Sub WizardLeavesAPictureWhoseOriginalCannotBeKept()
+            Dim file = LowContrastPicture(".jpg")
+            Dim before = IO.File.ReadAllBytes(file)
+            IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetDirectoryName(file), "original_photo", "a.jpg"))
+            Dim main = PictureEditorTests.ShowFolder(IO.Path.GetDirectoryName(file))
+            PictureEditorTests.ClickThumbnail(main, 0)
+            PictureEditorTests.Press(Of frmAutoLevelCorrectThumbNailSaveFolderSetting)("OK", Sub(d) d.Controls.OfType(Of CheckBox)().First().Checked = True)
+            PictureEditorTests.Press(Of frmAutoLevelCorrectWizard)("解析開始")
+            PictureEditorTests.Press(Of frmAutoLevelCorrect)("補正を実行する")
+            Try
+                Ui(Sub() main.btnThumbNailAutoLevel.PerformClick())
+                Pump(500)
+                Assert.Equal(before, IO.File.ReadAllBytes(file))
+            Finally
+                TestSupport.Answer = Nothing
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
