@@ -365,6 +365,31 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' A line dragged so that it runs over the photo's right edge still lies on the photo: it
+        ' stays with the photo when the editor closes (the edge test works in pixels of a few
+        ' hundred).
+        <Fact>
+        Public Sub LineDraggedOverThePhotoEdgeStaysWithThePhoto()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                TestSupport.Ui(Sub() ci.直線ToolStripButton2.PerformClick())
+                PictureEditorTests.Mouse(ci.PicView, "MouseDown", 100, 80)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 1000, 740)
+                PictureEditorTests.Mouse(ci.PicView, "MouseUp", 1000, 740)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 550, 410, MouseButtons.None)
+                PictureEditorTests.Mouse(ci.PicView, "MouseDown", 550, 410)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 850, 410)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 1150, 410)
+                PictureEditorTests.Mouse(ci.PicView, "MouseUp", 1150, 410)
+                Dim l As cLine = TestSupport.Ui(Function() mLineObject.colLine(0)("1"))
+                Assert.True(TestSupport.Ui(Function() l.PX2) * TestSupport.Ui(Function() ci.PageScale) > TestSupport.Ui(Function() ci.PicView.Width))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal(1, TestSupport.Ui(Function() cAlbumObjectArray.LineArray(0, 1)))
+        End Sub
+
     End Class
 
 
