@@ -208,6 +208,35 @@ Namespace FreePhotomasterPro.NET
                End Sub)
         End Sub
 
+        ' Tab (the editor's MoveToNextObject) goes from a shape to the one below it at the same
+        ' left edge, even when that one lies under it.
+        <Fact>
+        Public Sub TabGoesToTheShapeBelowThoughItLiesUnder()
+            Ui(Sub()
+                   ResetObjects()
+                   Add(mRectObject.colRect(0), RectNum(0), Rect(20, 20, 120, 80, 39, 2))
+                   Add(mRectObject.colRect(0), RectNum(0), Rect(20, 150, 120, 200, 39, 1))
+                   ReDim SelectedObjectClass(1, 0)
+                   SelectedObjectClass(0, 0) = EnumObjectSelect.mm_Rect : SelectedObjectClass(1, 0) = 1
+                   SeekNextObject(0, 0)
+                   Assert.Equal(2, SelectedObjectClass(1, 0))
+               End Sub)
+        End Sub
+
+        ' Tab from the only rectangle goes on to a balloon beside it.
+        <Fact>
+        Public Sub TabGoesFromTheOnlyRectangleToABalloon()
+            Ui(Sub()
+                   ResetObjects()
+                   Add(mRectObject.colRect(0), RectNum(0), Rect(20, 20, 120, 80, 39, 1))
+                   Add(colLineBalloon(0), LineBalloonNum(0), New cLineBalloon With {.PL = 200, .pt = 20, .pW = 100, .pH = 40, .JointStartX = 150, .JointStartY = 110, .JointMiddleX = 180, .JointMiddleY = 40, .LineWeightIndex = 3, .Zorder = 2})
+                   ReDim SelectedObjectClass(1, 0)
+                   SelectedObjectClass(0, 0) = EnumObjectSelect.mm_Rect : SelectedObjectClass(1, 0) = 1
+                   SeekNextObject(0, 0)
+                   Assert.Equal(CInt(EnumObjectSelect.mm_LineBalloon), SelectedObjectClass(0, 0))
+               End Sub)
+        End Sub
+
     End Class
 
     Public Class CommentInfoObjectTests
