@@ -591,9 +591,9 @@ Partial Friend Class frmThumbNailPicEdit
                         cAlbumObjectArray.cPoleCopy(tObject, tmpobject)
 
                         ' A new run of poles starts when the source StartID differs from
-                        ' PrevStartID. PrevStartID holds the PoleNum of the copy that opened the
-                        ' current run, and that number is written to StartID of every copy in the
-                        ' run.
+                        ' PrevStartID. PrevStartID holds the source StartID of the current run, and
+                        ' the PoleNum of the copy that opened the run is written to StartID of
+                        ' every copy in the run.
                         If FlagFirst = False Then
                             If PrevStartID <> tObject.StartID Then
                                 FlagFirst = True
@@ -602,8 +602,8 @@ Partial Friend Class frmThumbNailPicEdit
 
                         ' FlagFirst starts True, so the first pole copied always opens a run.
                         If FlagFirst = True Then
-                            PrevStartID = PoleNum(Index)
-                            tmpGroupStart = PrevStartID
+                            PrevStartID = tObject.StartID
+                            tmpGroupStart = PoleNum(Index)
                             FlagFirst = False
                         End If
 
