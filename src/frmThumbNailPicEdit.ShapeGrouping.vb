@@ -531,6 +531,7 @@ Partial Friend Class frmThumbNailPicEdit
         cAPIFunctions.SelectObject(formobj, npen)
         cAPIFunctions.DeleteObject(Fosub)
         ghDC.ReleaseHdc(formobj)
+        ghDC.Dispose()
     End Sub
 
     'グループ化の枠の取得
