@@ -41,7 +41,10 @@ Partial Friend Class frmThumbNailPicEdit
 
             '--[拡大表示ビットマップ作成]
             tmphBitmap = GetThisSizeBitmap()
-            If tmphBitmap = 0 Then Exit Sub
+            If tmphBitmap = 0 Then
+                Me.Cursor = Cursors.Default
+                Exit Sub
+            End If
 
             Dim Left As Single
             Dim Bottom As Single
@@ -90,17 +93,21 @@ Partial Friend Class frmThumbNailPicEdit
 
                 '*** 貼り付けていたオブジェクトを削除する ***
                 cAPIFunctions.DeleteObject(tmphDIBitmap)
+                tmphDIBitmap = 0
                 ' Runs only after a successful cut.
                 cAlbumObjectArray.DeletePastedObject()
             End If
 
             ' The view bitmap is deleted whether or not the cut succeeded.
             cAPIFunctions.DeleteObject(tmphBitmap)
+            tmphBitmap = 0
             Me.Cursor = Cursors.Default
 
 
         Catch ex As Exception
             Me.Cursor = Cursors.Default
+            If tmphDIBitmap <> 0 Then cAPIFunctions.DeleteObject(tmphDIBitmap)
+            If tmphBitmap <> 0 Then cAPIFunctions.DeleteObject(tmphBitmap)
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", _
                                  MessageBoxButtons.OK, _
                                  MessageBoxIcon.Exclamation)
@@ -318,6 +325,7 @@ Partial Friend Class frmThumbNailPicEdit
         cAPIFunctions.DeleteDC(scalehBrash)
 
         g.ReleaseHdc(viewWidth)
+        g.Dispose()
 
         Return tmphBitmap
 
@@ -359,10 +367,11 @@ Partial Friend Class frmThumbNailPicEdit
 
         Me.Cursor = Cursors.WaitCursor
 
+        Dim tmphDIBitmap As Integer
+
         Try
             Dim myImage As Image
             Dim tmphBitmap As Integer
-            Dim tmphDIBitmap As Integer
 
 
             '*** ビットマップ作成 ***
@@ -392,6 +401,8 @@ Partial Friend Class frmThumbNailPicEdit
             cAPIFunctions.DeleteObject(tmphDIBitmap)
 
         Catch ex As Exception
+            Me.Cursor = Cursors.Default
+            If tmphDIBitmap <> 0 Then cAPIFunctions.DeleteObject(tmphDIBitmap)
             MessageBox.Show(ex.Message, "フリー版フォトマスターII Pro", _
                             MessageBoxButtons.OK, _
                             MessageBoxIcon.Exclamation)
@@ -472,6 +483,7 @@ Partial Friend Class frmThumbNailPicEdit
             cAPIFunctions.DeleteDC(scalehBrash)
 
             g.ReleaseHdc(viewWidth)
+            g.Dispose()
 
             cAPIFunctions.DeleteObject(tmphDIBitmap)
 
@@ -483,7 +495,11 @@ Partial Friend Class frmThumbNailPicEdit
             Return trimImage
         End If
 
+        cAPIFunctions.SelectObject(scalehBrash, tmpOlddhDC)
+        cAPIFunctions.DeleteDC(scalehBrash)
+
         g.ReleaseHdc(viewWidth)
+        g.Dispose()
 
         cAPIFunctions.DeleteObject(tmphDIBitmap)
 
@@ -623,6 +639,8 @@ Partial Friend Class frmThumbNailPicEdit
                     .SetValue(New Point(cPublicVar.m_TrimRect.intRight, cPublicVar.m_TrimRect.intBottom), 2)
                     .SetValue(New Point(cPublicVar.m_TrimRect.intLeft, cPublicVar.m_TrimRect.intBottom), 3)
                 End With
+
+                tmpClipBoardPic.Dispose()
 
             End If
 
