@@ -232,7 +232,7 @@ Partial Friend Class frmThumbNailPicEdit
             If (KeyValues And Keys.Shift) = Keys.Shift Then
                 If tmpRect_brX = tmpRect_tlX Then
                 Else
-                    If RectHandlePos = EnumRectHandlePos.mm_No1Handle Then
+                    If TrimPolygonHandlePos = EnumRectHandlePos.mm_No1Handle Then
                         vX2 = tmpRect_tlX + vX1
                         vY2 = tmpRect_tlY + vY1
                         If vY2 < tmpRect_brY Then
@@ -240,7 +240,8 @@ Partial Friend Class frmThumbNailPicEdit
                         Else
                             vY2 = tmpRect_brY + System.Math.Abs(vX2 - tmpRect_brX) * (tmpRect_brY - tmpRect_tlY) / System.Math.Abs(tmpRect_brX - tmpRect_tlX)
                         End If
-                    ElseIf RectHandlePos = EnumRectHandlePos.mm_No3Handle Then
+                        vY1 = vY2 - tmpRect_tlY
+                    ElseIf TrimPolygonHandlePos = EnumRectHandlePos.mm_No3Handle Then
                         vX2 = tmpRect_brX + vX1
                         vY2 = tmpRect_tlY + vY1
                         If vY2 < tmpRect_brY Then
@@ -248,7 +249,8 @@ Partial Friend Class frmThumbNailPicEdit
                         Else
                             vY2 = tmpRect_brY + System.Math.Abs(vX2 - tmpRect_tlX) * (tmpRect_brY - tmpRect_tlY) / System.Math.Abs(tmpRect_brX - tmpRect_tlX)
                         End If
-                    ElseIf RectHandlePos = EnumRectHandlePos.mm_No5Handle Then
+                        vY1 = vY2 - tmpRect_tlY
+                    ElseIf TrimPolygonHandlePos = EnumRectHandlePos.mm_No5Handle Then
                         vX2 = tmpRect_brX + vX1
                         vY2 = tmpRect_brY + vY1
                         If vY2 < tmpRect_tlY Then
@@ -256,7 +258,8 @@ Partial Friend Class frmThumbNailPicEdit
                         Else
                             vY2 = tmpRect_tlY + System.Math.Abs(vX2 - tmpRect_tlX) * (tmpRect_brY - tmpRect_tlY) / System.Math.Abs(tmpRect_brX - tmpRect_tlX)
                         End If
-                    ElseIf RectHandlePos = EnumRectHandlePos.mm_No7Handle Then
+                        vY1 = vY2 - tmpRect_brY
+                    ElseIf TrimPolygonHandlePos = EnumRectHandlePos.mm_No7Handle Then
                         vX2 = tmpRect_tlX + vX1
                         vY2 = tmpRect_brY + vY1
                         If vY2 < tmpRect_tlY Then
@@ -264,6 +267,7 @@ Partial Friend Class frmThumbNailPicEdit
                         Else
                             vY2 = tmpRect_tlY + System.Math.Abs(vX2 - tmpRect_brX) * (tmpRect_brY - tmpRect_tlY) / System.Math.Abs(tmpRect_brX - tmpRect_tlX)
                         End If
+                        vY1 = vY2 - tmpRect_brY
                     End If
                 End If
             End If
