@@ -321,8 +321,8 @@ Partial Friend Class CommentInfo
                 FlagObjectDraw = True
                 m_FreeFormType = mPolygonObject.EnumFreeFormType.mm_PolyLine
             Case "フリーハンド"
-                ' Freehand leaves m_PolygonIndex and m_DrawingPolygonNum unchanged, unlike the
-                ' other free-form buttons.
+                m_PolygonIndex = -1
+                m_DrawingPolygonNum = 0
                 m_FlagPolyLineType = mPolygonObject.EnumPolyLineType.mm_LineTypeFreeHand
                 PanelPenBrushVisibleFalse()
                 TextBoxSelectedModeChangeToMove()
