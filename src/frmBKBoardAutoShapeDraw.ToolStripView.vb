@@ -255,9 +255,9 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                 FlagObjectDraw = True
                 m_FreeFormType = EnumFreeFormType.mm_PolyLine
 
-            ' Unlike the closed, continuous and curve cases, the polygon index and count are left
-            ' as they are here.
             Case "フリーハンド"
+                m_PolygonIndex = -1
+                m_DrawingPolygonNum = 0
                 m_FlagPolyLineType = EnumPolyLineType.mm_LineTypeFreeHand
 
                 Call PanelPenBrushVisibleFalse()
