@@ -2623,7 +2623,7 @@ Partial Friend Class CommentInfo
         'mnuAutoLevelCorrect
         '
         Me.mnuAutoLevelCorrect.Name = "mnuAutoLevelCorrect"
-        Me.mnuAutoLevelCorrect.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) Or System.Windows.Forms.Keys.L), System.Windows.Forms.Keys)
+        Me.mnuAutoLevelCorrect.ShortcutKeys = CType(((System.Windows.Forms.Keys.Control Or System.Windows.Forms.Keys.Shift) Or System.Windows.Forms.Keys.P), System.Windows.Forms.Keys)
         Me.mnuAutoLevelCorrect.Size = New System.Drawing.Size(283, 22)
         Me.mnuAutoLevelCorrect.Text = "自動レベル補正(&P)"
         '
