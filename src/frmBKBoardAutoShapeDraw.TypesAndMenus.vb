@@ -337,7 +337,7 @@ NextNum:
         With YokoText
             ' Focus is set first so that SelectedText reflects the text box's own selection.
             .Focus()
-            If .SelectedText IsNot Nothing Then
+            If .SelectedText <> "" Then
                 Try
                     ' The clipboard can be held by another process and throw. A failed copy is
                     ' ignored.
@@ -354,7 +354,7 @@ NextNum:
 
         With YokoText
             .Focus()
-            If .SelectedText IsNot Nothing Then
+            If .SelectedText <> "" Then
                 Try
                     My.Computer.Clipboard.Clear()
                     My.Computer.Clipboard.SetText(.SelectedText)
