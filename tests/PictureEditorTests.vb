@@ -571,6 +571,24 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' The key of 自動レベル補正 in the editor's menu stretches the levels of the picture; it
+        ' must not also be the key of another command (左90度回転 would turn it to 80 x 120).
+        <Fact>
+        Public Sub AutoLevelKeyCorrectsTheEditorsPicture()
+            Dim f = PictureEditorTests.OpenEditor(LowContrastPicture(".bmp"))
+            Try
+                Dim key = Ui(Function() f.mnuAutoLevelCorrect.ShortcutKeys)
+                Ui(Sub() GetType(Form).GetMethod("ProcessCmdKey", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {Message.Create(f.Handle, &H100, IntPtr.Zero, IntPtr.Zero), key}))
+                Pump(300)
+                Using b = PictureEditorTests.Pixels(Ui(Function() f.GethBitmap()))
+                    Assert.Equal(New Size(120, 80), b.Size)
+                    Assert.True(b.GetPixel(10, 10).R < 60 AndAlso b.GetPixel(100, 10).R > 180, b.GetPixel(10, 10).ToString() & b.GetPixel(100, 10).ToString())
+                End Using
+            Finally
+                PictureEditorTests.CloseEditor(f)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
