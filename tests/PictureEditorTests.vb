@@ -438,6 +438,33 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' A red-white scale drawn as one run (two bands) and copied by a Ctrl drag stays one run:
+        ' both copies carry the run number of the first copy.
+        <Fact>
+        Public Sub CopiedScaleRunStaysOneRun()
+            Dim f = OpenEditor(NewPicture("a.bmp"))
+            Try
+                Press(Of frmPoleLinkSelect)("OK", Sub(d) DirectCast(d, frmPoleLinkSelect).OptMultiple.Checked = True)
+                Ui(Sub() f.赤白帯距離スケールToolStripButton5.PerformClick())
+                For Each x In {20, 60, 100}
+                    Mouse(f.PicView, "MouseDown", x, 30)
+                    Mouse(f.PicView, "MouseUp", x, 30)
+                Next
+                TestSupport.Answer = Nothing
+                Press(Of frmPoleLinkSetting)("OK")
+                Mouse(f.PicView, "MouseDown", 100, 30, MouseButtons.Right)
+                Assert.Equal(2, Ui(Function() mPoleObject.PoleNum(0)))
+                Ui(Sub() f.mnuAllObjectSelect.PerformClick())
+                ' the drop of the Ctrl drag (its key can't be held here)
+                Ui(Sub() GetType(frmThumbNailPicEdit).GetMethod("CopyDrawClass", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, New Object() {f.PicView, 0, f.PageScale, 0.0F, 0.0F, 60.0F, 60.0F}))
+                Assert.Equal(4, Ui(Function() mPoleObject.PoleNum(0)))
+                Assert.Equal(3, Ui(Function() CType(mPoleObject.colPole(0).Item("3"), cPole).StartID))
+                Assert.Equal(3, Ui(Function() CType(mPoleObject.colPole(0).Item("4"), cPole).StartID))
+            Finally
+                CloseEditor(f)
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>The auto-level wizard: on the picture of the editor, and on a thumbnail.</summary>
