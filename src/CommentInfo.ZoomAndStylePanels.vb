@@ -1045,7 +1045,7 @@ Partial Class CommentInfo
         If 描画対象オブジェクト Is Nothing Then Exit Sub
         ' Converts the object's pen style back to a button index from 0 to 5.
         oldColor = GetSelectedPenStyleIndex(描画対象オブジェクト.PenStyle)
-        For i = 0 To 5
+        For i = 0 To GetUbound(PenStyle, 0)
             If i <> oldColor Then
                 PenStyle(i).BackColor = System.Drawing.SystemColors.Control    '  選択不可状態に戻す
             End If
