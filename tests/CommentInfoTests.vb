@@ -390,6 +390,25 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(1, TestSupport.Ui(Function() cAlbumObjectArray.LineArray(0, 1)))
         End Sub
 
+        ' With the one drawn rectangle selected, moving over the pen style panel clears the other
+        ' boxes of its five without running past the last one.
+        <Fact>
+        Public Sub PenStylePanelIsCrossedWithOneShapeSelected()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            Try
+                TestSupport.Ui(Sub() ci.長方形ToolStripButton2.PerformClick())
+                PictureEditorTests.Mouse(ci.PicView, "MouseDown", 100, 80)
+                PictureEditorTests.Mouse(ci.PicView, "MouseMove", 300, 240)
+                PictureEditorTests.Mouse(ci.PicView, "MouseUp", 300, 240)
+                TestSupport.Ui(Sub() ci.PenStyle(4).BackColor = Color.Gray)
+                PictureEditorTests.Mouse(ci.PanelPenStyle, "MouseMove", 2, 2, MouseButtons.None)
+                Assert.Equal(SystemColors.Control, TestSupport.Ui(Function() ci.PenStyle(4).BackColor))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
     End Class
 
 
