@@ -640,6 +640,7 @@ exitsub:
         m_ExcelManualCorrect = tmpOptionInfo.ExcelManualCorrect
         m_JPEGProgression = tmpOptionInfo.emJPEGProgressive
         m_FlagExcelLineDuplicate = tmpOptionInfo.emFlagExcelLineDuplicate
+        m_FlagFileNameWithExtention = tmpOptionInfo.emFlagFileNameWithExtention
     End Sub
     ''' <summary>
     ''' Copies the current global option values into tmpOptionInfo. It serves both to take a
@@ -698,6 +699,7 @@ exitsub:
         tmpOptionInfo.ExcelManualCorrect = m_ExcelManualCorrect
         tmpOptionInfo.emJPEGProgressive = m_JPEGProgression
         tmpOptionInfo.emFlagExcelLineDuplicate = m_FlagExcelLineDuplicate
+        tmpOptionInfo.emFlagFileNameWithExtention = m_FlagFileNameWithExtention
     End Sub
     Private Function WritePackageOption(ByVal sw As StreamWriter) As Boolean
         Dim OptionInfoWk As New OptionInfo
