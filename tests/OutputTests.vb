@@ -445,6 +445,45 @@ Namespace FreePhotomasterPro.NET
             Assert.False(Directory.Exists(Path.Combine(Path.GetDirectoryName(zip), "送付")))
         End Sub
 
+        ''' <summary>Small size with mosaic: a picture already smaller than 440x330 is still mosaicked (blocks of 20 px).</summary>
+        <Fact>
+        Public Sub SmallSizeWithMosaicMosaicsAPictureAlreadySmallerThanTheTarget()
+            Dim main = AlbumTest.Start()
+            Dim pic = Path.Combine(TestSupport.NewFolder("out"), "写真1.jpg")
+            Using b As New Bitmap(320, 240)
+                Using g = Graphics.FromImage(b)
+                    g.Clear(Color.Black)
+                    For x = 10 To 319 Step 40
+                        g.FillRectangle(Brushes.White, x, 0, 20, 240)    ' stripes 20 px wide, half a mosaic block off
+                    Next
+                End Using
+                b.Save(pic, Imaging.ImageFormat.Jpeg)
+            End Using
+            AlbumTest.AddFiles(main, {pic})
+            Dim zip = Path.Combine(TestSupport.NewFolder("zip"), "送付.zip")
+            OutputTest.PressOK(Of frmAlbumDataCompress)(Function(f) f.btnCompress, Sub(f)
+                                                                                       f.OptThisAlbumData.Checked = True
+                                                                                       f.OptSmallSize.Checked = True
+                                                                                       f.chkMozaic.Checked = True
+                                                                                   End Sub)
+            OutputTest.FileDialogAnswers(zip)
+            AlbumTest.Click(main, "mnuAlbumDataCompress_Click")
+            Dim until = Date.Now.AddSeconds(30)
+            Do Until (File.Exists(zip) AndAlso Not Directory.Exists(Path.Combine(Path.GetDirectoryName(zip), "送付"))) OrElse Date.Now > until
+                TestSupport.Pump(200)
+            Loop   ' the zip is whole once the folder made for packing is gone
+            Assert.True(File.Exists(zip), String.Join(" | ", TestSupport.Answered.Concat(AlbumTest.Dialogs)))
+            Dim grey = 0.0
+            Using z As New ICSharpCode.SharpZipLib.Zip.ZipFile(zip)
+                Dim entry = z.Cast(Of ICSharpCode.SharpZipLib.Zip.ZipEntry)().First(Function(e) e.Name.EndsWith(".jpg", StringComparison.OrdinalIgnoreCase))
+                Using st = z.GetInputStream(entry), b As New Bitmap(st)
+                    ' the share of pixels that are neither the black nor the white of the stripes
+                    grey = OutputTest.Share(b, Color.FromArgb(128, 128, 128))
+                End Using
+            End Using
+            Assert.True(grey > 0.5, "grey share " & grey)
+        End Sub
+
     End Class
 
 End Namespace
