@@ -391,6 +391,25 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ''' <summary>When the group's work folder does not exist (a clean install), the dialog offers the default work folder.</summary>
+        <Fact>
+        Public Sub WithoutAGroupFolderTheDefaultFolderIsOffered()
+            Dim main = StartMainWindow()
+            Dim before = Ui(Function() New String() {cPublicVar.m_AlbumTempDataParentFolderPath, cPublicVar.m_AlbumTempDataFolderPath})
+            Try
+                Ui(Sub() cPublicVar.m_AlbumTempDataFolderPath = Path.Combine(NewFolder("temp"), "none") & Path.DirectorySeparatorChar)
+                Dim f = FolderToolTestHelpers.Open(Sub() main.mnuTempFolderSetting.PerformClick(), Function() My.MyProject.Forms.frmTempFolder)
+                Assert.Equal(Ui(Function() cPublicVar.m_DefaultAlbumTempDataParentFolderPath), Ui(Function() f.TextTempFolderPath.Text))
+                Ui(Sub() f.btnCancel.PerformClick())
+                WaitFor(Function() Not f.Visible)
+            Finally
+                Ui(Sub()
+                       cPublicVar.m_AlbumTempDataParentFolderPath = before(0)
+                       cPublicVar.m_AlbumTempDataFolderPath = before(1)
+                   End Sub)
+            End Try
+        End Sub
+
     End Class
 
     ''' <summary>Thumbnail cache: 一時ファイルの作成 / 削除 on the folder shown in the main window.</summary>
