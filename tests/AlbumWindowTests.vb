@@ -249,6 +249,30 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({2, 0}, back)
         End Sub
 
+        ''' <summary>An old-format CoverFormatSetting.ini (before ProVer2.08.20) with sixteen item candidates, as many as the defaults, is read.</summary>
+        <Fact>
+        Public Sub OldCoverFileWithSixteenItemCandidatesIsRead()
+            MainWindow()
+            Dim settings = TestSupport.FreshSettings()
+            Directory.CreateDirectory(settings)
+            Dim lines As New List(Of String) From {"""ProVer2.05.00""", "1"}
+            For i = 0 To 9 : lines.Add("#TRUE#") : Next
+            lines.Add("2") : lines.Add("""T0""") : lines.Add("""T1""")
+            lines.Add("16")
+            For i = 0 To 15 : lines.Add("""I" & i & """") : Next
+            For i = 0 To 9 : lines.Add(CStr(i + 1)) : Next
+            For i = 0 To 9 : lines.Add("""C" & i & """") : Next
+            For i = 1 To 18 : lines.Add("0") : Next
+            File.WriteAllLines(Path.Combine(settings, "CoverFormatSetting.ini"), lines)
+            Dim read = Ui(Function()
+                              mSettingFileReadAndWrite.CoverFormatInitialSetting()
+                              Return String.Join(" ", cPublicVar.CoverItemCandidates(15), cPublicVar.CoverItemIndex(9), cPublicVar.CoverContents(0))
+                          End Function)
+            File.Delete(Path.Combine(settings, "CoverFormatSetting.ini"))
+            Ui(Sub() mSettingFileReadAndWrite.CoverFormatInitialSetting())
+            Assert.Equal("I15 10 C0", read)
+        End Sub
+
     End Class
 
     ''' <summary>A cover row switched on is drawn in the window colour; the cover preview opens.</summary>
