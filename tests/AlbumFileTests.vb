@@ -100,6 +100,14 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(File.ReadAllLines(first), File.ReadAllLines(second))
         End Sub
 
+        <Fact>
+        Public Sub DefaultCtrlPIsOnPrintNotOnPrintPreview()
+            Dim arr(,) As Keys = Nothing
+            mShortCutKey.SetMenuArray(arr)
+            Assert.Equal({"アルバムを印刷プレビュー", "アルバムを印刷"}, {mShortCutKey.SubMenuArray(0, 4), mShortCutKey.SubMenuArray(0, 5)})
+            Assert.Equal({Keys.None, Keys.Control Or Keys.P}, {arr(0, 4), arr(0, 5)})
+        End Sub
+
     End Class
     ''' <summary>
     ''' What the album tests share: the main window with an empty album, answers to the album's own
