@@ -338,7 +338,7 @@ Partial Module mFileOpenNew
             If NumberOfGroups > 0 Then
                 ReDim cPublicVar.CoverTitleCandidates(NumberOfGroups - 1)
             End If
-            For d = 0 To UBound(cPublicVar.CoverTitleCandidates)
+            For d = 0 To NumberOfGroups - 1
                 cPublicVar.CoverTitleCandidates(d) = GetstrTextFromTwoWay(i, False)
             Next d
 
@@ -349,7 +349,7 @@ Partial Module mFileOpenNew
             If NumberOfGroups > 0 Then
                 ReDim cPublicVar.CoverItemCandidates(NumberOfGroups - 1)
             End If
-            For d = 0 To UBound(cPublicVar.CoverItemCandidates)
+            For d = 0 To NumberOfGroups - 1
                 cPublicVar.CoverItemCandidates(d) = GetstrTextFromTwoWay(i, False)
             Next d
             For d = 0 To 9
