@@ -1606,7 +1606,7 @@ FinishNG:
                     Return 0
                 Else
                     If m_AlbumForm Is My.Forms.m_frmAlbum Then
-                        m_AlbumForm.Text = "アルバム編集" & Space(2) & System.IO.Path.GetFileNameWithoutExtension(tmpAlbumPath)
+                        m_AlbumForm.Text = "アルバム編集" & Space(2) & System.IO.Path.GetFileNameWithoutExtension(strAlbumInfoBackUpPath)
                     End If
                     m_TempOverWriteSaveFolderPath = String.Empty
                     SetAlbumSaveAs(True)
