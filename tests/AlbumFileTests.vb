@@ -691,6 +691,29 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
             Assert.Empty(TestSupport.Answered)
         End Sub
+
+        <Fact>
+        Public Sub SortByLastWriteTimeAscendingOrdersAcrossYearsAndHours()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg")
+            Dim before = AlbumTest.Pictures()
+            ' a at 9 o'clock on a January day, b at 10 o'clock on that day, c in the December before
+            Dim times = {New Date(2026, 1, 10, 9, 0, 0), New Date(2026, 1, 10, 10, 0, 0), New Date(2025, 12, 20, 10, 0, 0)}
+            TestSupport.Ui(Sub()
+                               For k = 0 To 2
+                                   IO.File.SetLastWriteTime(cPublicVar.m_AlbumTempDataFolderPath & before(k), times(k))
+                               Next
+                           End Sub)
+            AlbumTest.Responders("frmAlbumPictureSort") = Sub(f)
+                                                              Dim d = CType(f, frmAlbumPictureSort)
+                                                              d.OptLastWriteTime.Checked = True
+                                                              d.OptAscending.Checked = True
+                                                              d.btnOK.PerformClick()
+                                                          End Sub
+            AlbumTest.Click(main, "btnPictureSort_Click")
+            Assert.Equal({before(2), before(0), before(1)}, AlbumTest.Pictures())
+            Assert.Empty(AlbumTest.Dialogs)
+        End Sub
     End Class
 
     ''' <summary>The album-data pane: the stored albums of a folder listed, read, renamed, deleted, merged into the open album, previewed.</summary>
