@@ -355,6 +355,24 @@ Namespace FreePhotomasterPro.NET
             Next
         End Sub
 
+        <Fact>
+        Public Sub PathFileCutAfterItsLastFieldIsStillRead()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a1.jpg")
+            Dim folder As String = Nothing
+            Dim path = AlbumTest.AlbumPaths("途中", folder)
+            Assert.Equal(1, AlbumTest.Save(path, folder))
+            ' the file of the photos' original paths, as a write cut short leaves it: no line after the last field
+            Dim dat = IO.Directory.GetFiles(folder, "01*path.dat", IO.SearchOption.AllDirectories).Single()
+            Dim bytes = IO.File.ReadAllBytes(dat)
+            Dim ascii = System.Text.Encoding.ASCII.GetString(bytes)
+            IO.File.WriteAllBytes(dat, bytes.Take(ascii.TrimEnd().LastIndexOf("###############")).ToArray())
+            Dim lines = IO.File.ReadAllLines(dat, cAlbum1.GetPhotomasEncoding(dat, cAlbum1.EnumFileReadOrSave.MM_FileRead))
+            Dim read = Threading.Tasks.Task.Run(Function() mFileOpenNew.ReadPicOrgFilePathInfo(dat, lines(2), lines(4)))
+            Assert.True(read.Wait(10000), "the read does not end")
+            Assert.True(read.Result)
+        End Sub
+
     End Class
 
     ''' <summary>Option.ini and RecentFolder.ini: written when the main window closes, read as the start reads them.</summary>
