@@ -579,13 +579,13 @@ Partial Public Class frmThumbNailRename
                     Next j
                     ' An unselected item keeps its name, so any match is a real clash.
                     If flag = False Then
-                        If tmpName = .Items(i).Text Then
+                        If String.Equals(tmpName, .Items(i).Text, System.StringComparison.OrdinalIgnoreCase) Then
                             ''***この時点で同じ名前のスペースがあるということは、当該アルバムで同じ文字列がすでに存在するということ
                             Return False
                         End If
                     Else
                         If k <> tmpk Then
-                            If tmpName = UndoRedoFileName(m2, tmpk) Then
+                            If String.Equals(tmpName, UndoRedoFileName(m2, tmpk), System.StringComparison.OrdinalIgnoreCase) Then
                                 ''***自分と違うインデックスで選択されていて、undoredo後のファイル名が同じであればアウト
                                 Return False
                             End If
