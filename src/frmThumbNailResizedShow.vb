@@ -2011,7 +2011,9 @@ Public Class frmThumbNailResizedShow
 
     Private Sub Label1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Label1.Paint
         Dim lblPanel As Label = DirectCast(sender, Label)
-        e.Graphics.DrawRectangle(New Pen(Color.White, 2), 1, 1, lblPanel.Width - 2, lblPanel.Height - 2)
+        Using framePen As New Pen(Color.White, 2)
+            e.Graphics.DrawRectangle(framePen, 1, 1, lblPanel.Width - 2, lblPanel.Height - 2)
+        End Using
         lblPanel = Nothing
     End Sub
 
