@@ -327,9 +327,8 @@ Partial Public Class frmFormat
         Select Case e.KeyChar
             Case vbCr
                 e.Handled = True
-            ' Backspace, digits and characters from "`" through "i" reach the combo. Enter and
-            ' every other key are swallowed.
-            Case vbBack, "0"c To "9"c, "`"c To "i"c
+            ' Backspace and digits reach the combo. Enter and every other key are swallowed.
+            Case vbBack, "0"c To "9"c
             Case Else
                 e.Handled = True
         End Select
@@ -355,7 +354,7 @@ Partial Public Class frmFormat
             Case vbCr
                 e.Handled = True
             ' Same key filter as the header logo height combo.
-            Case vbBack, "0"c To "9"c, "`"c To "i"c
+            Case vbBack, "0"c To "9"c
             Case Else
                 e.Handled = True
         End Select
