@@ -374,8 +374,8 @@ Public Class frmHeaderFooterEdit
     End Sub
 
     ''' <summary>
-    ''' Characters '`' through 'i' pass as well as digits. No decimal point or minus sign can be
-    ''' typed, so heights are whole numbers. Enter and everything else are swallowed.
+    ''' Only digits and Backspace pass. No decimal point or minus sign can be typed, so heights
+    ''' are whole numbers. Enter and everything else are swallowed.
     ''' </summary>
     Private Sub ComboHeaderHeight_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ComboHFHeight.KeyPress
         Select Case e.KeyChar
@@ -383,7 +383,6 @@ Public Class frmHeaderFooterEdit
                 e.Handled = True
             Case ControlChars.Back
             Case "0"c To "9"c
-            Case "`"c To "i"c
             Case Else
                 e.Handled = True
         End Select
