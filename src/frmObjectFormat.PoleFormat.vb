@@ -403,7 +403,7 @@ Partial Public Class frmObjectFormat
             Case Chr(13)  'Enter
                 e.Handled = True
             Case Chr(8)  'BackSpace
-            Case "0"c To "9"c, Chr(96) To Chr(105)
+            Case "0"c To "9"c
             Case "."c
                 If cText.IndexOf("."c) >= 0 Then ' 既に小数点が付いていたら、無効にする
                     e.Handled = True
@@ -525,7 +525,7 @@ Partial Public Class frmObjectFormat
         Select Case e.KeyChar
             Case Chr(&H8) 'BackSpace
             Case "."c
-            Case "0"c To "9"c, Chr(96) To Chr(105)
+            Case "0"c To "9"c
             Case Else
                 e.Handled = True
         End Select
