@@ -224,6 +224,23 @@ Namespace FreePhotomasterPro.NET
             Assert.True(Messages.Any(Function(m) m.Contains("同名ファイルが生じる")), String.Join(" | ", FormsSeen) & " || " & String.Join(" | ", Answered))
         End Sub
 
+        ''' <summary>フィルターリセット in the menu shows every file again, whatever the filter box holds.</summary>
+        <Fact>
+        Public Sub FilterResetFromTheMenuShowsAllFiles()
+            Dim dir = FolderWith("a1.jpg", "b1.jpg", "c1.jpg")
+            Dim f = OpenRename(dir)
+            Ui(Sub()
+                   f.txtFilter.Text = "a*"
+                   f.btnFilter.PerformClick()
+               End Sub)
+            Assert.Equal(1, Ui(Function() f.ListView1.Items.Count))
+            Ui(Sub()
+                   f.txtFilter.Text = "b*"
+                   f.フィルターリセットFToolStripMenuItem.PerformClick()
+               End Sub)
+            Assert.Equal(3, Ui(Function() f.ListView1.Items.Count))
+        End Sub
+
     End Class
 
     ''' <summary>Batch resize: frmThumbNailResize from the main window, run by frmThumbNailResizeStart.</summary>
