@@ -413,6 +413,7 @@ Partial Public Class frmThumbNailRename
         ComboAddStringPos.SelectedIndex = emReNameInfo.AddStringPosIndex
         'つなぎ文字列のフォーマット
         ComboAddConnectingString.SelectedIndex = emReNameInfo.AddConnectingStringIndex
+        CheckAddConnectingString.Checked = emReNameInfo.FlagAddConnectingString
         '拡張子の設定
         CheckSameExt.Checked = emReNameInfo.FlagSameExt
 
