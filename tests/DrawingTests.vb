@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-' Tests of the drawing layer (part 2): selection of the drawing objects and their handles, saving
+' Tests of the drawing layer: selection of the drawing objects and their handles, saving
 ' and reading them back through the album's writer and reader, drawing them through the GDI
 ' stand-in, and saving an album picture with its objects.
 Namespace FreePhotomasterPro.NET

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-' Tests of the image operations of the drawing layer (part 2) as the program calls them: the
+' Tests of the image operations of the drawing layer as the program calls them: the
 ' thumbnail rotate-and-save, saving a picture with a quality and EXIF, or in the format
 ' of its extension, and drawing a PNG with an alpha channel.
 Namespace FreePhotomasterPro.NET
