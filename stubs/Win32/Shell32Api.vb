@@ -66,7 +66,7 @@ Namespace FreePhotomasterPro.NET
                     browsing(h) = dlg
                 End SyncLock
                 Try
-                    Dim cb As [Delegate] = TryCast(CObj(bi.lpfn), [Delegate])
+                    Dim cb As [Delegate] = TryCast(bi.lpfn, [Delegate])
                     If cb IsNot Nothing Then cb.DynamicInvoke(h, 1, 0, CInt(bi.lParam))
                     Dim owner As Control = User32.ControlOf(CInt(bi.hwndOwner))
                     Dim result As DialogResult = If(owner IsNot Nothing, dlg.ShowDialog(owner), dlg.ShowDialog())
