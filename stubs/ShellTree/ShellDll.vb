@@ -13,6 +13,7 @@ Imports System.Collections.Generic
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports ShellTree
+Imports SFGAO = FreePhotomasterPro.NET.ShellDll.SFGAO
 
 Namespace FreePhotomasterPro.NET
 
@@ -277,18 +278,18 @@ Namespace ShellTree
             If items IsNot Nothing AndAlso path Is Nothing Then path = ShellPidl.PathOfItems(items)
             Dim isFolder As Boolean = If(items IsNot Nothing, ShellPidl.IsFolder(items), Directory.Exists(path))
             If isFolder Then
-                a = a Or &H20000000 ' FOLDER
-                If items Is Nothing OrElse ShellPidl.HasSubFolders(items) Then a = a Or &H80000000 ' HASSUBFOLDER
+                a = a Or SFGAO.FOLDER
+                If items Is Nothing OrElse ShellPidl.HasSubFolders(items) Then a = a Or SFGAO.HASSUBFOLDER
             Else
-                a = a Or &H400000 ' STREAM
+                a = a Or SFGAO.STREAM
             End If
             If Not String.IsNullOrEmpty(path) Then
-                a = a Or &H40000000 Or &H1 Or &H2 Or &H4 Or &H10 Or &H20 ' FILESYSTEM, copy, move, link, rename, delete
-                If isFolder Then a = a Or &H10000000 Or &H100 ' FILESYSANCESTOR, DROPTARGET
+                a = a Or SFGAO.FILESYSTEM Or SFGAO.CANCOPY Or SFGAO.CANMOVE Or SFGAO.CANLINK Or SFGAO.CANRENAME Or SFGAO.CANDELETE
+                If isFolder Then a = a Or SFGAO.FILESYSANCESTOR Or SFGAO.DROPTARGET
                 Try
                     Dim fa As FileAttributes = File.GetAttributes(path)
-                    If (fa And FileAttributes.ReadOnly) = FileAttributes.ReadOnly AndAlso Not isFolder Then a = a Or &H40000
-                    If (fa And FileAttributes.Hidden) = FileAttributes.Hidden OrElse IO.Path.GetFileName(path).StartsWith(".") Then a = a Or &H80000
+                    If (fa And FileAttributes.ReadOnly) = FileAttributes.ReadOnly AndAlso Not isFolder Then a = a Or SFGAO.[READONLY]
+                    If (fa And FileAttributes.Hidden) = FileAttributes.Hidden OrElse IO.Path.GetFileName(path).StartsWith(".") Then a = a Or SFGAO.HIDDEN
                 Catch
                 End Try
             End If
