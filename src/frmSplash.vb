@@ -8,7 +8,7 @@ Namespace FreePhotomasterPro.NET
     ''' continues as trial, then shows Thumbnail or the trial notice Limit). The main window closes it
     ''' once it is shown (Thumbnail_Shown), or when the main window cannot start (Thumbnail.FormLoad.vb,
     ''' Thumbnail.LabelIndex.vb). If the password window or the trial notice is closed without going on, the
-    ''' splash closes too and the program ends. (Look: P4b's splash, title, version, message.)
+    ''' splash closes too and the program ends.
     ''' </summary>
     Public Class frmSplash
         Inherits System.Windows.Forms.Form
