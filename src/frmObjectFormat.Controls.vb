@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Namespace FreePhotomasterPro.NET
-' The controls that InitializeComponent (frmObjectFormat.Designer.vb) creates and that no other piece
+' The controls that InitializeComponent (frmObjectFormat.Designer.vb) creates and that no other file
 ' declares, with the container, the Dispose and the designer's constructor.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class frmObjectFormat

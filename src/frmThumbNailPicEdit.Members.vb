@@ -8,7 +8,7 @@ Namespace FreePhotomasterPro.NET
 Partial Friend Class frmThumbNailPicEdit
     Inherits System.Windows.Forms.Form
 
-    ' Members that the frmThumbNailPicEdit pieces use and no piece holds. The editor shows one
+    ' Members that the other frmThumbNailPicEdit files use and none of them holds. The editor shows one
     ' picture file (page 0 of the drawing objects, as the photo of CommentInfo) with its
     ' autoshapes; most members follow their counterparts in CommentInfo.
 
