@@ -436,7 +436,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intLeft)
 		Y1 = (PicRect.intTop + ((PicRect.intBottom - PicRect.intTop - H) / 2))
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.VSplit
 			IsEdgeTrimIconSelected = EnumTrimKind.MM_TrimLeft
 			Exit Function
@@ -445,7 +445,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intRight - W)
 		Y1 = (PicRect.intTop + ((PicRect.intBottom - PicRect.intTop - H) / 2))
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.VSplit
 			IsEdgeTrimIconSelected = EnumTrimKind.MM_TrimRight
 			Exit Function
@@ -454,7 +454,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intLeft + ((PicRect.intRight - PicRect.intLeft - W) / 2))
 		Y1 = (PicRect.intTop)
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.HSplit
 			IsEdgeTrimIconSelected = EnumTrimKind.MM_TrimTop
 			Exit Function
@@ -463,7 +463,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intLeft + ((PicRect.intRight - PicRect.intLeft - W) / 2))
 		Y1 = (PicRect.intBottom - H)
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.HSplit
 			IsEdgeTrimIconSelected = EnumTrimKind.MM_TrimBottom
 			Exit Function
@@ -492,7 +492,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intLeft)
 		Y1 = (PicRect.intTop + ((PicRect.intBottom - PicRect.intTop - H) / 2))
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.VSplit
 			Exit Sub
 		End If
@@ -500,7 +500,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intRight - W)
 		Y1 = (PicRect.intTop + ((PicRect.intBottom - PicRect.intTop - H) / 2))
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.VSplit
 			Exit Sub
 		End If
@@ -508,7 +508,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intLeft + ((PicRect.intRight - PicRect.intLeft - W) / 2))
 		Y1 = (PicRect.intTop)
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.HSplit
 			Exit Sub
 		End If
@@ -516,7 +516,7 @@ Partial Public Class frmPanoramaSave
 		X1 = (PicRect.intLeft + ((PicRect.intRight - PicRect.intLeft - W) / 2))
 		Y1 = (PicRect.intBottom - H)
 		RVal = New System.Drawing.RectangleF(X1, Y1, W, H)
-		If RVal.Contains(CSng(X), CSng(Y)) Then
+		If RVal.Contains(X, Y) Then
 			Pict.Cursor = System.Windows.Forms.Cursors.HSplit
 			Exit Sub
 		End If

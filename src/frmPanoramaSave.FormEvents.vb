@@ -441,7 +441,7 @@ Partial Public Class frmPanoramaSave
 
 
         '保存時画質
-        emSaveQuality = CInt((20 - ComboSaveQuality0.SelectedIndex) * 5)
+        emSaveQuality = (20 - ComboSaveQuality0.SelectedIndex) * 5
 
         '保存時のファイルサイズ
         emSaveFileSize = CSng(Val(txtSaveFileSize0.Text) * 1024)

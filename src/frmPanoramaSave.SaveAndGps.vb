@@ -341,7 +341,7 @@ Partial Public Class frmPanoramaSave
             flagIDO = True
             i = strTmp.IndexOf("度")
             If i >= 0 Then
-                tmpDouble = (CDbl(Val(strTmp.Substring(0, i))))
+                tmpDouble = (Val(strTmp.Substring(0, i)))
                 tmpInteger = Math.Floor(tmpDouble)
                 tmpDouble = tmpDouble - tmpInteger
                 If tmpDouble = 0 Then
@@ -351,7 +351,7 @@ Partial Public Class frmPanoramaSave
                     If strTmp <> String.Empty Then
                         i = strTmp.IndexOf("分")
                         If i >= 0 Then
-                            tmpDouble = (CDbl(Val(strTmp.Substring(0, i))))
+                            tmpDouble = (Val(strTmp.Substring(0, i)))
                             tmpInteger = Math.Floor(tmpDouble)
                             tmpDouble = tmpDouble - tmpInteger
                             If tmpDouble = 0 Then
@@ -361,7 +361,7 @@ Partial Public Class frmPanoramaSave
                                 If strTmp <> String.Empty Then
                                     i = strTmp.IndexOf("秒")
                                     If i >= 0 Then
-                                        tmpSingle = (CDbl(Val(strTmp.Substring(0, i))))
+                                        tmpSingle = (Val(strTmp.Substring(0, i)))
                                         tmpIDOKEIDO.IDOSec = tmpSingle
                                     End If
                                 End If
@@ -399,7 +399,7 @@ Partial Public Class frmPanoramaSave
             flagKEIDO = True
             i = strTmp.IndexOf("度")
             If i >= 0 Then
-                tmpDouble = (CDbl(Val(strTmp.Substring(0, i))))
+                tmpDouble = (Val(strTmp.Substring(0, i)))
                 tmpInteger = Math.Floor(tmpDouble)
                 tmpDouble = tmpDouble - tmpInteger
                 If tmpDouble = 0 Then
@@ -408,7 +408,7 @@ Partial Public Class frmPanoramaSave
                     If strTmp <> String.Empty Then
                         i = strTmp.IndexOf("分")
                         If i >= 0 Then
-                            tmpDouble = (CDbl(Val(strTmp.Substring(0, i))))
+                            tmpDouble = (Val(strTmp.Substring(0, i)))
                             tmpInteger = Math.Floor(tmpDouble)
                             tmpDouble = tmpDouble - tmpInteger
                             If tmpDouble = 0 Then
@@ -418,7 +418,7 @@ Partial Public Class frmPanoramaSave
                                 If strTmp <> String.Empty Then
                                     i = strTmp.IndexOf("秒")
                                     If i >= 0 Then
-                                        tmpSingle = (CDbl(Val(strTmp.Substring(0, i))))
+                                        tmpSingle = (Val(strTmp.Substring(0, i)))
                                         tmpIDOKEIDO.KEIDOSec = tmpSingle
                                     End If
                                 End If
@@ -457,8 +457,8 @@ Partial Public Class frmPanoramaSave
             ' Only the number before "(" is taken. Without a "(" the altitude stays 0.
             i = strTmp.IndexOf("(")
             If i >= 0 Then
-                tmpDouble = (CDbl(Val(strTmp.Substring(0, i))))
-                tmpIDOKEIDO.Altitude = CSng(tmpDouble)
+                tmpDouble = (Val(strTmp.Substring(0, i)))
+                tmpIDOKEIDO.Altitude = tmpDouble
             End If
         End If
 
@@ -486,11 +486,11 @@ Partial Public Class frmPanoramaSave
                 If strTmp <> String.Empty Then
                     i = strTmp.IndexOf("/")
                     If i >= 0 Then
-                        ImageDirectionnum = (CDbl(Val(strTmp.Substring(0, i))))
+                        ImageDirectionnum = (Val(strTmp.Substring(0, i)))
                         strTmp = strTmp.Substring(i + 1)
                         If strTmp <> String.Empty Then
                             i = strTmp.IndexOf("度")
-                            ImageDirectiondenom = (CDbl(Val(strTmp.Substring(0, i))))
+                            ImageDirectiondenom = (Val(strTmp.Substring(0, i)))
                             sSngArray(nIndex) = ImageDirectionnum / ImageDirectiondenom
                         End If
                     End If
