@@ -122,10 +122,10 @@ Partial Public Class frmMakePanorama
         y = CInt(-Yorg + PicRect.intTop)
 
         '幅の設定
-        W = CInt(PicRect.intRight - PicRect.intLeft - 1)
+        W = PicRect.intRight - PicRect.intLeft - 1
 
         '高さの設定
-        h = CInt(PicRect.intBottom - PicRect.intTop - 1)
+        h = PicRect.intBottom - PicRect.intTop - 1
 
         nowpen = New Pen(Color.Gray, 1.0!)
 

@@ -466,9 +466,9 @@ Partial Public Class frmMakePanorama
 
         h0 = g.GetHdc()
         h1 = cAPIFunctions.CreateCompatibleDC(h0)
-        hBmp = cAPIFunctions.SelectObject(h1, CInt(tmphBitmap))
+        hBmp = cAPIFunctions.SelectObject(h1, tmphBitmap)
 
-        cAPIFunctions.GetBitmapObject(CInt(tmphBitmap), Marshal.SizeOf(GetType(cPublicVar.BitmapEx)), bmp)
+        cAPIFunctions.GetBitmapObject(tmphBitmap, Marshal.SizeOf(GetType(cPublicVar.BitmapEx)), bmp)
 
         w = bmp.bmWidth
         h = bmp.bmHeight

@@ -524,8 +524,8 @@ Partial Public Class frmMakePanorama
         BitInfo.bmiHeader.biBitCount = 24
         ' The thumbnail size comes from ThumbNailWidth and ThumbNailHeight. A positive height
         ' gives a bottom-up DIB.
-        BitInfo.bmiHeader.biHeight = CInt(ThumbNailHeight)
-        BitInfo.bmiHeader.biWidth = CInt(ThumbNailWidth)
+        BitInfo.bmiHeader.biHeight = ThumbNailHeight
+        BitInfo.bmiHeader.biWidth = ThumbNailWidth
         BitInfo.bmiHeader.biPlanes = 1
         BitInfo.bmiHeader.biCompression = BI_RGB
 
