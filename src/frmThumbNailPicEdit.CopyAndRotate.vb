@@ -19,7 +19,7 @@ Partial Friend Class frmThumbNailPicEdit
             If blnWk = True Then
                 ' LineWeightIndex is used directly as the picker index, so it must be 0 to 9.
                 If defObj.LineWeightIndex <> InValidSetting And defObj.LineWeightIndex <> InitSetting Then
-                    Old = CInt(defObj.LineWeightIndex)
+                    Old = defObj.LineWeightIndex
                     LineWeight(Old).BackColor = ToColor(PenSelectedColor)
                 End If
                 ' The selected picker is skipped so its highlight survives. With Old at -1, all
@@ -96,7 +96,7 @@ Partial Friend Class frmThumbNailPicEdit
             SetSelectedObjectRectAttri(defObj, True)
             If blnWk = True Then
                 If defObj.PenStyle <> InValidSetting And defObj.PenStyle <> InitSetting Then
-                    Old = CInt(GetPenStyleIndex(defObj.PenStyle))
+                    Old = GetPenStyleIndex(defObj.PenStyle)
                     PenStyle(Old).BackColor = ToColor(PenSelectedColor)
                 End If
 

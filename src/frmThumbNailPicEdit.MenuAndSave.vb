@@ -180,7 +180,7 @@ NextgropNum:
         emptybmp = New Bitmap(10, 10)
         g = Graphics.FromImage(emptybmp)
 		winhdc = g.GetHdc()
-        m_rc = New Rectangle(CInt(0), CInt(0), CInt(w), CInt(h))
+        m_rc = New Rectangle(0, 0, w, h)
 		
         mf = New Metafile(winhdc, m_rc, MetafileFrameUnit.Pixel, EmfType.EmfOnly)
 		g2 = Graphics.FromImage(mf)

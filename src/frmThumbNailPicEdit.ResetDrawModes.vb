@@ -119,7 +119,7 @@ Partial Friend Class frmThumbNailPicEdit
                 ' underneath.
                 Call cAPIFunctions.SetBkMode(tmphDCMem, 1)
 
-                tmphBrush = cAPIFunctions.CreateHatchBrush(CInt(tmpFillBorderOption.HATCHStyle), tmpFillBorderOption.FillColor)
+                tmphBrush = cAPIFunctions.CreateHatchBrush(tmpFillBorderOption.HATCHStyle, tmpFillBorderOption.FillColor)
                 tmphPreBrush = cAPIFunctions.SelectObject(tmphDCMem, tmphBrush)
                 Call cAPIFunctions.FillRgn(tmphDCMem, tmphRgn, tmphBrush)
                 Call cAPIFunctions.SelectObject(tmphDCMem, tmphPreBrush)

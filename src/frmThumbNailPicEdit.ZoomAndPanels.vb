@@ -667,7 +667,7 @@ DrawSelectedObjectNext:
 			Next 
 			Exit Sub
 		End If
-		SelObj = CType(GetSelectedObjectClass(0, 0), Object)
+		SelObj = GetSelectedObjectClass(0, 0)
 		If SelObj Is Nothing Then Exit Sub
 		OldPoleWidth = SelObj.PoleWidth
 		' A width not in the table leaves OldPoleType at 0, so swatch 0 is then treated as the
@@ -723,7 +723,7 @@ DrawSelectedObjectNext:
 		' Outline drawn straight on the panel surface; it is not kept and is gone once the panel
 		' repaints.
 		Using graphics As System.Drawing.Graphics = PanelBrush.CreateGraphics()
-			graphics.DrawRectangle(System.Drawing.Pens.Black, CInt(X1), CInt(Y1), CInt(X2 - X1), CInt(Y2 - Y1))
+			graphics.DrawRectangle(System.Drawing.Pens.Black, X1, Y1, X2 - X1, Y2 - Y1)
 		End Using
 		PanelBrush.Visible = False
 		FlagPanelBrushShow = False
@@ -817,7 +817,7 @@ DrawSelectedObjectNext:
 		If cDrawPicture.GetUbound(SelectedObjectClass, 1) = -1 Or cDrawPicture.GetUbound(SelectedObjectClass, 1) > 0 Then
 			Exit Sub
 		End If
-		SelObj = CType(GetSelectedObjectClass(0, 0), Object)
+		SelObj = GetSelectedObjectClass(0, 0)
 		If SelObj Is Nothing Then Exit Sub
 		SelectedIndex = CInt(SelObj.LineWeightIndex)
 		' Assumes ten line-weight swatches, indices 0 to 9.
