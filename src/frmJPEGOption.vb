@@ -166,7 +166,7 @@ Friend Class frmJPEGOption
             nQuality = .emSaveQuality
             If nQuality < 5 Then nQuality = 5
             If nQuality > 100 Then nQuality = 100
-            ComboSaveQuality.SelectedIndex = 20 - CInt(nQuality \ 5)
+            ComboSaveQuality.SelectedIndex = 20 - nQuality \ 5
             If .emSubSampling = cPublicVar.EnumSubSampling.MM_444 Then
                 OptSubSampling444.Checked = True
             Else

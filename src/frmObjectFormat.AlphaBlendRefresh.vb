@@ -66,7 +66,7 @@ Partial Public Class frmObjectFormat
         For i = 0 To cDrawPicture.GetUbound(mObjectCommon.SelectedObjectClass, 1)
             ' Row 0 of SelectedObjectClass holds each selected object's type and row 1 its number.
             ' Column i is one selection.
-            Dim mType As mObjectCommon.EnumObjectSelect = CType(mObjectCommon.SelectedObjectClass(0, i), Integer)
+            Dim mType As mObjectCommon.EnumObjectSelect = mObjectCommon.SelectedObjectClass(0, i)
             Dim mNum As Integer = mObjectCommon.SelectedObjectClass(1, i)
             Dim objCol As Object = mObjectCommon.GetSelectedObjectClass(mSelectIndex, i)
 

@@ -145,7 +145,7 @@ Public Class frmRegWordList
             AddHandler vsc.VisibleChanged, AddressOf vsc_VisibleChanged
         Next vsc
         ' Example with the designer layout: 642 - 10 - 10 gives a label 622 pixels wide.
-        Me.Label1.Width = CInt((Me.FGrid.Width - Me.FGrid.Left - Me.Label1.Left))
+        Me.Label1.Width = Me.FGrid.Width - Me.FGrid.Left - Me.Label1.Left
     End Sub
     'フォームの初期設定（グリッド）
     Private Sub SetFGrid()
@@ -219,7 +219,7 @@ Public Class frmRegWordList
     'コントロールポジションを設定
     Private Sub ControlSetting()
         With Me
-            .Label1.Width = CInt((Me.FGrid.Width - Me.FGrid.Left - Me.Label1.Left))
+            .Label1.Width = Me.FGrid.Width - Me.FGrid.Left - Me.Label1.Left
             ' btnClose is anchored right and the others left, so a narrow window would let
             ' btnClose overlap them; an overlapped button stays hidden until the window widens.
             If (.btnClose.Left < (.btnRegWordInput.Left + .btnRegWordInput.Width)) Then
@@ -612,7 +612,7 @@ NoPHFTCSelected:
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
         Dim MyIcon As Icon = My.Resources.SizeGrip
         ' The size-grip icon is drawn in the panel's bottom-right corner.
-        e.Graphics.DrawIcon(MyIcon, CInt((CType(sender, Panel).ClientRectangle.Width - MyIcon.Width)), CInt((CType(sender, Panel).ClientRectangle.Height - MyIcon.Height)))
+        e.Graphics.DrawIcon(MyIcon, CType(sender, Panel).ClientRectangle.Width - MyIcon.Width, CType(sender, Panel).ClientRectangle.Height - MyIcon.Height)
         MyIcon.Dispose()
     End Sub
 

@@ -61,7 +61,7 @@ Partial Public Class frmThumbNailRename
         emSATUEIBI = Nothing
         emFilter = "*.*"
         ' The same pattern is passed to Directory.GetFiles when the list is rebuilt.
-        CType(Me.txtFilter, System.Windows.Forms.TextBox).Text = emFilter
+        Me.txtFilter.Text = emFilter
         '   delete all line in ListView
         '   when this is called from Information form or other form previously loaded.
         Call ResetShortCutKeysCommand()
