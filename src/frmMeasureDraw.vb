@@ -188,7 +188,7 @@ Friend Class frmMeasureDraw
     End Sub
 
     Private Sub SetEnabled()
-        If ComboType.Enabled Then numDiagonalAngle.Enabled = (ComboType.SelectedIndex = 2)
+        If ComboType.Enabled Then numDiagonalAngle.Enabled = (ComboType.SelectedIndex = mMeasureObject.EnumMeasureType.MM_Diagonal)
         numSubLineAngle.Enabled = chkSubLineAngle.Checked
         txtPreFirst.Enabled = chkPreFirst.Checked
         txtPostFirst.Enabled = chkPostFirst.Checked
@@ -277,7 +277,7 @@ Friend Class frmMeasureDraw
             If Me.Owner IsNot Nothing Then
                 Dim own As Object = Me.Owner
                 own.emSubLineTheta = mObjectCommon.NewMeasureClass.SubLineAngle
-                If ComboType.SelectedIndex = 2 Then own.emDiagonalTheta = CSng(numDiagonalAngle.Value * Math.PI / 180)
+                If ComboType.SelectedIndex = mMeasureObject.EnumMeasureType.MM_Diagonal Then own.emDiagonalTheta = CSng(numDiagonalAngle.Value * Math.PI / 180)
                 own.SetMeasureDraw()
             End If
         Else
