@@ -494,7 +494,7 @@ Partial Public Class Thumbnail
                 End If
             Next
 
-            s = CInt(GetUbound(ThumbFileName, 0))
+            s = GetUbound(ThumbFileName, 0)
 
             ReDim Preserve L(GetUbound(L, 0) + newFileCount)
             ReDim Preserve ListThumbPicDate(s + newFileCount)

@@ -552,7 +552,7 @@ Partial Public Class Thumbnail
         Call cAPIFunctions.DrawTextExLong(pHDC, "A", B, rr, 11264, 0)
 
         HH = Dy + 8
-        TextHeight = CInt(rr.intBottom - rr.intTop + 1)
+        TextHeight = rr.intBottom - rr.intTop + 1
 
         Call cAPIFunctions.SetRect(rr, Dx + CatalogModeColWidth1(0), HH, Dx + CatalogModeColWidth1(1), HH + TextHeight)
         MStr = GetThumbFileName(QIndex)

@@ -242,7 +242,7 @@ Partial Public Class Thumbnail
 
         ' Redraw of the tree is held while the parent's children are rebuilt, and released with 0
         ' afterwards.
-        LockWindow(CInt(Tv1.Handle.ToInt32))
+        LockWindow(Tv1.Handle.ToInt32)
 
         ' The flag is raised only for the duration of the rebuild.
         Tv1.TVSelectedCancel = True
@@ -361,7 +361,7 @@ Partial Public Class Thumbnail
 
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
-        LockWindow(CInt(Tv2.Handle.ToInt32))
+        LockWindow(Tv2.Handle.ToInt32)
 
         Tv2.TVSelectedCancel = True
         RefreshNode(Tv2, objNode)
@@ -398,7 +398,7 @@ Partial Public Class Thumbnail
         hItem = System.IntPtr.Zero
 
         ' Tv1 shows the same folders, so it is refreshed as well.
-        LockWindow(CInt(Tv1.Handle.ToInt32))
+        LockWindow(Tv1.Handle.ToInt32)
 
         If IsTreeViewFolderShown(Tv1, ParentFolderPath) Then
             Try

@@ -78,14 +78,14 @@ Partial Public Class Thumbnail
                 If Not cPublicVar.m_FlagRecycleBin Then
                     ' False means the scan was cancelled or superseded, so the drawing flags are
                     ' reset and nothing further is loaded.
-                    If Not CBool(FolderSearch(FolderKen2, m_Csh1.PIDL, m_Csh1.relPIDL, True)) Then
+                    If Not FolderSearch(FolderKen2, m_Csh1.PIDL, m_Csh1.relPIDL, True) Then
                         cAlbumLayout.m_FlagDraw = False
                         FlagPaint = False
                         FlagThumbNailShowCompleted = True
                         Exit Sub
                     End If
                 Else
-                    If Not CBool(RecycleBinFolderSearch(FolderKen2, m_Csh1.PIDL, m_Csh1.relPIDL, True)) Then
+                    If Not RecycleBinFolderSearch(FolderKen2, m_Csh1.PIDL, m_Csh1.relPIDL, True) Then
                         cAlbumLayout.m_FlagDraw = False
                         FlagPaint = False
                         FlagThumbNailShowCompleted = True
@@ -717,7 +717,7 @@ Partial Public Class Thumbnail
                             ReDim Me.L(tmpintFolderKen - 1)
                             ReDim Me.FolderInitQ(cDrawPicture.GetUbound(Me.L, 0))
                             For cID = 0 To tmpintFolderKen - 1
-                                Me.L(cID) = CInt(cID)
+                                Me.L(cID) = cID
                                 Me.FolderInitQ(cID) = Me.L(cID)
                             Next
                         End If

@@ -651,7 +651,7 @@ Partial Public Class Thumbnail
         Select Case intKeyCode
             Case Keys.Up, Keys.Down, Keys.Right, Keys.Left
                 '書式セット
-                SetTextHeaderSel(CInt(index))
+                SetTextHeaderSel(index)
                 cAlbum1.SetAllCtrlFormatChangeOrNot(CType(sender, RichTextBoxEx))
         End Select
 

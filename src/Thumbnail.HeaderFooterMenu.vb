@@ -753,7 +753,7 @@ Partial Public Class Thumbnail
 nextpicd1:
             ' Percent done, counted over every selected picture including skipped ones. Example:
             ' picture 3 of 8 gives 3 / 8 * 100 = 37.5, and CInt rounds half to even, so 38.
-            frmProgressBar.ProgressBar1.Value = CInt(CSng(CSng(i) / CSng(sgh) * 100.0!))
+            frmProgressBar.ProgressBar1.Value = CInt(CSng(i) / CSng(sgh) * 100.0!)
             frmProgressBar.Label1.Text = i.ToString & "/" & sgh.ToString
             ' Lets the progress form repaint and lets m_FlagBreak be set. The flag is checked only
             ' after the current picture is finished, so a file is never left half written by a

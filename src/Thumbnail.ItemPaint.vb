@@ -226,7 +226,7 @@ Partial Public Class Thumbnail
             ' pixels; text taller than the row stays at the top.
             moveRowHeight = (RowHeight - (CalcRect.intBottom - CalcRect.intTop)) / 2
             If moveRowHeight > 0 Then
-                Call OffsetRect(lpRect, 0, CInt(moveRowHeight))
+                Call OffsetRect(lpRect, 0, moveRowHeight)
             End If
         End If
 
@@ -546,7 +546,7 @@ Partial Public Class Thumbnail
         RowHeight = rcText.intBottom - rcText.intTop
         moveRowHeight = (RowHeight - (CalcRect.intBottom - CalcRect.intTop)) / 2
         If moveRowHeight > 0 Then
-            Call OffsetRect(rcText, 0, CInt(moveRowHeight))
+            Call OffsetRect(rcText, 0, moveRowHeight)
         End If
         returnHeight = DrawTextExLong(pHDC, str, cchText, rcText, uFormat, 0)
 

@@ -481,7 +481,7 @@ Partial Public Class Thumbnail
             Dim drivetype As System.IO.DriveType
             Dim strPath As String
 
-            strPath = GetPathFromPIDL(CType(CType(CType(e.Item, System.Windows.Forms.TreeNode).Tag, cShItem).PIDL, IntPtr))
+            strPath = GetPathFromPIDL(CType(CType(e.Item, System.Windows.Forms.TreeNode).Tag, cShItem).PIDL)
             If strPath <> String.Empty Then
                 ' The path is given a trailing separator before the drive type is queried.
                 If strPath.Substring(strPath.Length - 1, 1) <> cPublicVar.m_strPathSeparatorChar Then

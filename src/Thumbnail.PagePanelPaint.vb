@@ -762,12 +762,12 @@ Partial Public Class Thumbnail
         ' disabled. A step past 6 is undone and the sub exits without redrawing.
         ChangeIndex = ChangeIndex + 1
 
-        If ChangeIndex >= CInt(6) Then
+        If ChangeIndex >= 6 Then
             拡大ToolStripButton2.Enabled = False
             拡大ToolStripButton3.Enabled = False
         End If
 
-        If ChangeIndex > CInt(6) Then
+        If ChangeIndex > 6 Then
             ChangeIndex = ChangeIndex - 1
             Exit Sub
         Else
@@ -809,7 +809,7 @@ Partial Public Class Thumbnail
             縮小ToolStripButton2.Enabled = False
             縮小ToolStripButton3.Enabled = False
         End If
-        If ChangeIndex < CInt(6) Then
+        If ChangeIndex < 6 Then
             拡大ToolStripButton2.Enabled = True
             拡大ToolStripButton3.Enabled = True
         End If

@@ -58,7 +58,7 @@ Partial Public Class Thumbnail
                 ' and Int(1 / 3) = 0 ends the loop.
                 SpanI = 1
                 Do Until SpanI >= TempFolderKen / 3
-                    SpanI = CInt(3 * SpanI + 1)
+                    SpanI = 3 * SpanI + 1
                 Loop
 
                 Do Until SpanI <= 0
@@ -259,7 +259,7 @@ Partial Public Class Thumbnail
             If Flag = True Then
                 SpanI = 1
                 Do Until SpanI >= TempFolderKen / 3
-                    SpanI = CInt(3 * SpanI + 1)
+                    SpanI = 3 * SpanI + 1
                 Loop
 
                 Do Until SpanI <= 0
