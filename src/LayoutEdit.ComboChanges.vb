@@ -134,7 +134,7 @@ Partial Public Class LayoutEdit
                 ' Height left after margins, header, footer, the one-unit bottom reserve and the
                 ' W4 - 1 gaps between rows, shared by W4 rows. Titles and comments take no height
                 ' in this layout.
-                PictureTateSize = CSng((H8 - (W4 - 1) * PPV - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4)
+                PictureTateSize = (H8 - (W4 - 1) * PPV - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4
 
                 ' 高さからみた1枚の横のサイズ
                 PictureYokoSize = PictureTateSize * nRatio
@@ -143,7 +143,7 @@ Partial Public Class LayoutEdit
                 W1 = H5
                 ' Besides the W3 - 1 gaps between columns, each of the W3 columns gives up W1 (the
                 ' comment width) plus the PCH gap. With no title and no comment both are zero.
-                PictureYokoSize2 = CSng((W8 - LocMarginLeft - LocMarginRight - W3 * (W1 + PCH) - (W3 - 1) * PPH) / W3)
+                PictureYokoSize2 = (W8 - LocMarginLeft - LocMarginRight - W3 * (W1 + PCH) - (W3 - 1) * PPH) / W3
 
                 ' 幅からみた1枚の縦のサイズ
                 PictureTateSize2 = PictureYokoSize2 / nRatio
@@ -159,14 +159,14 @@ Partial Public Class LayoutEdit
                 End If
                 ' Each row also loses W9, the title height plus its extra unit. Comments still
                 ' take side room, so the width sum below matches case 0.
-                PictureTateSize = CSng((H8 - (W4 - 1) * PPV - W4 * W9 - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4)  ' A4の幅を引数として　2010/04/22
+                PictureTateSize = (H8 - (W4 - 1) * PPV - W4 * W9 - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4  ' A4の幅を引数として　2010/04/22
 
                 ' 高さからみた1枚の横のサイズ
                 PictureYokoSize = PictureTateSize * nRatio
 
                 ' 幅が収まらないときのサイズ
                 W1 = H5
-                PictureYokoSize2 = CSng((W8 - LocMarginLeft - LocMarginRight - W3 * (W1 + PCH) - (W3 - 1) * PPH) / W3)
+                PictureYokoSize2 = (W8 - LocMarginLeft - LocMarginRight - W3 * (W1 + PCH) - (W3 - 1) * PPH) / W3
 
                 ' 幅からみた1枚の縦のサイズ
                 PictureTateSize2 = PictureYokoSize2 / nRatio
@@ -181,7 +181,7 @@ Partial Public Class LayoutEdit
 
                 ' Each row loses title, comment and the PCV gap, so comment room is taken from the
                 ' height and none is reserved across the width.
-                PictureTateSize = CSng((H8 - (W4 - 1) * PPV - W4 * (W9 + H9 + PCV) - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4)  ' A4の幅を引数として　2010/04/22
+                PictureTateSize = (H8 - (W4 - 1) * PPV - W4 * (W9 + H9 + PCV) - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4  ' A4の幅を引数として　2010/04/22
 
                 ' 高さからみた1枚の横のサイズ
                 PictureYokoSize = PictureTateSize * nRatio
@@ -189,7 +189,7 @@ Partial Public Class LayoutEdit
                 ' 幅が収まらないときのサイズ
                 W1 = H5
                 ' Only margins and column gaps come off the width in this layout.
-                PictureYokoSize2 = CSng((W8 - LocMarginLeft - LocMarginRight - (W3 - 1) * PPH) / W3)
+                PictureYokoSize2 = (W8 - LocMarginLeft - LocMarginRight - (W3 - 1) * PPH) / W3
 
                 ' 幅からみた1枚の縦のサイズ
                 PictureTateSize2 = PictureYokoSize2 / nRatio
@@ -212,13 +212,13 @@ Partial Public Class LayoutEdit
 
                 ' Same height sum as case 2, but here PCV is kept when either a title or a comment
                 ' is shown.
-                PictureTateSize = CSng((H8 - (W4 - 1) * PPV - W4 * (W9 + H9 + PCV) - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4)  ' A4の幅を引数として　2010/04/22
+                PictureTateSize = (H8 - (W4 - 1) * PPV - W4 * (W9 + H9 + PCV) - LocMarginUp - LocMarginDown - H1 - H2 - nBL) / W4  ' A4の幅を引数として　2010/04/22
 
                 ' 高さからみた1枚の横のサイズ
                 PictureYokoSize = PictureTateSize * nRatio
 
                 ' 幅が収まらないときのサイズ
-                PictureYokoSize2 = CSng((W8 - LocMarginLeft - LocMarginRight - (W3 - 1) * PPH) / W3)
+                PictureYokoSize2 = (W8 - LocMarginLeft - LocMarginRight - (W3 - 1) * PPH) / W3
 
                 ' 幅からみた1枚の縦のサイズ
                 PictureTateSize2 = PictureYokoSize2 / nRatio

@@ -71,7 +71,7 @@ Partial Public Class LayoutSetting
         ' any setting has changed.
         If FlagStyle(emSelectedTabNum, emSelectedPicSheetNum, emFlagSelectedPaper) = False Then
             emMessage = "指定されたレイアウトは適切ではありません。"
-            MessageBox.Show(emMessage, CStr("フリー版フォトマスターII Pro"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            MessageBox.Show(emMessage, "フリー版フォトマスターII Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
 
@@ -164,7 +164,7 @@ Partial Public Class LayoutSetting
                         ' user is asked first only when the current selection is mm_UserInput.
                         If emShowNumberSelected = 3 Then
                             If mPicNum.m_TitleShowOneSelect = mPicNum.EnumShowSelect.mm_UserInput Then
-                                msgrt1 = MessageBox.Show(emMessage, CStr("写真番号(連番入力)について"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+                                msgrt1 = MessageBox.Show(emMessage, "写真番号(連番入力)について", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                                 If msgrt1 = System.Windows.Forms.DialogResult.Yes Then
                                     ' The final argument is False on the title path and True on
                                     ' the comment path.
@@ -191,7 +191,7 @@ Partial Public Class LayoutSetting
                             Else
                                 ' Only comment selection 0 asks before removing.
                                 If mPicNum.m_CommentShowMultiSelect = 0 Then
-                                    msgrt2 = MessageBox.Show(emMessage, CStr("写真番号(連番入力)について"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
+                                    msgrt2 = MessageBox.Show(emMessage, "写真番号(連番入力)について", MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                                     If msgrt2 = System.Windows.Forms.DialogResult.Yes Then
                                         mPicNum.PicNumRemove(1, lTotalKosu, emPicNumFormatLeft, emPicNumFormatRight, True) 'last modified 2012/09/01
                                         For i = 1 To cDrawPicture.GetUbound(cPublicVar.RTFCommentArray, 0)
