@@ -106,7 +106,7 @@ Public Class HslColor
             b = l
         Else
             Dim v1, v2 As Single
-            Dim hue As Single = CSng(h) / 60.0F
+            Dim hue As Single = h / 60.0F
 
             ' i is the 60° sector, 0 to 5, and f is the position inside it.
             Dim i As Integer = CInt(Math.Floor(CDbl(hue)))
