@@ -553,13 +553,11 @@ Partial Public Class Thumbnail
     End Function
 
     Public Function GetThumbCatalogTableListFilePath(ByVal CatalogFolderPath As String) As String
-        Dim strThumbCatalogTablePath As String = CatalogFolderPath & "CatalogTable.lst"
-        Return strThumbCatalogTablePath
+        Return CatalogFolderPath & "CatalogTable.lst"
     End Function
 
     Public Function GetListCatalogTableListFilePath(ByVal CatalogFolderPath As String) As String
-        Dim strThumbCatalogTablePath As String = CatalogFolderPath & "CatalogListTable.lst"
-        Return strThumbCatalogTablePath
+        Return CatalogFolderPath & "CatalogListTable.lst"
     End Function
 
     ''' <summary>
