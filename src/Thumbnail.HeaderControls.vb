@@ -626,8 +626,7 @@ Partial Public Class Thumbnail
         ' m_FlagKeyDown stays True from KeyDown until the matching KeyUp.
         mAlbumReDoUnDoDef.m_FlagKeyDown = True
         Select Case e.KeyCode
-            ' Key code 13 is Keys.Enter.
-            Case 13
+            Case Keys.Enter
                 '改行キー(Enter)が押された場合
                 cAlbumSizeChange.TextHeaderEnterKey(sender)
                 Exit Sub
