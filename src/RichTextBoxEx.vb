@@ -21,9 +21,7 @@ Public Class RichTextBoxEx
 
     Public Property FlagIMECompleted() As Boolean
         Get
-            Dim tTemp As Boolean = m_FlagIMECompleted
-
-            Return tTemp
+            Return m_FlagIMECompleted
         End Get
         Set(ByVal Value As Boolean)
             m_FlagIMECompleted = Value
