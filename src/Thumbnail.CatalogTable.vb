@@ -839,7 +839,7 @@ file_lock_handl:
             Case EnumThumbNailMode.MM_CatalogMode2
                 PicPanelRowItemValue = CatalogModeRowHeight
             Case EnumThumbNailMode.MM_ListMode
-                PicPanelRowItemValue = 16
+                PicPanelRowItemValue = ListRowHeight
         End Select
 
         Dim PicPanelRow As Integer

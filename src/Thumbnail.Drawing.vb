@@ -470,7 +470,7 @@ Partial Public Class Thumbnail
                 MyRow = NowIndex
                 MyLeft = 0
                 ' List rows have a fixed height of 16 pixels.
-                MyTop = MyRow * 16
+                MyTop = MyRow * ListRowHeight
 
                 Call DrawList(pHDC, NowIndex, DIndex, MyLeft, MyTop)
 

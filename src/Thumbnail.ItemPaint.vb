@@ -32,7 +32,7 @@ Partial Public Class Thumbnail
         ' Past the end, or with an empty name, the row is cleared in white across the full
         ' scrolled width so nothing from an earlier paint shows.
         If LIndex > GetUbound(ThumbFileName, 0) OrElse ThumbFileName(LIndex) = String.Empty Then
-            Call myFillRectangle(pHDC, 0, dy, PicPanel.Width + HScrollValue, 16, RGB(255, 255, 255))
+            Call myFillRectangle(pHDC, 0, dy, PicPanel.Width + HScrollValue, ListRowHeight, RGB(255, 255, 255))
             Exit Sub
         End If
 
@@ -44,7 +44,7 @@ Partial Public Class Thumbnail
                 emFontColor = RGB(255, 255, 255)
                 ' The fill starts 2 pixels left of the icon column's right edge, so the icon
                 ' column stays unhighlighted.
-                Call myFillRectangle(pHDC, dx + IconColWidth - 2, dy, PicPanel.Width + HScrollValue, 16, HighlightColor)
+                Call myFillRectangle(pHDC, dx + IconColWidth - 2, dy, PicPanel.Width + HScrollValue, ListRowHeight, HighlightColor)
             End If
         Else
             Dim jj As Integer
@@ -60,7 +60,7 @@ Partial Public Class Thumbnail
             Next jj
             If FlagSelected Then
                 emFontColor = RGB(255, 255, 255)
-                Call myFillRectangle(pHDC, dx + IconColWidth - 2, dy, PicPanel.Width + HScrollValue, 16, HighlightColor)
+                Call myFillRectangle(pHDC, dx + IconColWidth - 2, dy, PicPanel.Width + HScrollValue, ListRowHeight, HighlightColor)
             End If
         End If
 
@@ -76,20 +76,20 @@ Partial Public Class Thumbnail
 
         FilehBitmapIndex = -1
 
-        Call SetRect(rcText, CenterIconWidth + 18, dy, ListColWidth(0), dy + 16)
+        Call SetRect(rcText, CenterIconWidth + 18, dy, ListColWidth(0), dy + ListRowHeight)
         strText = GetThumbFileName(LIndex)
         Call DrawItem(pHDC, strText, rcText, 0, mObjectCommon.nAlignV.mm_vCenter, emFontColor, 9, True)
 
         ' The size and date arrays hold files only and start from zero after the folders, so
         ' folder rows get no size or date columns.
         If LIndex - FolderKen >= 0 And LIndex - FolderKen <= GetUbound(ListThumbFileSize, 0) Then
-            Call SetRect(rcText, ListColWidth(0), dy, ListColWidth(1), dy + 16) ' File Size
+            Call SetRect(rcText, ListColWidth(0), dy, ListColWidth(1), dy + ListRowHeight) ' File Size
             Call DrawItem(pHDC, ListThumbFileSize(LIndex - FolderKen), rcText, 0, mObjectCommon.nAlignV.mm_vCenter, emFontColor, 9, True)
 
-            Call SetRect(rcText, ListColWidth(1), dy, ListColWidth(2), dy + 16) ' Pic. Size
+            Call SetRect(rcText, ListColWidth(1), dy, ListColWidth(2), dy + ListRowHeight) ' Pic. Size
             Call DrawItem(pHDC, ListThumbPicSize(LIndex - FolderKen), rcText, 0, mObjectCommon.nAlignV.mm_vCenter, emFontColor, 9, True)
 
-            Call SetRect(rcText, ListColWidth(2), dy, ListColWidth(3), dy + 16)
+            Call SetRect(rcText, ListColWidth(2), dy, ListColWidth(3), dy + ListRowHeight)
             Call DrawItem(pHDC, ListThumbPicDate(LIndex - FolderKen), rcText, 0, mObjectCommon.nAlignV.mm_vCenter, emFontColor, 9, True)
         End If
     End Sub
@@ -127,7 +127,7 @@ Partial Public Class Thumbnail
         ' This centres the small icon in the 20 pixel column and 16 pixel row. A 16 pixel icon
         ' lands at dx + 2, dy.
         xDest = dx + (IconColWidth - IconWidth) / 2
-        yDest = dy + (16 - IconHeight) / 2
+        yDest = dy + (ListRowHeight - IconHeight) / 2
         If LIndex <= FolderKen - 1 Then  ' Folder
             Dim hIcon As Integer
             hIcon = GetFolderIcon(LIndex)

@@ -100,7 +100,7 @@ Partial Public Class Thumbnail
 							index = i + m_PicRow * m_colConst
 							If index <= intTotalKen - 1 And index <= cDrawPicture.GetUbound(L, 0) Then
 								left = 2
-								top = i * 16 + ListHeaderRowHeight + 2
+								top = i * ListRowHeight + ListHeaderRowHeight + 2
 								' In list mode the marker square sits at the row's left edge. Its
 								' side comes from the system metric, less 2.
 								Call cAPIFunctions.SetRect(tmpRect, left, top, left + tmpMetrix - 2, top + tmpMetrix - 2)
@@ -448,8 +448,8 @@ Partial Public Class Thumbnail
 				For i = 0 To intThumbKen - 1
 					lngTemp = i
 					left = 0
-					top = lngTemp * 16 + ListHeaderRowHeight
-					Call cAPIFunctions.SetRect(tmpRect, left, top, left + Me.PicPanel.Width, top + 16)
+					top = lngTemp * ListRowHeight + ListHeaderRowHeight
+					Call cAPIFunctions.SetRect(tmpRect, left, top, left + Me.PicPanel.Width, top + ListRowHeight)
 					' The list has one column per row, so the scroll offset is added without
 					' m_colConst.
 					If (i + m_PicRow < intTotalKen) Then
@@ -562,7 +562,7 @@ Partial Public Class Thumbnail
 				m2 = cPublicVar.m_ThumbnailScrollRows
 
 			Case cPublicVar.EnumThumbNailMode.MM_ListMode
-				m1 = 16
+				m1 = ListRowHeight
 				m2 = MaxStep
 		End Select
 		Try
