@@ -5,7 +5,7 @@ Imports FreePhotomasterPro.NET.cPublicVar
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' レイアウト編集（LayoutEdit）の、ファイルにないメンバー：色パネルの表示と、書式のタブ（SSTab3）を
+''' レイアウト編集（LayoutEdit）のメンバー：色パネルの表示と、書式のタブ（SSTab3）を
 ''' 開いたときに編集中のレイアウト（tmStyle(TabNum, SheetNum, emFlagSelectedPaper)）の書式を
 ''' コントロールに出す処理（一度出したタブは FlagTab で覚え、OK でその値を書き戻す）。
 ''' </summary>

@@ -3,7 +3,7 @@ Option Explicit On
 
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' レイアウト設定の、ファイルにないメンバー：スタイル見本（PicSheet1～4）の選択・描画・並べ替え、
+''' レイアウト設定のメンバー：スタイル見本（PicSheet1～4）の選択・描画・並べ替え、
 ''' 用紙・方向・写真の配置の切替、タブとスクロール、レイアウト編集（LayoutEdit）を開くボタン。
 ''' </summary>
 Partial Public Class LayoutSetting
