@@ -9,7 +9,6 @@ Imports System.IO
 Namespace FreePhotomasterPro.NET
 Partial Public Class frmAlbum
 
-    ' from Thumbnail.AlbumMenus.vb:9
     Private Sub ComboBoxOuterLine2_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs)
         ' DrawItem can arrive with Index -1 when there is no item to draw, and indexing Items with
         ' it would throw.
@@ -60,7 +59,6 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.AlbumMenus.vb:55
     Private Sub ComboBoxOuterLine3_DrawItem(ByVal sender As Object, ByVal e As DrawItemEventArgs)
         If e.Index = -1 Then Exit Sub
         Dim imgX As Integer, imgY As Integer
@@ -99,7 +97,6 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.Setup.vb:386
     ''' <summary>Footer text box of page i (the twin of CreateHeader).</summary>
     Public Sub CreateFooter(ByVal i As Integer)
         If TextFooter Is Nothing Then ReDim TextFooter(1)
@@ -134,7 +131,6 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.HeaderControls.vb:548
     '------------------------------------------------------------------------------
     ' 関数名：　ヘッダーコントロール作成
     '------------------------------------------------------------------------------
@@ -177,7 +173,6 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.Setup.vb:343
     ''' <summary>Page panel i (0: left page, 1: right page) on the page canvas.</summary>
     Public Sub CreatePagePanel(ByVal i As Integer)
         If PagePanel Is Nothing Then ReDim PagePanel(1)
@@ -203,7 +198,6 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.Setup.vb:412
     ''' <summary>The stripe drawn beside page i (the binding side of the page).</summary>
     Public Sub CreatePageStripe(ByVal i As Integer)
         If PageStripe Is Nothing Then ReDim PageStripe(1)
@@ -221,7 +215,6 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.Setup.vb:511
     ''' <summary>The splitter bar shown while a title/comment/picture border of a page is dragged.</summary>
     Private Sub CreateSplitterBar()
         DisposeSplitterBar()
@@ -234,7 +227,6 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.Setup.vb:529
     ''' <summary>The page-number boxes of the page slide bar (left page and right page).</summary>
     Private Sub CreateTextPageNum()
         DisposeTextPageNum()
@@ -258,7 +250,6 @@ Partial Public Class frmAlbum
         End With
     End Sub
 
-    ' from Thumbnail.Setup.vb:212
     ''' <summary>Releases the group tabs and their pages (at closing).</summary>
     Private Sub DeleteTabControl2()
         If TabControl2 Is Nothing Then Exit Sub
@@ -276,7 +267,6 @@ Partial Public Class frmAlbum
         Next
     End Sub
 
-    ' from Thumbnail.Setup.vb:563
     ''' <summary>Removes the page slide bar and its buttons (CreatePageSlideBar makes them).</summary>
     Public Sub DisposePageSlideBar()
         DisposePicPageView()
@@ -332,7 +322,6 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.Setup.vb:656
     Private Sub DisposePicSlideView()
         If PicSlideView Is Nothing Then Exit Sub
         RemoveHandler PicSlideView.Paint, AddressOf PicSlideView_Paint
@@ -341,7 +330,6 @@ Partial Public Class frmAlbum
         cAlbumPageSlideLayout.DeletehViewBitmap()
     End Sub
 
-    ' from Thumbnail.Events.vb:650
     ''' <summary>The focus is on a title/comment/header/footer box of the album pane.</summary>
     Private Function IsAlbumCtrlFocused() As Boolean
         For Each arr As Control() In New Control()() {ExTitle, ExComment, TextHeader, TextFooter, ExPic, ExMamezu}
@@ -353,7 +341,6 @@ Partial Public Class frmAlbum
         Return False
     End Function
 
-    ' from Thumbnail.Events.vb:661
     ''' <summary>The focus is on the format tool bars, their combos or the colour palette.</summary>
     Private Function IsToolStripFocused() As Boolean
         If LabelColor IsNot Nothing Then
@@ -366,7 +353,6 @@ Partial Public Class frmAlbum
         Return False
     End Function
 
-    ' from Thumbnail.Events.vb:702
     ''' <summary>The layout can be changed only when the album holds pictures.</summary>
     Public Sub LayoutChangeButtonEnabled()
         Dim en As Boolean = (cPublicVar.LastPicNum > 0)
@@ -375,7 +361,6 @@ Partial Public Class frmAlbum
         mnuSelectedLayout.Enabled = en
     End Sub
 
-    ' from Thumbnail.ScreenChange.vb:598
     ''' <summary>
     ''' Disables the album editing menus and buttons. Each menu array is indexed only when GetUbound
     ''' reports a high enough upper bound: at least 2 for mnuSubAlbum1 and at least 7 for
@@ -413,7 +398,6 @@ Partial Public Class frmAlbum
         End Try
     End Sub
 
-    ' from Thumbnail.Colors.vb:285
     Private Sub PanelColorVisibleFalse()
         ' The flag guards the hide, so repeated calls do nothing while the palette is closed.
         If FlagPanelColorShow = True Then
@@ -422,17 +406,14 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:213
     Private Sub PanelFirstPageButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         PanelPageMove(1)
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:216
     Private Sub PanelLastPageButton_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         PanelPageMove(m_TotalpageNum)
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:564
     Private Sub PanelPageView_Paint(ByVal sender As Object, _
                              ByVal e As System.Windows.Forms.PaintEventArgs)
 
@@ -454,13 +435,11 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.Setup.vb:618
     ''' <summary>A click on the slide button itself moves to the page under it.</summary>
     Private Sub PanelSlideButton_Click(ByVal sender As Object, ByVal e As EventArgs)
         PanelSlideBar.Focus()
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:59
     Private Sub PanelSlideButton_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Select Case e.Button
             Case System.Windows.Forms.MouseButtons.Left
@@ -493,7 +472,6 @@ Partial Public Class frmAlbum
         End Select
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:90
     Private Sub PanelSlideButton_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim tmpY As Single
         Dim tmpPageNum As Integer
@@ -554,7 +532,6 @@ Partial Public Class frmAlbum
         OldPanelSlideButtonY = e.Y
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:162
     Private Sub PanelSlideButton_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim tmpPageNum As Integer
         ' The page is read from the drop position before the preview is disposed. The page number
@@ -570,7 +547,6 @@ Partial Public Class frmAlbum
         FlagPanelSlideButtonMouseDown = False
     End Sub
 
-    ' from Thumbnail_PageSlide.vb:83
     ''' <summary>
     ''' Click fires after MouseDown, so a photo picked in MouseDown is kept here while the page
     ''' moves. Tag is the preview row, turned into a left page number; out-of-range pages are
@@ -624,7 +600,6 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail_PageSlide.vb:7
     Private Sub PicPageView_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         Dim intTag As Integer = CType(CType(sender, PictureBox).Tag, Integer)
         Dim intIndex As Integer = cAlbumPageViewLayout.GetPicPageViewDropTargetPicNum(CType(sender, PictureBox), intTag, New Point(e.X, e.Y))
@@ -701,13 +676,11 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.Setup.vb:623
     ''' <summary>While the slide button is not held, the pointer's page is shown as a tool tip.</summary>
     Private Sub PicSlideBar_MouseMove(ByVal sender As Object, ByVal e As MouseEventArgs)
         ToolTip1.SetToolTip(PicSlideBar, String.Empty)
     End Sub
 
-    ' from Thumbnail.Setup.vb:628
     ''' <summary>A click on the bar (outside the slide button) goes to that page.</summary>
     Private Sub PicSlideBar_MouseUp(ByVal sender As Object, ByVal e As MouseEventArgs)
         If e.Button <> MouseButtons.Left Then Exit Sub
@@ -717,7 +690,6 @@ Partial Public Class frmAlbum
         PanelPageMove(GetPageNumFromSliderButtonPos())
     End Sub
 
-    ' from Thumbnail_PageSlide.vb:136
     Private Sub PicSlideBar_MouseWheel(ByVal sender As Object, ByVal e As MouseEventArgs)
         ' With the flag set, wheel up (Delta > 0) turns back; without it the direction is
         ' reversed. PicPageView_MouseWheel must stay the same.
@@ -736,7 +708,6 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:598
     Private Sub PicSlideBar_Paint(ByVal sender As Object, _
                        ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim CenterPageNum As Integer
@@ -772,7 +743,6 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:456
     Private Sub SetPageSlideBar()
         Dim i As Integer
         Dim PageWidth As Integer
@@ -844,7 +814,6 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.Setup.vb:258
     ''' <summary>
     ''' Shows group TabIndex: the tab is selected without running the tab-change handler, the canvas
     ''' moves into it and the pages are laid out again. The group's data must already be restored
@@ -874,7 +843,6 @@ Partial Public Class frmAlbum
         TabControl2.Refresh()
     End Sub
 
-    ' from Thumbnail.Events.vb:710
     ''' <summary>The colour of the split button's colour bar for the colour chosen (border or font).</summary>
     Private Sub ShowPicColor(ByVal btn As ToolStripSplitButton, ByVal ColorSelect As cPublicVar.EnumColorSelect)
         cPublicVar.m_ColorSelect = ColorSelect
@@ -886,7 +854,6 @@ Partial Public Class frmAlbum
         FlagPanelColorShow = True
     End Sub
 
-    ' from Thumbnail.Events.vb:673
     ''' <summary>A header box got the focus: it becomes the selected header and the tool bars follow it.</summary>
     Private Sub TextHeaderGotFocus(ByVal Index As Integer)
         FlagHGetFocus = True
@@ -902,7 +869,6 @@ Partial Public Class frmAlbum
         SetTextHeaderSel(Index)
     End Sub
 
-    ' from Thumbnail.Events.vb:721
     ''' <summary>Drags over a picture: the drop frame (FlagDragOverDrawRectangle) is drawn on the page panels.</summary>
     Private Sub ThumbnailDropOverDrawRectangle(ByVal Index As Integer, ByRef Effect As DragDropEffects, ByVal State As cPublicVar.DragOverState, ByVal PHFTC As cPublicVar.EnumPHFTC)
         Select Case State
@@ -919,7 +885,6 @@ Partial Public Class frmAlbum
         Next
     End Sub
 
-    ' from Thumbnail.FavoritePane.vb:568
 	Private Sub VScroll2Proc(ByVal newScrollValue As Integer)
 		' While FlagScroll is set, scroll events move nothing.
 		If FlagScroll Then Exit Sub
@@ -983,7 +948,6 @@ Partial Public Class frmAlbum
 		cAlbumTag.LabelIndexMove()
 	End Sub
 
-    ' from Thumbnail.SlideBar.vb:585
     Private Sub btnPageView_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         ' The page view can only be toggled in OnlyAlbumMode; in other modes the button is
         ' disabled by SetPageSlideBar.
@@ -998,7 +962,6 @@ Partial Public Class frmAlbum
         End If
     End Sub
 
-    ' from Thumbnail.PictureMenus.vb:419
 	Private Sub mnuAlbumPageEdit_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1027,7 +990,6 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.AlbumMenus.vb:614
     Private Sub mnuCommentStep_Click(sender As Object, e As EventArgs)
 
         Dim MenuIndex As Integer
@@ -1070,7 +1032,6 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.FavoritePane.vb:698
 	Private Sub mnuPageEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 		' Tag 0 inserts, 1 deletes and 2 adds a page. Ignored while a page is drawn or a print
 		' preview is prepared.
@@ -1087,7 +1048,6 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.PictureMenus.vb:384
 	Private Sub mnuPictureAttribute_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1123,7 +1083,6 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.PictureMenus.vb:346
 	Private Sub mnuPictureChange_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1162,7 +1121,6 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.PictureMenus.vb:164
 	Private Sub mnuPictureEdit_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 
@@ -1345,7 +1303,6 @@ Partial Public Class frmAlbum
 		End Select
 	End Sub
 
-    ' from Thumbnail.PictureMenus.vb:508
 	Private Sub mnuSelectedLayoutChange_Click(sender As Object, e As EventArgs)
 		Dim mnuIndex As Integer = CInt(CType(sender, ToolStripMenuItem).Tag)
 		If cAlbumLayout.m_FlagDraw = True Then
@@ -1370,7 +1327,6 @@ Partial Public Class frmAlbum
 		mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_LayoutSetting, 0, 0)
 	End Sub
 
-    ' from Thumbnail.AlbumMenus.vb:449
     Private Sub mnuTextSetting1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim n As Integer
         Dim MenuIndex As Integer
@@ -1536,7 +1492,6 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:149
     Private Sub TimerPageSlideView_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerPageSlideView.Tick
         ' The timer is one-shot. It stops without redrawing if the page now being viewed already
         ' has its full render.
@@ -1551,7 +1506,6 @@ Partial Public Class frmAlbum
         DirectCast(sender, System.Windows.Forms.Timer).Enabled = False
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:560
     Private Sub btnAutoLevel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAutoLevel.Click
         '---------------------
         '----- 同期整合値自動レベル補正
@@ -1571,12 +1525,10 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.AlbumSave.vb:184
 	Private Sub btnBackWard_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnBackWard.Click
 		PageBackward()
 	End Sub
 
-    ' from Thumbnail.RecentFolders.vb:498
     Private Sub btnBackWard_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnBackWard.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1584,12 +1536,10 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.AlbumSave.vb:187
 	Private Sub btnFirstPage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnFirstPage.Click
 		PageFirst()
 	End Sub
 
-    ' from Thumbnail.RecentFolders.vb:505
     Private Sub btnFirstPage_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnFirstPage.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1597,12 +1547,10 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.AlbumSave.vb:181
 	Private Sub btnForward_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnForward.Click
 		PageForward()
 	End Sub
 
-    ' from Thumbnail.RecentFolders.vb:491
     Private Sub btnForward_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnForward.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1610,12 +1558,10 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.AlbumSave.vb:190
 	Private Sub btnLastPage_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnLastPage.Click
 		PageLast()
 	End Sub
 
-    ' from Thumbnail.RecentFolders.vb:512
     Private Sub btnLastPage_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnLastPage.MouseDown
 
         ToolBar2_Enabled_False()
@@ -1623,7 +1569,6 @@ Partial Public Class frmAlbum
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.AlbumSave.vb:171
 	Private Sub btnPageIndicate_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnPageIndicate.Click
 
         PanelColorVisibleFalse()
@@ -1635,7 +1580,6 @@ Partial Public Class frmAlbum
         frmPageIndicate.ShowDialog()
 	End Sub
 
-    ' from Thumbnail.ViewMenus.vb:453
     '------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
     '   画面モードメニュークリック
     '------------------------------------------------------------------------------------------------------------------------------------------------------------------------------------
@@ -1657,7 +1601,6 @@ Partial Public Class frmAlbum
         AlbumPictureSort(True)
     End Sub
 
-    ' from Thumbnail.PicTagMenu.vb:146
     Private Sub mnu10Group_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu10Group.Click
 
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
@@ -1696,7 +1639,6 @@ Partial Public Class frmAlbum
         cAlbum1.SetAlbumDirty()
     End Sub
 
-    ' from Thumbnail.PicTagMenu.vb:183
     Private Sub mnu15Group_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnu15Group.Click
 
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
@@ -1713,7 +1655,6 @@ Partial Public Class frmAlbum
 
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:18
 Private Sub mnuAlbumFolder_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAlbumFolder.Click
     '****************************************
     ' ｱﾙﾊﾞﾑ最近使ったﾌｫﾙﾀﾞ ｸﾘｯｸ時の処理
@@ -1730,7 +1671,6 @@ Private Sub mnuAlbumFolder_Click(ByVal sender As Object, ByVal e As System.Event
     Thumbnail.SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
 End Sub
 
-    ' from Thumbnail.RecentFolders.vb:34
 Private Sub mnuAlbumFolder_DropDownOpened(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAlbumFolder.DropDownOpened
     '***************************************************
     ' ｱﾙﾊﾞﾑ最近更新したﾌｫﾙﾀﾞ ドロップダウン オープン時処理
@@ -1745,17 +1685,14 @@ Private Sub mnuAlbumFolder_DropDownOpened(ByVal sender As System.Object, ByVal e
     Thumbnail.SetRecentFolder(mnuRecentAlbumFolder, Folder, True)
 End Sub
 
-    ' from Thumbnail.ErrorBackup.vb:123
 	Private Sub mnuAllCTSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllCTSelect.Click
 		AllControlSelect()
 	End Sub
 
-    ' from Thumbnail.ErrorBackup.vb:127
 	Private Sub mnuAllHFSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuAllHFSelect.Click
 		AllControlSelect()
 	End Sub
 
-    ' from Thumbnail.AlbumMenus.vb:323
     Private Sub mnuAllTextDelete_Click(ByVal sender As System.Object, ByVal e As EventArgs) Handles mnuAllTextDelete.Click
         Dim n As Integer, x As Integer
         Dim TitleShowKosu As Integer
@@ -1882,12 +1819,10 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:579
     Private Sub mnuAutoLevel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAutoLevel.Click
         btnAutoLevel.PerformClick()
     End Sub
 
-    ' from Thumbnail.AlbumMenus.vb:312
     Private Sub mnuExcludePicNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExcludePicNum.Click
 
         mnuIncludePicNum.Checked = False
@@ -1896,7 +1831,6 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:503
     Private Sub mnuHFRegWordChangeGroupe_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHFRegWordChangeGroupe.DropDownOpening
         ' Same six group names as the print-page menu, with the same accelerators.
         mnuHFGroupe(0).Text = m_RegWordGroupName(0) + "(&A)"
@@ -1907,7 +1841,6 @@ End Sub
         mnuHFGroupe(5).Text = m_RegWordGroupName(5) + "(&F)"
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:116
     Private Sub mnuHeaderFooterEdit_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuHeaderFooterEdit.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
@@ -1917,7 +1850,6 @@ End Sub
         frmHeaderFooterEdit.ShowDialog(Me)
     End Sub
 
-    ' from Thumbnail.AlbumMenus.vb:302
     Private Sub mnuIncludePicNum_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuIncludePicNum.Click
 
         ' The two items act as a pair with exactly one checked, and the checks are set before the
@@ -1928,7 +1860,6 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:346
     Private Sub mnuLogoSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLogoSave.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
@@ -1939,7 +1870,6 @@ End Sub
         cAlbum1.SaveLogoFile(m_PHFTCSelect)
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:241
     '----- メニュー→ヘッダーフッター→ロゴ表示・非表示
     Private Sub mnuLogoShowChange_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuLogoShowChange.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
@@ -2043,7 +1973,6 @@ End Sub
         cAlbum1.SetAlbumDirty()
     End Sub
 
-    ' from Thumbnail.PicTagMenu.vb:198
     Private Sub mnuMaxGroupNum_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuMaxGroupNum.DropDownOpening
         ' Any value other than MaxStep is shown as the 15-group setting.
         If cAlbumMultiShow.m_AlbumTabNum = MaxStep Then
@@ -2056,7 +1985,6 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:202
     '----- メニュー→ヘッダーフッター→ページノンブル
     Private Sub mnuPicInfoFormat_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuPicInfoFormat.Click
         '----- ページノンブル記号
@@ -2096,12 +2024,10 @@ End Sub
         mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_PicInfo, 0, 0)
     End Sub
 
-    ' from Thumbnail.PicAlignment.vb:655
     Private Sub mnuPicturePLusObjectSave2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPicturePLusObjectSave2.Click
         Thumbnail.mnuPicturePLusObjectSave.PerformClick()
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:494
     Private Sub mnuRegWordChangeGroupe_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuRegWordChangeGroupe.DropDownOpening
         ' Six groups with accelerators A to F, so mnuGroupe must hold at least six items.
         mnuGroupe(0).Text = m_RegWordGroupName(0) + "(&A)"
@@ -2112,7 +2038,6 @@ End Sub
         mnuGroupe(5).Text = m_RegWordGroupName(5) + "(&F)"
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:513
     ''' <summary>
     ''' The menu item mirrors the button, so enabling or disabling the button also governs the menu.
     ''' </summary>
@@ -2120,7 +2045,6 @@ End Sub
         アンドゥToolStripMenuItem.Enabled = CType(sender, System.Windows.Forms.ToolStripButton).Enabled
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:548
     ''' <summary>
     ''' PerformClick raises Click only when the button is enabled, so the menu follows the button's
     ''' state.
@@ -2129,17 +2053,14 @@ End Sub
         アンドゥToolStripButton.PerformClick()
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:520
     Private Sub リドゥToolStripButton_EnabledChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles リドゥToolStripButton.EnabledChanged
         リドゥToolStripMenuItem.Enabled = CType(sender, System.Windows.Forms.ToolStripButton).Enabled
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:556
     Private Sub リドゥToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles リドゥToolStripMenuItem.Click
         リドゥToolStripButton.PerformClick()
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:125
     Private Sub ロゴマークToolStripButton2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ロゴマークToolStripButton2.Click, ロゴマークToolStripButton3.Click
         If cAlbumLayout.m_FlagDraw = True Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint = True Then Exit Sub '印刷中 MuPDF利用シークレット空港対応 
@@ -2204,7 +2125,6 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.HeaderFooterMenu.vb:453
     Private Sub 写真の自動回転ToolStripMenuItem_DropDownOpening(ByVal sender As Object, ByVal e As System.EventArgs) Handles 写真の自動回転ToolStripMenuItem.DropDownOpening
         ' The check marks are rebuilt from the flag each time the menu opens, so exactly one item
         ' is checked.
@@ -2217,7 +2137,6 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.ScreenChange.vb:417
     ''' <summary>
     ''' Rebuilds the visible album pages for the current LayoutType. Any exception ends the method
     ''' silently, and the steps after the failing one don't run.
@@ -2398,7 +2317,6 @@ End Sub
         End Try
     End Sub
 
-    ' from Thumbnail.LabelIndex.vb:335
     ''' <summary>
     ''' Enables or disables the alignment, style, colour and font tools on both text toolbars
     ''' together.
@@ -2427,7 +2345,6 @@ End Sub
         Me.ComboOuterLine3.Enabled = blnWk
     End Sub
 
-    ' from Thumbnail.AlbumSave.vb:31
 	Public Sub AddPastelastPage()
 
         PanelColorVisibleFalse()
@@ -2556,7 +2473,6 @@ End Sub
         Call ReserveAlbumReDoUnDo(m_AlbumTabIndex, EnumAlbumReDoUnDoKind.MM_PageAdd, 0, 0)
 	End Sub
 
-    ' from Thumbnail.Setup.vb:488
     ''' <summary>Writes the page numbers over the page panels (left page PageNum; spreads also PageNum + 1).</summary>
     Public Sub LabelPageNumShow(ByVal PageNum As Integer, ByVal TotalPageNum As Integer)
         If LabelPageNum Is Nothing Then Exit Sub
@@ -2580,19 +2496,16 @@ End Sub
         Next
     End Sub
 
-    ' from Thumbnail.Setup.vb:468
     Public Sub ExPicNumAddHandler(ByVal i As Integer)
         If ExPicNum(i) Is Nothing Then Exit Sub
         ExPicNum(i).ContextMenuStrip = mnuPicture
     End Sub
 
-    ' from Thumbnail.Setup.vb:473
     Public Sub ExPicNumRemoveHandler(ByVal i As Integer)
         If ExPicNum(i) Is Nothing Then Exit Sub
         ExPicNum(i).ContextMenuStrip = Nothing
     End Sub
 
-    ' from Thumbnail.Setup.vb:459
     ''' <summary>Room for Num picture-number marks (cAlbum1.ShowExPicNum fills them).</summary>
     Public Sub CreateExPicNum(ByVal Num As Integer)
         If Num <= 0 Then
@@ -2602,7 +2515,6 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.Setup.vb:182
     ''' <summary>
     ''' Makes the group tabs: one tab per album group (m_AlbumTabNum), holding the page canvas
     ''' (PageBackPanel) in the selected tab. Right-clicking a tab opens the group menu.
@@ -2633,7 +2545,6 @@ End Sub
         AddHandler TabControl2.DoubleClick, AddressOf TabControl2_DoubleClick
     End Sub
 
-    ' from Thumbnail.Setup.vb:229
     ''' <summary>
     ''' First setting of the album pane: the tabs get their colour, the first group is selected and
     ''' the page canvas goes into its tab.
@@ -2652,7 +2563,6 @@ End Sub
         FlagTabControl2Changed = True
     End Sub
 
-    ' from Thumbnail.MenuEnable.vb:519
     Private Sub SetPicButtons()
 
         With PicLineButton2
@@ -2710,7 +2620,6 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:241
     Private Sub ComboPicPageViewRowVisible(ByVal blnWk As Boolean)
         If LabelPicPageViewRow IsNot Nothing Then
             With LabelPicPageViewRow
@@ -2738,7 +2647,6 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.ButtonControl.vb:482
     ''' <summary>
     ''' 撮影日時等挿入・削除ボタンの利用制限　20101023
     ''' </summary>
@@ -2751,7 +2659,6 @@ End Sub
         End If
     End Sub
 
-    ' from Thumbnail.NewAlbum.vb:19
     Private Sub 新規作成_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 新規作成.Click
         Dim FlagNewlyMadeBlank As Boolean = True      '新規に作られたグループかのフラグ
         Dim ReturnValue As DialogResult
@@ -2966,7 +2873,6 @@ End Sub
         cDrawPicture.LockWindow(0)
     End Sub
 
-    ' from Thumbnail.PagePanelPaint.vb:604
     Private Sub レイアウト設定_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles レイアウト設定.Click
         'レイアウト設定　印刷中に行えない 2010/09/09
 
@@ -2985,7 +2891,6 @@ End Sub
 
     End Sub
 
-    ' from Thumbnail.Colors.vb:292
     '表紙設定ボタン
     Private Sub 表紙設定_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles 表紙設定.Click
         PanelColorVisibleFalse()
@@ -2999,7 +2904,6 @@ End Sub
         My.Forms.frmCover.ShowDialog(Me)
     End Sub
 
-    ' from Thumbnail.PageNavigation.vb:267
     ''' <summary>
     ''' 写真追加
     ''' </summary>
@@ -3089,7 +2993,6 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.NewAlbum.vb:513
     Private Sub コメント入力_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles コメント入力.Click
 
 
@@ -3147,7 +3050,6 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.Colors.vb:305
     Private Sub Excel保存_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Excel保存.Click
         If m_FlagAlbumSaveOrOpenBusy Then
             Return
@@ -3155,7 +3057,6 @@ PictureAdd:
         Thumbnail.ShowExcelSaveDialog()
     End Sub
 
-    ' from Thumbnail.ButtonControl.vb:306
     Private Sub レイアウト既定登録_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles レイアウト既定登録.Click
         ' Panels are hidden even when the guards below then reject the command.
         PanelColorVisibleFalse()
@@ -3164,13 +3065,11 @@ PictureAdd:
         cAlbum1.RayoutRegularReg()
     End Sub
 
-    ' from Thumbnail.ExcelSave.vb:630
     Private Sub btnAddPasteLastPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddPasteLastPage.Click
         If cPublicVar.m_FlagAlbumSaveOrOpenBusy Then Exit Sub
         Call AddPastelastPage()
     End Sub
 
-    ' from Thumbnail.PictureMenus.vb:447
 	Private Sub レイアウト変更ToolStripButton2_Click(sender As Object, e As EventArgs) Handles レイアウト変更ToolStripButton2.Click
 		If cAlbumLayout.m_FlagPrePrint = True Then
 			Exit Sub
@@ -3227,7 +3126,6 @@ PictureAdd:
 		mAlbumReDoUnDoReserve.ReserveAlbumReDoUnDo(cAlbumMultiShow.m_AlbumTabIndex, mAlbumReDoUnDoDef.EnumAlbumReDoUnDoKind.MM_LayoutSetting, 0, 0)
 	End Sub
 
-    ' from Thumbnail.ButtonControl.vb:466
     Private Sub mnuTurnPage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTurnPage.Click
         If cAlbumLayout.m_FlagDraw Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint Then Exit Sub
@@ -3237,7 +3135,6 @@ PictureAdd:
         cAlbum1.SetAlbumDirty()
     End Sub
 
-    ' from Thumbnail.ButtonControl.vb:459
     Private Sub mnuPageInsertForward_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPageInsertForward.Click
         If cAlbumLayout.m_FlagDraw Then Exit Sub
         If cAlbumLayout.m_FlagPrePrint Then Exit Sub
@@ -3245,7 +3142,6 @@ PictureAdd:
         btnPageInsert.PerformClick()
     End Sub
 
-    ' from Thumbnail.Events.vb:642
     ''' <summary>The header boxes are made as high as their text (frmFormat's 最適化).</summary>
     Private Sub mnuOptimizeHF_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuOptimizeHF.Click
         If cAlbumLayout.m_FlagDraw Or cAlbumLayout.m_FlagPrePrint Then Exit Sub
@@ -3254,7 +3150,6 @@ PictureAdd:
         Refresh()
     End Sub
 
-    ' from Thumbnail.TextFormat.vb:473
     '区切る
     Private Sub フォントの色ToolStripSplitButton2_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles フォントの色ToolStripSplitButton2.ButtonClick
         ' Clicking the button face only focuses ToolStrip2 and hides the colour panel. The colour
@@ -3263,13 +3158,11 @@ PictureAdd:
         PanelColorVisibleFalse()
     End Sub
 
-    ' from Thumbnail.TextFormat.vb:480
     Private Sub フォントの色ToolStripSplitButton3_ButtonClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles フォントの色ToolStripSplitButton3.ButtonClick
         ToolStrip2.Select()
         PanelColorVisibleFalse()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:587
     Private Sub BackPanel3_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 
         ' Panel and tab presses also hide the colour panel before disabling the toolbars.
@@ -3279,17 +3172,14 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.FolderEdit.vb:549
     Private Sub ComboFontName2_DropDown(ByVal sender As Object, ByVal e As System.EventArgs)
 
     End Sub
 
-    ' from Thumbnail.FolderEdit.vb:564
     Private Sub ComboOuterLine2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
 
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:715
     Private Sub Excel保存_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Excel保存.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3297,23 +3187,19 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.ButtonControl.vb:705
     Private Sub Frame1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Frame1.MouseDown
         PanelColorVisibleFalse()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:777
     Private Sub Frame1_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Frame1.Paint
         cAlbum1.GroupBoxDraw3DStyle(Frame1, e.Graphics)
 
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:783
     Private Sub Frame2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs)
         cAlbum1.GroupBoxDraw3DStyle(Frame2, e.Graphics)
     End Sub
 
-    ' from Thumbnail.FavoritePane.vb:720
 	Private Sub Frame3_Paint(ByVal sender As Object, ByVal e As PaintEventArgs) Handles Frame3.Paint
 		Dim colLine As Color
 		colLine = cAlbum2.ToColor(RGB(129, 129, 129))
@@ -3333,17 +3219,14 @@ PictureAdd:
 		cAlbum1.GroupBoxDraw3DStyle(Frame3, e.Graphics)
 	End Sub
 
-    ' from Thumbnail.RecentFolders.vb:787
     Private Sub Frame4_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Frame4.Paint
         cAlbum1.GroupBoxDraw3DStyle(Frame4, e.Graphics)
     End Sub
 
-    ' from Thumbnail.FavoritePane.vb:631
 	Private Sub HScroll2_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles HScroll2.ValueChanged
 		HScroll2Proc(CType(sender, HScrollBar).Value)
 	End Sub
 
-    ' from Thumbnail.HeaderControls.vb:349
     '
     Private Sub PageBackPanel_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PageBackPanel.MouseDown
         '
@@ -3368,14 +3251,12 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.PagePanelMouse.vb:404
 	Private Sub PageBackPanel_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PageBackPanel.MouseWheel
 		
 		AlbumMouseWheel(e)
 		
 	End Sub
 
-    ' from Thumbnail.NewAlbum.vb:461
     ''' <summary>
     ''' Page parts are only hidden here and never shown again by this handler. Nothing happens
     ''' before the form is shown or while FlagPageBackPanelResize is set. Each element is checked
@@ -3418,7 +3299,6 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:738
     Private Sub Panel2_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Panel2.MouseDown
 
         PanelColorVisibleFalse()
@@ -3427,12 +3307,10 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.AlbumSave.vb:193
 	Private Sub PanelButton_MouseDown(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs) Handles PanelButton.MouseDown
 		PanelColorVisibleFalse()
 	End Sub
 
-    ' from Thumbnail.PicTagMenu.vb:419
     Private Sub PanelButton_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles PanelButton.Paint
         Dim SepaColor As Color = m_SeparatorColor
         ' The separator sits in the middle of the gap after btnTurnPage. For example, Left 10 and
@@ -3446,7 +3324,6 @@ PictureAdd:
         End Using
     End Sub
 
-    ' from Thumbnail.PicTagMenu.vb:429
     Private Sub PanelButton1_Paint(sender As Object, e As System.Windows.Forms.PaintEventArgs) Handles PanelButton1.Paint
         Dim SepaColor As Color = m_SeparatorColor
         ' Any exception while drawing is discarded. Separators after the failing one are not
@@ -3485,19 +3362,16 @@ PictureAdd:
         End Try
     End Sub
 
-    ' from Thumbnail.FolderEdit.vb:538
     Private Sub ToolStrip2_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         PanelColorVisibleFalse()
 
     End Sub
 
-    ' from Thumbnail.FolderEdit.vb:544
     Private Sub ToolStrip3_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         PanelColorVisibleFalse()
 
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:539
     Private Sub btnPageAdd_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageAdd.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3505,7 +3379,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:545
     Private Sub btnPageDelete_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageDelete.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3513,7 +3386,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:559
     Private Sub btnPageIndicate_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageIndicate.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3521,7 +3393,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:566
     Private Sub btnPageInsert_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnPageInsert.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3529,7 +3400,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:552
     Private Sub btnTurnPage_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles btnTurnPage.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3537,7 +3407,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:708
     Private Sub コメント入力_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles コメント入力.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3545,7 +3414,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:573
     Private Sub レイアウト既定登録_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles レイアウト既定登録.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3553,7 +3421,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:580
     Private Sub レイアウト設定_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles レイアウト設定.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3561,7 +3428,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:483
     Private Sub 写真追加_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         ' MouseDown is raised before Click, so both toolbars are disabled before the pressed
         ' control's click action runs. The handlers below follow the same pattern.
@@ -3570,7 +3436,6 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.RecentFolders.vb:701
     Private Sub 表紙設定_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles 表紙設定.MouseDown
 
         ToolBar2_Enabled_False()
@@ -3578,7 +3443,7 @@ PictureAdd:
         ToolBar3_Enabled_False()
     End Sub
 
-    ' from Thumbnail.Setup.vb:513-536, 562 (cAlbum1.AllAlbumControlDispose calls these on the closing form)
+    ' cAlbum1.AllAlbumControlDispose calls these on the closing form.
     Public Sub DisposeTitle(ByVal i As Integer)
         If ExTitle Is Nothing OrElse i > ExTitle.Length - 1 Then Exit Sub
         If ExTitle(i) Is Nothing Then Exit Sub
@@ -3617,7 +3482,6 @@ PictureAdd:
         Next
     End Sub
 
-    ' from Thumbnail.Setup.vb:405
     Public Sub DisposeFooter(ByVal i As Integer)
         If TextFooter Is Nothing OrElse i > TextFooter.Length - 1 Then Exit Sub
         If TextFooter(i) Is Nothing Then Exit Sub
@@ -3625,7 +3489,6 @@ PictureAdd:
         TextFooter(i) = Nothing
     End Sub
 
-    ' from Thumbnail.HeaderControls.vb:589
     ''' <summary>
     ''' Does nothing for an empty slot. Setting the slot to Nothing lets CreateHeader and later
     ''' checks see it as free.
@@ -3655,7 +3518,6 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.Setup.vb:368
     Public Sub DisposePagePanel(ByVal i As Integer)
         If PagePanel Is Nothing OrElse i > PagePanel.Length - 1 Then Exit Sub
         If PagePanel(i) Is Nothing Then Exit Sub
@@ -3674,7 +3536,6 @@ PictureAdd:
         PagePanel(i) = Nothing
     End Sub
 
-    ' from Thumbnail.PagePanelPaint.vb:12
     Private Sub PagePanel_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         '===================================================================================
         'スプリッターバー（パネルSplitterBar）でマウスUPしたとき 追加 2016/01/08
@@ -3971,12 +3832,10 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.PagePanelMouse.vb:410
 	Private Sub PagePanel_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 		
 	End Sub
 
-    ' from Thumbnail.PagePanelPaint.vb:369
     '=================================================================================
     '関数名等 : PagePanel_Paint
     '=================================================================================
@@ -4212,7 +4071,6 @@ PictureAdd:
 
     End Sub
 
-    ' from Thumbnail.PagePanelMouse.vb:10
 	Public Sub DisposePageStripe(ByVal i As Integer)
 		
 		' A second call for the same slot does nothing, because the slot is set to Nothing after
@@ -4231,7 +4089,6 @@ PictureAdd:
 		
 	End Sub
 
-    ' from Thumbnail.PagePanelMouse.vb:523
 	Private Sub PageStripe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 		Dim Index As Integer
 		
@@ -4246,7 +4103,6 @@ PictureAdd:
 		End Select
 	End Sub
 
-    ' from Thumbnail.PagePanelMouse.vb:537
 	Private Sub PageStripe_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs)
 		Dim Index As Integer
 		
@@ -4270,14 +4126,12 @@ PictureAdd:
 		End If
 	End Sub
 
-    ' from Thumbnail.Setup.vb:523
     Public Sub DisposeSplitterBar()
         If PanelSplitterBar Is Nothing Then Exit Sub
         PanelSplitterBar.Dispose()
         PanelSplitterBar = Nothing
     End Sub
 
-    ' from Thumbnail.Setup.vb:552
     Public Sub DisposeTextPageNum()
         If txtLeftPageNum IsNot Nothing Then
             txtLeftPageNum.Dispose()
@@ -4289,7 +4143,6 @@ PictureAdd:
         End If
     End Sub
 
-    ' from Thumbnail.Setup.vb:285
     ''' <summary>The user chose another group tab: the shown group's data is kept and the chosen one's shown.</summary>
     Private Sub TabControl2_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
         If FlagTab = True Then Exit Sub
@@ -4313,7 +4166,6 @@ PictureAdd:
         FlagTabControl2Changed = True
     End Sub
 
-    ' from Thumbnail.Setup.vb:302
     Private Sub TabControl2_MouseDown(ByVal sender As Object, ByVal e As MouseEventArgs)
         PanelColorVisibleFalse()
         Dim Index As Integer = GetTabIndexAt(e.X, e.Y)
@@ -4329,7 +4181,6 @@ PictureAdd:
         End If
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:526
     Private Sub PicSlideView_Paint(ByVal sender As Object, _
                              ByVal e As System.Windows.Forms.PaintEventArgs)
 
@@ -4373,7 +4224,6 @@ PictureAdd:
         CenterStringFormat.Dispose()
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:176
     Private Sub PanelPageMove(ByVal tmpPageNum As Integer)
         Dim i As Integer
 
@@ -4412,7 +4262,6 @@ PictureAdd:
         cAlbum1.PagePanelRefresh()
     End Sub
 
-    ' from Thumbnail.SlideBar.vb:15
     Private Sub AlbumPageVisibleChange(ByVal blnWk As Boolean)
         Dim i As Integer
 
@@ -4457,10 +4306,8 @@ PictureAdd:
         If PageStripe(1) IsNot Nothing Then PageStripe(1).Visible = blnWk
     End Sub
 
-    ' from Thumbnail.Types.vb:139
     Public m_FlagHatchBrush As Boolean
 
-    ' from Thumbnail.Setup.vb:637
     ''' <summary>The page preview shown beside the slide bar while the slide button is dragged.</summary>
     Private Sub CreatePicSlideView()
         DisposePicSlideView()
@@ -4480,10 +4327,8 @@ PictureAdd:
         AddHandler PicSlideView.Paint, AddressOf PicSlideView_Paint
     End Sub
 
-    ' from Thumbnail.Types.vb:138
     Public m_PageSlideViewPageNumL As Integer
 
-    ' from Thumbnail.Setup.vb:664
     ''' <summary>
     ''' Renders page PageNum (and the right page of a spread) into the slide view's bitmaps with the
     ''' page's layout template; FlagQuality False is the quick render used while dragging.
@@ -4512,10 +4357,8 @@ PictureAdd:
         PicSlideView.Refresh()
     End Sub
 
-    ' from Thumbnail.Types.vb:137
     Public m_emPicSlideViewInfo As Thumbnail.PicSlideViewInfo
 
-    ' from Thumbnail.SlideBar.vb:268
     ''' <summary>
     ''' Returns 0 if a slider button is missing or the arithmetic throws, and 1 when there are one
     ''' or no pages. Otherwise the result is in 1..m_TotalpageNum.
@@ -4553,10 +4396,8 @@ PictureAdd:
         End Try
     End Function
 
-    ' from Thumbnail.FavoriteItems.vb:16
     Private Const IconColWidth As Integer = 20
 
-    ' from Thumbnail.SlideBar.vb:220
     Private Sub PageSlideButttonVisibleFalse()
         ' If any of the controls is missing, the method stops early, and any control already
         ' hidden stays hidden.
@@ -4578,10 +4419,8 @@ PictureAdd:
         PanelSlideButton.Visible = False
     End Sub
 
-    ' from Thumbnail.vb:399
     Dim FlagSplitter As Boolean
 
-    ' from Thumbnail.Setup.vb:247
     ''' <summary>Moves the page canvas from the old group's tab into the new one's.</summary>
     Private Sub SetAlbumCanvasPage(ByVal tmpTabIndex As Integer, ByVal tmpOldTabIndex As Integer)
         If tmpOldTabIndex >= 0 And tmpOldTabIndex <= TabControl2.TabPages.Count - 1 Then
@@ -4593,43 +4432,30 @@ PictureAdd:
         End If
     End Sub
 
-    ' from Thumbnail.Types.vb:129
     Dim currtxtLeftPageNumTop1 As Integer
 
-    ' from Thumbnail.Types.vb:122
     Dim currPagePanelTop1 As Integer
 
-    ' from Thumbnail.Types.vb:126
     Dim currPageStripeTop1 As Integer
 
-    ' from Thumbnail.Types.vb:118
     Dim currLabelPageNumTop1 As Integer
 
-    ' from Thumbnail.Types.vb:131
     Dim currtxtRightPageNumTop1 As Integer
 
-    ' from Thumbnail.Types.vb:123
     Dim currPagePanelTop2 As Integer
 
-    ' from Thumbnail.Types.vb:127
     Dim currPageStripeTop2 As Integer
 
-    ' from Thumbnail.Types.vb:119
     Dim currLabelPageNumTop2 As Integer
 
-    ' from Thumbnail.Types.vb:113
     Dim currLabelAlbumDataTop As Integer
 
-    ' from Thumbnail.Types.vb:115
     Dim currLabelGroupNameTop As Integer
 
-    ' from Thumbnail.vb:773
     Dim emTempPHFTCSelect As cPublicVar.EnumPHFTC
 
-    ' from Thumbnail.FolderCopyMove.vb:7
     Private Const MaxStep As Integer = 10
 
-    ' from Thumbnail.ErrorBackup.vb:14
     Private Sub AllControlSelect()
         ' Formatting is refused while a draw or print preparation is running.
         If cAlbumLayout.m_FlagPrePrint Then Exit Sub    'Add 080425
@@ -4739,16 +4565,12 @@ PictureAdd:
 		End If
 	End Sub
 
-    ' from Thumbnail.Types.vb:149
     Friend m_OldPHFTCSelect As cPublicVar.EnumPHFTC
 
-    ' from Thumbnail.Types.vb:150
     Friend m_OldFlagHeaderSelectedIndex As Integer
 
-    ' from Thumbnail.Types.vb:151
     Friend m_OldFlagFooterSelectedIndex As Integer
 
-    ' from Thumbnail.Events.vb:355
     ''' <summary>True when a selected picture is a HEIC/HEIF file.</summary>
     Private Function CheckIfHEICFileInclude() As Boolean
         For i As Integer = 1 To cPublicVar.m_SelectedTotalNum
@@ -4762,7 +4584,6 @@ PictureAdd:
         Return False
     End Function
 
-    ' from Thumbnail.FavoritePane.vb:635
 	''' <summary>
 	''' Horizontal counterpart of VScroll2Proc, using the saved Left origins.
 	''' </summary>
@@ -4826,7 +4647,6 @@ PictureAdd:
 
 	End Sub
 
-    ' from Thumbnail.HeaderControls.vb:372
     Private Sub PagePanelSelect()
         'フォーカス移動用
         Try
@@ -4845,7 +4665,6 @@ PictureAdd:
         End Try
     End Sub
 
-    ' from Thumbnail.PagePanelMouse.vb:414
 	Private Sub AlbumMouseWheel(ByVal e As System.Windows.Forms.MouseEventArgs)
 		
 		Dim Shift As System.Windows.Forms.Keys = System.Windows.Forms.Control.ModifierKeys
@@ -4955,7 +4774,6 @@ TateScroll:
 		End With
 	End Sub
 
-    ' from Thumbnail.PagePanelPaint.vb:308
     '=================================================================================
     '関数名等 : PagePanelSelectedRectVisibleFalse
     '=================================================================================
@@ -5009,7 +4827,6 @@ TateScroll:
 
     End Sub
 
-    ' from Thumbnail.Events.vb:748
     ''' <summary>The frame lines of the page's boxes, in the colours set for the page side (m_AlbumAngleInfo).</summary>
     Private Sub DrawAlbumAngle(ByVal g As Graphics, ByVal Index As Integer)
         If PagePanel Is Nothing OrElse Index > PagePanel.Length - 1 OrElse PagePanel(Index) Is Nothing Then Exit Sub
@@ -5047,7 +4864,6 @@ TateScroll:
         Next
     End Sub
 
-    ' from Thumbnail.Events.vb:737
     ''' <summary>The drop frame round picture DragOverIndex on page panel Index.</summary>
     Private Sub DrawRectangleDropOverFromThumbnail(ByVal g As Graphics, ByVal Index As Integer, ByVal DragOverIndex As Integer, ByVal PageNum As Integer)
         If ExPic Is Nothing OrElse DragOverIndex < 0 OrElse DragOverIndex > ExPic.Length - 1 Then Exit Sub
@@ -5059,7 +4875,6 @@ TateScroll:
         End Using
     End Sub
 
-    ' from Thumbnail.Setup.vb:335
     ''' <summary>The group tab under the point (client coordinates of TabControl2), or -1.</summary>
     Private Function GetTabIndexAt(ByVal X As Integer, ByVal Y As Integer) As Integer
         For i As Integer = 0 To TabControl2.TabCount - 1
@@ -5068,7 +4883,6 @@ TateScroll:
         Return -1
     End Function
 
-    ' from Thumbnail.Setup.vb:692
     ''' <summary>Draws the slide view's page bitmaps below its title band.</summary>
     Private Sub DrawPicSlideView(ByVal g As Graphics)
         If PicSlideView Is Nothing Then Exit Sub
@@ -5084,37 +4898,26 @@ TateScroll:
         Next
     End Sub
 
-    ' from Thumbnail.PicPanelMouse.vb:10
     Private Const CatalogHeaderRowHeight As Integer = 25
 
-    ' from Thumbnail.Types.vb:128
     Dim currtxtLeftPageNumLeft1 As Integer
 
-    ' from Thumbnail.Types.vb:120
     Dim currPagePanelLeft1 As Integer
 
-    ' from Thumbnail.Types.vb:124
     Dim currPageStripeLeft1 As Integer
 
-    ' from Thumbnail.Types.vb:116
     Dim currLabelPageNumLeft1 As Integer
 
-    ' from Thumbnail.Types.vb:130
     Dim currtxtRightPageNumLeft1 As Integer
 
-    ' from Thumbnail.Types.vb:121
     Dim currPagePanelLeft2 As Integer
 
-    ' from Thumbnail.Types.vb:125
     Dim currPageStripeLeft2 As Integer
 
-    ' from Thumbnail.Types.vb:117
     Dim currLabelPageNumLeft2 As Integer
 
-    ' from Thumbnail.Types.vb:112
     Dim currLabelAlbumDataLeft As Integer
 
-    ' from Thumbnail.Types.vb:114
     Dim currLabelGroupNameLeft As Integer
 
 End Class
