@@ -59,7 +59,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
     ''' ownership of it, so the handle is only freed if it is passed here.
     ''' </summary>
     Private Function DestroyIcon(ByVal handle As IntPtr) As Boolean
-        Return CBool(User32.DestroyIcon(New IntPtr(CLng(handle))))
+        Return CBool(User32.DestroyIcon(handle))
     End Function
     ''' <summary>
     ''' Frees GDI objects such as the mask and colour bitmaps used to build an icon. It returns
