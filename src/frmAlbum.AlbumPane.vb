@@ -847,8 +847,7 @@ Partial Public Class frmAlbum
     Private Sub ShowPicColor(ByVal btn As ToolStripSplitButton, ByVal ColorSelect As cPublicVar.EnumColorSelect)
         cPublicVar.m_ColorSelect = ColorSelect
         Dim ts As ToolStrip = btn.Owner
-        Dim p As Point = Me.PointToClient(ts.PointToScreen(New Point(btn.Bounds.Left, btn.Bounds.Bottom)))
-        PanelColor.Location = p
+        PanelColor.Location = Me.PointToClient(ts.PointToScreen(New Point(btn.Bounds.Left, btn.Bounds.Bottom)))
         PanelColor.Visible = True
         PanelColor.BringToFront()
         FlagPanelColorShow = True

@@ -175,8 +175,7 @@ Partial Public Class frmAlbumThumbnail
     ''' buttons stop at the smallest and largest line.
     ''' </summary>
     Private Sub SetToolBarEnabledChange(ByVal DisplayStyle As EnumDisplayStyle)
-        Dim FlagPicture As Boolean = (DisplayStyle = EnumDisplayStyle.MM_PictureStyle)
-        Combo1.Enabled = FlagPicture
+        Combo1.Enabled = (DisplayStyle = EnumDisplayStyle.MM_PictureStyle)
         縮小ToolStripButton1.Enabled = (cPublicVar.m_AlbumThumbNailSize > EnumAlbumThumbNailSize.MM_SmallSize)
         拡大ToolStripButton1.Enabled = (cPublicVar.m_AlbumThumbNailSize < EnumAlbumThumbNailSize.MM_LargeSize)
         mnuThumbNailSmaller.Enabled = 縮小ToolStripButton1.Enabled
