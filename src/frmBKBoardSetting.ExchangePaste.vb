@@ -74,8 +74,8 @@ Partial Friend Class frmBKBoardSetting
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
                         '横書き文字枠コントロールをつくりrctlInfoDatの情報をコピー
-                        mYokoTextBoxObject.colYokoTextBox(Index).Add(CType(mYokoTextBoxObject.YokoTextBoxNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mYokoTextBoxObject.YokoTextBoxNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mYokoTextBoxObject.colYokoTextBox(Index).Add(CType(mYokoTextBoxObject.YokoTextBoxNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mYokoTextBoxObject.YokoTextBoxNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_LineBalloon
                         mLineBalloonObject.LineBalloonNum(Index) = mLineBalloonObject.LineBalloonNum(Index) + 1
@@ -90,8 +90,8 @@ Partial Friend Class frmBKBoardSetting
                             .FlagBKBoard = True
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
-                        mLineBalloonObject.colLineBalloon(Index).Add(CType(mLineBalloonObject.LineBalloonNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mLineBalloonObject.LineBalloonNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mLineBalloonObject.colLineBalloon(Index).Add(CType(mLineBalloonObject.LineBalloonNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mLineBalloonObject.LineBalloonNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_TateTextBox
                         mTateTextBoxObject.TateTextBoxNum(Index) = mTateTextBoxObject.TateTextBoxNum(Index) + 1
@@ -109,8 +109,8 @@ Partial Friend Class frmBKBoardSetting
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
                         '縦書き文字枠コントロールをつくりrctlInfoDatの情報をコピー
-                        mTateTextBoxObject.colTateTextBox(Index).Add(CType(mTateTextBoxObject.TateTextBoxNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mTateTextBoxObject.TateTextBoxNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mTateTextBoxObject.colTateTextBox(Index).Add(CType(mTateTextBoxObject.TateTextBoxNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mTateTextBoxObject.TateTextBoxNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_Arrow
                         mArrowObject.ArrowNum(Index) = mArrowObject.ArrowNum(Index) + 1
@@ -126,11 +126,11 @@ Partial Friend Class frmBKBoardSetting
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
                         '矢印コントロールをつくりrctlInfoDatの情報をコピー
-                        mArrowObject.colArrow(Index).Add(CType(mArrowObject.ArrowNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mArrowObject.ArrowNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mArrowObject.colArrow(Index).Add(CType(mArrowObject.ArrowNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mArrowObject.ArrowNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         ' Only arrows and straight lines are passed to SetMeasureMember; other
                         ' shapes join groups but never measurements.
-                        Call CommentInfo.SetMeasureMember(Index, CType(TempObject, Object), SelectType, mArrowObject.ArrowNum(Index), SaveMeasureObjectTypeArray, SaveMeasureIndexArray, SaveMeasureZorderArray)
+                        Call CommentInfo.SetMeasureMember(Index, TempObject, SelectType, mArrowObject.ArrowNum(Index), SaveMeasureObjectTypeArray, SaveMeasureIndexArray, SaveMeasureZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_Ellipse
                         mEllipseObject.EllipseNum(Index) = mEllipseObject.EllipseNum(Index) + 1
@@ -146,8 +146,8 @@ Partial Friend Class frmBKBoardSetting
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
                         '楕円コントロールをつくりrctlInfoDatの情報をコピー
-                        mEllipseObject.colEllipse(Index).Add(CType(mEllipseObject.EllipseNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mEllipseObject.EllipseNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mEllipseObject.colEllipse(Index).Add(CType(mEllipseObject.EllipseNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mEllipseObject.EllipseNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_Rect
                         mRectObject.RectNum(Index) = mRectObject.RectNum(Index) + 1
@@ -163,8 +163,8 @@ Partial Friend Class frmBKBoardSetting
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
                         '四角コントロールをつくりrctlInfoDatの情報をコピー
-                        mRectObject.colRect(Index).Add(CType(mRectObject.RectNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mRectObject.RectNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mRectObject.colRect(Index).Add(CType(mRectObject.RectNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mRectObject.RectNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_Line
                         mLineObject.LineNum(Index) = mLineObject.LineNum(Index) + 1
@@ -180,9 +180,9 @@ Partial Friend Class frmBKBoardSetting
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
                         '直線コントロールをつくりrctlInfoDatの情報をコピー
-                        mLineObject.colLine(Index).Add(CType(mLineObject.LineNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mLineObject.LineNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
-                        Call CommentInfo.SetMeasureMember(Index, CType(TempObject, Object), SelectType, mLineObject.LineNum(Index), SaveMeasureObjectTypeArray, SaveMeasureIndexArray, SaveMeasureZorderArray)
+                        mLineObject.colLine(Index).Add(CType(mLineObject.LineNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mLineObject.LineNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        Call CommentInfo.SetMeasureMember(Index, TempObject, SelectType, mLineObject.LineNum(Index), SaveMeasureObjectTypeArray, SaveMeasureIndexArray, SaveMeasureZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_ClipPic
                         mClipPicObject.ClipPicNum(Index) = mClipPicObject.ClipPicNum(Index) + 1
@@ -201,8 +201,8 @@ Partial Friend Class frmBKBoardSetting
                             .Index = Index
                         End With
                         '図コントロールをつくりrctlInfoDatの情報をコピー
-                        mClipPicObject.colClipPic(Index).Add(CType(mClipPicObject.ClipPicNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mClipPicObject.ClipPicNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mClipPicObject.colClipPic(Index).Add(CType(mClipPicObject.ClipPicNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mClipPicObject.ClipPicNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         TempObject = Nothing
                     Case mObjectCommon.EnumObjectSelect.mm_Polygon
                         mPolygonObject.PolygonNum(Index) = mPolygonObject.PolygonNum(Index) + 1
@@ -218,8 +218,8 @@ Partial Friend Class frmBKBoardSetting
                             .Zorder = mObjectCommon.MaxZorder(Index)
                         End With
                         '折線コントロールをつくりrctlInfoDatの情報をコピー
-                        mPolygonObject.colPolygon(Index).Add(CType(mPolygonObject.PolygonNum(Index), String), CType(TempObject, Object))
-                        Call CommentInfo.SetGroupMember(Index, CType(TempObject, Object), SelectType, mPolygonObject.PolygonNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
+                        mPolygonObject.colPolygon(Index).Add(CType(mPolygonObject.PolygonNum(Index), String), TempObject)
+                        Call CommentInfo.SetGroupMember(Index, TempObject, SelectType, mPolygonObject.PolygonNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
                         TempObject = Nothing
 
                 End Select
@@ -238,7 +238,7 @@ Partial Friend Class frmBKBoardSetting
                 .Zorder = mObjectCommon.MaxZorder(Index)
                 .Index = Index
             End With
-            mClipPicObject.colClipPic(Index).Add(CType(mClipPicObject.ClipPicNum(Index), String), CType(TempObject, Object))
+            mClipPicObject.colClipPic(Index).Add(CType(mClipPicObject.ClipPicNum(Index), String), TempObject)
 
             Call CommentInfo.SetGroupMember(Index, TempObject, mObjectCommon.EnumObjectSelect.mm_ClipPic, mClipPicObject.ClipPicNum(Index), SaveGroupObjectTypeArray, SaveGroupIndexArray, SaveGroupZorderArray)
             ' The background picture's member list is cleared, then rebuilt from
