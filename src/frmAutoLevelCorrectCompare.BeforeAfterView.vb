@@ -713,11 +713,11 @@ Partial Public Class frmAutoLevelCorrectCompare
             ' 690 - 400 = 290, which is then clamped to 0..HMaxValueBefore.
             HScrollNew = CSng(middleX * RatePicture - MaxPictWBefore / 2)
             If HScrollNew < 0 Then HScrollNew = 0
-            NewHScrollValue = CSng(HScrollValueBefore * RatePicture)
+            NewHScrollValue = HScrollValueBefore * RatePicture
 
         Else
             HScrollNew = 0
-            NewHScrollValue = CSng(HScrollValueBefore * RatePicture)
+            NewHScrollValue = HScrollValueBefore * RatePicture
         End If
 
         If PictHBefore > MaxPictHBefore Then
@@ -728,10 +728,10 @@ Partial Public Class frmAutoLevelCorrectCompare
             End If
             VScrollNew = CSng(middleY * RatePicture - MaxPictHBefore / 2)
             If VScrollNew < 0 Then VScrollNew = 0
-            NewVScrollValue = CSng(VScrollvalueBefore * RatePicture)
+            NewVScrollValue = VScrollvalueBefore * RatePicture
         Else
             VScrollNew = 0
-            NewVScrollValue = CSng(VScrollvalueBefore * RatePicture)
+            NewVScrollValue = VScrollvalueBefore * RatePicture
         End If
 
         If PictHBefore > MaxPictHBefore Then
@@ -815,11 +815,11 @@ Partial Public Class frmAutoLevelCorrectCompare
             End If
             HScrollNew = CSng(middleX * RatePicture - MaxPictWAfter / 2)
             If HScrollNew < 0 Then HScrollNew = 0
-            NewHScrollValue = CSng(HScrollValueAfter * RatePicture)
+            NewHScrollValue = HScrollValueAfter * RatePicture
 
         Else
             HScrollNew = 0
-            NewHScrollValue = CSng(HScrollValueAfter * RatePicture)
+            NewHScrollValue = HScrollValueAfter * RatePicture
         End If
 
         If PictHAfter > MaxPictHAfter Then
@@ -830,10 +830,10 @@ Partial Public Class frmAutoLevelCorrectCompare
             End If
             VScrollNew = CSng(middleY * RatePicture - MaxPictHAfter / 2)
             If VScrollNew < 0 Then VScrollNew = 0
-            NewVScrollValue = CSng(VScrollvalueAfter * RatePicture)
+            NewVScrollValue = VScrollvalueAfter * RatePicture
         Else
             VScrollNew = 0
-            NewVScrollValue = CSng(VScrollvalueAfter * RatePicture)
+            NewVScrollValue = VScrollvalueAfter * RatePicture
         End If
 
         If PictHAfter > MaxPictHAfter Then

@@ -298,7 +298,7 @@ Partial Public Class frmAutoLevelCorrectCompare
             ' Histogram geometry. It is 256 pixels wide and centred, with 5-pixel margins at top
             ' and bottom. For example, Pict width 300 gives Xorg 22.
             XLen = 256
-            Xorg = CSng((.Width - XLen) / 2)
+            Xorg = (.Width - XLen) / 2
             Yorg = .Height - 5
             YLen = .Height - 10
             .SendToBack()

@@ -422,7 +422,7 @@ Partial Public Class frmAutoLevelCorrectCompare
     End Sub
 
     Private Sub PictAll_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictAll.MouseDown
-        Dim Button As MouseButtons = CType(e.Button, MouseButtons)
+        Dim Button As MouseButtons = e.Button
         Dim X As Single = CSng(e.X)
         Dim Y As Single = CSng(e.Y)
 
@@ -446,7 +446,7 @@ Partial Public Class frmAutoLevelCorrectCompare
 
     End Sub
     Private Sub PictAll_MouseMove(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictAll.MouseMove
-        Dim Button As MouseButtons = CType(e.Button, MouseButtons)
+        Dim Button As MouseButtons = e.Button
         Dim X As Single = CSng(e.X)
         Dim Y As Single = CSng(e.Y)
 
