@@ -440,14 +440,14 @@ Partial Public Class frmAlbum
             tmpIndex2 = -1
         ElseIf tmpCenterIndex = m_PageNumL Then
             tmpSideIndex = 0
-            If IsLayoutDifferent(tmpCenterIndex, CInt(tmpCenterIndex + 1)) Then
+            If IsLayoutDifferent(tmpCenterIndex, tmpCenterIndex + 1) Then
                 tmpIndex2 = -1
             Else
                 tmpIndex2 = 1
             End If
         Else
             tmpSideIndex = 1
-            If IsLayoutDifferent(tmpCenterIndex, CInt(tmpCenterIndex - 1)) Then
+            If IsLayoutDifferent(tmpCenterIndex, tmpCenterIndex - 1) Then
                 tmpIndex2 = -1
             Else
                 tmpIndex2 = 0

@@ -489,7 +489,7 @@ Partial Public Class frmAlbumThumbnail
         End If
         ' Pixel height is point size × CPointToPixelY; for example, 9 pt with a factor of 1.5
         ' gives 14, since 13.5 rounds to even.
-        tmpPointF = CSng(emFontSize) * cPublicVar.CPointToPixelY
+        tmpPointF = emFontSize * cPublicVar.CPointToPixelY
         HFont = CreateFont(CInt(tmpPointF), 0, 0, 0, fontweight, 0, 0, 0, 1, 0, 0, 0, 0, strFont)
         HFontOld = SelectObject(pHDC, HFont)
         lHeight = -1
@@ -558,7 +558,7 @@ Partial Public Class frmAlbumThumbnail
 
         strFont = "MS Pゴシック"
         fontweight = FW_NORMAL
-        tmpPointF = CSng(emFontSize) * cPublicVar.CPointToPixelY
+        tmpPointF = emFontSize * cPublicVar.CPointToPixelY
         HFont = CreateFont(CInt(tmpPointF), 0, 0, 0, fontweight, 0, 0, 0, 1, 0, 0, 0, 0, strFont)
         HFontOld = SelectObject(pHDC, HFont)
         ' File entries lose their first five characters, so every non-empty entry must be at least

@@ -414,7 +414,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
                     cAlbumObjectArray.cPolygonCopy(DrawClassBase, DrawClass)
 
                     NewX = ((X - m_MouseDownX) / tmpPageScale)
-                    NewY = CSng((Y - m_MouseDownY) / tmpPageScale)
+                    NewY = ((Y - m_MouseDownY) / tmpPageScale)
 
                     With DrawClass
                         ' Every vertex and the centre move by the same offset, so the polygon

@@ -698,7 +698,7 @@ Partial Friend Class frmBKBoardSetting
         tmpWidth = PicView.ClientRectangle.Width
         ' PageScale is view pixels per album picture unit. It comes from the client width, read
         ' after SetBounds.
-        Me.PageScale = CSng(PicView.ClientRectangle.Width / sizeF.Width)
+        Me.PageScale = PicView.ClientRectangle.Width / sizeF.Width
         tmpWidth = 0
 
         MamezuView.Width = Split1.Panel2.ClientRectangle.Width

@@ -37,7 +37,7 @@ Public Class frmBKItemListEdit
                 ' row 5 sits at 40 + 5 * 22 = 150.
                 .Location = New System.Drawing.Point(CInt(Me.ClientRectangle.Left + 50 * ratiboX), CInt(Me.ClientRectangle.Top + 40 * ratiboY + countM * (.Height + 3)))
                 ' emRowItemList must hold an entry for every index from 0 to 19.
-                .Text = frmBKStyleEdit.emRowItemList(CInt(countM))
+                .Text = frmBKStyleEdit.emRowItemList(countM)
                 .Visible = True
                 .Refresh()
             End With
@@ -54,7 +54,7 @@ Public Class frmBKItemListEdit
                 .Width = CInt(30 * ratiboX)
                 .Height = CInt(19 * ratiboY)
                 ' Each label sits 3 px left of its text box, at the same top.
-                .Location = New System.Drawing.Point(CInt(TextItem(countM).Left - .Width - 3), TextItem(countM).Top)
+                .Location = New System.Drawing.Point(TextItem(countM).Left - .Width - 3, TextItem(countM).Top)
                 ' Labels number the rows from 1, not 0.
                 .Text = (countM + 1).ToString
                 .TextAlign = System.Drawing.ContentAlignment.MiddleRight
@@ -132,7 +132,7 @@ Public Class frmBKItemListEdit
         For countM = 0 To cDrawPicture.GetUbound(frmBKStyleEdit.emRowItemList, 0)
             ' A slot left as Nothing keeps its old list value.
             If Not TextItem(countM) Is Nothing Then
-                frmBKStyleEdit.emRowItemList(CInt(countM)) = TextItem(countM).Text
+                frmBKStyleEdit.emRowItemList(countM) = TextItem(countM).Text
             End If
 
         Next

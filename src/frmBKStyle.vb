@@ -156,7 +156,7 @@ Partial Friend Class frmBKStyle
             VScroll1.Value = 0
             ' The extra 200 lets the panel scroll past its bottom. Example: panel 700 and client
             ' 356 give Maximum 544, and the scroll bar's reachable top is 544 - 100 + 1 = 445.
-            VScroll1.Maximum = CInt(PanelSheet.Height - BackPanel.ClientRectangle.Height + 200)
+            VScroll1.Maximum = PanelSheet.Height - BackPanel.ClientRectangle.Height + 200
             VScroll1.Visible = True
             SetVScrollValue()
         Else
@@ -324,7 +324,7 @@ Partial Friend Class frmBKStyle
             VScroll1.SetBounds(BackPanel.ClientRectangle.Width - VScroll1.Width, 0, VScroll1.Width, BackPanel.ClientRectangle.Height)
             VScroll1.BringToFront()
             VScroll1.Value = 0
-            VScroll1.Maximum = CInt(PanelSheet.Height - BackPanel.ClientRectangle.Height + 200)
+            VScroll1.Maximum = PanelSheet.Height - BackPanel.ClientRectangle.Height + 200
             VScroll1.Visible = True
             SetVScrollValue()
         Else
@@ -594,7 +594,7 @@ Partial Friend Class frmBKStyle
                         If (.Value + 70) < ((.Maximum - .LargeChange) + 1) Then
                             .Value += 70
                         Else
-                            .Value = CInt((.Maximum - .LargeChange) + 1)
+                            .Value = (.Maximum - .LargeChange) + 1
                         End If
                     End If
                 End If
@@ -606,7 +606,7 @@ Partial Friend Class frmBKStyle
                 VScroll1.Value = 0
             Else
                 'ホイールが後方向に回転している
-                VScroll1.Value = CInt((VScroll1.Maximum - VScroll1.LargeChange) + 1)
+                VScroll1.Value = (VScroll1.Maximum - VScroll1.LargeChange) + 1
             End If
 
         End Try

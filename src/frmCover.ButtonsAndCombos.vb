@@ -275,7 +275,7 @@ Partial Public Class frmCover
             Dim ii As Integer
             For ii = 0 To ListView1.Items.Count - 1
                 Call cAlbumMultiShow.SetAlbumGroupName(ii, ListView1.Items(ii).Text.ToString)
-                Call cAlbumMultiShow.SetTabPageText(DirectCast(cAlbum1.m_AlbumForm, Object).TabControl2, ii, cPublicVar.m_FlagMode, True, False)
+                Call cAlbumMultiShow.SetTabPageText(cAlbum1.m_AlbumForm.TabControl2, ii, cPublicVar.m_FlagMode, True, False)
             Next
         End If
 
