@@ -2537,15 +2537,11 @@ Partial Public Class frmAlbum
         Me.doubleClickTimer.Interval = 100
         Me.TimerPageSlideView.Interval = 100
         Me.Timer3.Interval = 100
-        Me.doubleClickTimer.Interval = 100
         '
-        'Thumbnail
+        'frmAlbum
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        '
-        'handlers that carry no Handles clause
-        '
         Me.PageBackPanel.ResumeLayout(False)
         Me.PageBackPanel.PerformLayout()
         Me.mnuPicTag.ResumeLayout(False)
