@@ -297,7 +297,7 @@ Namespace FreePhotomasterPro.NET
             Return Gdi32.CombineRgn(hDestRgn, hSrcRgn1, hSrcRgn2, nCombineMode)
         End Function
         Public Function CopyEnhMetaFile(ByVal hemfSrc As Integer, ByVal lpszFile As String) As Integer
-            Return Gdi32.CopyEnhMetaFileA(CInt(hemfSrc), lpszFile)
+            Return Gdi32.CopyEnhMetaFileA(hemfSrc, lpszFile)
         End Function
         Public Function CopyEnhMetaFile(ByVal hemfSrc As IntPtr, ByVal lpszFile As String) As IntPtr
             Return Gdi32.CopyEnhMetaFileA(CInt(hemfSrc), lpszFile)
@@ -333,7 +333,7 @@ Namespace FreePhotomasterPro.NET
             Return Gdi32.DeleteDC(hdc)
         End Function
         Public Function DeleteEnhMetaFile(ByVal hemf As Integer) As Integer
-            Return Gdi32.DeleteEnhMetaFile(CInt(hemf))
+            Return Gdi32.DeleteEnhMetaFile(hemf)
         End Function
         Public Function DeleteEnhMetaFile(ByVal hemf As IntPtr) As Integer
             Return Gdi32.DeleteEnhMetaFile(CInt(hemf))
@@ -360,7 +360,7 @@ Namespace FreePhotomasterPro.NET
             Return Gdi32.GetEnhMetaFileA(lpszMetaFile)
         End Function
         Public Function GetEnhMetaFilePaletteEntries(ByVal hemf As Integer, ByVal cEntries As Integer, ByRef lppe As cPublicVar.RGBQUAD) As Integer
-            Return Gdi32.GetEnhMetaFilePaletteEntries(CInt(hemf), cEntries)
+            Return Gdi32.GetEnhMetaFilePaletteEntries(hemf, cEntries)
         End Function
         Public Function GetEnhMetaFilePaletteEntries(ByVal hemf As IntPtr, ByVal cEntries As Integer, ByRef lppe As cPublicVar.RGBQUAD) As Integer
             Return Gdi32.GetEnhMetaFilePaletteEntries(CInt(hemf), cEntries)
@@ -381,7 +381,7 @@ Namespace FreePhotomasterPro.NET
             Return Gdi32.PatBlt(hdc, x, y, nWidth, nHeight, dwRop)
         End Function
         Public Function PlayEnhMetaFile(ByVal hdc As Integer, ByVal hemf As Integer, ByRef lpRect As RECTEx) As Integer
-            Return Gdi32.PlayEnhMetaFile(hdc, CInt(hemf), lpRect.intLeft, lpRect.intTop, lpRect.intRight, lpRect.intBottom)
+            Return Gdi32.PlayEnhMetaFile(hdc, hemf, lpRect.intLeft, lpRect.intTop, lpRect.intRight, lpRect.intBottom)
         End Function
         Public Function PlayEnhMetaFile(ByVal hdc As Integer, ByVal hemf As IntPtr, ByRef lpRect As RECTEx) As Integer
             Return Gdi32.PlayEnhMetaFile(hdc, CInt(hemf), lpRect.intLeft, lpRect.intTop, lpRect.intRight, lpRect.intBottom)
@@ -567,7 +567,7 @@ Namespace FreePhotomasterPro.NET
             Return Kernel32.GetProcAddress(hModule, lpProcName)
         End Function
         Public Function IsWow64Process(ByVal hProcess As IntPtr, ByRef Wow64Process As Boolean) As Boolean
-            Return CBool(Kernel32.IsWow64Process(hProcess, Wow64Process))
+            Return Kernel32.IsWow64Process(hProcess, Wow64Process)
         End Function
         Public Function lstrcpyAnsi(ByRef lpString1 As String, ByVal lpString2 As IntPtr) As Integer
             Return Kernel32.lstrcpyA(lpString1, lpString2)
@@ -627,7 +627,7 @@ Namespace FreePhotomasterPro.NET
             Return Shell32Api.SHGetSpecialFolderLocation(hwndOwner, nFolder, ppidl)
         End Function
         Public Function ShellExecute(ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
-            Return Shell32Api.ShellExecuteA(CInt(hwnd), lpOperation, lpFile, lpParameters, lpDirectory, nShowCmd)
+            Return Shell32Api.ShellExecuteA(hwnd, lpOperation, lpFile, lpParameters, lpDirectory, nShowCmd)
         End Function
         Public Function ShellExecute(ByVal hwnd As IntPtr, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
             Return Shell32Api.ShellExecuteA(CInt(hwnd), lpOperation, lpFile, lpParameters, lpDirectory, nShowCmd)
