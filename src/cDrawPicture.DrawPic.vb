@@ -479,7 +479,7 @@ Partial Module cDrawPicture
             ' and 76*4=304 bytes. The source stride is passed separately, so padding may differ.
             lBytCol = CInt(Math.Floor(Math.Floor(bmp.Width * bitCount + 31) / 32) * 4)
             bmpData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadOnly, bmp.PixelFormat)
-            CopyMemoryUpSideDown(CInt(dstBits), CInt(bmpData.Scan0), lBytCol, bmpData.Stride, bmp.Height)
+            CopyMemoryUpSideDown(dstBits, CInt(bmpData.Scan0), lBytCol, bmpData.Stride, bmp.Height)
             bmp.UnlockBits(bmpData)
             g.ReleaseHdc(lPtr)
             lPtr = 0
@@ -536,7 +536,7 @@ Partial Module cDrawPicture
 
                 lBytCol = CInt(Math.Floor(Math.Floor(bmp.Width * bpp + 31) / 32) * 4)
                 bmpData = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), ImageLockMode.ReadOnly, bmp.PixelFormat)
-                CopyMemoryUpSideDown(CInt(dstBits), CInt(bmpData.Scan0), lBytCol, bmpData.Stride, bmp.Height)
+                CopyMemoryUpSideDown(dstBits, CInt(bmpData.Scan0), lBytCol, bmpData.Stride, bmp.Height)
                 bmp.UnlockBits(bmpData)
                 ' ''モノトーンでパレットをコールする場合　使用
                 ' ''モノトーンに変換している場合ＯＫだが
@@ -610,7 +610,7 @@ Partial Module cDrawPicture
                 Dim lSize As Integer = CInt(Math.Floor(((bmp.Width * bpp + 31) / 32)) * 4)
                 ' Rows are copied in their current order. This gives a bottom-up DIB only because
                 ' GetDrawPichBitmap flips the image vertically before calling here.
-                CopyMemory(CInt(dstBits), bmpData.Scan0, (CInt(lSize * bmp.Height)))
+                CopyMemory(dstBits, bmpData.Scan0, (lSize * bmp.Height))
                 bmp.UnlockBits(bmpData)
                 'モノトーンでパレットをコールする場合　使用
                 'モノトーンに変換している場合ＯＫだが

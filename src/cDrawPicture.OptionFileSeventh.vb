@@ -1040,7 +1040,7 @@ Partial Module cDrawPicture
             ''     文字色
             cPublicVar.m_LeadStringFontColorIndex = CInt(Val(lines(lngIndex + 4)))
             ''     文字の角度
-            cPublicVar.m_LeadStringAngle = CDbl(Val(lines(lngIndex + 5)))
+            cPublicVar.m_LeadStringAngle = Val(lines(lngIndex + 5))
             lngIndex = lngIndex + 6
             cPublicVar.m_FlagEllipseSameWidthHeight = CBool(lines(lngIndex))
             lngIndex = lngIndex + 1
@@ -1716,7 +1716,7 @@ Partial Module cDrawPicture
             cPublicVar.m_ThumbNailLeadStringFontBoldIndex = CInt(Val(lines(lngIndex + 2)))
             cPublicVar.m_ThumbNailLeadStringFontSizeIndex = CInt(Val(lines(lngIndex + 3)))
             cPublicVar.m_ThumbNailLeadStringFontColorIndex = CInt(Val(lines(lngIndex + 4)))
-            cPublicVar.m_ThumbNailLeadStringAngle = CDbl(Val(lines(lngIndex + 5)))
+            cPublicVar.m_ThumbNailLeadStringAngle = Val(lines(lngIndex + 5))
             lngIndex = lngIndex + 6
         End If
 

@@ -444,7 +444,7 @@ Partial Module cDrawPicture
     ''' four 32-bit integers.
     ''' </summary>
     Public Function GetWindowRect(ByVal hWnd As IntPtr, ByRef lpRect As cAPIFunctions.RECTEx) As Boolean
-        Return CBool(User32.GetWindowRect(hWnd, lpRect.intLeft, lpRect.intTop, lpRect.intRight, lpRect.intBottom))
+        Return User32.GetWindowRect(hWnd, lpRect.intLeft, lpRect.intTop, lpRect.intRight, lpRect.intBottom)
     End Function
 
 

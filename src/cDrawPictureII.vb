@@ -516,9 +516,9 @@ Partial Module cDrawPicture
         '// get the total # of lines of text in the repaired  Text box, then
         '// multiply the lines by the calculated text height to get the total
         '// height of the final text.
-        fTextHeight = CInt(fTextHeight * ret)
+        fTextHeight = fTextHeight * ret
         ' For example, 3 lines at 20 px give 60 + 2 × 2 = 64 px.
-        fTextHeight = CInt(fTextHeight + intAutoLine * (ret - 1))
+        fTextHeight = fTextHeight + intAutoLine * (ret - 1)
 
         ' k is the spare height. With intBottom = 100 and a 64 px text, k = 36: centring puts the
         ' top at 18, and bottom alignment puts it at 36 - GraphHeight when that is positive.
