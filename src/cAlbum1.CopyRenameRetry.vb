@@ -122,7 +122,7 @@ Partial Module cAlbum1
 			' PicNumStorage is read from index 1 up to SelectedTotalNum, and each stored number
 			' maps to tmpMyFile at that number plus one.
 			For i = 1 To SelectedTotalNum
-                tmpPicNum = CInt(PicNumStorage(i))
+                tmpPicNum = PicNumStorage(i)
 
                 temp = tmpMyFile(tmpPicNum + 1)
 
@@ -172,7 +172,7 @@ Partial Module cAlbum1
 
                     ' The name is re-read from the snapshot because the HEIC branch may have
                     ' replaced temp, so the numbered name is built from the original file name.
-                    tmpPicNum = CInt(PicNumStorage(i))
+                    tmpPicNum = PicNumStorage(i)
 
                     temp = tmpMyFile(tmpPicNum + 1)
 

@@ -233,7 +233,7 @@ Partial Module cAlbum1
                 CutL = CMillToPixelX
             Case nAlignH.mm_Center
                 ' Centring example: box 300 wide and logo 100 wide gives a left edge of 100.
-                CutL = CInt(CSng(FormWidth - PicWidth) / 2)
+                CutL = CInt((FormWidth - PicWidth) / 2)
             Case nAlignH.mm_hRight
                 CutL = FormWidth - PicWidth - CMillToPixelX
         End Select
@@ -241,7 +241,7 @@ Partial Module cAlbum1
             Case nAlignV.mm_vUp
                 CutT = 0
             Case nAlignV.mm_vCenter
-                CutT = CInt(CSng(FormHeight - PicHeight) / 2)
+                CutT = CInt((FormHeight - PicHeight) / 2)
             Case nAlignV.mm_vDown
                 CutT = FormHeight - PicHeight
         End Select

@@ -693,7 +693,7 @@ merr:
             Call My.Forms.frmProgressBar.Show(Frm)
             .Refresh()
             .ProgressBar1.Maximum = tmpPageNum
-            .ProgressBar1.Value = CInt(0)
+            .ProgressBar1.Value = 0
             .Label1.Text = CStr(1) & "/" & tmpPageNum.ToString
             .lblPercent.Text = "(0%)"
         End With
@@ -767,7 +767,7 @@ merr:
             Application.DoEvents()
 
             With My.Forms.frmProgressBar
-                .ProgressBar1.Value += CInt(1)
+                .ProgressBar1.Value += 1
                 .Label1.Text = tmpPicNum.ToString & "/" & tmpPageNum.ToString
                 ' CInt rounds half to even: 3 of 8 gives 37.5 and shows 38%.
                 .lblPercent.Text = "(" & CInt(tmpPicNum / tmpPageNum * 100).ToString & "%)"

@@ -135,7 +135,7 @@ ERR_Renamed:
         ' The trailing separator is stripped because the directory check and creation take the
         ' bare folder path. m_AlbumTempDataFolderPath itself keeps its separator, which
         ' PicFileFinalCheck relies on when it appends file names.
-        If CStr(Temp.Substring(Temp.Length - 1)) = cPublicVar.m_strPathSeparatorChar Then
+        If Temp.Substring(Temp.Length - 1) = cPublicVar.m_strPathSeparatorChar Then
             Temp = Temp.Substring(0, Temp.Length - 1)
         End If
         If Not DirectoryExists(Temp) Then
@@ -143,7 +143,7 @@ ERR_Renamed:
             m_AlbumTempDataFolderPath = GetDefaultTempDataFolderName(m_AlbumTabIndex)
             'フォルダの最後が「\」ならば取り除く
             Temp = m_AlbumTempDataFolderPath
-            If CStr(Temp.Substring(Temp.Length - 1)) = cPublicVar.m_strPathSeparatorChar Then
+            If Temp.Substring(Temp.Length - 1) = cPublicVar.m_strPathSeparatorChar Then
                 Temp = Temp.Substring(0, Temp.Length - 1)
             End If
             'フォルダを作る
