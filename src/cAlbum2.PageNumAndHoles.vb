@@ -246,7 +246,7 @@ Partial Module cAlbum2
                     PageNumX = cP.ClientRectangle.Width - (MarginLR + m_LRSpace * TextWidth + TextSizeQ.Width)
             End Select
 
-            PageNumY = CSng(TextSpaceYMM)
+            PageNumY = TextSpaceYMM
         Else
             TextSpaceYMM = (m_TBSpace - 2) * CMillToPixelY * PageScale
 
@@ -366,7 +366,7 @@ Partial Module cAlbum2
                     End If
             End Select
 
-            PageNumY = CSng(TextSpaceYMM)
+            PageNumY = TextSpaceYMM
         Else
             TextSpaceYMM = (m_TBSpace - 2) * CMillToPixelY * PageScale
 

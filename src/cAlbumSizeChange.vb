@@ -206,7 +206,7 @@ Module cAlbumSizeChange
 				If HeaderArray(i) <> vbNullString Then
 					w_HeadText = HeaderArray(i)
 				ElseIf RTFHeaderArray(i) <> vbNullString Then 
-					TmpNumpie.Rtf = CStr(RTFHeaderArray(i))
+					TmpNumpie.Rtf = RTFHeaderArray(i)
 					w_HeadText = TmpNumpie.Text
 				End If
 				
@@ -310,7 +310,7 @@ Module cAlbumSizeChange
 				If FooterArray(i) <> vbNullString Then
 					w_FootText = FooterArray(i)
 				ElseIf RTFFooterArray(i) <> vbNullString Then 
-					TmpNumpie.Rtf = CStr(RTFFooterArray(i))
+					TmpNumpie.Rtf = RTFFooterArray(i)
 					w_FootText = TmpNumpie.Text
 				End If
 				
