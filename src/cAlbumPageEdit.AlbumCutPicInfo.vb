@@ -21,7 +21,7 @@ Namespace FreePhotomasterPro.NET
             Dim myCount As Integer
 
             '枠付文字カウント
-            Dim myYokoTextCount As Integer = CInt(cAlbumObjectArray.YokoTextBoxArray(0, PicStartNum + k))
+            Dim myYokoTextCount As Integer = cAlbumObjectArray.YokoTextBoxArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myYokoTextCount > 0 Then
@@ -51,7 +51,7 @@ Namespace FreePhotomasterPro.NET
 
 
             '引き出し文字枠カウント
-            myCount = CInt(cAlbumObjectArray.LineBalloonArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.LineBalloonArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -74,7 +74,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '縦枠付文字カウント
-            myCount = CInt(cAlbumObjectArray.TateTextBoxArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.TateTextBoxArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -93,7 +93,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '矢印カウント
-            myCount = CInt(cAlbumObjectArray.ArrowArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.ArrowArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -112,7 +112,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '楕円オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.EllipseArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.EllipseArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -131,7 +131,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '四角オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.RectArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.RectArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -150,7 +150,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '直線オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.LineArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.LineArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -169,7 +169,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             'カッコオブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.BracketsArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.BracketsArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -188,7 +188,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '中カッコオブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.CurlyBraceArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.CurlyBraceArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -207,7 +207,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '左カッコオブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.LeftBracketArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.LeftBracketArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -226,7 +226,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             'クリップ画像オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.ClipPicArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.ClipPicArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -245,7 +245,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '多角形オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.PolygonArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.PolygonArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -264,7 +264,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '電柱オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.PoleArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.PoleArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -283,7 +283,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             'グループオブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.GroupArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.GroupArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -302,7 +302,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '長さオブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.MeasureArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.MeasureArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -321,7 +321,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '引き出し線オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.LeadArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.LeadArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
@@ -340,7 +340,7 @@ Namespace FreePhotomasterPro.NET
             Next n
 
             '注釈線オブジェクトカウント
-            myCount = CInt(cAlbumObjectArray.AddLineArray(0, PicStartNum + k))
+            myCount = cAlbumObjectArray.AddLineArray(0, PicStartNum + k)
 
             'カウントが０より大きくなら、配列へ新規セットする
             If myCount > 0 Then
