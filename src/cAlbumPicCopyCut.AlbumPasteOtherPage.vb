@@ -18,7 +18,7 @@ Partial Module cAlbumPicCopyCut
         'サムネイルビットマップのコピー
         tempAlbumThumbBitmap(Index)(PicNum).hBitmap = cPublicVar.CutAlbumThumbBitmap
         ' The handle is zeroed here so that only the album page holds it after the move.
-        cPublicVar.CutAlbumThumbBitmap = CInt(0)
+        cPublicVar.CutAlbumThumbBitmap = 0
         'サイズ比率のコピー
         tempAlbumPicSizeRates(Index)(PicNum) = cPublicVar.CutPicSizeRate
 
@@ -43,7 +43,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolYokoTextBox(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolYokoTextBox(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumYokoTextBoxObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -57,7 +57,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolLineBalloon(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolLineBalloon(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumLineBalloonObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -71,7 +71,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolTateTextBox(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolTateTextBox(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumTateTextBoxObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -85,7 +85,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolArrow(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolArrow(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumArrowObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -99,7 +99,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolEllipse(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolEllipse(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumEllipseObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -113,7 +113,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolRect(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolRect(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumRectObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -127,7 +127,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolLine(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolLine(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumLineObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -141,7 +141,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolBrackets(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolBrackets(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumBracketsObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -155,7 +155,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolCurlyBrace(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolCurlyBrace(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumCurlyBraceObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -169,7 +169,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolLeftBracket(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolLeftBracket(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumLeftBracketObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -206,7 +206,7 @@ Partial Module cAlbumPicCopyCut
                 ObjectData.FileName = FileName2
                 CopyClipPicFromOneTempFolderToAnother(tmpAlbumTempDataFolderPath, tempAlbumTempDataFolderPath(Index), FileName1, FileName2, cAlbumPageEdit.EnumCopyOrCut.MM_Cut)
             End If
-            tempAlbumcolClipPic(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolClipPic(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumClipPicObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -219,7 +219,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolPolygon(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolPolygon(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumPolygonObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -234,7 +234,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolPole(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolPole(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumPoleObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -248,7 +248,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolGroup(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolGroup(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumGroupObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -261,7 +261,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolMeasure(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolMeasure(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumMeasureObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -275,7 +275,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolLead(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolLead(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumLeadObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -289,7 +289,7 @@ Partial Module cAlbumPicCopyCut
             If ObjectData Is Nothing Then
                 Continue For
             End If
-            tempAlbumcolAddLine(Index)(0).Add(CStr((PicNum - 1) * CInt(1000) + k + 1), ObjectData)
+            tempAlbumcolAddLine(Index)(0).Add(CStr((PicNum - 1) * 1000 + k + 1), ObjectData)
             cPublicVar.AlbumAddLineObject(k) = Nothing
             ObjectData = Nothing
         Next
@@ -398,11 +398,11 @@ Partial Module cAlbumPicCopyCut
             ' A difference of more than 1 between neighbours means the number right after the
             ' lower one is unused.
             If ClipNum(i) + 1 < ClipNum(i + 1) Then
-                Return CInt(ClipNum(i) + 1)
+                Return ClipNum(i) + 1
             End If
         Next i
         ' There are no gaps, so the next number is one past the highest.
-        Return CInt(ClipNum(Kazu - 1) + 1)
+        Return ClipNum(Kazu - 1) + 1
 ' Any error gives 0, which makes the caller fall back to the highest number plus one.
 ErrorHandler:
         'エラー処理
@@ -451,7 +451,7 @@ ErrorHandler:
                     Next
                 End If
             End If
-            tempAlbumGetMaxClipPicNum = CInt(MaxNum + 1)
+            tempAlbumGetMaxClipPicNum = MaxNum + 1
         End If
     End Function
 End Module
