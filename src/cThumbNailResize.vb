@@ -639,11 +639,11 @@ Module cThumbNailResize
                 hDOBJ = SelectObject(hMemDC, hBitmap)
                 ' &HFF0062 is the WHITENESS raster operation, so the background starts white. If
                 ' PatBlt fails, the same white fill is done with a brush.
-                lRes = PatBlt(hMemDC, 0, 0, nDispBW, nDispBH, CInt(&HFF0062))
+                lRes = PatBlt(hMemDC, 0, 0, nDispBW, nDispBH, &HFF0062)
 
                 If lRes = 0 Then
                     SetRect(uRect, 0, 0, nDispBW, nDispBH)
-                    hBrush = CreateSolidBrush(CInt(RGB(255, 255, 255)))
+                    hBrush = CreateSolidBrush(RGB(255, 255, 255))
                     hOldBrush = SelectObject(hMemDC, hBrush)
                     FillRect(hMemDC, uRect, hBrush)
                     SelectObject(hMemDC, hOldBrush)
@@ -848,7 +848,7 @@ Module cThumbNailResize
 
                 If nRes = 0 Then
                     SetRect(uRect, 0, 0, nDispBW, nDispBH)
-                    hBrush = CreateSolidBrush(CInt(RGB(255, 255, 255)))
+                    hBrush = CreateSolidBrush(RGB(255, 255, 255))
                     hOldBrush = SelectObject(hDCDest, hBrush)
                     FillRect(hDCDest, uRect, hBrush)
                     SelectObject(hDCDest, hOldBrush)
