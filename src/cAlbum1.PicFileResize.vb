@@ -282,10 +282,8 @@ Partial Module cAlbum1
                     defHeight = 0
                     defWidth = 0
                     If ResizeSetting.SelectFileSizeType = cPublicVar.EnumResizedFileSizeType.MM_None Then
-                        Dim FlagCopy As Boolean
                         cPictureShow.ReleaseDC(hWnd, W32DC)
-                        FlagCopy = mFileSave.CopyFile(strSrcFilePath, strDestFilePath)
-                        Return FlagCopy
+                        Return mFileSave.CopyFile(strSrcFilePath, strDestFilePath)
 
                     End If
 
@@ -315,9 +313,7 @@ Partial Module cAlbum1
 
                             Else
 
-                                Dim FlagCopy As Boolean
-                                FlagCopy = mFileSave.CopyFile(strSrcFilePath, strDestFilePath)
-                                Return FlagCopy
+                                Return mFileSave.CopyFile(strSrcFilePath, strDestFilePath)
                             End If
                         End If
                     End If

@@ -373,7 +373,6 @@ Partial Friend Module cAlbum1
 
         intContentsCount = GetKosu(m_PageNumL)
 
-        Dim tmpPNo As Integer
         If LayoutType = LayoutPage.SinglePage Then
             PageNoL = m_PageNumL
             intPicNumCountFrom = 0
@@ -393,8 +392,7 @@ Partial Friend Module cAlbum1
         End If
         ' This gives the 1-based overall picture number. Example: PageNoL 3 with GetTotalKosu(2) =
         ' 10 and Index 3 gives 14.
-        tmpPNo = GetTotalKosu(PageNoL - 1) + Index + 1 - intPicNumCountFrom
-        Return tmpPNo
+        Return GetTotalKosu(PageNoL - 1) + Index + 1 - intPicNumCountFrom
     End Function
 
     'ファイル切換の度、ファイル未保存としないため
