@@ -214,7 +214,7 @@ Module mPoleObject
                     Return True
                 End If
             End If
-            If IsPtInPole(Xst, Yst, Xen, Yen, CSng(X), CSng(Y), CSng(PoleWidth)) Then
+            If IsPtInPole(Xst, Yst, Xen, Yen, X, Y, PoleWidth) Then
                 ' Ctrl over the body shows the copy-drag cursor; without it, the move cursor.
                 If (KeyValues And Keys.Control) <> 0 Then
                     Pict.Cursor = DragCopyCursor
@@ -464,7 +464,7 @@ Module mPoleObject
                     ' Acts only if the mouse-down point lay on this same handle. Otherwise nothing
                     ' is drawn and the stored ends keep their previous values. A grouped pole's
                     ' ends cannot be dragged.
-                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), CSng(PoleWidth)) = EnumArrowHandlePos.mm_No1Handle Then
+                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), PoleWidth) = EnumArrowHandlePos.mm_No1Handle Then
                         If objClass.FlagGrouped = True Then Return
                         Pict.Cursor = Cursors.Cross
                         Xst = Xst + H
@@ -495,7 +495,7 @@ Module mPoleObject
                         ArrowEnY = Yen
                     End If
                 Case EnumArrowHandlePos.mm_No2Handle
-                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), CSng(PoleWidth)) = EnumArrowHandlePos.mm_No2Handle Then
+                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), PoleWidth) = EnumArrowHandlePos.mm_No2Handle Then
                         If objClass.FlagGrouped = True Then Return
                         Pict.Cursor = Cursors.Cross
                         Xen = Xen + H
@@ -614,7 +614,7 @@ Module mPoleObject
         Else
             Select Case ArrowHandlePos
                 Case EnumArrowHandlePos.mm_No1Handle
-                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), CSng(PoleWidth)) = EnumArrowHandlePos.mm_No1Handle Then
+                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), PoleWidth) = EnumArrowHandlePos.mm_No1Handle Then
                         If objClass.FlagGrouped = True Then Return False
                         Xst = Xst + H
                         Yst = Yst + V
@@ -630,7 +630,7 @@ Module mPoleObject
                         Return True
                     End If
                 Case EnumArrowHandlePos.mm_No2Handle
-                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), CSng(PoleWidth)) = EnumArrowHandlePos.mm_No2Handle Then
+                    If GetPoleHandlePos(m_MouseDownX, m_MouseDownY, CSng(Xst), CSng(Yst), CSng(Xen), CSng(Yen), PoleWidth) = EnumArrowHandlePos.mm_No2Handle Then
                         If objClass.FlagGrouped = True Then Return False
                         Xen = Xen + H
                         Yen = Yen + V
