@@ -259,8 +259,8 @@ Module mClipBoard
         If bmp Is Nothing Then bmp = GetClipboardBitmap()
         If bmp Is Nothing Then Exit Sub
         Try
-            Dim sub_ As String = If(From = cAlbumObjectDraw.PictureFrom.MM_FromCommentInfo, cAlbumMamezuArray.MamezuWorkFolder, cAlbumMamezuArray.MamezuFolder)
-            Dim folder As String = cPublicVar.m_AlbumTempDataFolderPath & sub_
+            Dim strSubFolder As String = If(From = cAlbumObjectDraw.PictureFrom.MM_FromCommentInfo, cAlbumMamezuArray.MamezuWorkFolder, cAlbumMamezuArray.MamezuFolder)
+            Dim folder As String = cPublicVar.m_AlbumTempDataFolderPath & strSubFolder
             If Not Directory.Exists(folder) Then Directory.CreateDirectory(folder)
             Dim name As String = cAlbumMamezuArray.MakeMamezuFileName(".bmp", EnumPicType.MM_Bitmap)
             bmp.Save(folder & name, Imaging.ImageFormat.Bmp)
