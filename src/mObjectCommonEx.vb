@@ -2,9 +2,8 @@ Option Strict Off
 Option Explicit On
 Namespace FreePhotomasterPro.NET
 ''' <summary>
-''' The members of mObjectCommon that its callers use and its pieces do not hold: the selected
-''' objects, the pens of the drawing objects, the start of a new object and the cursor over the
-''' selected objects.
+''' More members of mObjectCommon: the selected objects, the pens of the drawing objects, the
+''' start of a new object and the cursor over the selected objects.
 ''' </summary>
 Partial Module mObjectCommon
 
