@@ -83,7 +83,7 @@ Module mArrowDraw
         If FontHeight < 1 Then FontHeight = 1
         Using bmp As New Bitmap(1, 1)
             Using g As Graphics = Graphics.FromImage(bmp)
-                Using f As New Font(FontName, FontHeight, If(FontWeight >= 700, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
+                Using f As New Font(FontName, FontHeight, If(FontWeight >= cAPIFunctions.FW_BOLD, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
                     Dim sz As SizeF = g.MeasureString(strMeasure, f, New PointF(0, 0), StringFormat.GenericTypographic)
                     Return New SizeF(sz.Width, Math.Max(sz.Height, f.GetHeight(g)))
                 End Using
@@ -281,7 +281,7 @@ Module mArrowDraw
                     g.FillRectangle(br, rf)
                 End Using
             End If
-            Using f As New Font(fontName, elxy, If(weight >= 700, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
+            Using f As New Font(fontName, elxy, If(weight >= cAPIFunctions.FW_BOLD, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.Pixel)
                 Using br As New SolidBrush(cAlbum2.ToColor(Math.Max(0, retColor(objMeasure.RectFontColorIndex))))
                     g.DrawString(info.strMeasure, f, br, rf.Location, StringFormat.GenericTypographic)
                 End Using
