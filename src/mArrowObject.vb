@@ -1778,7 +1778,7 @@ Module mArrowObject
         ArrowEnY = Y2
 
         nPen = GetROP2(hDC)
-        SetROP2(hDC, 6)
+        SetROP2(hDC, R2_NOT)
         pen1 = CreatePen(PS_SOLID, 1, FromColor(Drawing.Color.Black))
         hpenOld = SelectObject(hDC, pen1)
         MoveToEx(hDC, CInt(X1), CInt(Y1), tmpPoint)

@@ -77,8 +77,8 @@ Module mBlur
 		Call cAPIFunctions.SelectObject(hMemDC2, iOldBrush)
 		Call cAPIFunctions.DeleteObject(hBrush)
 
-		' Mode 4 is HALFTONE, and that mode needs the brush origin reset right after it.
-		Call cAPIFunctions.SetStretchBltMode(hMemDC2, 4)
+		' HALFTONE needs the brush origin reset right after it.
+		Call cAPIFunctions.SetStretchBltMode(hMemDC2, cAPIFunctions.HALFTONE)
 		cAPIFunctions.SetBrushOrgEx(hMemDC2, 0, 0, 0)
 		' &HCC0020 is SRCCOPY, a plain 1:1 copy; GDI converts the pixels to the target bit depth.
 		bRet = cAPIFunctions.BitBlt(hMemDC2, 0, 0, lWidth, iBuf, hMemDC1, 0, 0, &HCC0020)

@@ -62,8 +62,8 @@ Module mClipPicDraw
 			sCopyDC0 = CreateCompatibleDC(pHDC)
 			XNO = SelectObject(sCopyDC0, BitBltFlag)
 			
-			' Mode 4 is HALFTONE, and GDI requires the brush origin to be reset after choosing it.
-			CM = SetStretchBltMode(pHDC, 4)
+			' GDI requires the brush origin to be reset after choosing it.
+			CM = SetStretchBltMode(pHDC, HALFTONE)
 			SetBrushOrgEx(pHDC, 0, 0, 0)
 			
 			RetPlay = StretchBlt(pHDC, CInt(X1), CInt(Y1), CInt(X2 - X1), CInt(Y2 - Y1), sCopyDC0, 0, 0, SampleXLen, SampleYLen, SRCCOPY)

@@ -212,7 +212,7 @@ Partial Module mObjectCommon
         SetROP2NOT = cAPIFunctions.GetROP2(pHDC)
         ' R2_NOT inverts the destination pixels, so drawing the same frame a second time restores
         ' the screen. The previous mode is returned so the caller can restore it.
-        cAPIFunctions.SetROP2(pHDC, 6)    'R2_NOT
+        cAPIFunctions.SetROP2(pHDC, R2_NOT)
 
     End Function
     Public Sub LineMove(ByVal pHDC As Integer, _

@@ -813,7 +813,7 @@ Module mPoleObject
 
         PreviousROP2 = GetROP2(hDC)
 
-        SetROP2(hDC, 6)
+        SetROP2(hDC, R2_NOT)
 
         hPen = CreatePen(PS_SOLID, 1, FromColor(Color.Black))
         hPrePen = SelectObject(hDC, hPen)

@@ -229,7 +229,7 @@ Module mYokoTextBoxObject
 		
 		' R2_NOT (6) inverts whatever is under the pen, so drawing the same pattern again erases
 		' it. The previous mode is restored before the handles are drawn.
-		Call SetROP2(pHDC, 6)
+		Call SetROP2(pHDC, R2_NOT)
 		If TextBoxSelectedMode = SelectedMode.mm_Input Then
 			Dim inCreateDot As Integer
 			Dim inOldDot As Integer
