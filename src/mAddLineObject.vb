@@ -88,7 +88,7 @@ Module mAddLineObject
         ' an object that is still selected into a device context.
         tmpBrush = cAPIFunctions.CreateSolidBrush(cAlbum2.FromColor(Color.Yellow))
         tmpBrushOld = cAPIFunctions.SelectObject(pHDC, tmpBrush)
-        tmpPen = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+        tmpPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
         tmpPenOld = cAPIFunctions.SelectObject(pHDC, tmpPen)
 
         If FlagAddLineDirection = EnumAddLineDirection.MM_Horz Then

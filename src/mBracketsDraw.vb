@@ -207,7 +207,7 @@ nextEnd:
                 ' A 2-pixel solid pen draws a closed helper outline: the brackets, plus top and
                 ' bottom lines that overlap the bracket ends by 2 pixels, so the flood cannot leak
                 ' out.
-                newPen = cAPIFunctions.CreatePen(0, 2, tmpPenColor)
+                newPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 2, tmpPenColor)
                 oldPen = cAPIFunctions.SelectObject(pHDC, newPen)
                 Call mBracketsObject.DrawBracketsSkelton(pHDC, left + 2 * cPublicVar.CPointToPixelX / 2, top, Right, bottom)
                 Call cAPIFunctions.MoveToEx(pHDC, CInt(left + tAngle - 2), CInt(top), tPoint)

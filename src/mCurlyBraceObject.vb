@@ -433,7 +433,7 @@ Continue1:
         End With
         ' Snap Rect Action
         CDC = SetROP2NOT(pHDC)
-        pen1 = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+        pen1 = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
         pen = cAPIFunctions.SelectObject(pHDC, pen1)
 
         ' A handle can be dragged past the opposite edge, so the corners are put back in order
@@ -600,7 +600,7 @@ Continue1:
         End If
 
         CDC = SetROP2NOT(hdc)
-        pen1 = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+        pen1 = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
         pen = cAPIFunctions.SelectObject(hdc, pen1)
 
         Call DrawCurlyBraceSkelton(hdc, OX1, OY1, OX2, OY2)

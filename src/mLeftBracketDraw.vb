@@ -164,7 +164,7 @@ Module mLeftBracketDraw
 
                 ' The outline is drawn in the fill colour, 2 pixels wide, so it closes the area
                 ' that ExtFloodFill bounds. The visible outline is drawn over it afterwards.
-                hPen = CreatePen(0, 2, tmpRGB)
+                hPen = CreatePen(PS_SOLID, 2, tmpRGB)
                 hOldPen = SelectObject(pHDC, hPen)
                 DrawLeftBracketSkelton(pHDC, X1, Y1, X2, Y2, True)
 

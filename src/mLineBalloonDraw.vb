@@ -296,7 +296,7 @@ Module mLineBalloonDraw
                 Else
                     brushColor = semirate
                 End If
-                hPen = cAPIFunctions.CreatePen(0, 1, brushColor)
+                hPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, brushColor)
                 hOldPen = cAPIFunctions.SelectObject(pHDC, hPen)
 
                 Dim poly(2) As Point

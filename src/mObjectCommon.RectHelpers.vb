@@ -231,7 +231,7 @@ Partial Module mObjectCommon
 
         '2003AddStt フレームの色変更
         '使用するペンを作成し､DCに選択し直す｡
-        NewPen = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(System.Drawing.Color.Black))
+        NewPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(System.Drawing.Color.Black))
         ' Under R2_NOT the pixels are inverted whatever the pen colour is. The old pen is kept so
         ' it can be reselected before the new pen is deleted.
         OldPen = cAPIFunctions.SelectObject(pHDC, NewPen)

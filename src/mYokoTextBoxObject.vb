@@ -234,7 +234,7 @@ Module mYokoTextBoxObject
 			Dim inCreateDot As Integer
 			Dim inOldDot As Integer
 			
-			inCreateDot = CreatePen(0, 1, FromColor(System.Drawing.Color.Black))
+			inCreateDot = CreatePen(PS_SOLID, 1, FromColor(System.Drawing.Color.Black))
 			inOldDot = SelectObject(pHDC, inCreateDot)
 			
 			' Diagonals start every 4 px along the top edge and run down-left. Running up to W + H
@@ -250,7 +250,7 @@ Module mYokoTextBoxObject
 			Dim inCreateDot As Integer
 			Dim inOldDot As Integer
 			
-			inCreateDot = CreatePen(0, 2, FromColor(System.Drawing.Color.Black))
+			inCreateDot = CreatePen(PS_SOLID, 2, FromColor(System.Drawing.Color.Black))
 			inOldDot = SelectObject(pHDC, inCreateDot)
 			
 			'上の線の点
@@ -806,7 +806,7 @@ Module mYokoTextBoxObject
 		End If
 		
 		
-		inNewPen = CreatePen(0, 1, OrgBrush)
+		inNewPen = CreatePen(PS_SOLID, 1, OrgBrush)
 		inOldPen = SelectObject(pHDC, inNewPen)
 		
 		NewBrush = CreateSolidBrush(lColor)
