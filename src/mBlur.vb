@@ -80,8 +80,8 @@ Module mBlur
 		' HALFTONE needs the brush origin reset right after it.
 		Call cAPIFunctions.SetStretchBltMode(hMemDC2, cAPIFunctions.HALFTONE)
 		cAPIFunctions.SetBrushOrgEx(hMemDC2, 0, 0, 0)
-		' &HCC0020 is SRCCOPY, a plain 1:1 copy; GDI converts the pixels to the target bit depth.
-		bRet = cAPIFunctions.BitBlt(hMemDC2, 0, 0, lWidth, iBuf, hMemDC1, 0, 0, &HCC0020)
+		' SRCCOPY is a plain 1:1 copy; GDI converts the pixels to the target bit depth.
+		bRet = cAPIFunctions.BitBlt(hMemDC2, 0, 0, lWidth, iBuf, hMemDC1, 0, 0, cAPIFunctions.SRCCOPY)
 
 		'メモリDC と Bitmap の関連付けを解除して解放
 		Call cAPIFunctions.SelectObject(hMemDC1, iOldOriginalBitmap)

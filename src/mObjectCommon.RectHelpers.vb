@@ -453,7 +453,7 @@ Partial Module mObjectCommon
             hbmpOld = cAPIFunctions.SelectObject(hDstDC, hbmResult)
 
             'copy the bitmap
-            cAPIFunctions.BitBlt(hDstDC, 0, 0, lngWidth, lngHeight, hSrcDC, 0, 0, &HCC0020)    'SRCCOPY
+            cAPIFunctions.BitBlt(hDstDC, 0, 0, lngWidth, lngHeight, hSrcDC, 0, 0, cAPIFunctions.SRCCOPY)
 
             'clean up
             cAPIFunctions.SelectObject(hDstDC, hbmpOld)

@@ -673,7 +673,7 @@ Partial Module mSendAlbumData
 
                 '描画元de描画先へ
                 If iWidth < CInt(4000) And iHeight < CInt(4000) Then
-                    result = cAPIFunctions.StretchBlt(hOutDC, 0, 0, off_w, off_h, hSourceDC, 0, 0, iWidth, iHeight, &HCC0020)
+                    result = cAPIFunctions.StretchBlt(hOutDC, 0, 0, off_w, off_h, hSourceDC, 0, 0, iWidth, iHeight, cAPIFunctions.SRCCOPY)
                 Else
                     '巨大画像用
                     Dim p_band As Integer
@@ -681,9 +681,9 @@ Partial Module mSendAlbumData
 
                     p_band = CInt(off_h / 3)
                     src_band = CInt(iHeight / 3)
-                    result = cAPIFunctions.StretchBlt(hOutDC, 0, 0, off_w, p_band, hSourceDC, 0, 0, iWidth, src_band, &HCC0020)
-                    result = cAPIFunctions.StretchBlt(hOutDC, 0, p_band, off_w, p_band * 2, hSourceDC, 0, src_band, iWidth, src_band * 2, &HCC0020)
-                    result = cAPIFunctions.StretchBlt(hOutDC, 0, off_h - 2 * p_band, off_w, off_h, hSourceDC, 0, iHeight - 2 * src_band, iWidth, iHeight, &HCC0020)
+                    result = cAPIFunctions.StretchBlt(hOutDC, 0, 0, off_w, p_band, hSourceDC, 0, 0, iWidth, src_band, cAPIFunctions.SRCCOPY)
+                    result = cAPIFunctions.StretchBlt(hOutDC, 0, p_band, off_w, p_band * 2, hSourceDC, 0, src_band, iWidth, src_band * 2, cAPIFunctions.SRCCOPY)
+                    result = cAPIFunctions.StretchBlt(hOutDC, 0, off_h - 2 * p_band, off_w, off_h, hSourceDC, 0, iHeight - 2 * src_band, iWidth, iHeight, cAPIFunctions.SRCCOPY)
                 End If
 
                 ' deselect the output DIBSection and delete the objects
