@@ -142,7 +142,7 @@ Module mAutoLevel
 	'---------------------------------------------------------------------------------------
 	Public Function AutoLevelConditionChangeNotice() As Boolean
 		
-		Call cAPIFunctions.MessageBeep(48)
+		Call cAPIFunctions.MessageBeep(cAPIFunctions.MB_ICONEXCLAMATION)
 		frmAutoLevelConditionChangeNotice.ShowDialog()
 		' The result is read from cDrawPicture.m_ReturnDialog, not from ShowDialog's return value.
 		If cDrawPicture.m_ReturnDialog = System.Windows.Forms.DialogResult.Cancel Then

@@ -146,7 +146,7 @@ Partial Module mFileOpenNew
             cAlbum1.m_AlbumForm.Cursor = System.Windows.Forms.Cursors.Default
 
             mFileSave.intErrorNo = mFileSave.ErrorFaultNO.DataReadFault
-            cAPIFunctions.MessageBeep(48)
+            cAPIFunctions.MessageBeep(cAPIFunctions.MB_ICONEXCLAMATION)
             frmErrorDialog.ShowDialog()
 
             System.Windows.Forms.Application.DoEvents()
@@ -591,7 +591,7 @@ Partial Module mFileOpenNew
             cAlbum1.m_AlbumForm.Cursor = System.Windows.Forms.Cursors.Default
 
             mFileSave.intErrorNo = mFileSave.ErrorFaultNO.AnyReason
-            cAPIFunctions.MessageBeep(48)
+            cAPIFunctions.MessageBeep(cAPIFunctions.MB_ICONEXCLAMATION)
             frmErrorDialog.ShowDialog()
 
             System.Windows.Forms.Application.DoEvents()

@@ -32,7 +32,7 @@ Partial Module mFileOpenNew
                     If m_Flag続行 = False Then
                         cAlbum1.m_AlbumForm.Cursor = System.Windows.Forms.Cursors.Default
                         strErrorData = objClipPic.FileName
-                        MessageBeep(48)
+                        MessageBeep(MB_ICONEXCLAMATION)
                         frmErrorDialog.ShowDialog()
                         System.Windows.Forms.Application.DoEvents()
                         ' Cancel discards every clip picture in both collections and zeroes all
@@ -97,7 +97,7 @@ Partial Module mFileOpenNew
                         ' The first six characters of the stored name are not shown to the user,
                         ' so a stored name needs at least six characters.
                         strErrorData = MamezuPicArray(i).Substring(6)
-                        MessageBeep(48)
+                        MessageBeep(MB_ICONEXCLAMATION)
                         frmErrorDialog.ShowDialog()
                         System.Windows.Forms.Application.DoEvents()
                         ' On cancel, only this entry and those after it are cleared. Entries

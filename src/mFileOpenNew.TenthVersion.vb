@@ -111,7 +111,7 @@ Partial Module mFileOpenNew
             cAlbum1.m_AlbumForm.Cursor = System.Windows.Forms.Cursors.Default
 
             mFileSave.intErrorNo = mFileSave.ErrorFaultNO.DataReadFault
-            cAPIFunctions.MessageBeep(48)
+            cAPIFunctions.MessageBeep(cAPIFunctions.MB_ICONEXCLAMATION)
             frmErrorDialog.ShowDialog()
 
             System.Windows.Forms.Application.DoEvents()
@@ -550,7 +550,7 @@ Partial Module mFileOpenNew
             cAlbum1.m_AlbumForm.Cursor = System.Windows.Forms.Cursors.Default
 
             mFileSave.intErrorNo = mFileSave.ErrorFaultNO.AnyReason
-            cAPIFunctions.MessageBeep(48)
+            cAPIFunctions.MessageBeep(cAPIFunctions.MB_ICONEXCLAMATION)
             frmErrorDialog.ShowDialog()
 
             System.Windows.Forms.Application.DoEvents()

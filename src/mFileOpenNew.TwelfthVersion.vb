@@ -250,7 +250,7 @@ Partial Module mFileOpenNew
             cAlbumLayout.m_FlagDraw = False
             cAlbum1.m_AlbumForm.Cursor = System.Windows.Forms.Cursors.Default
             mFileSave.intErrorNo = mFileSave.ErrorFaultNO.AnyReason
-            cAPIFunctions.MessageBeep(48)
+            cAPIFunctions.MessageBeep(cAPIFunctions.MB_ICONEXCLAMATION)
             frmErrorDialog.ShowDialog()
             Return 0
         End Try
