@@ -225,9 +225,9 @@ nextEnd:
                 ' bottom edges. If the seed is outside, that pass fills nothing.
                 Call mObjectCommon.GetExtFloodFillPoint(PicRect, extFillRect, tAngle + cLineWait + 2, mObjectCommon.EnumObjectSelect.mm_Brackets, LineLeft, LineTop)
                 If cAPIFunctions.PtInRect(extFillRect, CInt(LineLeft), CInt(LineTop)) <> 0 Then
-                    ' Flag 0 is FLOODFILLBORDER. It fills from the seed until it reaches pixels of
+                    ' FLOODFILLBORDER fills from the seed until it reaches pixels of
                     ' tmpPenColor, the colour just used for the helper outline.
-                    Call cAPIFunctions.ExtFloodFill(pHDC, CInt(LineLeft), CInt(LineTop), tmpPenColor, 0)
+                    Call cAPIFunctions.ExtFloodFill(pHDC, CInt(LineLeft), CInt(LineTop), tmpPenColor, cAPIFunctions.FLOODFILLBORDER)
                 End If
 
                 ' The old brush is selected back before the new one is deleted; the pens follow

@@ -196,7 +196,7 @@ Module mLeftBracketDraw
                 ' Fill only from a seed inside the shape's rectangle. A seed outside would flood
                 ' the page.
                 If PtInRect(TextRect, FloodFillX, FloodFillY) Then
-                    ExtFloodFill(pHDC, FloodFillX, FloodFillY, tmpRGB, 0)
+                    ExtFloodFill(pHDC, FloodFillX, FloodFillY, tmpRGB, FLOODFILLBORDER)
                 End If
 
                 SelectObject(pHDC, hOldBrush)

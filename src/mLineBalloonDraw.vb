@@ -335,7 +335,7 @@ Module mLineBalloonDraw
                 ' triangle; a seed outside the outline would spread the fill over the surrounding
                 ' page.
                 If cDrawPicture.IsPointInPolygon(New Point(CInt(gx), CInt(gy)), cDrawPicture.GetUbound(poly, 0) + 1, poly(0)) <> 0 Then
-                    cAPIFunctions.ExtFloodFill(pHDC, CInt(gx), CInt(gy), brushColor, 0)
+                    cAPIFunctions.ExtFloodFill(pHDC, CInt(gx), CInt(gy), brushColor, cAPIFunctions.FLOODFILLBORDER)
                 End If
                 cAPIFunctions.SelectObject(pHDC, hOldPen)
                 cAPIFunctions.DeleteObject(hPen)
