@@ -110,10 +110,9 @@ Partial Module mFileOpenNew
             ' before Dispose.
             hdcDest = hGraphics.GetHdc().ToInt32()
             Call SetTextColor((hdcDest), (FromColor(Color.Black)))
-            ' Mode 1 is TRANSPARENT for SetBkMode and MM_TEXT for SetMapMode, so one logical unit
-            ' is one pixel.
-            Call SetBkMode((hdcDest), (1))
-            Call SetMapMode((hdcDest), (1))
+            ' MM_TEXT makes one logical unit one pixel.
+            Call SetBkMode((hdcDest), (TRANSPARENT))
+            Call SetMapMode((hdcDest), (MM_TEXT))
 
             Flag_Draw = cPublicVar.m_FlagUseExifPic
 
