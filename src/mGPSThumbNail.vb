@@ -117,8 +117,8 @@ Module mGPSThumbNail
         End If
 
         Dim hwnd As Integer = 0
-        ' Show command 1 opens the application window normally.
-        hwnd = cAPIFunctions.ShellExecute(Thumbnail.Handle.ToInt32, "open", strParentFolderPath, strCommand, Nothing, 1)
+        ' SW_SHOWNORMAL opens the application window normally.
+        hwnd = cAPIFunctions.ShellExecute(Thumbnail.Handle.ToInt32, "open", strParentFolderPath, strCommand, Nothing, cAPIFunctions.SW_SHOWNORMAL)
     End Sub
 
     ''' <summary>
