@@ -17,13 +17,6 @@ Module mClipBoard
     End Enum
 
     ''' <summary>
-    ''' Clipboard format numbers of the Win32 clipboard that the program asks for.
-    ''' </summary>
-    Private Const CF_BITMAP_ As Integer = 2
-    Private Const CF_METAFILEPICT_ As Integer = 3
-    Private Const CF_ENHMETAFILE_ As Integer = 14
-
-    ''' <summary>
     ''' The number of formats the clipboard holds (0 when it is empty).
     ''' </summary>
     Public Function CountClipFormats() As Integer
@@ -39,9 +32,9 @@ Module mClipBoard
     Private Function HasFormat(ByVal fmt As Integer) As Boolean
         Try
             Select Case fmt
-                Case CF_BITMAP_ : Return Clipboard.ContainsImage()
-                Case CF_ENHMETAFILE_ : Return Clipboard.ContainsData(DataFormats.EnhancedMetafile)
-                Case CF_METAFILEPICT_ : Return Clipboard.ContainsData(DataFormats.MetafilePict)
+                Case cAPIFunctions.CF_BITMAP : Return Clipboard.ContainsImage()
+                Case CClipBoardFormats.CF_ENHMETAFILE : Return Clipboard.ContainsData(DataFormats.EnhancedMetafile)
+                Case cAPIFunctions.CF_METAFILEPICT : Return Clipboard.ContainsData(DataFormats.MetafilePict)
             End Select
         Catch
         End Try
@@ -57,7 +50,7 @@ Module mClipBoard
         If CountClipFormats() = 0 Then Return 0
         Dim list As New List(Of Integer)
         list.Add(paFormatPriorityList)
-        For Each f As Integer In New Integer() {CF_ENHMETAFILE_, CF_BITMAP_, CF_METAFILEPICT_}
+        For Each f As Integer In New Integer() {CClipBoardFormats.CF_ENHMETAFILE, cAPIFunctions.CF_BITMAP, cAPIFunctions.CF_METAFILEPICT}
             If Not list.Contains(f) Then list.Add(f)
         Next
         For i As Integer = 0 To Math.Min(cFormats, list.Count) - 1
