@@ -34,7 +34,7 @@ Partial Friend Class CommentInfo
 
         ' The test rectangle starts at the picture size, then Nmax (10) is passed as the inflate
         ' amount for both axes. For a 640x480 picture the call gets (0,0)-(640,480) plus 10, 10.
-        Call cAPIFunctions.SetRect(DragUpRect, 0, 0, CInt(Xmax), CInt(Ymax))
+        Call cAPIFunctions.SetRect(DragUpRect, 0, 0, Xmax, Ymax)
         Call cAPIFunctions.InflateRect(DragUpRect, Nmax, Nmax)
 
         '最初に全てOFF

@@ -63,7 +63,7 @@ Partial Friend Class CommentInfo
         MeasureRow = NewMeasureClass.Row
         k = 0   '測定データの数の初期化。ソート順で使用
 
-        tmpSubLineTheta = CSng(emSubLineTheta)
+        tmpSubLineTheta = emSubLineTheta
         ' For any other type no lines are built and the angle stays 0.
         Select Case MeasureType
             Case EnumMeasureType.MM_Horz

@@ -360,7 +360,7 @@ Partial Friend Class CommentInfo
                 End If
             Else
                 ' At exactly PI / 2 the line is vertical through OldX and spans the full height.
-                D1 = CSng(OldX) : Y1 = 0 : D2 = CSng(OldX) : Y2 = Me.PicView.ClientRectangle.Height
+                D1 = OldX : Y1 = 0 : D2 = OldX : Y2 = Me.PicView.ClientRectangle.Height
             End If
 
             '描画中のポイントの水平直線を描画する

@@ -72,7 +72,7 @@ Partial Friend Class CommentInfo
 
         PicView.Refresh()
         Dim g As Graphics = PicView.CreateGraphics
-        pHDC = CInt(g.GetHdc.ToInt32)
+        pHDC = g.GetHdc.ToInt32
         tmpPen = CreatePen(2, 1, tmpColor)
         brushOld = SelectObject(pHDC, tmpPen)
 
@@ -88,7 +88,7 @@ Partial Friend Class CommentInfo
     Private Sub TrimPolygonDrawSelectedLine(ByVal objClass As cPolygon)
         If objClass Is Nothing Then Exit Sub
         Dim g As Graphics = PicView.CreateGraphics
-        Dim pHDC As Integer = CInt(g.GetHdc.ToInt32)
+        Dim pHDC As Integer = g.GetHdc.ToInt32
         TrimPolygonDrawAlternateLine(pHDC, objClass)
         mPolygonObject.DrawPolygonHandle(PicView, g, pHDC, objClass, -HScrollValue, -VScrollvalue, False)
         ' The HDC must be released before the Graphics is disposed.
@@ -167,7 +167,7 @@ Partial Friend Class CommentInfo
         If GetRealTrimViewSize(sX, sY, eX, eY) = False Then Exit Sub
 
         Dim g As Graphics = PicView.CreateGraphics
-        Dim pHDC As Integer = CInt(g.GetHdc.ToInt32)
+        Dim pHDC As Integer = g.GetHdc.ToInt32
 
         sX = sX - HScrollValue : eX = eX - HScrollValue
         sY = sY - VScrollvalue : eY = eY - VScrollvalue
