@@ -172,9 +172,9 @@ Partial Friend Class CommentInfo
 
                         cAPIFunctions.SetStretchBltMode(dest, 4)
                         cAPIFunctions.SetBrushOrgEx(dest, 0, 0, 0)
-                        ReturnValue = cAPIFunctions.StretchBlt(dest, DestX + RectX, DestY + RectY, RectW, RectH, NewDC, 0, 0, bW, bH, &HCC0020)
+                        ReturnValue = cAPIFunctions.StretchBlt(dest, DestX + RectX, DestY + RectY, RectW, RectH, NewDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
 
-                        ReturnValue = cAPIFunctions.BitBlt(MasterDest, 0, 0, NewWidth, NewHeight, dest, 0, 0, &HCC0020)
+                        ReturnValue = cAPIFunctions.BitBlt(MasterDest, 0, 0, NewWidth, NewHeight, dest, 0, 0, cAPIFunctions.SRCCOPY)
                         ' The old object goes back into the DC before the DC and DIB are deleted,
                         ' so no deleted object stays selected.
                         cAPIFunctions.SelectObject(dest, MesNum)
@@ -219,7 +219,7 @@ Partial Friend Class CommentInfo
 
                         ClipPlayEnhMetaFile(dest, tmphDIBitmap, RectS)
 
-                        ReturnValue = cAPIFunctions.BitBlt(MasterDest, 0, 0, NewWidth, NewHeight, dest, 0, 0, &HCC0020)
+                        ReturnValue = cAPIFunctions.BitBlt(MasterDest, 0, 0, NewWidth, NewHeight, dest, 0, 0, cAPIFunctions.SRCCOPY)
                         cAPIFunctions.SelectObject(dest, MesNum)
                         cAPIFunctions.DeleteDC(dest)
                         If Not MamezuImage Is Nothing Then
@@ -546,9 +546,9 @@ Partial Friend Class CommentInfo
             cAPIFunctions.SelectObject(dest, PrevBrushH)
             cAPIFunctions.DeleteObject(FillBrushH)
             If (SizeIndex > 0) Then
-                ReturnValue = cAPIFunctions.StretchBlt(dest, PictLeft, PictTop, PictWidth, PictHeight, NewDC, srcX, srcY, srcW, srcH, &HCC0020)
+                ReturnValue = cAPIFunctions.StretchBlt(dest, PictLeft, PictTop, PictWidth, PictHeight, NewDC, srcX, srcY, srcW, srcH, cAPIFunctions.SRCCOPY)
             Else
-                ReturnValue = cAPIFunctions.StretchBlt(dest, PictLeft, PictTop, PictWidth, PictHeight, NewDC, 0, 0, PicW, PicH, &HCC0020)
+                ReturnValue = cAPIFunctions.StretchBlt(dest, PictLeft, PictTop, PictWidth, PictHeight, NewDC, 0, 0, PicW, PicH, cAPIFunctions.SRCCOPY)
             End If
             cAPIFunctions.SelectObject(dest, PrevDestObjecth)
             cAPIFunctions.DeleteDC(dest)
@@ -670,7 +670,7 @@ Partial Friend Class CommentInfo
             cAPIFunctions.DeleteObject(FillBrushH)
 
 
-            ReturnValue = cAPIFunctions.BitBlt(dest, 0, 0, bW, bH, NewDC, 0, 0, &HCC0020)
+            ReturnValue = cAPIFunctions.BitBlt(dest, 0, 0, bW, bH, NewDC, 0, 0, cAPIFunctions.SRCCOPY)
             cAPIFunctions.SelectObject(dest, DestOldObjectH)
             cAPIFunctions.DeleteDC(dest)
             cAPIFunctions.SelectObject(NewDC, OldObjectH)

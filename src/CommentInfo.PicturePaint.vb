@@ -206,14 +206,14 @@ Partial Friend Class CommentInfo
 
 		If SizeIndex > 0 Then
 			If (bHFrom <= capTop And bHTo >= capTop And bHTo <= capTop + capWidth) Then
-				CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, rectTop, capTop, rectWidth, bHTo - capTop, &HCC0020)
+				CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, rectTop, capTop, rectWidth, bHTo - capTop, cAPIFunctions.SRCCOPY)
 			ElseIf (bHFrom >= capTop And bHTo <= capTop + capWidth) Then
-				CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, rectTop, bHFrom, rectWidth, bHTo - bHFrom, &HCC0020)
+				CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, rectTop, bHFrom, rectWidth, bHTo - bHFrom, cAPIFunctions.SRCCOPY)
 			ElseIf (bHFrom >= capTop And bHFrom <= capTop + capWidth And bHTo >= capTop + capWidth) Then
-				CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, rectTop, bHFrom, rectWidth, capTop + capWidth - bHFrom, &HCC0020)
+				CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, rectTop, bHFrom, rectWidth, capTop + capWidth - bHFrom, cAPIFunctions.SRCCOPY)
 			End If
 		Else
-			CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, 0, bHFrom, bW, bHTo - bHFrom, &HCC0020)
+			CmpBmap = StretchBlt(readDC, pL, calHeight, pW, hw, capDC, 0, bHFrom, bW, bHTo - bHFrom, cAPIFunctions.SRCCOPY)
 		End If
 
 		'選択文字色化
@@ -397,9 +397,9 @@ Partial Friend Class CommentInfo
 					oldStretchBltBrushOrgEx = SetBrushOrgEx(readDC, 0, 0, 0)
 
 					If SizeIndex > 0 Then
-						Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, dstLeft, dstTop, dstWidght, dstHeight, &HCC0020)
+						Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, dstLeft, dstTop, dstWidght, dstHeight, cAPIFunctions.SRCCOPY)
 					Else
-						Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, &HCC0020)
+						Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
 					End If
 
 					SetStretchBltMode(readDC, oldStretchBltMode)
@@ -429,9 +429,9 @@ Partial Friend Class CommentInfo
 			End If
 
 			If SizeIndex > 0 Then
-				Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, dstLeft, dstTop, dstWidght, dstHeight, &HCC0020)
+				Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, dstLeft, dstTop, dstWidght, dstHeight, cAPIFunctions.SRCCOPY)
 			Else
-				Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, &HCC0020)
+				Cret = StretchBlt(readDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
 			End If
 
 			'選択文字色化
@@ -797,9 +797,9 @@ Partial Friend Class CommentInfo
 
 
 				If SizeIndex > 0 Then
-					Cret = StretchBlt(brushDC, pL, pT, pW, pH, capDC, rectLeft, rectTop, rectWidght, rectHeight, &HCC0020)
+					Cret = StretchBlt(brushDC, pL, pT, pW, pH, capDC, rectLeft, rectTop, rectWidght, rectHeight, cAPIFunctions.SRCCOPY)
 				Else
-					Cret = StretchBlt(brushDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, &HCC0020)
+					Cret = StretchBlt(brushDC, pL, pT, pW, pH, capDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
 				End If
 
 				SetStretchBltMode(brushDC, oldStretchBltMode)
@@ -817,7 +817,7 @@ Partial Friend Class CommentInfo
 				SelectObject(readDC, OldBmap)
 				DeleteObject(hBrush)
 
-				Cret = BitBlt(readDC, 0, 0, MaxPictW, MaxPictH, brushDC, 0, 0, &HCC0020)
+				Cret = BitBlt(readDC, 0, 0, MaxPictW, MaxPictH, brushDC, 0, 0, cAPIFunctions.SRCCOPY)
 
 				SelectObject(brushDC, CmpBmap)
 				DeleteDC(brushDC)

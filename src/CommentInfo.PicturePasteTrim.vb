@@ -385,9 +385,9 @@ Partial Friend Class CommentInfo
             OldStretchBltMode = cAPIFunctions.SetStretchBltMode(DestDC, 4)
 
             cAPIFunctions.SetBrushOrgEx(DestDC, 0, 0, 0)
-            ' &HCC0020 is SRCCOPY. The whole clipboard image is stretched into the pasted
+            ' The whole clipboard image is stretched into the pasted
             ' rectangle, and only the part inside the clip region reaches the copy.
-            md = cAPIFunctions.StretchBlt(DestDC, TrimPastedPicRect.intLeft, TrimPastedPicRect.intTop, TrimPastedPicRect.intRight - TrimPastedPicRect.intLeft, TrimPastedPicRect.intBottom - TrimPastedPicRect.intTop, smDC, 0, 0, intbmResX, intbmResY, &HCC0020)
+            md = cAPIFunctions.StretchBlt(DestDC, TrimPastedPicRect.intLeft, TrimPastedPicRect.intTop, TrimPastedPicRect.intRight - TrimPastedPicRect.intLeft, TrimPastedPicRect.intBottom - TrimPastedPicRect.intTop, smDC, 0, 0, intbmResX, intbmResY, cAPIFunctions.SRCCOPY)
 
             'ビットブロック転送の拡大・縮小時の品質を元に戻す
             cAPIFunctions.SetStretchBltMode(DestDC, OldStretchBltMode)
@@ -640,7 +640,7 @@ Partial Friend Class CommentInfo
         cAPIFunctions.SetBrushOrgEx(ddc, 0, 0, 0)
         ' The negative offset aligns source pixel rc.left,rc.top with 0,0, and the clip region
         ' keeps only the inside of the outline.
-        cAPIFunctions.BitBlt(ddc, -rc.intLeft, -rc.intTop, PicWidth, PicHeight, mdc, 0, 0, &HCC0020)
+        cAPIFunctions.BitBlt(ddc, -rc.intLeft, -rc.intTop, PicWidth, PicHeight, mdc, 0, 0, cAPIFunctions.SRCCOPY)
 
         'ビットブロック転送の拡大・縮小時の品質を元に戻す
         cAPIFunctions.SetStretchBltMode(ddc, OldStretchBltMode)
