@@ -171,7 +171,7 @@ Partial Friend Class CommentInfo
         hPrevBitmapdc = cAPIFunctions.SelectObject(hDestdc, hCreatedBitmap)
 
         Dim pOldMode As Integer
-        pOldMode = cAPIFunctions.SetStretchBltMode(hDestdc, 4) 'HALFTONE
+        pOldMode = cAPIFunctions.SetStretchBltMode(hDestdc, cAPIFunctions.HALFTONE)
 
         '----- 2003.08.29 -----
         Call cAPIFunctions.SetBrushOrgEx(hDestdc, 0, 0, 0)

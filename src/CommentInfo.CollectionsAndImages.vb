@@ -246,7 +246,7 @@ Partial Friend Class CommentInfo
                 PclipDC = CreateCompatibleDC(PHDC)
                 ClipDC = SelectObject(PclipDC, MmHdc)
                 ' Mode 3 is COLORONCOLOR. The previous mode is restored once the copy is done.
-                prevClipMode = SetStretchBltMode(PHDC, 3)
+                prevClipMode = SetStretchBltMode(PHDC, cAPIFunctions.COLORONCOLOR)
 
                 SetRect(rcClip, 0, 0, w, h)
                 PDCBrush = CreateSolidBrush(RGB(255, 255, 255))
@@ -349,7 +349,7 @@ Partial Friend Class CommentInfo
 
         PclipDC = CreateCompatibleDC(pHDC)
         ClipDC = SelectObject(PclipDC, ClipBytes)
-        prevClipMode = SetStretchBltMode(pHDC, 3)
+        prevClipMode = SetStretchBltMode(pHDC, cAPIFunctions.COLORONCOLOR)
 
         SetRect(rcClip, 0, 0, w, h)
         PDCBrush = CreateSolidBrush(RGB(255, 255, 255))
@@ -408,7 +408,7 @@ Partial Friend Class CommentInfo
             If PicViewhBitmap <> 0 Then
                 PclipDC = CreateCompatibleDC(pHDC)
                 ClipDC = SelectObject(PclipDC, PicViewhBitmap)
-                prevClipMode = SetStretchBltMode(pHDC, 3)
+                prevClipMode = SetStretchBltMode(pHDC, cAPIFunctions.COLORONCOLOR)
 
                 SetRect(rcClip, 0, 0, MaxPictW, MaxPictH)
                 PDCBrush = CreateSolidBrush(RGB(255, 255, 255))

@@ -170,7 +170,7 @@ Partial Friend Class CommentInfo
                         cAPIFunctions.SelectObject(dest, PrevBrushH)
                         cAPIFunctions.DeleteObject(FillBrushH)
 
-                        cAPIFunctions.SetStretchBltMode(dest, 4)
+                        cAPIFunctions.SetStretchBltMode(dest, cAPIFunctions.HALFTONE)
                         cAPIFunctions.SetBrushOrgEx(dest, 0, 0, 0)
                         ReturnValue = cAPIFunctions.StretchBlt(dest, DestX + RectX, DestY + RectY, RectW, RectH, NewDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
 
@@ -535,7 +535,7 @@ Partial Friend Class CommentInfo
             dest = cAPIFunctions.CreateCompatibleDC(MasterDest)
             PrevDestObjecth = cAPIFunctions.SelectObject(dest, newDIB)
 
-            cAPIFunctions.SetStretchBltMode(dest, 4)
+            cAPIFunctions.SetStretchBltMode(dest, cAPIFunctions.HALFTONE)
             cAPIFunctions.SetBrushOrgEx(dest, 0, 0, 0)
 
             ' 現在のクリッピング領域を塗りつぶす
@@ -657,7 +657,7 @@ Partial Friend Class CommentInfo
             DestOldObjectH = cAPIFunctions.SelectObject(dest, newDIB)
 
             ' 拡大縮小のモード設定。
-            cAPIFunctions.SetStretchBltMode(dest, 4)
+            cAPIFunctions.SetStretchBltMode(dest, cAPIFunctions.HALFTONE)
             ' ブラシの原点を設定する。
             cAPIFunctions.SetBrushOrgEx(dest, 0, 0, 0)
 

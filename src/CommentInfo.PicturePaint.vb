@@ -167,7 +167,7 @@ Partial Friend Class CommentInfo
 
 		' Mode 4 is halftone stretching, and GDI expects the brush origin to be reset after
 		' choosing it, hence SetBrushOrgEx. The old mode is restored before the DC is handed back.
-		oldStretchBltMode = SetStretchBltMode(readDC, 4)
+		oldStretchBltMode = SetStretchBltMode(readDC, cAPIFunctions.HALFTONE)
 		oldStretchBltBrushOrgEx = SetBrushOrgEx(readDC, 0, 0, 0)
 
 		'選択文字色化
@@ -393,7 +393,7 @@ Partial Friend Class CommentInfo
 					Dim oldStretchBltMode As Integer
 					Dim oldStretchBltBrushOrgEx As Integer
 
-					oldStretchBltMode = SetStretchBltMode(readDC, 4)
+					oldStretchBltMode = SetStretchBltMode(readDC, cAPIFunctions.HALFTONE)
 					oldStretchBltBrushOrgEx = SetBrushOrgEx(readDC, 0, 0, 0)
 
 					If SizeIndex > 0 Then
@@ -416,7 +416,7 @@ Partial Friend Class CommentInfo
 			Dim oldStretchBltMode1 As Integer
 			Dim oldStretchBltBrushOrgEx1 As Integer
 
-			oldStretchBltMode1 = SetStretchBltMode(readDC, 4)
+			oldStretchBltMode1 = SetStretchBltMode(readDC, cAPIFunctions.HALFTONE)
 			oldStretchBltBrushOrgEx1 = SetBrushOrgEx(readDC, 0, 0, 0)
 
 			'選択文字色化
@@ -782,7 +782,7 @@ Partial Friend Class CommentInfo
 				Dim oldStretchBltMode As Integer
 				Dim oldStretchBltBrushOrgEx As Integer
 
-				oldStretchBltMode = SetStretchBltMode(brushDC, 4)
+				oldStretchBltMode = SetStretchBltMode(brushDC, cAPIFunctions.HALFTONE)
 				oldStretchBltBrushOrgEx = SetBrushOrgEx(brushDC, 0, 0, 0)
 
 				Dim lR As RECTEx

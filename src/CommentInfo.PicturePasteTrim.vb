@@ -382,7 +382,7 @@ Partial Friend Class CommentInfo
 
             ' Mode 4 is HALFTONE for smoother scaling; GDI expects the brush origin to be reset
             ' after this mode is selected.
-            OldStretchBltMode = cAPIFunctions.SetStretchBltMode(DestDC, 4)
+            OldStretchBltMode = cAPIFunctions.SetStretchBltMode(DestDC, cAPIFunctions.HALFTONE)
 
             cAPIFunctions.SetBrushOrgEx(DestDC, 0, 0, 0)
             ' The whole clipboard image is stretched into the pasted
@@ -636,7 +636,7 @@ Partial Friend Class CommentInfo
 
         cAPIFunctions.SelectClipRgn(ddc, tmphRgn)
 
-        OldStretchBltMode = cAPIFunctions.SetStretchBltMode(ddc, 4)
+        OldStretchBltMode = cAPIFunctions.SetStretchBltMode(ddc, cAPIFunctions.HALFTONE)
         cAPIFunctions.SetBrushOrgEx(ddc, 0, 0, 0)
         ' The negative offset aligns source pixel rc.left,rc.top with 0,0, and the clip region
         ' keeps only the inside of the outline.

@@ -505,7 +505,7 @@ SkipCommentLayout:
         hOldPal = SelectObject(hDC, myOldPalette)
         ' Mode 4 is HALFTONE, which averages source pixels when shrinking. Win32 requires the
         ' brush origin to be set after choosing it, hence SetBrushOrgEx.
-        SetStretchBltMode(hDC, 4) ' カラーを考慮
+        SetStretchBltMode(hDC, cAPIFunctions.HALFTONE) ' カラーを考慮
         SetBrushOrgEx(hDC, 0, 0, 0) ' ブラシをローカル座標系に
         Call SetRect(lpRect, 0, 0, MaxPictW, MaxPictH)
 
