@@ -116,7 +116,7 @@ Partial Friend Class CommentInfo
             Else
                 ' A transparent background mode leaves the pixels between hatch lines unchanged
                 ' instead of painting them with the background colour.
-                cAPIFunctions.SetBkMode(lngSourceDC, 1) 'TRANSPARENT:
+                cAPIFunctions.SetBkMode(lngSourceDC, cAPIFunctions.TRANSPARENT)
                 lngNewBrush = cAPIFunctions.CreateHatchBrush(CInt(tmpFillBorderOption.HATCHStyle), tmpFillBorderOption.FillColor)
                 lngOldBrush = cAPIFunctions.SelectObject(lngSourceDC, lngNewBrush)
                 cAPIFunctions.FillRgn(lngSourceDC, lngNewRgn, lngNewBrush)
@@ -140,7 +140,7 @@ Partial Friend Class CommentInfo
             la.lbHatch = 0
             lngNewBrush = mObjectCommon.CreateBrushIndirect(la)
             lngOldBrush = cAPIFunctions.SelectObject(lngSourceDC, lngNewBrush)
-            NewPen = cAPIFunctions.CreatePen(0, CInt(LineWidth), tmpFillBorderOption.BorederLineColor) 'PS_SOLID
+            NewPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, CInt(LineWidth), tmpFillBorderOption.BorederLineColor)
             OldPen = cAPIFunctions.SelectObject(lngSourceDC, NewPen)
 			mPolygonObject.Polygon(lngSourceDC, ArrayPt(0), cDrawPicture.GetUbound(ArrayPt, 0) + 1)
             cAPIFunctions.SelectObject(lngSourceDC, lngOldBrush)

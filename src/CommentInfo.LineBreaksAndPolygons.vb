@@ -239,9 +239,9 @@ Partial Friend Class CommentInfo
         R2Mode = cAPIFunctions.GetROP2(pHDC)
         ' The current raster mode is saved first so that it can be put back after the curve is
         ' drawn.
-        cAPIFunctions.SetROP2(pHDC, 6)
+        cAPIFunctions.SetROP2(pHDC, cAPIFunctions.R2_NOT)
 
-        newPen = cAPIFunctions.CreatePen(0, 1, cAlbum2.FromColor(Color.Black))
+        newPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
         oldPen = cAPIFunctions.SelectObject(pHDC, newPen)
 
         ' If NumPoint is 0, this gives an empty array and the copy loop does not run.

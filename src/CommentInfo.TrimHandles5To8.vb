@@ -52,7 +52,7 @@ Partial Friend Class CommentInfo
             ' Mode 6 is R2_NOT, which inverts the pixels under the line. Drawing the same outline
             ' a second time restores them, which lets the preview be erased between mouse moves.
             ' It also means the pen colour has no visible effect.
-            cAPIFunctions.SetROP2(pHDC, 6)
+            cAPIFunctions.SetROP2(pHDC, cAPIFunctions.R2_NOT)
             hPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
             hPenOld = cAPIFunctions.SelectObject(pHDC, hPen)
             cAPIFunctions.MoveToEx(pHDC, m_PolygonPoint(0).x, m_PolygonPoint(0).y, ptPoint)
@@ -103,7 +103,7 @@ Partial Friend Class CommentInfo
                 m_PolygonPoint(ii).y = ytemp
             Next ii
             OldDrawMode = cAPIFunctions.GetROP2(pHDC)
-            cAPIFunctions.SetROP2(pHDC, 6)
+            cAPIFunctions.SetROP2(pHDC, cAPIFunctions.R2_NOT)
             hPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
             hPenOld = cAPIFunctions.SelectObject(pHDC, hPen)
             cAPIFunctions.MoveToEx(pHDC, m_PolygonPoint(0).x, m_PolygonPoint(0).y, ptPoint)
@@ -153,7 +153,7 @@ Partial Friend Class CommentInfo
                 m_PolygonPoint(ii).y = ytemp
             Next ii
             OldDrawMode = cAPIFunctions.GetROP2(pHDC)
-            cAPIFunctions.SetROP2(pHDC, 6)
+            cAPIFunctions.SetROP2(pHDC, cAPIFunctions.R2_NOT)
             hPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
             hPenOld = cAPIFunctions.SelectObject(pHDC, hPen)
             cAPIFunctions.MoveToEx(pHDC, m_PolygonPoint(0).x, m_PolygonPoint(0).y, ptPoint)
@@ -203,7 +203,7 @@ Partial Friend Class CommentInfo
                 m_PolygonPoint(ii).y = ytemp
             Next ii
             OldDrawMode = cAPIFunctions.GetROP2(pHDC)
-            cAPIFunctions.SetROP2(pHDC, 6)
+            cAPIFunctions.SetROP2(pHDC, cAPIFunctions.R2_NOT)
             hPen = cAPIFunctions.CreatePen(cAPIFunctions.PS_SOLID, 1, cAlbum2.FromColor(Color.Black))
             hPenOld = cAPIFunctions.SelectObject(pHDC, hPen)
             cAPIFunctions.MoveToEx(pHDC, m_PolygonPoint(0).x, m_PolygonPoint(0).y, ptPoint)
