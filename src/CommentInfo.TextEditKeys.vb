@@ -153,7 +153,7 @@ Partial Friend Class CommentInfo
                     ' feed, so typing starts on the second line. The message sent to the box uses
                     ' position 1 for both of its arguments, and the selection length is then
                     ' cleared.
-                    SendMessageInt(TextComment.Handle.ToInt32, &HB1, 1, 1)
+                    SendMessageInt(TextComment.Handle.ToInt32, cAPIFunctions.EM_SETSEL, 1, 1)
                     TextComment.SelectionLength = 0
                 End If
             End If

@@ -329,11 +329,11 @@ Partial Friend Class CommentInfo
         ' The bottom extends one pixel past the client height and does not move when the top
         ' shifts.
         RectNEW.intBottom = clientHeight + 1
-        hRet = cAPIFunctions.SendMessageRectangle(hDC, 179, 0, RectNEW)
+        hRet = cAPIFunctions.SendMessageRectangle(hDC, cAPIFunctions.EM_SETRECT, 0, RectNEW)
 
         ' The returned value is used as the number of lines. Values below 1 are clamped, so an
         ' empty title is still measured as one line.
-        CharFromHeight = cAPIFunctions.SendMessageByRefInt(hDC, 186, 0, 0)
+        CharFromHeight = cAPIFunctions.SendMessageByRefInt(hDC, cAPIFunctions.EM_GETLINECOUNT, 0, 0)
         If CharFromHeight < 1 Then
             CharFromHeight = 1
         End If
@@ -385,7 +385,7 @@ Partial Friend Class CommentInfo
             RectNEW.intRight = clientWidth - newPictAutoArrageDX
             RectNEW.intBottom = clientHeight + 1
 
-            hRet = cAPIFunctions.SendMessageRectangle(hDC, 179, 0, RectNEW)
+            hRet = cAPIFunctions.SendMessageRectangle(hDC, cAPIFunctions.EM_SETRECT, 0, RectNEW)
             TextTitle.Refresh()
         End With
     End Sub
@@ -449,7 +449,7 @@ Partial Friend Class CommentInfo
                     ' empty.
                     If TextComment.Text = String.Empty Then
                         TextComment.Text = String.Empty & vbLf
-                        cAPIFunctions.SendMessageInt(TextComment.Handle.ToInt32, 177, 1, 1)
+                        cAPIFunctions.SendMessageInt(TextComment.Handle.ToInt32, cAPIFunctions.EM_SETSEL, 1, 1)
                         NewSelectionStart = TextComment.TextLength
                         nowSelectLength = 0
                     Else
@@ -658,7 +658,7 @@ End Sub
             CarFormat.cbSize = Marshal.SizeOf(CarFormat)
             CarFormat.dwMask = &H20000000
             CarFormat.szFaceName = SelFontName
-            cAPIFunctions.SendMessageCharFormat(.Handle.ToInt32, &H444, 4, CarFormat)
+            cAPIFunctions.SendMessageCharFormat(.Handle.ToInt32, cAPIFunctions.EM_SETCHARFORMAT, 4, CarFormat)
         End With
     End Sub
 #End Region
