@@ -433,10 +433,10 @@ Partial Friend Class CommentInfo
                 cDIB.bmiHeader.biHeight = MaxPictH
                 cDIB.bmiHeader.biWidth = MaxPictW
                 cDIB.bmiHeader.biPlanes = 1
-                cDIB.bmiHeader.biCompression = 0
+                cDIB.bmiHeader.biCompression = cAPIFunctions.BI_RGB
                 ' biHeight is positive, so this is a bottom-up 24-bit DIB. Each row is padded to 4
                 ' bytes: a width of 101 gives 303 bytes, padded to 304 per row.
-                hBtmp = CreateDIBSection(pHDC, cDIB, 0, buf, 0, 0)
+                hBtmp = CreateDIBSection(pHDC, cDIB, cAPIFunctions.DIB_RGB_COLORS, buf, 0, 0)
 
 
                 PclipDC = CreateCompatibleDC(pHDC)

@@ -138,7 +138,7 @@ Partial Friend Class CommentInfo
             BmpInfo.bmiHeader.biHeight = NewHeight
             BmpInfo.bmiHeader.biWidth = NewWidth
             BmpInfo.bmiHeader.biPlanes = 1
-            BmpInfo.bmiHeader.biCompression = 0
+            BmpInfo.bmiHeader.biCompression = cAPIFunctions.BI_RGB
 
             ' Bitmap handles are stretched in through a memory DC. Any other file type is played
             ' into the target rectangle by ClipPlayEnhMetaFile.
@@ -157,7 +157,7 @@ Partial Friend Class CommentInfo
                     cPictureShow.GetMamezuRect(RectX, RectW, RectY, RectH, bW, bH, PictHeight, PictWidth)
                     NewDC = cAPIFunctions.CreateCompatibleDC(MasterDest)
                     PrevObjecth = cAPIFunctions.SelectObject(NewDC, tmphDIBitmap)
-                    newDIB = cAPIFunctions.CreateDIBSection(MasterDest, BmpInfo, 0, DIBBits, 0, 0)
+                    newDIB = cAPIFunctions.CreateDIBSection(MasterDest, BmpInfo, cAPIFunctions.DIB_RGB_COLORS, DIBBits, 0, 0)
                     If newDIB Then
                         dest = cAPIFunctions.CreateCompatibleDC(MasterDest)
                         MesNum = cAPIFunctions.SelectObject(dest, newDIB)
@@ -203,7 +203,7 @@ Partial Friend Class CommentInfo
                     MamezuPicObject.Clear(Color.Black)
                     MasterDest = MamezuPicObject.GetHdc().ToInt32
                     cPictureShow.GetMamezuRect(RectX, RectW, RectY, RectH, bW, bH, PictHeight, PictWidth)
-                    newDIB = cAPIFunctions.CreateDIBSection(MasterDest, BmpInfo, 0, DIBBits, 0, 0)
+                    newDIB = cAPIFunctions.CreateDIBSection(MasterDest, BmpInfo, cAPIFunctions.DIB_RGB_COLORS, DIBBits, 0, 0)
                     If newDIB Then
                         dest = cAPIFunctions.CreateCompatibleDC(MasterDest)
                         MesNum = cAPIFunctions.SelectObject(dest, newDIB)
@@ -524,13 +524,13 @@ Partial Friend Class CommentInfo
         bmi24.bmiHeader.biHeight = MaxPictH
         bmi24.bmiHeader.biWidth = MaxPictW
         bmi24.bmiHeader.biPlanes = 1
-        bmi24.bmiHeader.biCompression = 0
+        bmi24.bmiHeader.biCompression = cAPIFunctions.BI_RGB
 
         PictDC = PicView.CreateGraphics()
         MasterDest = PictDC.GetHdc.ToInt32
         NewDC = cAPIFunctions.CreateCompatibleDC(MasterDest)
         PrevObjecth = cAPIFunctions.SelectObject(NewDC, bufferH)
-        newDIB = cAPIFunctions.CreateDIBSection(MasterDest, bmi24, 0, DIBBits, 0, 0)
+        newDIB = cAPIFunctions.CreateDIBSection(MasterDest, bmi24, cAPIFunctions.DIB_RGB_COLORS, DIBBits, 0, 0)
         If (newDIB) Then
             dest = cAPIFunctions.CreateCompatibleDC(MasterDest)
             PrevDestObjecth = cAPIFunctions.SelectObject(dest, newDIB)
@@ -644,14 +644,14 @@ Partial Friend Class CommentInfo
         BmpInfo.bmiHeader.biHeight = bH
         BmpInfo.bmiHeader.biWidth = bW
         BmpInfo.bmiHeader.biPlanes = 1
-        BmpInfo.bmiHeader.biCompression = 0
+        BmpInfo.bmiHeader.biCompression = cAPIFunctions.BI_RGB
         PictDC = PicView.CreateGraphics()
         MasterDest = PictDC.GetHdc.ToInt32
 
         NewDC = cAPIFunctions.CreateCompatibleDC(MasterDest)
         OldObjectH = cAPIFunctions.SelectObject(NewDC, tmphDIBitmap)
 
-        newDIB = cAPIFunctions.CreateDIBSection(MasterDest, BmpInfo, 0, DIBBits, 0, 0)
+        newDIB = cAPIFunctions.CreateDIBSection(MasterDest, BmpInfo, cAPIFunctions.DIB_RGB_COLORS, DIBBits, 0, 0)
         If newDIB Then
             dest = cAPIFunctions.CreateCompatibleDC(MasterDest)
             DestOldObjectH = cAPIFunctions.SelectObject(dest, newDIB)

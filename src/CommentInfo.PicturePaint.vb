@@ -759,7 +759,7 @@ Partial Friend Class CommentInfo
 					.bmiHeader.biHeight = MaxPictH
 					.bmiHeader.biWidth = MaxPictW
 					.bmiHeader.biPlanes = 1
-					.bmiHeader.biCompression = 0
+					.bmiHeader.biCompression = cAPIFunctions.BI_RGB
 
 				End With
 
@@ -767,7 +767,7 @@ Partial Friend Class CommentInfo
 				Dim CmpBmap As Integer
 
 				Dim hDIBitmap As Integer
-				hDIBitmap = CreateDIBSection(readDC, hDib, 0, pbits, 0, 0&)
+				hDIBitmap = CreateDIBSection(readDC, hDib, cAPIFunctions.DIB_RGB_COLORS, pbits, 0, 0&)
 				If hDIBitmap = 0& Then
 					SelectObject(capDC, OldBmap)
 					DeleteDC(capDC)

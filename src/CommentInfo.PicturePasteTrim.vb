@@ -599,12 +599,12 @@ Partial Friend Class CommentInfo
         BMI.bmiHeader.biHeight = Height
         BMI.bmiHeader.biWidth = Width
         BMI.bmiHeader.biPlanes = 1
-        BMI.bmiHeader.biCompression = 0
+        BMI.bmiHeader.biCompression = cAPIFunctions.BI_RGB
 
         Graphic1 = PicView.CreateGraphics()
         ddc2 = Graphic1.GetHdc.ToInt32
 
-        hDIB = cAPIFunctions.CreateDIBSection(ddc2, BMI, 0, bits_ptr, 0, 0)
+        hDIB = cAPIFunctions.CreateDIBSection(ddc2, BMI, cAPIFunctions.DIB_RGB_COLORS, bits_ptr, 0, 0)
 
         ' If the DIB cannot be created, the shown picture and hBitmap stay unchanged.
         If hDIB = 0 Then
