@@ -37,7 +37,6 @@ Partial Friend Class CommentInfo
         Dim X As Single = e.X
         Dim Y As Single = e.Y
         Dim Index As Integer
-        Dim OldClassArray(,) As Integer = Nothing
         Dim ObjectSelect2 As mObjectCommon.EnumObjectSelect
         Dim objA As Object
 
@@ -60,8 +59,6 @@ Partial Friend Class CommentInfo
             PicView.Select()
             FlagMenuWhereFrom = MenuWhereFrom.mm_FromPicView
             PicView.ContextMenuStrip = Nothing
-
-            mObjectCommon.CopySelectedObjectClass(OldClassArray)
 
             ' ---- the points of the measurement tools ----
             If emFlagLeadStringAngleMode Then
