@@ -6,7 +6,7 @@ Partial Friend Class CommentInfo
     Inherits System.Windows.Forms.Form
 
     ' Layout of the photo detail editor: the controls declared in CommentInfo.Designer.vb, the
-    ' numbered designer pieces and CommentInfo.vb, created with their parents, menu trees and texts.
+    ' other designer pieces and CommentInfo.vb, created with their parents, menu trees and texts.
     ' Sizes and positions are starting values; ControlArrange lays the window out on Shown and Resize.
     ' The tool bar buttons show no pictures until art is given; their Text is what
     ' ToolStrip1ButtonClick / ToolStrip2ButtonClick / ToolStrip5ButtonClick dispatch on.
