@@ -245,7 +245,7 @@ Partial Friend Class CommentInfo
 
                 PclipDC = CreateCompatibleDC(PHDC)
                 ClipDC = SelectObject(PclipDC, MmHdc)
-                ' Mode 3 is COLORONCOLOR. The previous mode is restored once the copy is done.
+                ' The previous mode is restored once the copy is done.
                 prevClipMode = SetStretchBltMode(PHDC, cAPIFunctions.COLORONCOLOR)
 
                 SetRect(rcClip, 0, 0, w, h)

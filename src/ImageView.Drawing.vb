@@ -998,8 +998,7 @@ Partial Friend Class ImageView
                     SetBrushOrgEx(hDestDC, 0, 0, 0)
 
                     If PictW > PicWidth And PictH > PicHeight Then
-                        ' &HCC0020 is the GDI SRCCOPY raster operation.
-                        retValue = StretchBlt(hDestDC, PicLeft, PicTop, PicWidth, PicHeight, hSrcDC, StretchH, StretchV, iX, iY, &HCC0020)
+                        retValue = StretchBlt(hDestDC, PicLeft, PicTop, PicWidth, PicHeight, hSrcDC, StretchH, StretchV, iX, iY, cAPIFunctions.SRCCOPY)
                     Else
                         Dim SxPoint As Integer
                         Dim sYPoint As Integer
@@ -1016,7 +1015,7 @@ Partial Friend Class ImageView
                             sYPoint = PicTop
                         End If
 
-                        retValue = StretchBlt(hDestDC, SxPoint, sYPoint, PictW, PictH, hSrcDC, SetX, SetY, bW, bH, &HCC0020)
+                        retValue = StretchBlt(hDestDC, SxPoint, sYPoint, PictW, PictH, hSrcDC, SetX, SetY, bW, bH, cAPIFunctions.SRCCOPY)
 
                     End If
 

@@ -117,7 +117,7 @@ Partial Public Class Thumbnail
                     hPreDCMemoryMarker = SelectObject(hDCMemoryMarker, hThumbAddedMarkerBitmap)
                     ' The square marker is scaled to a square two pixels smaller than a small
                     ' icon. The icon width is used for both sides.
-                    ret = StretchBlt(pHDC, 2, dy + 2, IconWidth - 2, IconWidth - 2, hDCMemoryMarker, 0, 0, ThumbAddedMarkerWidth, ThumbAddedMarkerWidth, &HCC0020)
+                    ret = StretchBlt(pHDC, 2, dy + 2, IconWidth - 2, IconWidth - 2, hDCMemoryMarker, 0, 0, ThumbAddedMarkerWidth, ThumbAddedMarkerWidth, cAPIFunctions.SRCCOPY)
                     hPreDCMemoryMarker = SelectObject(hDCMemoryMarker, hPreDCMemoryMarker)
                     ret = DeleteDC(hDCMemoryMarker)
                 End If
@@ -156,7 +156,7 @@ Partial Public Class Thumbnail
             hFile = FilehBitmap(FilehBitmapIndex)
             hDCMemory = CreateCompatibleDC(pHDC)
             hPreDCMemory = SelectObject(hDCMemory, hFile)
-            ret = BitBlt(pHDC, xDest, yDest, IconWidth, IconHeight, hDCMemory, 0, 0, &HCC0020)
+            ret = BitBlt(pHDC, xDest, yDest, IconWidth, IconHeight, hDCMemory, 0, 0, cAPIFunctions.SRCCOPY)
             ' The old object goes back into the memory DC before DeleteDC, so the cached bitmap is
             ' not left selected. The bitmap belongs to FilehBitmap and is not deleted here.
             hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
@@ -305,7 +305,7 @@ Partial Public Class Thumbnail
         n = SetStretchBltMode(pHDC, 3)
         ' BitBlt copies without scaling, so only the top-left MyW by MyH area of the cached bitmap
         ' is shown.
-        ret = BitBlt(pHDC, dx, dy, MyW, MyH, hDCMemory, 0, 0, &HCC0020) '=SRCCOPY
+        ret = BitBlt(pHDC, dx, dy, MyW, MyH, hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) '=SRCCOPY
         hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
         n = DeleteDC(hDCMemory)
 
@@ -318,7 +318,7 @@ Partial Public Class Thumbnail
                         hPreDCMemory = SelectObject(hDCMemory, hGPSMarkerBitmap)
                         ' The GPS marker is a MaxStep square in the bottom-right corner; the added
                         ' marker goes top-right.
-                        n = BitBlt(pHDC, dx + MyW - MaxStep, dy + MyH - MaxStep, MaxStep, MaxStep, hDCMemory, 0, 0, &HCC0020) ' 13369376=SRCCOPY
+                        n = BitBlt(pHDC, dx + MyW - MaxStep, dy + MyH - MaxStep, MaxStep, MaxStep, hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) ' 13369376=SRCCOPY
                         hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
                         n = DeleteDC(hDCMemory)
                     End If
@@ -331,7 +331,7 @@ Partial Public Class Thumbnail
                         hDCMemory = CreateCompatibleDC(pHDC)
                         hPreDCMemory = SelectObject(hDCMemory, hThumbAddedMarkerBitmap)
                         n = BitBlt(pHDC, dx + MyW - ThumbAddedMarkerWidth, dy, ThumbAddedMarkerWidth, ThumbAddedMarkerWidth,
-                              hDCMemory, 0, 0, &HCC0020) ' 13369376=SRCCOPY
+                              hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) ' 13369376=SRCCOPY
                         hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
                         n = DeleteDC(hDCMemory)
                     End If
@@ -367,7 +367,7 @@ Partial Public Class Thumbnail
         n = SetStretchBltMode(pHDC, 3)
         ' Column 0 is MyW + 8 and the row is MyH + 8, so after the 4 pixel inset this copies
         ' exactly MyW by MyH. BitBlt does not scale, so a larger bitmap is cropped.
-        ret = BitBlt(pHDC, dx + 4, dy + 4, CatalogModeColWidth1(0) - 8, CatalogModeRowHeight - 8, hDCMemory, 0, 0, &HCC0020) '=SRCCOPY
+        ret = BitBlt(pHDC, dx + 4, dy + 4, CatalogModeColWidth1(0) - 8, CatalogModeRowHeight - 8, hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) '=SRCCOPY
         hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
         n = DeleteDC(hDCMemory)
 
@@ -377,7 +377,7 @@ Partial Public Class Thumbnail
                     hDCMemory = CreateCompatibleDC(pHDC)
                     hPreDCMemory = SelectObject(hDCMemory, hGPSMarkerBitmap)
                     ' Both markers sit inside the 4 pixel inset: GPS bottom-left, added top-right.
-                    n = BitBlt(pHDC, dx + 4, dy + CatalogModeRowHeight - 4 - MaxStep, MaxStep, MaxStep, hDCMemory, 0, 0, &HCC0020) ' 13369376=SRCCOPY
+                    n = BitBlt(pHDC, dx + 4, dy + CatalogModeRowHeight - 4 - MaxStep, MaxStep, MaxStep, hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) ' 13369376=SRCCOPY
                     hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
                     n = DeleteDC(hDCMemory)
                 End If
@@ -391,7 +391,7 @@ Partial Public Class Thumbnail
                     hDCMemory = CreateCompatibleDC(pHDC)
                     hPreDCMemory = SelectObject(hDCMemory, hThumbAddedMarkerBitmap)
                     n = BitBlt(pHDC, dx + CatalogModeColWidth1(0) - 4 - ThumbAddedMarkerWidth, dy + 4, ThumbAddedMarkerWidth, ThumbAddedMarkerWidth,
-                                  hDCMemory, 0, 0, &HCC0020) ' 13369376=SRCCOPY
+                                  hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) ' 13369376=SRCCOPY
                     hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
                     n = DeleteDC(hDCMemory)
                 End If
@@ -425,7 +425,7 @@ Partial Public Class Thumbnail
         hDCMemory = CreateCompatibleDC(pHDC)
         hPreDCMemory = SelectObject(hDCMemory, hFile)
         n = SetStretchBltMode(pHDC, 3)
-        ret = BitBlt(pHDC, dx + 4, dy + 4, CatalogModeColWidth2(0) - 8, CatalogModeRowHeight - 8, hDCMemory, 0, 0, &HCC0020) '=SRCCOPY
+        ret = BitBlt(pHDC, dx + 4, dy + 4, CatalogModeColWidth2(0) - 8, CatalogModeRowHeight - 8, hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) '=SRCCOPY
         hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
         n = DeleteDC(hDCMemory)
 
@@ -434,7 +434,7 @@ Partial Public Class Thumbnail
                 If ThumbGPS(tmpIndex) = True Then
                     hDCMemory = CreateCompatibleDC(pHDC)
                     hPreDCMemory = SelectObject(hDCMemory, hGPSMarkerBitmap)
-                    n = BitBlt(pHDC, dx + 4, dy + CatalogModeRowHeight - 4 - MaxStep, MaxStep, MaxStep, hDCMemory, 0, 0, &HCC0020) ' 13369376=SRCCOPY
+                    n = BitBlt(pHDC, dx + 4, dy + CatalogModeRowHeight - 4 - MaxStep, MaxStep, MaxStep, hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) ' 13369376=SRCCOPY
                     hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
                     n = DeleteDC(hDCMemory)
                 End If
@@ -448,7 +448,7 @@ Partial Public Class Thumbnail
                     hDCMemory = CreateCompatibleDC(pHDC)
                     hPreDCMemory = SelectObject(hDCMemory, hThumbAddedMarkerBitmap)
                     n = BitBlt(pHDC, dx + CatalogModeColWidth2(0) - 4 - ThumbAddedMarkerWidth, dy + 4, ThumbAddedMarkerWidth, ThumbAddedMarkerWidth,
-                                  hDCMemory, 0, 0, &HCC0020) ' 13369376=SRCCOPY
+                                  hDCMemory, 0, 0, cAPIFunctions.SRCCOPY) ' 13369376=SRCCOPY
                     hPreDCMemory = SelectObject(hDCMemory, hPreDCMemory)
                     n = DeleteDC(hDCMemory)
                 End If

@@ -319,11 +319,11 @@ Partial Public Class Thumbnail
                                 ' Resets the brush origin, which Windows requires after a DC is
                                 ' switched to HALFTONE stretching.
                                 SetBrushOrgEx(NowTargetMemoryDC2, 0, 0, 0)
-                                ' &HCC0020 is SRCCOPY, so the scaled picture replaces the gray
+                                ' SRCCOPY makes the scaled picture replace the gray
                                 ' fill inside the destination rectangle.
                                 RetCode = _
                                     StretchBlt(NowTargetMemoryDC2, xSrcPoint, ySrcPoint, DestinationPictureWidth, DestinationPictureHeight, _
-                                               NowTargetMemoryDC, 0, 0, PicWidth, PicHeight, &HCC0020)
+                                               NowTargetMemoryDC, 0, 0, PicWidth, PicHeight, cAPIFunctions.SRCCOPY)
                                 ' The DC is deleted but the DIB is kept, because its handle now
                                 ' belongs to ThumbBitmap.
                                 SelectObject(NowTargetMemoryDC2, NowOldBitmap2)
@@ -415,7 +415,7 @@ Partial Public Class Thumbnail
                     SetBrushOrgEx(NowTargetMemoryDC2, 0, 0, 0)
                     RetCode = _
                         StretchBlt(NowTargetMemoryDC2, xSrcPoint, ySrcPoint, DestinationPictureWidth, DestinationPictureHeight, _
-                        NowTargetMemoryDC, 0, 0, PicWidth, PicHeight, &HCC0020)
+                        NowTargetMemoryDC, 0, 0, PicWidth, PicHeight, cAPIFunctions.SRCCOPY)
                     SelectObject(NowTargetMemoryDC2, NowOldBitmap2)
                     DeleteDC(NowTargetMemoryDC2)
                     ThumbBitmap(TargetIndex) = nowhBitmap

@@ -495,7 +495,7 @@ Partial Module cAlbum1
                             bmWidth, bmHeight, _
                             hMemDCforOrgBitmap, _
                             0, 0, _
-                            &HCC0020)
+                            cAPIFunctions.SRCCOPY)
         Call cAPIFunctions.SetStretchBltMode(hMemDCforClipedBitmap, StrTch)
         Call cAPIFunctions.SelectClipRgn(hMemDCforClipedBitmap, 0)
 

@@ -445,18 +445,18 @@ Partial Module cAlbum1
                 ' success.
                 If stWidth < 4000 And stHeight < 4000 Then
                     BMPRet = StretchBlt(DIBc, 0, 0, dstw, dsth, _
-                    BMPc, 0, 0, stWidth, stHeight, &HCC0020)
+                    BMPc, 0, 0, stWidth, stHeight, cAPIFunctions.SRCCOPY)
                 Else
                     Dim Y_1 As Integer
                     Dim Y_2 As Integer
                     Y_1 = dsth / 3
                     Y_2 = stHeight / 3
                     BMPRet = StretchBlt(DIBc, 0, 0, dstw, Y_1, _
-                    BMPc, 0, 0, stWidth, Y_2, &HCC0020)
+                    BMPc, 0, 0, stWidth, Y_2, cAPIFunctions.SRCCOPY)
                     BMPRet = StretchBlt(DIBc, 0, Y_1, dstw, Y_1 * 2, _
-                    BMPc, 0, Y_2, stWidth, Y_2 * 2, &HCC0020)
+                    BMPc, 0, Y_2, stWidth, Y_2 * 2, cAPIFunctions.SRCCOPY)
                     BMPRet = StretchBlt(DIBc, 0, dsth - 2 * Y_1, dstw, dsth, _
-                    BMPc, 0, stHeight - 2 * Y_2, stWidth, stHeight, &HCC0020)
+                    BMPc, 0, stHeight - 2 * Y_2, stWidth, stHeight, cAPIFunctions.SRCCOPY)
                 End If
                 ' Original objects are selected back before the DCs are deleted. hBMP is no longer
                 ' needed, but hDIB is kept until MakeResizedFile has written it.

@@ -253,11 +253,11 @@ Partial Module cAlbum1
 
                     OldStretchBltMode = cAPIFunctions.SetStretchBltMode(hMemDC2, 4)
                     cAPIFunctions.SetBrushOrgEx(hMemDC2, 0, 0, 0)
-                    ' &HCC0020 is SRCCOPY, so the scaled picture replaces the gray fill inside the
+                    ' SRCCOPY makes the scaled picture replace the gray fill inside the
                     ' destination rectangle.
                     intRetVal = cAPIFunctions.StretchBlt(hMemDC2, DestX, DestY, DestWidth, _
                                                          DestHeight, hMemDC, 0, 0, intWidth, _
-                                                         intHeight, &HCC0020)
+                                                         intHeight, cAPIFunctions.SRCCOPY)
 
                     cAPIFunctions.SetStretchBltMode(hMemDC2, OldStretchBltMode)
                     ' The new bitmap is deselected before its DC is deleted, so the handle stored

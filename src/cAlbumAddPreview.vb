@@ -230,8 +230,8 @@ Partial Friend Module cAlbumAddPreview
         ' HALFTONE gives smoother downscaling. The previous mode is saved and put back so other
         ' drawing on this DC is unaffected.
         TmpBAYOH = SetStretchBltMode(g2hDC, HALFTONE)
-        ' &HCC0020 is the GDI SRCCOPY raster operation, a plain copy.
-        nRet = StretchBlt(g2hDC, 0, 0, Pict.ClientRectangle.Width, Pict.ClientRectangle.Height, hBGDC, 0, 0, TmpWIDTH, TmpHeight, &HCC0020)
+        ' SRCCOPY is the GDI raster operation for a plain copy.
+        nRet = StretchBlt(g2hDC, 0, 0, Pict.ClientRectangle.Width, Pict.ClientRectangle.Height, hBGDC, 0, 0, TmpWIDTH, TmpHeight, cAPIFunctions.SRCCOPY)
         SetStretchBltMode(g2hDC, TmpBAYOH)
         SelectObject(hBGDC, hBGBMPOld)
         DeleteDC(hBGDC)

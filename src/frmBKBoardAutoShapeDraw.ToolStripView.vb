@@ -440,7 +440,7 @@ Partial Friend Class frmBKBoardAutoShapeDraw
 
         'ステップ7：
         BitBltRtn = cAPIFunctions.BitBlt(pHDC, 0, 0, nWidth, nHeight, _
-                                        NewHDC, 0, 0, &HCC0020)
+                                        NewHDC, 0, 0, cAPIFunctions.SRCCOPY)
 
         'ステップ8：
         Call cAPIFunctions.SelectObject(NewHDC, OldBitmap)

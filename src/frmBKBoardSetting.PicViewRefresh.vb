@@ -91,7 +91,7 @@ Partial Friend Class frmBKBoardSetting
             ' photo, and ImageDstLeft and ImageDstWidth as its width and height. The corner cases
             ' below use them the same way, so the right edge is ImageDstTop + ImageDstLeft and the
             ' bottom edge is ImageDstHeight + ImageDstWidth.
-            retLong = cAPIFunctions.StretchBlt(DsthDc, ImageDstTop, ImageDstHeight, ImageDstLeft, ImageDstWidth, SrchhDc, 0, 0, BmW, BmH, &HCC0020)
+            retLong = cAPIFunctions.StretchBlt(DsthDc, ImageDstTop, ImageDstHeight, ImageDstLeft, ImageDstWidth, SrchhDc, 0, 0, BmW, BmH, cAPIFunctions.SRCCOPY)
             cAPIFunctions.SetStretchBltMode(DsthDc, retValue)
             cAPIFunctions.SelectObject(SrchhDc, MemoryhDcPic)
             cAPIFunctions.DeleteDC(SrchhDc)
@@ -452,9 +452,9 @@ Partial Friend Class frmBKBoardSetting
                 cAPIFunctions.SetStretchBltMode(hMemDC, 4)
                 cAPIFunctions.SetBrushOrgEx(hMemDC, 0, 0, Nothing)
                 'target dib への写真のコピー
-                retValue = cAPIFunctions.StretchBlt(hMemDC, x + dx, y + dy, dw, dh, hMamezuMemDC, 0, 0, mamezu_w, mamezu_h, &HCC0020)
+                retValue = cAPIFunctions.StretchBlt(hMemDC, x + dx, y + dy, dw, dh, hMamezuMemDC, 0, 0, mamezu_w, mamezu_h, cAPIFunctions.SRCCOPY)
                 'hdcへの描画
-                retValue = cAPIFunctions.BitBlt(scrnDC, 0, 0, ew, eh, hMemDC, 0, 0, &HCC0020)
+                retValue = cAPIFunctions.BitBlt(scrnDC, 0, 0, ew, eh, hMemDC, 0, 0, cAPIFunctions.SRCCOPY)
 
                 'dib target device context の後処理
                 cAPIFunctions.SelectObject(hMemDC, hOldBitmap)
@@ -497,7 +497,7 @@ Partial Friend Class frmBKBoardSetting
             ' dw and y + dy + dh.
             mClipBoard.ClipPlayEnhMetaFile(hMemDC, My.Forms.CommentInfo.hMamezuEMF, CopyRect)
             'hdcへの描画
-            retValue = cAPIFunctions.BitBlt(scrnDC, 0, 0, ew, eh, hMemDC, 0, 0, &HCC0020)
+            retValue = cAPIFunctions.BitBlt(scrnDC, 0, 0, ew, eh, hMemDC, 0, 0, cAPIFunctions.SRCCOPY)
             'dib target device context の後処理
             cAPIFunctions.SelectObject(hMemDC, hOldBitmap)
             cAPIFunctions.DeleteDC(hMemDC)

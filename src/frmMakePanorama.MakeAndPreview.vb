@@ -483,13 +483,13 @@ Partial Public Class frmMakePanorama
             Call cAPIFunctions.SelectObject(hMemDC2, hOldBrush)
             Call cAPIFunctions.DeleteObject(hBrush)
 
-            ' Mode 3 is COLORONCOLOR. &HCC0020 is SRCCOPY, a plain copy.
+            ' Mode 3 is COLORONCOLOR. SRCCOPY is a plain copy.
             Call cAPIFunctions.SetStretchBltMode(hMemDC2, 3)
             Call cAPIFunctions.SetBrushOrgEx(hMemDC2, 0, 0, 0)
             ' Order matters here. The first bitmap is copied unclipped, then the second is drawn
             ' over it through the polygon clip, so the first bitmap stays visible outside the
             ' polygon.
-            rtn = cAPIFunctions.BitBlt(hMemDC2, CInt(w1), CInt(h1), BW, BH, hMemDC, 0, 0, &HCC0020)
+            rtn = cAPIFunctions.BitBlt(hMemDC2, CInt(w1), CInt(h1), BW, BH, hMemDC, 0, 0, cAPIFunctions.SRCCOPY)
             ' hMemDC gets its original bitmap back before the second bitmap is selected, so
             ' hPTMemDC still holds that original object.
             Call cAPIFunctions.SelectObject(hMemDC, hPTMemDC)
@@ -510,7 +510,7 @@ Partial Public Class frmMakePanorama
             ' is cleared below.
             Call cAPIFunctions.SelectClipRgn(hMemDC2, rgnc)
 
-            rtn = cAPIFunctions.BitBlt(hMemDC2, CInt(w2), CInt(h2), bW2, bH2, hMemDC, 0, 0, &HCC0020)    'Right
+            rtn = cAPIFunctions.BitBlt(hMemDC2, CInt(w2), CInt(h2), bW2, bH2, hMemDC, 0, 0, cAPIFunctions.SRCCOPY)    'Right
 
             Call cAPIFunctions.SelectClipRgn(hMemDC2, 0)
 
@@ -610,7 +610,7 @@ Partial Public Class frmMakePanorama
             ' after switching to it, as HALFTONE requires.
             Call cAPIFunctions.SetStretchBltMode(hDc, 4)
             Call cAPIFunctions.SetBrushOrgEx(hDc, 0, 0, 0)
-            rtn = cAPIFunctions.StretchBlt(hDc, X, Y, tmpW, tmpH, hLPTMemDC, 0, 0, Dw, Dh, &HCC0020)
+            rtn = cAPIFunctions.StretchBlt(hDc, X, Y, tmpW, tmpH, hLPTMemDC, 0, 0, Dw, Dh, cAPIFunctions.SRCCOPY)
             Call cAPIFunctions.SelectObject(hLPTMemDC, hLPTMemDC2)
             Call cAPIFunctions.DeleteDC(hLPTMemDC)
             g.ReleaseHdc(hDc)

@@ -420,7 +420,7 @@ Partial Public Class frmMakePanorama
         cAPIFunctions.SetStretchBltMode(r4, 4)
         cAPIFunctions.SetBrushOrgEx(r4, 0, 0, 0)
         '描画2
-        ret = cAPIFunctions.StretchBlt(r4, 0, 0, nW, nH, h1, 0, 0, bW, bH, &HCC0020)
+        ret = cAPIFunctions.StretchBlt(r4, 0, 0, nW, nH, h1, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
 
         ' Each DC gets its original object back before it is deleted. A bitmap still selected into
         ' a DC cannot be deleted.
@@ -492,7 +492,7 @@ Partial Public Class frmMakePanorama
             cAPIFunctions.SetStretchBltMode(h2, 4) '描画方法を設定
             cAPIFunctions.SetBrushOrgEx(h2, 0, 0, 0)
             'コピーする
-            ret = cAPIFunctions.StretchBlt(h2, 0, 0, pW, pH, h1, 0, 0, w, h, &HCC0020)
+            ret = cAPIFunctions.StretchBlt(h2, 0, 0, pW, pH, h1, 0, 0, w, h, cAPIFunctions.SRCCOPY)
             'メモリＤＣのオブジェクトを選択する
             cAPIFunctions.SelectObject(h2, hBMP1)
             'メモリＤＣを削除

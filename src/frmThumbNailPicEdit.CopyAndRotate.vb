@@ -539,11 +539,11 @@ Partial Friend Class frmThumbNailPicEdit
         cAPIFunctions.SelectObject(hDC2, hOldBrush)
         cAPIFunctions.DeleteObject(tBrush)
         If SizeIndex > 0 Then
-            LRes = cAPIFunctions.StretchBlt(hDC2, lngLeft, lngTop, lngWidth, lngHeight, hDC, srcX, srcY, srcW, srcH, &HCC0020)
+            LRes = cAPIFunctions.StretchBlt(hDC2, lngLeft, lngTop, lngWidth, lngHeight, hDC, srcX, srcY, srcW, srcH, cAPIFunctions.SRCCOPY)
         Else
             ' At SizeIndex 0, the whole DIB is stretched into the placement from
             ' SetPicturePosAndSize.
-            LRes = cAPIFunctions.StretchBlt(hDC2, lngLeft, lngTop, lngWidth, lngHeight, hDC, 0, 0, bW, bH, &HCC0020)
+            LRes = cAPIFunctions.StretchBlt(hDC2, lngLeft, lngTop, lngWidth, lngHeight, hDC, 0, 0, bW, bH, cAPIFunctions.SRCCOPY)
         End If
 
         cAPIFunctions.SelectObject(hDC2, hOldPen)

@@ -73,8 +73,7 @@ Partial Friend Class frmThumbNailPicEdit
 			SetBrushOrgEx(tmpDC, 0, 0, 0)
 			
 			' Scales the whole clipboard bitmap into TrimPastedPicRect, clipped to the polygon.
-			' &HCC0020 is SRCCOPY.
-			RetValue = StretchBlt(tmpDC, TrimPastedPicRect.intLeft, TrimPastedPicRect.intTop, TrimPastedPicRect.intRight - TrimPastedPicRect.intLeft, TrimPastedPicRect.intBottom - TrimPastedPicRect.intTop, wkTmpdc, 0, 0, intWidth, intHeight, &HCC0020)
+			RetValue = StretchBlt(tmpDC, TrimPastedPicRect.intLeft, TrimPastedPicRect.intTop, TrimPastedPicRect.intRight - TrimPastedPicRect.intLeft, TrimPastedPicRect.intBottom - TrimPastedPicRect.intTop, wkTmpdc, 0, 0, intWidth, intHeight, cAPIFunctions.SRCCOPY)
 			
 			SetStretchBltMode(tmpDC, tmpStretchMode)
 			
@@ -278,7 +277,7 @@ Partial Friend Class frmThumbNailPicEdit
 			
 			' The negative offset puts the crop rectangle's top-left corner at (0,0). For example,
 			' a left of 50 and a top of 30 bring image pixel (50,30) to the origin.
-			RetValue = BitBlt(newhDC, -tmpTrimRect.intLeft, -tmpTrimRect.intTop, InfWidth, InfHeight, outtmpDC, 0, 0, &HCC0020)
+			RetValue = BitBlt(newhDC, -tmpTrimRect.intLeft, -tmpTrimRect.intTop, InfWidth, InfHeight, outtmpDC, 0, 0, cAPIFunctions.SRCCOPY)
 			SetStretchBltMode(newhDC, outSramode)
 			
 			SelectClipRgn(newhDC, 0)

@@ -107,9 +107,9 @@ Partial Friend Class frmThumbNailPicEdit
             resDIBBitmap = cAPIFunctions.SelectObject(OrghMemDevice, hBitmap)
             SaveStretchMode = cAPIFunctions.SetStretchBltMode(PaperSizeBitmapSrc_hDC, 4)
             cAPIFunctions.SetBrushOrgEx(PaperSizeBitmapSrc_hDC, 0, 0, 0)
-            ' &HCC0020 is SRCCOPY at the image's own size, so nothing is stretched.
+            ' The copy is at the image's own size, so nothing is stretched.
             err_Renamed = cAPIFunctions.BitBlt(PaperSizeBitmapSrc_hDC, drawX,
-             drawY, imgWidth, imgHeight, OrghMemDevice, 0, 0, &HCC0020)
+             drawY, imgWidth, imgHeight, OrghMemDevice, 0, 0, cAPIFunctions.SRCCOPY)
             cAPIFunctions.SetStretchBltMode(PaperSizeBitmapSrc_hDC, SaveStretchMode)
             cAPIFunctions.SelectObject(OrghMemDevice, resDIBBitmap)
             cAPIFunctions.DeleteDC(OrghMemDevice)
@@ -195,7 +195,7 @@ Partial Friend Class frmThumbNailPicEdit
                             cAPIFunctions.SelectObject(Org_hMemDevice, SaveBrushHwnd)
                             cAPIFunctions.DeleteObject(BrushHwnd)
                         End If
-                        err_Renamed = cAPIFunctions.BitBlt(Org_hMemDevice, 0, 0, drawWidth, drawHeight, OrghMemDevice, 0, 0, &HCC0020)
+                        err_Renamed = cAPIFunctions.BitBlt(Org_hMemDevice, 0, 0, drawWidth, drawHeight, OrghMemDevice, 0, 0, cAPIFunctions.SRCCOPY)
 
                         ' Each DC gets its original bitmap back before DeleteDC. The GetHbitmap
                         ' copy is deleted only once it is no longer selected.

@@ -217,9 +217,9 @@ Partial Friend Class frmThumbNailPicEdit
         ' while selected into a DC.
         Call cAPIFunctions.SelectObject(pHDC, h0)
         Call cAPIFunctions.DeleteObject(DeskTophBrush)
-        ' &HCC0020 is the SRCCOPY raster operation: source pixels overwrite the destination
+        ' SRCCOPY is the raster operation in which source pixels overwrite the destination
         ' unchanged.
-        pHDC0 = cAPIFunctions.BitBlt(pHDC, 0, 0, Width, Height, srcDC, 0, 0, &HCC0020)
+        pHDC0 = cAPIFunctions.BitBlt(pHDC, 0, 0, Width, Height, srcDC, 0, 0, cAPIFunctions.SRCCOPY)
 
         ' The saved bitmap is selected out of srcDC first, then the DC is deleted, and only then
         ' the bitmap.
@@ -265,7 +265,7 @@ Partial Friend Class frmThumbNailPicEdit
                 Call cAPIFunctions.FillRect(pHDC, APIRect, DeskTophBrush)
                 Call cAPIFunctions.SelectObject(pHDC, h0)
                 Call cAPIFunctions.DeleteObject(DeskTophBrush)
-                pHDC0 = cAPIFunctions.BitBlt(pHDC, 0, 0, MaxPictW, MaxPictH, srcDC, 0, 0, &HCC0020)
+                pHDC0 = cAPIFunctions.BitBlt(pHDC, 0, 0, MaxPictW, MaxPictH, srcDC, 0, 0, cAPIFunctions.SRCCOPY)
 
                 Call cAPIFunctions.SelectObject(srcDC, pResult)
                 Call cAPIFunctions.DeleteDC(srcDC)
@@ -302,7 +302,7 @@ Partial Friend Class frmThumbNailPicEdit
                 Call cAPIFunctions.SelectObject(srcDC, h0)
                 Call cAPIFunctions.DeleteObject(DeskTophBrush)
                 'デスクトップをビットデバイスコンテキストにコピー   
-                pHDC0 = cAPIFunctions.BitBlt(pHDC, 0, 0, MaxPictW, MaxPictH, srcDC, 0, 0, &HCC0020)
+                pHDC0 = cAPIFunctions.BitBlt(pHDC, 0, 0, MaxPictW, MaxPictH, srcDC, 0, 0, cAPIFunctions.SRCCOPY)
                 '選択を解除   
                 Call cAPIFunctions.SelectObject(srcDC, pResult)
                 'デバイスコンテキストの破棄   

@@ -290,7 +290,7 @@ Partial Friend Class frmThumbNailPicEdit
 
             If SizeIndex > 0 Then '--[拡大縮小100%より大きかったら]
 
-                ' &HCC0020 is the plain source-copy raster operation.
+                ' SRCCOPY is the plain source-copy raster operation.
                 cAPIFunctions.StretchBlt(tmpOlddhBitmap, _
                             viewPicX, viewPicY, _
                             DrawWidth, DrawHeight, _
@@ -299,7 +299,7 @@ Partial Friend Class frmThumbNailPicEdit
                             TrimY, _
                             TrimWidth, _
                             TrimHeight, _
-                            &HCC0020)
+                            cAPIFunctions.SRCCOPY)
             Else
 
                 ' At zoom index 0 or below, the whole picture is drawn into its display rectangle
@@ -312,7 +312,7 @@ Partial Friend Class frmThumbNailPicEdit
                             0, _
                             PicWidth, _
                             PicHeight, _
-                            &HCC0020)
+                            cAPIFunctions.SRCCOPY)
 
             End If
 
@@ -474,7 +474,7 @@ Partial Friend Class frmThumbNailPicEdit
                     bW, bH, _
                     scalehBrash, _
                     0, 0, _
-                    &HCC0020)
+                    cAPIFunctions.SRCCOPY)
 
             cAPIFunctions.SelectObject(tmphBrash, OlddhDC)
             cAPIFunctions.DeleteDC(tmphBrash)

@@ -419,8 +419,8 @@ Partial Public Class frmThumbNailRename
 		cAPIFunctions.SetStretchBltMode(TmpDC, 4)
 		cAPIFunctions.SetBrushOrgEx(TmpDC, 0, 0, 0)
 		
-		' &HCC0020 is SRCCOPY, a plain copy of the source into the scaled rectangle.
-		lngResult = cAPIFunctions.StretchBlt(TmpDC, DestLeft, DestTop, RectWidth, RectHeight, Tmp, 0, 0, srcWidth, srcHeight, &HCC0020)
+		' SRCCOPY is a plain copy of the source into the scaled rectangle.
+		lngResult = cAPIFunctions.StretchBlt(TmpDC, DestLeft, DestTop, RectWidth, RectHeight, Tmp, 0, 0, srcWidth, srcHeight, cAPIFunctions.SRCCOPY)
 		
 		cAPIFunctions.SelectObject(Tmp, TmpBit)
 		cAPIFunctions.DeleteDC(Tmp)
