@@ -625,7 +625,7 @@ Module mPicNum
         Dim maxValue As Integer = Integer.MinValue
 
         For Each i As Integer In System.Enum.GetValues(_Enum)
-            value = DirectCast(i, Integer)
+            value = i
 
             If value > maxValue Then
                 maxValue = value
