@@ -570,7 +570,7 @@ err_Renamed:
                                        ByVal emFontFormat As FontSetting) As String
 
         ' Returns the RTF of RichTextBox1 with one attribute (colour, bold or underline) set
-        ' across the whole text. It returns String.Empty when no character differs from the
+        ' across the whole text. It returns the RTF unchanged when no character differs from the
         ' reference page in the checked attributes.
         Dim tmpCharFormat As CharFormat
         Dim f As Integer
@@ -707,7 +707,7 @@ err_Renamed:
 
         If blnFlag = False Then
             '変更なし
-            RichTextCharFormat = String.Empty
+            RichTextCharFormat = RichTextBox1.Rtf
             Exit Function
         End If
 

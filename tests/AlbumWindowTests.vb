@@ -654,6 +654,26 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("基礎工", cPublicVar.HeaderArray.ElementAtOrDefault(2))
         End Sub
 
+        ''' <summary>A font colour chosen with all headers selected keeps the header text of every page.</summary>
+        <Fact>
+        Public Sub FontColourForAllHeadersKeepsTheirTexts()
+            Dim main = MainWithPages(3)
+            ChooseHeaderOf(main, 1)
+            Ui(Sub()
+                   Dim r As New RichTextBox With {.Text = "Pier 3"}
+                   For p = 1 To 3
+                       cPublicVar.HeaderArray(p) = r.Text
+                       cPublicVar.RTFHeaderArray(p) = r.Rtf
+                   Next
+                   main.mnuAllHFSelect.PerformClick()
+                   main.フォントの色ToolStripSplitButton2.ShowDropDown()
+                   GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main.LabelColor(16), New Object() {EventArgs.Empty})
+               End Sub)
+            WaitIdle(main)
+            Dim texts = Ui(Function() Enumerable.Range(1, 3).Select(Function(p) New RichTextBox With {.Rtf = cPublicVar.RTFHeaderArray(p)}.Text.TrimEnd()).ToArray())
+            Assert.Equal({"Pier 3", "Pier 3", "Pier 3"}, texts)
+        End Sub
+
     End Class
 
     ''' <summary>The picture-number format chosen in the dialog becomes the album's format.</summary>
