@@ -261,6 +261,39 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' 前コメント on the first photo of page 2, the photo before it on a page without comments:
+        ' the comment typed afterwards keeps to its photo.
+        <Fact>
+        Public Sub CommentTypedAfterCopyingFromAPageWithoutCommentsIsKept()
+            Dim main = AlbumTest.Start()
+            AlbumTest.Responders("CommentInfo") = Sub(f)
+                                                  End Sub
+            Dim dir = TestSupport.NewFolder("ci")
+            Dim n = TestSupport.Ui(Function() cPageAttribute.GetKosu(1)) + 1
+            AlbumTest.AddFiles(main, Enumerable.Range(1, n).Select(Function(i) TestSupport.MakePicture(IO.Path.Combine(dir, i & ".jpg"), 160, 120, Color.Red)).ToArray())
+            TestSupport.Ui(Sub()
+                               Dim pg = cPublicVar.tmPageInfo(1)
+                               Dim other = If(pg.tmLayoutStyle = 1, 2, 1)
+                               cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper) = cPublicVar.tmStyle(pg.tmLayoutStyle, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper)
+                               cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper).tmFlagComment = False
+                               cPublicVar.tmPageInfo(1).tmLayoutStyle = other
+                               cPublicVar.CommentArray(n - 1) = "隠れた説明"
+                           End Sub)
+            Dim shown As Task = Nothing
+            Dim ci = CommentInfoTest.Open(main, shown)
+            Try
+                TestSupport.Ui(Sub()
+                                   For i = 2 To n : ci.btnForward.PerformClick() : Next
+                                   ci.btnForBeforeComment.PerformClick()
+                                   ci.TextComment.Text = "最後の説明"
+                               End Sub)
+                Assert.Equal(n, TestSupport.Ui(Function() ci.emPicNum))
+            Finally
+                CommentInfoTest.Close(ci, shown)
+            End Try
+            Assert.Equal("最後の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(n)))
+        End Sub
+
         ' On a page of layout 3 (its own comment column) a comment font size that fits the column
         ' is taken from the size box.
         <Fact>
