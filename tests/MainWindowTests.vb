@@ -494,6 +494,32 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal({"現場A"}, TestSupport.Ui(Function() main.ListFavorite.SelectedItems.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToArray()))
         End Sub
 
+        ''' <summary>With the folder favourites switched off, laying out the folder tab (up/down, then side by side) leaves the album favourites on.</summary>
+        <Fact>
+        Public Sub FolderFavoritesOffLeaveTheAlbumFavoritesOn()
+            Dim main = MainWindow()
+            Dim was = TestSupport.Ui(Function() {main.CheckFavorite.Checked, main.CheckAlbumFavorite.Checked})
+            TestSupport.Ui(Sub()
+                               main.TabControl1.SelectedIndex = 0
+                               main.CheckAlbumFavorite.Checked = True
+                               main.CheckFavorite.Checked = False
+                           End Sub)
+            Try
+                For Each mode In {main.画面モード4ToolStripMenuItem, main.画面モード2ToolStripMenuItem}
+                    TestSupport.Ui(Sub() mode.PerformClick())
+                    TestSupport.Pump(300)
+                    Assert.True(TestSupport.Ui(Function() main.CheckAlbumFavorite.Checked AndAlso cPublicVar.m_FlagAlbumFavoriteOnOff), mode.Text)
+                Next
+            Finally
+                StandardScreen(main)
+                TestSupport.Ui(Sub()
+                                   main.CheckFavorite.Checked = was(0)
+                                   main.CheckAlbumFavorite.Checked = was(1)
+                               End Sub)
+                TestSupport.Pump(300)
+            End Try
+        End Sub
+
     End Class
 
 
