@@ -326,14 +326,14 @@ Partial Public Class Thumbnail
                 ProgressBar1.Visible = False
                 SetBtnThumbNailVisible(True)
                 If m_OldThumbNailMode <> EnumThumbNailMode.MM_ListMode Then
-                    ' The selection is converted in place only when the folder and picture arrays
-                    ' have the same upper bound. Any failure falls through to Rin for a full
+                    ' The selection is converted in place only when the thumbnail order Q and the list
+                    ' order L have the same upper bound. Any failure falls through to Rin for a full
                     ' reload.
-                    If GetUbound(CSelectedNum, 0) = GetUbound(ArrPicNum, 0) Then
+                    If GetUbound(Q, 0) = GetUbound(L, 0) Then
                         Try
                             If FlagFolderLabelNameSelected = True Then
                                 If FolderLabelNameIndex >= 0 And FolderLabelNameIndex <= folderCount Then
-                                    ConvertFolderSelectedIndex(ThumbFileName(CSelectedNum(FolderLabelNameIndex)), m_ThumbNailMode)
+                                    ConvertFolderSelectedIndex(ThumbFileName(Q(FolderLabelNameIndex)), m_ThumbNailMode)
                                 End If
                                 ConvertstrMyFile(EnumThumbNailMode.MM_ListMode)
                             Else
@@ -359,7 +359,7 @@ Partial Public Class Thumbnail
 Rin:
                     If FlagFolderLabelNameSelected = True Then
                         If FolderLabelNameIndex >= 0 And FolderLabelNameIndex <= folderCount Then
-                            strFolderLabelName = ThumbFileName(CSelectedNum(FolderLabelNameIndex))
+                            strFolderLabelName = ThumbFileName(Q(FolderLabelNameIndex))
                         End If
                     Else
                         ReDim arrstrMyFile(m_SelectedTotalNum)
@@ -398,7 +398,7 @@ Rin:
                 If m_OldThumbNailMode <> EnumThumbNailMode.MM_ListMode Then
                     If FlagFolderLabelNameSelected = True Then
                         If FolderLabelNameIndex >= 0 And FolderLabelNameIndex <= folderCount Then
-                            strFolderLabelName = ThumbFileName(CSelectedNum(FolderLabelNameIndex))
+                            strFolderLabelName = ThumbFileName(Q(FolderLabelNameIndex))
                         End If
                     Else
                         ReDim arrstrMyFile(m_SelectedTotalNum)

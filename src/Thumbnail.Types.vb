@@ -129,10 +129,6 @@ Partial Public Class Thumbnail
     Dim currtxtRightPageNumLeft1 As Integer
     Dim currtxtRightPageNumTop1 As Integer
 
-    ' 選択したサムネイルの表示位置と写真番号
-    Dim CSelectedNum() As Integer
-    Dim ArrPicNum() As Integer
-
     Public m_emPicSlideViewInfo As PicSlideViewInfo
     Public m_PageSlideViewPageNumL As Integer
     Public m_FlagHatchBrush As Boolean

@@ -277,6 +277,22 @@ Namespace FreePhotomasterPro.NET
             End Using
         End Sub
 
+        ''' <summary>A folder tile chosen and the view switched to the detail list (一覧): the folder stays chosen.</summary>
+        <Fact>
+        Public Sub ChosenFolderStaysChosenInTheDetailList()
+            Dim main = MainWindow()
+            ChooseFolder(main, FolderWithSubfolder())
+            MouseOnFirstTile(main, "OnMouseDown", "OnMouseUp")
+            Try
+                TestSupport.Ui(Sub() main.CheckThumbNailMode4.Checked = True)
+                TestSupport.Pump(1500)
+                Assert.True(TestSupport.Ui(Function() main.FlagFolderLabelNameSelected))
+            Finally
+                TestSupport.Ui(Sub() main.CheckThumbNailMode1.Checked = True)
+                TestSupport.Pump(1500)
+            End Try
+        End Sub
+
         ''' <summary>A picture changed on disk and its tile refreshed (as the viewer does after turning it) shows its new size, in a folder with a subfolder too.</summary>
         <Fact>
         Public Sub RefreshedTileShowsThePicturesNewSize()
