@@ -369,6 +369,8 @@ Namespace FreePhotomasterPro.NET
             Next
             TestSupport.ShowFolderThumbnails(dir)
             Dim before = TestSupport.Ui(Function() String.Join("|", cPublicVar.PicArray) & "/" & cPublicVar.m_TotalpageNum & "/" & cPublicVar.TitleArray(1))
+            ' the ratio of the album's style slot that the thumbnail sheets borrow
+            TestSupport.Ui(Sub() cPublicVar.tmStyle(3, 0, 0).tmnRatio = 0.75F)
             OutputTest.PressOK(Of frmThumbNailPrint)(Function(f) f.btnOK, Sub(f)
                                                                                f.OptAllPic.Checked = True
                                                                                f.NumTate.Value = 2
@@ -391,6 +393,7 @@ Namespace FreePhotomasterPro.NET
             Assert.Contains("p1.jpg", OutputTest.PdfLines(pdf, 1))
             Assert.Contains("p5.jpg", OutputTest.PdfLines(pdf, 2))
             TestSupport.Ui(Sub() cPrinterSetting.PrintPreviewForm.Close())
+            Assert.Equal(0.75F, TestSupport.Ui(Function() cPublicVar.tmStyle(3, 0, 0).tmnRatio))
         End Sub
 
         ''' <summary>After an album print 袋とじ, the thumbnails still print one page a sheet, and the album print keeps 袋とじ.</summary>
