@@ -780,6 +780,33 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("基礎工 配筋", cPublicVar.TitleArray(1))
         End Sub
 
+        ''' <summary>The font size and name chosen while a photo on the last page has the focus go to that page's style, not to page 0's.</summary>
+        <Fact>
+        Public Sub PhotoFontChosenOnTheLastPageGoesToThatPagesStyle()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg", "d.jpg", "e.jpg", "f.jpg", "g.jpg", "h.jpg", "i.jpg", "j.jpg")
+            TestSupport.Ui(Sub() main.PageLast())
+            AlbumTest.WaitIdle()
+            ' page 0 gets a style of its own, so that a value written there does not reach the last page too
+            TestSupport.Ui(Sub()
+                               Dim p0 = cPublicVar.tmPageInfo(0)
+                               cPublicVar.tmStyle(p0.tmLayoutStyle, 3, p0.tmFlagSelectedPaper) = cPublicVar.tmStyle(p0.tmLayoutStyle, p0.tmSelectedPicSheetNum, p0.tmFlagSelectedPaper)
+                               cPublicVar.tmPageInfo(0).tmSelectedPicSheetNum = 3
+                           End Sub)
+            TestSupport.Ui(Sub() main.GetType().GetMethod("ExPicGotFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {0}))
+            Dim font = Function(pg As Integer) TestSupport.Ui(Function() cPublicVar.tmStyle(cPublicVar.tmPageInfo(pg).tmLayoutStyle, cPublicVar.tmPageInfo(pg).tmSelectedPicSheetNum, cPublicVar.tmPageInfo(pg).tmFlagSelectedPaper).tmPicFont)
+            Dim last = TestSupport.Ui(Function() cPublicVar.m_PageNumL)
+            Dim before = font(last), before0 = font(0)
+            TestSupport.Ui(Sub() main.ComboFontSize2.SelectedIndex = If(before.tmFontSize = 12, 7, 6))
+            AlbumTest.WaitIdle()
+            TestSupport.Ui(Sub() main.ComboFontName2.SelectedIndex = If(before.tmFontName = 1, 2, 1))
+            AlbumTest.WaitIdle()
+            Assert.Equal(If(before.tmFontSize = 12, 13, 12), font(last).tmFontSize)
+            Assert.Equal(If(before.tmFontName = 1, 2, 1), font(last).tmFontName)
+            Assert.Equal(before0.tmFontSize, font(0).tmFontSize)
+            Assert.Equal(before0.tmFontName, font(0).tmFontName)
+        End Sub
+
         ''' <summary>太字 on a title or comment with nothing selected leaves the other boxes of its kind enterable.</summary>
         <Fact>
         Public Sub BoldWithNothingSelectedLeavesTheOtherBoxesEnterable()
