@@ -838,9 +838,9 @@ Partial Public Class frmMakePanorama
             End If
         End If
         '-------------------
-        'm = bH2 n = bW2 
+        'm = 1 n = bW2 
         '-------------------
-        p1 = New PointF(bW2, bH2)
+        p1 = New PointF(bW2, m)
         nIndex += 1
         ReDim Preserve lppt(nIndex)
         lppt(nIndex) = p1

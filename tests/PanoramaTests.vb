@@ -125,6 +125,47 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' Both photos are joined on the line from (150, 20) to (190, 80), which meets the top and
+        ' right edges: the second photo (all blue) is laid over the first in the corner right of
+        ' the line, and the first (red | lime) stays on the rest.
+        <Fact>
+        Public Sub ALineMeetingTheTopAndRightEdgesLaysTheTopRightCornerOver()
+            Dim dir = TestSupport.NewFolder("pano")
+            Photo(IO.Path.Combine(dir, "1.jpg"), Color.Red, Color.Lime)
+            Photo(IO.Path.Combine(dir, "2.jpg"), Color.Blue, Color.Blue)
+            Dim main = PictureEditorTests.ShowFolder(dir)
+            Ui(Sub() main.btnAllSelect.PerformClick())
+            Ui(Sub() main.btnMakePanorama.PerformClick())
+            Pump(800)
+            Dim f = Ui(Function() My.MyProject.Forms.frmMakePanorama)
+            Try
+                Ui(Sub() f.btnNext1.PerformClick())
+                Pump(300)
+                For Each v In {1, 2}
+                    ClickPoint(f, v, 150, 20)
+                    ClickPoint(f, v, 190, 80)
+                Next
+                Dim joined As Bitmap = Nothing
+                TestSupport.Answer = Function(d)
+                                         If TypeOf d Is frmPanoramaSave AndAlso DirectCast(d, frmPanoramaSave).GethBitmap() <> 0 AndAlso joined Is Nothing Then
+                                             joined = PictureEditorTests.Pixels(DirectCast(d, frmPanoramaSave).GethBitmap())
+                                             d.BeginInvoke(New MethodInvoker(Sub() d.Close()))
+                                             Return True
+                                         End If
+                                         Return False
+                                     End Function
+                Ui(Sub() f.btnPanoramaSave.PerformClick())
+                Assert.NotNull(joined)
+                Assert.True(Near(joined.GetPixel(190, 10), 0, 0, 255))
+                Assert.True(Near(joined.GetPixel(170, 60), 0, 255, 0))
+            Finally
+                TestSupport.Answer = Nothing
+                Ui(Sub() f.Close())
+                Ui(Sub() main.btnAllReset.PerformClick())
+                Pump(2000)
+            End Try
+        End Sub
+
         ' The file-size box of the save dialog takes digits and '.', and drops letters, those from
         ' "a" to "i" too.
         <Fact>
