@@ -670,6 +670,25 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ' Picture 1 cut from page 1 of 3, comments numbered: the frames show the comments moved up.
+        <Fact>
+        Public Sub PictureCutOnAPageBeforeTheLastShowsTheCommentMovedIntoItsFrameRenumbered()
+            Dim main = AlbumTest.Start()
+            Dim old = TestSupport.Ui(Function() mPicNum.m_CommentShowMultiSelect)
+            TestSupport.Ui(Sub() mPicNum.m_CommentShowMultiSelect = mPicNum.EnumShowSelect.mm_OnlyPicNum)
+            Try
+                Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
+                AlbumTest.AddPictures(main, Enumerable.Range(1, 2 * per + 1).Select(Function(i) "p" & i & ".jpg").ToArray())
+                TestSupport.Ui(Sub() cPublicVar.CommentArray(2) &= " b")
+                AlbumEditTest.SelectPictures(1)
+                AlbumEditTest.ClickItem(main, "mnuPictureEdit_Click", main.mnuPictureEdit4)
+                ' picture 2's comment moves into the first frame under number 1
+                Assert.Equal(TestSupport.Ui(Function() cPublicVar.CommentArray(1)), TestSupport.Ui(Function() main.ExComment(0).Text))
+            Finally
+                TestSupport.Ui(Sub() mPicNum.m_CommentShowMultiSelect = old)
+            End Try
+        End Sub
+
         <Fact>
         Public Sub TitleWithACharacterOutsideShiftJISKeepsItsRichText()
             Dim main = AlbumTest.Start()
