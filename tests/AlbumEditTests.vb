@@ -122,6 +122,23 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        ' The small drawing of picture 1 holds a pasted picture in its second place, the first empty.
+        <Fact>
+        Public Sub CopiedPagePastedBehindKeepsASmallDrawingsPictureBehindAnEmptyPlace()
+            Dim main = AlbumTest.Start()
+            Dim per = TestSupport.Ui(Function() cPageAttribute.GetKosu(1))
+            AlbumTest.AddPictures(main, Enumerable.Range(1, per + 1).Select(Function(i) "p" & i & ".jpg").ToArray())
+            TestSupport.Ui(Sub()
+                               cAlbumObjectDraw.m_colClipPic(1).Add("2", New cClipPic With {.FileName = "c00001.jpg"})
+                               cAlbumObjectArray.ClipPicArray(1, 1) = 2
+                           End Sub)
+            AlbumEditTest.SelectPage(1)
+            AlbumTest.Click(main, "mnuPageCopy_Click")
+            AlbumTest.Click(main, "mnuPasteBackward_Click")
+            ' the pasted page's small drawing has the picture too
+            Assert.Equal(2, TestSupport.Ui(Function() cAlbumObjectDraw.m_colClipPic(1).Count))
+        End Sub
+
         <Fact>
         Public Sub CutPagePastedBehindAndPageMovedBackChangeThePageOrder()
             Dim main = AlbumTest.Start()
