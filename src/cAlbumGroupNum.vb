@@ -388,7 +388,7 @@ Module cAlbumGroupNum
             tmpPageInfoIndexC = 1
             lrC = 1
             tmpArrayKosu = tmpTotalKosu
-        ElseIf cPublicVar.LayoutType = cPublicVar.LayoutPage.Single_DoublePage Then
+        ElseIf tmpLayoutType = cPublicVar.LayoutPage.Single_DoublePage Then
 
             tmpPageInfoIndexC = 1
             lrC = 2

@@ -252,6 +252,19 @@ Namespace FreePhotomasterPro.NET
             AlbumTest.Click(main, "mnu10Group_Click")
         End Sub
 
+        ' Groups 11 to 15 are copies of group 1 (複ページ), also when group 2 is shown in 見開き.
+        <Fact>
+        Public Sub FifteenGroupsTakeGroupOnesLayoutNotTheShownOnes()
+            Dim main = AlbumTest.Start()
+            AlbumTest.SelectGroup(main, 1)
+            AlbumTest.Click(main, "見開き表示ToolStripMenuItem_Click")
+            AlbumGroupTest.AnswerOK()
+            AlbumTest.Click(main, "mnu15Group_Click")
+            AlbumTest.SelectGroup(main, 12)
+            Assert.Equal("Single_DoublePage 1", TestSupport.Ui(Function() cPublicVar.LayoutType.ToString() & " " & cPublicVar.m_PageNumL))
+            AlbumTest.Click(main, "mnu10Group_Click")
+        End Sub
+
         <Fact>
         Public Sub ShowOrderPutsTheChosenGroupFirstAndKeepsItsPictures()
             Dim main = AlbumTest.Start()
