@@ -852,68 +852,62 @@ Partial Public Class frmFormat
                     Call CenterComboText(ComboFHeight)
                     Call CenterComboText(ComboFooterLogoHeight)
                     chkFooterAutoSize.Checked = GetFooterAutoSize(emPageNum)
-                End If
+                    lblFooterLogoRegged.Text = "登録状況： 未登録"
+                    strBuff = GetRegHeaderFooterLogoFileName(EnumPHFTC.mm_TextFooter)
+                    If strBuff <> String.Empty Then
+                        lblFooterLogoRegged.Text = "登録状況： 登録済"
+                    End If
+                    lblFooterLogoRegged.Refresh()
+                    OptFooterLogoShow.Checked = GetFooterLogoFlagShow(emPageNum)
+                    OptFooterLogoNotShow.Checked = Not GetFooterLogoFlagShow(emPageNum)
+                    SetstrItems(strTemp, 2)
+                    With ComboFooterLogoHeight
+                        .Visible = False
+                        .Items.Clear()
+                        .BeginUpdate()
+                        .Items.AddRange(strTemp)
+                        .EndUpdate()
+                        ' Same mapping as the header list: index = stored footer logo height - 2. For
+                        ' example, 3 selects the second entry. Values below 1 or beyond the end of the
+                        ' list throw ArgumentOutOfRangeException.
+                        .SelectedIndex = GetFooterLogoHeight(emPageNum) - 2
+                        .Visible = True
+                        .Refresh()
+                    End With
+                    SetComboHF(EnumPHFTC.mm_TextFooter)
+                    SetComboHFHeight(EnumPHFTC.mm_TextFooter)
 
-                ' This logo block sits outside the FlagTab(4) check, so unlike the header tab it
-                ' runs on every call with NN = 4. The registration label, the show/hide options,
-                ' the height list and both logo alignment lists are rebuilt and reread from
-                ' emPageNum each time the footer tab is filled. Any choice made in these controls
-                ' and not yet stored is replaced.
-                lblFooterLogoRegged.Text = "登録状況： 未登録"
-                strBuff = GetRegHeaderFooterLogoFileName(EnumPHFTC.mm_TextFooter)
-                If strBuff <> String.Empty Then
-                    lblFooterLogoRegged.Text = "登録状況： 登録済"
+                    With ComboFooterLogoAlignH
+                        .Visible = False
+                        .Items.Clear()
+                        .Items.Add("左詰め")
+                        .Items.Add("右詰め")
+                        .Items.Add("中央")
+                        ' Same rule as the header logo: an unmatched alignment leaves the list blank.
+                        ' The Case indexes must follow the item order left, right, centre.
+                        Select Case GetFooterLogoAlignH(emPageNum)
+                            Case nAlignH.mm_hLeft : .SelectedIndex = 0
+                            Case nAlignH.mm_hRight : .SelectedIndex = 1
+                            Case nAlignH.mm_Center : .SelectedIndex = 2
+                        End Select
+                        .Visible = True
+                        .Refresh()
+                    End With
+                    With ComboFooterLogoAlignV
+                        .Visible = False
+                        .Items.Clear()
+                        .Items.Add("上詰め")
+                        .Items.Add("下詰め")
+                        .Items.Add("中央")
+                        Select Case GetFooterLogoAlignV(emPageNum)
+                            Case nAlignV.mm_vUp : .SelectedIndex = 0
+                            Case nAlignV.mm_vDown : .SelectedIndex = 1
+                            Case nAlignV.mm_vCenter : .SelectedIndex = 2
+                        End Select
+                        .Visible = True
+                        .Refresh()
+                    End With
                 End If
-                lblFooterLogoRegged.Refresh()
-                OptFooterLogoShow.Checked = GetFooterLogoFlagShow(emPageNum)
-                OptFooterLogoNotShow.Checked = Not GetFooterLogoFlagShow(emPageNum)
-                SetstrItems(strTemp, 2)
-                With ComboFooterLogoHeight
-                    .Visible = False
-                    .Items.Clear()
-                    .BeginUpdate()
-                    .Items.AddRange(strTemp)
-                    .EndUpdate()
-                    ' Same mapping as the header list: index = stored footer logo height - 2. For
-                    ' example, 3 selects the second entry. Values below 1 or beyond the end of the
-                    ' list throw ArgumentOutOfRangeException.
-                    .SelectedIndex = GetFooterLogoHeight(emPageNum) - 2
-                    .Visible = True
-                    .Refresh()
-                End With
-                SetComboHF(EnumPHFTC.mm_TextFooter)
-                SetComboHFHeight(EnumPHFTC.mm_TextFooter)
-
-                With ComboFooterLogoAlignH
-                    .Visible = False
-                    .Items.Clear()
-                    .Items.Add("左詰め")
-                    .Items.Add("右詰め")
-                    .Items.Add("中央")
-                    ' Same rule as the header logo: an unmatched alignment leaves the list blank.
-                    ' The Case indexes must follow the item order left, right, centre.
-                    Select Case GetFooterLogoAlignH(emPageNum)
-                        Case nAlignH.mm_hLeft : .SelectedIndex = 0
-                        Case nAlignH.mm_hRight : .SelectedIndex = 1
-                        Case nAlignH.mm_Center : .SelectedIndex = 2
-                    End Select
-                    .Visible = True
-                    .Refresh()
-                End With
-                With ComboFooterLogoAlignV
-                    .Visible = False
-                    .Items.Clear()
-                    .Items.Add("上詰め")
-                    .Items.Add("下詰め")
-                    .Items.Add("中央")
-                    Select Case GetFooterLogoAlignV(emPageNum)
-                        Case nAlignV.mm_vUp : .SelectedIndex = 0
-                        Case nAlignV.mm_vDown : .SelectedIndex = 1
-                        Case nAlignV.mm_vCenter : .SelectedIndex = 2
-                    End Select
-                    .Visible = True
-                    .Refresh()
-                End With
                 FlagTab(4) = True
         End Select
         ' FlagCombo is cleared for every NN, including values with no matching Case.

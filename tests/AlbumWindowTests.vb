@@ -816,6 +816,33 @@ Namespace FreePhotomasterPro.NET
             Assert.NotEqual(0, cPublicVar.m_HeaderFooterLogoInfo.HeaderLogoInfo.hBitmap)
         End Sub
 
+        ''' <summary>Footer logo choices not yet stored outlast a visit to the header tab, as the header's do.</summary>
+        <Fact>
+        Public Sub FooterLogoChoicesOutlastAVisitToAnotherTab()
+            Dim main = MainWindow()
+            TestSupport.FreshSettings()
+            Dim closed = Post(main, Sub() main.ロゴマークToolStripButton2.PerformClick())
+            Dim notice = WaitForm("frmLogoNotice")
+            Ui(Sub() CType(notice, frmLogoNotice).btnRegist.PerformClick())
+            Dim fmt = CType(WaitForm("frmFormat"), frmFormat)
+            Dim chosen = Ui(Function()
+                                fmt.SSTab3.SelectedIndex = 4
+                                fmt.OptFooterLogoShow.Checked = Not fmt.OptFooterLogoShow.Checked
+                                fmt.ComboFooterLogoHeight.SelectedIndex = (fmt.ComboFooterLogoHeight.SelectedIndex + 1) Mod 3
+                                fmt.ComboFooterLogoAlignH.SelectedIndex = (fmt.ComboFooterLogoAlignH.SelectedIndex + 1) Mod 3
+                                fmt.ComboFooterLogoAlignV.SelectedIndex = (fmt.ComboFooterLogoAlignV.SelectedIndex + 1) Mod 3
+                                Return {fmt.OptFooterLogoShow.Checked, fmt.ComboFooterLogoHeight.Text, fmt.ComboFooterLogoAlignH.SelectedIndex, fmt.ComboFooterLogoAlignV.SelectedIndex}
+                            End Function)
+            Dim back = Ui(Function()
+                              fmt.SSTab3.SelectedIndex = 3
+                              fmt.SSTab3.SelectedIndex = 4
+                              Return {fmt.OptFooterLogoShow.Checked, fmt.ComboFooterLogoHeight.Text, fmt.ComboFooterLogoAlignH.SelectedIndex, fmt.ComboFooterLogoAlignV.SelectedIndex}
+                          End Function)
+            Assert.Equal(chosen, back)
+            Ui(Sub() fmt.btnCancel.PerformClick())
+            WaitUntil(closed, "format dialog closed")
+        End Sub
+
     End Class
 
     ''' <summary>The search result window steps through the album's matches with 次を検索.</summary>
