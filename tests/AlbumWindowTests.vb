@@ -273,6 +273,31 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("I15 10 C0", read)
         End Sub
 
+        ' A new item typed on a row showing the blank entry, slot 0 being blank as in older cover files,
+        ' goes after the last candidate, in the candidates and the lists alike.
+        <Fact>
+        Public Sub ItemTypedOnABlankRowGoesAfterTheLastCandidate()
+            Dim main = MainWindow()
+            Dim closed = Post(main, Sub() main.表紙設定.PerformClick())
+            Dim cover = CType(WaitForm("frmCover"), frmCover)
+            Dim flagCombo = GetType(frmCover).GetField("FlagCombo", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Dim before = Ui(Function()
+                                cover.emCoverItemCandidates(0) = ""
+                                cover.ComboItem0.SelectedIndex = 0
+                                ' typed text leaves the list with no entry chosen, which is no choice of the user's
+                                flagCombo.SetValue(cover, True)
+                                cover.ComboItem0.SelectedIndex = -1
+                                cover.ComboItem0.Text = "測点"
+                                flagCombo.SetValue(cover, False)
+                                Return CType(cover.emCoverItemCandidates.Clone(), String())
+                            End Function)
+            Ui(Sub() GetType(Control).GetMethod("OnLeave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(cover.ComboItem0, {EventArgs.Empty}))
+            Assert.Equal(before.Concat({"測点"}), Ui(Function() cover.emCoverItemCandidates))
+            Assert.Equal(before.Length + 1, Ui(Function() cover.ComboItem9.Items.Count))
+            Ui(Sub() cover.btnCancel.PerformClick())
+            WaitUntil(closed, "cover closed")
+        End Sub
+
     End Class
 
     ''' <summary>A cover row switched on is drawn in the window colour; the cover preview opens.</summary>
