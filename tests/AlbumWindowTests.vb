@@ -1098,6 +1098,33 @@ Namespace FreePhotomasterPro.NET
             Assert.Contains("Concrete", footer)
         End Sub
 
+        ''' <summary>There the font size chosen while a photo on the last page has the focus goes to that page's style, not to page 0's.</summary>
+        <Fact>
+        Public Sub PhotoFontSizeChosenThereOnTheLastPageGoesToThatPagesStyle()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg", "d.jpg", "e.jpg", "f.jpg", "g.jpg", "h.jpg", "i.jpg", "j.jpg")
+            Ui(Sub() main.アルバム欄分割表示ToolStripButton1.PerformClick())
+            Dim album = CType(WaitForm("frmAlbum"), frmAlbum)
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            Ui(Sub() cAlbum1.ShowIndicatedPage(cPublicVar.m_TotalpageNum, True, True))
+            WaitUntil(Function() Not cAlbumLayout.m_FlagDraw, "album drawn")
+            ' page 0 gets a style of its own, so that a value written there does not reach the last page too
+            Ui(Sub()
+                   Dim p0 = cPublicVar.tmPageInfo(0)
+                   cPublicVar.tmStyle(p0.tmLayoutStyle, 3, p0.tmFlagSelectedPaper) = cPublicVar.tmStyle(p0.tmLayoutStyle, p0.tmSelectedPicSheetNum, p0.tmFlagSelectedPaper)
+                   cPublicVar.tmPageInfo(0).tmSelectedPicSheetNum = 3
+               End Sub)
+            Dim font = Function(pg As Integer) Ui(Function() cPublicVar.tmStyle(cPublicVar.tmPageInfo(pg).tmLayoutStyle, cPublicVar.tmPageInfo(pg).tmSelectedPicSheetNum, cPublicVar.tmPageInfo(pg).tmFlagSelectedPaper).tmPicFont.tmFontSize)
+            Dim last = cPublicVar.m_PageNumL, before = font(last), before0 = font(0)
+            Ui(Sub()
+                   MouseDownOn(album.ExPic(0))
+                   album.ComboFontSize2.SelectedIndex = If(before = 12, 7, 6)
+               End Sub)
+            Ui(Sub() main.btnWindow.PerformClick())
+            WaitUntil(Function() Not IsShown("frmAlbum"), "split window closed")
+            Assert.Equal({If(before = 12, 13, 12), before0}, {font(last), font(0)})
+        End Sub
+
         ''' <summary>There ページ番号 and 罫線 show the page numbers and comment rules that the album draws.</summary>
         <Fact>
         Public Sub PageNumberAndRuleBoxesThereShowWhatTheAlbumDraws()
