@@ -807,6 +807,26 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal(before0.tmFontName, font(0).tmFontName)
         End Sub
 
+        ''' <summary>A comment's font size changed on the right page of a spread leaves the left page's comments at the left page's size.</summary>
+        <Fact>
+        Public Sub CommentSizeChangedOnTheRightPageLeavesTheLeftPagesSize()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg", "d.jpg", "e.jpg", "f.jpg", "g.jpg", "h.jpg", "i.jpg", "j.jpg")
+            Dim left = TestSupport.Ui(Function() cPublicVar.m_PageNumL)
+            ' the left page gets a style of its own, so that the right page's size does not reach it too
+            TestSupport.Ui(Sub()
+                               Dim p = cPublicVar.tmPageInfo(left)
+                               cPublicVar.tmStyle(p.tmLayoutStyle, 3, p.tmFlagSelectedPaper) = cPublicVar.tmStyle(p.tmLayoutStyle, p.tmSelectedPicSheetNum, p.tmFlagSelectedPaper)
+                               cPublicVar.tmPageInfo(left).tmSelectedPicSheetNum = 3
+                           End Sub)
+            Dim before = TestSupport.Ui(Function() main.ExComment(0).Font.Size)
+            Dim right = TestSupport.Ui(Function() main.ExComment(cPageAttribute.GetKosu(left)))
+            TestSupport.Ui(Sub() main.GetType().GetMethod("ExComment_Enter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {right, EventArgs.Empty}))
+            TestSupport.Ui(Sub() main.ComboFontSize2.SelectedIndex = If(cPageAttribute.GetCommentFontSize(left + 1) = 12, 7, 6))
+            AlbumTest.WaitIdle()
+            Assert.Equal(before, TestSupport.Ui(Function() main.ExComment(0).Font.Size))
+        End Sub
+
         ''' <summary>太字 on a title or comment with nothing selected leaves the other boxes of its kind enterable.</summary>
         <Fact>
         Public Sub BoldWithNothingSelectedLeavesTheOtherBoxesEnterable()
