@@ -620,6 +620,19 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        ''' <summary>The frame around a picture whose title starts left of it and whose caption starts right of its left edge reaches the caption's right edge.</summary>
+        <Fact>
+        Public Sub FrameAroundTitleLeftOfThePictureReachesTheCaptionsRightEdge()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, "a.jpg", "b.jpg")
+            Dim r = TestSupport.Ui(Function()
+                                       main.ExTitle(0).Left = main.ExPic(0).Left - 5
+                                       main.ExComment(0).Left = main.ExPic(0).Left + 20
+                                       Return {main.ExComment(0).Right, cAlbum2.GetWholeSelectedRect(cPublicVar.m_PageNumL, 0, 0, 0, 0, 0).intRight}
+                                   End Function)
+            Assert.Equal(r(0), r(1))
+        End Sub
+
     End Class
 
     ''' <summary>Pictures copied into the album: the progress window, a picture that cannot be copied.</summary>
