@@ -812,19 +812,22 @@ Namespace FreePhotomasterPro.NET
         Public Sub CommentSizeChangedOnTheRightPageLeavesTheLeftPagesSize()
             Dim main = AlbumTest.Start()
             AlbumTest.AddPictures(main, "a.jpg", "b.jpg", "c.jpg", "d.jpg", "e.jpg", "f.jpg", "g.jpg", "h.jpg", "i.jpg", "j.jpg")
-            Dim left = TestSupport.Ui(Function() cPublicVar.m_PageNumL)
+            Dim left = TestSupport.Ui(Function() cPublicVar.m_PageNumL), sheet = 0
             ' the left page gets a style of its own, so that the right page's size does not reach it too
             TestSupport.Ui(Sub()
                                Dim p = cPublicVar.tmPageInfo(left)
+                               sheet = p.tmSelectedPicSheetNum
                                cPublicVar.tmStyle(p.tmLayoutStyle, 3, p.tmFlagSelectedPaper) = cPublicVar.tmStyle(p.tmLayoutStyle, p.tmSelectedPicSheetNum, p.tmFlagSelectedPaper)
                                cPublicVar.tmPageInfo(left).tmSelectedPicSheetNum = 3
                            End Sub)
             Dim before = TestSupport.Ui(Function() main.ExComment(0).Font.Size)
             Dim right = TestSupport.Ui(Function() main.ExComment(cPageAttribute.GetKosu(left)))
             TestSupport.Ui(Sub() main.GetType().GetMethod("ExComment_Enter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, New Object() {right, EventArgs.Empty}))
-            TestSupport.Ui(Sub() main.ComboFontSize2.SelectedIndex = If(cPageAttribute.GetCommentFontSize(left + 1) = 12, 7, 6))
+            TestSupport.Ui(Sub() main.ComboFontSize2.SelectedIndex = If(cPageAttribute.GetCommentFontSize(left + 1) = 14, 9, 8))
             AlbumTest.WaitIdle()
-            Assert.Equal(before, TestSupport.Ui(Function() main.ExComment(0).Font.Size))
+            Dim after = TestSupport.Ui(Function() main.ExComment(0).Font.Size)
+            TestSupport.Ui(Sub() cPublicVar.tmPageInfo(left).tmSelectedPicSheetNum = sheet)
+            Assert.Equal(before, after)
         End Sub
 
         ''' <summary>太字 on a title or comment with nothing selected leaves the other boxes of its kind enterable.</summary>
