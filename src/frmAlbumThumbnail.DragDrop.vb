@@ -306,7 +306,7 @@ Partial Public Class frmAlbumThumbnail
             End If
 
             ' The target page is brought into view before the drop is applied.
-            If IsPageVisible(TargetIndex) = False Then
+            If IsPageVisible(PageNum) = False Then
                 Call cAlbum1.ShowIndicatedPage(PageNum, True, True)
             End If
 

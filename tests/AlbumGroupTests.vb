@@ -564,6 +564,40 @@ Namespace FreePhotomasterPro.NET
             Assert.Empty(AlbumTest.Dialogs)
         End Sub
 
+        <Fact>
+        Public Sub ThumbnailDroppedInTheOverviewOnAPictureOfAPageNotShownGoesBeforeThatPicture()
+            Dim main = AlbumTest.Start()
+            AlbumTest.AddPictures(main, Enumerable.Range(1, 12).Select(Function(i) "a" & i & ".jpg").ToArray())
+            ' pages 3 and 4 shown: picture 3 lies on page 1, and its number is that of a page shown
+            TestSupport.Ui(Sub() cAlbum1.ShowIndicatedPage(3, True, True))
+            AlbumTest.WaitIdle()
+            ShowPictures("x1.jpg")
+            TestSupport.Ui(Sub() main.btnAllSelect_Click(main.btnAllSelect, EventArgs.Empty))
+            TestSupport.Ui(Sub() main.アルバム欄詳細表示ToolStripButton2.PerformClick())
+            AlbumTest.WaitIdle()
+            Dim overview = TestSupport.Ui(Function() My.MyProject.Forms.frmAlbumThumbnail)
+            AlbumTest.Responders("PicAdd") = Sub(f)
+                                                 AlbumGroupTest.WhenShown(f)
+                                                 CType(f, PicAdd).btnAdd.PerformClick()
+                                             End Sub
+            ' the thumbnail is dropped on picture 3 in the list
+            TestSupport.Ui(Sub()
+                               Dim list = overview.picThumbNailDetail, flags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                               Dim index = GetType(frmAlbumThumbnail).GetMethod("GetDragIndex", flags)
+                               Dim p = (From y In Enumerable.Range(0, list.Height \ 8) From x In Enumerable.Range(0, list.Width \ 8)
+                                        Where CInt(index.Invoke(overview, New Object() {CSng(x * 8), CSng(y * 8)})) = 3
+                                        Select list.PointToScreen(New Point(x * 8, y * 8))).First()
+                               cPublicVar.m_FlagThumbNailPicDragDrop = True
+                               Dim e As New DragEventArgs(New DataObject(DataFormats.FileDrop, New String() {"x"}), 0, p.X, p.Y, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.Copy)
+                               GetType(frmAlbumThumbnail).GetMethod("picThumbNailDetail_DragDrop", flags).Invoke(overview, New Object() {list, e})
+                               cPublicVar.m_FlagThumbNailPicDragDrop = False
+                               overview.Close()
+                           End Sub)
+            AlbumTest.WaitIdle()
+            Dim pics = AlbumTest.Pictures()
+            Assert.EndsWith("x1.jpg", pics(2))
+        End Sub
+
     End Class
 
 End Namespace
