@@ -203,10 +203,10 @@ Namespace FreePhotomasterPro.NET
             Assert.Equal("前の写真の説明", TestSupport.Ui(Function() cPublicVar.CommentArray(2)))
         End Sub
 
-        ' An album filling page 1 and one photo more on page 2, the title shown on one of the two
-        ' pages only (the other laid out by a copy of page 1's layout without title), CommentInfo
-        ' opened on the first photo.
-        Private Shared Function OpenWithTitleOnOnePage(ByVal titleOnPage As Integer, ByRef main As Thumbnail, ByRef shown As Task) As CommentInfo
+        ' An album filling page 1 and one photo more on page 2, the title (with hideComment, the
+        ' comment) shown on one of the two pages only (the other laid out by a copy of page 1's
+        ' layout without it), CommentInfo opened on the first photo.
+        Private Shared Function OpenWithTitleOnOnePage(ByVal titleOnPage As Integer, ByRef main As Thumbnail, ByRef shown As Task, Optional ByVal hideComment As Boolean = False) As CommentInfo
             main = AlbumTest.Start()
             AlbumTest.Responders("CommentInfo") = Sub(f)
                                                   End Sub
@@ -217,7 +217,12 @@ Namespace FreePhotomasterPro.NET
                                Dim pg = cPublicVar.tmPageInfo(1)
                                Dim other = If(pg.tmLayoutStyle = 1, 2, 1)
                                cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper) = cPublicVar.tmStyle(pg.tmLayoutStyle, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper)
-                               cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper).tmFlagTitle = False
+                               If hideComment Then
+                                   cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper).tmFlagComment = False
+                                   cPublicVar.CommentArray(n - 1) = "隠れた説明"
+                               Else
+                                   cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper).tmFlagTitle = False
+                               End If
                                cPublicVar.tmPageInfo(3 - titleOnPage).tmLayoutStyle = other
                            End Sub)
             Assert.Equal(2, TestSupport.Ui(Function() cPageAttribute.GetPicPageNum(n)))
@@ -265,22 +270,9 @@ Namespace FreePhotomasterPro.NET
         ' the comment typed afterwards keeps to its photo.
         <Fact>
         Public Sub CommentTypedAfterCopyingFromAPageWithoutCommentsIsKept()
-            Dim main = AlbumTest.Start()
-            AlbumTest.Responders("CommentInfo") = Sub(f)
-                                                  End Sub
-            Dim dir = TestSupport.NewFolder("ci")
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = OpenWithTitleOnOnePage(2, main, shown, hideComment:=True)
             Dim n = TestSupport.Ui(Function() cPageAttribute.GetKosu(1)) + 1
-            AlbumTest.AddFiles(main, Enumerable.Range(1, n).Select(Function(i) TestSupport.MakePicture(IO.Path.Combine(dir, i & ".jpg"), 160, 120, Color.Red)).ToArray())
-            TestSupport.Ui(Sub()
-                               Dim pg = cPublicVar.tmPageInfo(1)
-                               Dim other = If(pg.tmLayoutStyle = 1, 2, 1)
-                               cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper) = cPublicVar.tmStyle(pg.tmLayoutStyle, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper)
-                               cPublicVar.tmStyle(other, pg.tmSelectedPicSheetNum, pg.tmFlagSelectedPaper).tmFlagComment = False
-                               cPublicVar.tmPageInfo(1).tmLayoutStyle = other
-                               cPublicVar.CommentArray(n - 1) = "隠れた説明"
-                           End Sub)
-            Dim shown As Task = Nothing
-            Dim ci = CommentInfoTest.Open(main, shown)
             Try
                 TestSupport.Ui(Sub()
                                    For i = 2 To n : ci.btnForward.PerformClick() : Next
