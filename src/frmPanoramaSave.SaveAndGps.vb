@@ -115,7 +115,7 @@ Partial Public Class frmPanoramaSave
         Return True
     End Function
 
-    Private Sub PanoramaSave(ByVal strSaveFilePath As String)
+    Private Function PanoramaSave(ByVal strSaveFilePath As String) As Boolean
         Dim strDummySaveFilePath As String
         Dim rtn As Integer
         Dim udtPictureInfo As cAPIFunctions.PictureInfo
@@ -142,10 +142,10 @@ Partial Public Class frmPanoramaSave
 
         'Shift-JIS判定可能なフォルダ名に変更
         If Not cCheckShiftJIF.CheckShiftJIS(strSaveFilePath) Then
-            ' If no Shift-JIS-safe name can be made, nothing is saved. The waiting panel stays
-            ' shown until the caller hides it.
+            ' If no Shift-JIS-safe name can be made, nothing is saved and False is returned. The
+            ' waiting panel stays shown until the caller hides it.
             If Not cGPS.MakeShiftJisNameFile(strSaveFilePath, blnChangeFolderPath) Then
-                Exit Sub
+                Return False
             End If
         End If
 
@@ -243,7 +243,8 @@ Partial Public Class frmPanoramaSave
                 End If
             Next n
         End If
-    End Sub
+        Return True
+    End Function
 
     Private Sub PanelWaitingMessage_Paint(sender As System.Object, e As System.Windows.Forms.PaintEventArgs) Handles PanelWaitingMessage.Paint
         Dim msg As String
@@ -689,9 +690,14 @@ Partial Public Class frmPanoramaSave
             End If
 
             Me.Cursor = Cursors.WaitCursor
-            Call PanoramaSave(strFileName)
+            If Not PanoramaSave(strFileName) Then
+                Me.Cursor = Cursors.Default
+                Call HideWaitingMessage()
+                cDialog.Dispose()
+                Exit Sub
+            End If
             Me.Cursor = Cursors.Default
-            ' Set after PanoramaSave returns, whichever way it exited.
+            ' Set only after PanoramaSave has saved the file.
             frmMakePanorama.emFlagPanoramaSaveDone = True
             Call HideWaitingMessage()
             If emFlagOpenFolderAfterSave = True Then

@@ -89,7 +89,11 @@ Partial Public Class frmPanoramaSave
 
         Me.Cursor = Cursors.WaitCursor
 
-        PanoramaSave(SavePath)
+        If Not PanoramaSave(SavePath) Then
+            Me.Cursor = Cursors.Default
+            HideWaitingMessage()
+            Exit Sub
+        End If
 
         Me.Cursor = Cursors.Default
 
