@@ -97,6 +97,10 @@ Public Class frmWhatisMeasure
         Dim PPVBackup As Integer
 
         Dim strPicFolderPathBackup As String
+        Dim flagPrintFolderSelectBackup As Boolean
+        Dim typePrintLayoutBackup As PrintType
+        Dim flagShowCoverBackup As Boolean
+        Dim flagGroupTabOutPutBackup() As Boolean
         '-----------------------------------------
 
         '現在の写真ファイル名配列をバックアップする
@@ -175,6 +179,10 @@ Public Class frmWhatisMeasure
         PPVBackup = cPageAttribute.GetPPV(0)
 
         strPicFolderPathBackup = mstrPath
+        flagPrintFolderSelectBackup = m_FlagPrintFolderSelect
+        typePrintLayoutBackup = m_PrintLayoutType
+        flagShowCoverBackup = m_FlagShowCover
+        flagGroupTabOutPutBackup = m_GroupTabOutPut
 
 
         '-----------------------------------------------------
@@ -273,6 +281,10 @@ Public Class frmWhatisMeasure
             LastPicNum = numLastPicNumBackup
 
             mstrPath = strPicFolderPathBackup
+            m_FlagPrintFolderSelect = flagPrintFolderSelectBackup
+            m_PrintLayoutType = typePrintLayoutBackup
+            m_FlagShowCover = flagShowCoverBackup
+            m_GroupTabOutPut = flagGroupTabOutPutBackup
 
             ' This must run before tmPageInfo is restored, because the index still comes from the
             ' sample page 0 and so hits the same slot that was overwritten.
@@ -339,6 +351,10 @@ Public Class frmWhatisMeasure
         LastPicNum = numLastPicNumBackup
 
         mstrPath = strPicFolderPathBackup
+        m_FlagPrintFolderSelect = flagPrintFolderSelectBackup
+        m_PrintLayoutType = typePrintLayoutBackup
+        m_FlagShowCover = flagShowCoverBackup
+        m_GroupTabOutPut = flagGroupTabOutPutBackup
 
         ' As in the cancel branch, the style fields go back while tmPageInfo(0) still names the
         ' sample slot, and only then is tmPageInfo restored.

@@ -932,6 +932,37 @@ Namespace FreePhotomasterPro.NET
             End Try
         End Sub
 
+        <Fact>
+        Public Sub CancellingTheSampleGivesTheAlbumItsPrintSettingsBack()
+            Dim main As Thumbnail = Nothing, shown As Task = Nothing
+            Dim ci = CommentInfoTest.OpenOnNewAlbum(main, shown)
+            AlbumTest.Responders("frmWhatisMeasure") = Sub(d)
+                                                       End Sub
+            Dim settings = Function() TestSupport.Ui(Function() cPrinterSetting.m_FlagPrintFolderSelect & "/" & cPrinterSetting.m_PrintLayoutType & "/" & cPrinterSetting.m_FlagShowCover & "/" & String.Join("|", cPublicVar.m_GroupTabOutPut))
+            TestSupport.Ui(Sub()
+                               cPrinterSetting.m_FlagPrintFolderSelect = True
+                               cPrinterSetting.m_PrintLayoutType = cPrinterSetting.PrintType.DoublePrint
+                               cPrinterSetting.m_FlagShowCover = True
+                               cPublicVar.m_GroupTabOutPut = Enumerable.Range(0, cAlbumMultiShow.m_AlbumTabNum).Select(Function(i) i = 1).ToArray()
+                           End Sub)
+            Dim before = settings()
+            Dim w As frmWhatisMeasure = Nothing, wShown As Task = Nothing
+            Try
+                wShown = BlackboardTests.ShowModal(Sub() ci.mnuWhatsMeasure.PerformClick(), Function() My.MyProject.Forms.frmWhatisMeasure)
+                w = TestSupport.Ui(Function() My.MyProject.Forms.frmWhatisMeasure)
+                TestSupport.Ui(Sub() w.Pic.Image = New Bitmap(30, 20))
+                OutputTest.PressOK(Of frmPrintSetting)(Function(f) f.btnCancel)
+                TestSupport.Ui(Sub() w.btnPrint.PerformClick())
+                Assert.Equal(before, settings())
+            Finally
+                If wShown IsNot Nothing Then
+                    TestSupport.Ui(Sub() w.btnClose.PerformClick())
+                    Assert.True(wShown.Wait(20000), "frmWhatisMeasure did not close")
+                End If
+                CommentInfoTest.Close(ci, shown)
+            End Try
+        End Sub
+
     End Class
 
 End Namespace
