@@ -152,7 +152,7 @@ Partial Module mObjectCommon
 
                         TextBoxSelectedMode = SelectedMode.mm_Input
                         ReDim SelectedObjectClass(1, 0)
-                        SelectedObjectClass(0, 0) = InitFontSize
+                        SelectedObjectClass(0, 0) = 11
                         SelectedObjectClass(1, 0) = LineBalloonNum(Index)
 
                     Case EnumObjectSelect.mm_TateTextBox
